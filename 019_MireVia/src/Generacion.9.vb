@@ -1,0 +1,244 @@
+Imports System.Data.SqlClient
+
+Imports Funcion.Funciones
+
+Partial Public Class Generacion
+
+    Public Function TotalMayorista(ByVal fechadesde As String, ByVal fechahasta As String, ByVal numvendedor As String, ByVal condicionesventa As String, ByVal condicionescobranza As String, ByVal condicionespendiente As String, ByVal candecimales As Integer, ByVal codempresa As String) As Decimal
+
+        sql = ""
+        sql = " /*TODO LO COBRADO POR FACTURAS CREDITO EN EL PERIODO*/ " & _
+              " SELECT MAX(RTRIM(VE.NUMVENDEDOR)) AS NUMVENDEDOR, MAX(RTRIM(VE.DESVENDEDOR)) AS DESVENDEDOR, " & _
+              " 1 AS ORDEN, " & _
+              " CAST(MAX(V.FECHAVENTA) AS DATETIME) AS FECHAORDEN, " & _
+              " CONVERT(VARCHAR(10), MAX(V.FECHAVENTA), 103) AS FECHA, " & _
+              " MONTH(MAX(V.FECHAVENTA)) AS MESVENTA, " & _
+              " 'COBRANZA DE FACTURA CREDITO' AS COMPROBANTE, MAX(RTRIM(V.NUMVENTA)) AS VENTA, '' AS PAGARE, " & _
+              " MAX(RTRIM(CL.NUMCLIENTE)) AS NUMCLIENTE, MAX(RTRIM(CL.APELLIDO)) AS CLIENTE, " & _
+              " MAX((V.TOTALEXENTA + V.TOTALGRAVADA + V.TOTALIVA - V.TOTALDESCUENTO) * V.COTIZACION1) AS TOTAL, " & _
+              " ISNULL(((SELECT SUM(FAF.IMPORTE) FROM FACTURAAFECTADA FAF WHERE FAF.CODVENTA = V.CODVENTA) " & _
+              " /(SELECT SUM(FAF.IMPORTE) FROM FACTURAAFECTADA FAF WHERE FAF.CODCOBRANZA = C.CODCOBRANZA) " & _
+              " *(SELECT MAX(CB.IMPORTECOBRO * CB.COTIZACION1) " & _
+              " FROM COBRANZAS CB INNER JOIN TIPOFORMACOBRO TF ON TF.CODFORCOBRO = CB.CODFORCOBRO " & _
+              " WHERE RTRIM(TF.NUMFORCOBRO) = 'DES' " & _
+              " AND CB.CODCOBRANZA = C.CODCOBRANZA) " & _
+              " ),0) AS DESCUENTO, " & _
+              " (CASE MAX(RTRIM(TC.NUMTIPOCOMPRO)) WHEN 'DEV' THEN ISNULL(SUM(FA.IMPORTE * C.COTIZACION1MR), 0) ELSE 0 END) AS DEVOLUCION, " & _
+              " MAX(RTRIM(C.NUMCOMPROBANTE)) AS NUMERO, " & _
+              " (CASE MAX(RTRIM(TC.NUMTIPOCOMPRO)) WHEN 'DEV' THEN 0 ELSE ISNULL(SUM(FA.IMPORTE * C.COTIZACION1MR), 0) END) AS MONTO, " & _
+              " ISNULL((MAX((V.TOTALEXENTA + V.TOTALGRAVADA + V.TOTALIVA - V.TOTALDESCUENTO) * V.COTIZACION1) " & _
+              " -(SELECT SUM(FAF.IMPORTE) " & _
+              " FROM FACTURAAFECTADA FAF INNER JOIN COBRANZAS CB ON CB.CODCOBRANZA = FAF.CODCOBRANZA " & _
+              " AND CB.MON_CODMONEDA = FAF.CODMONEDA " & _
+              " AND CB.CODFORCOBRO = FAF.CODFORCOBRO " & _
+              " WHERE FAF.CODVENTA = V.CODVENTA " & _
+              " AND CB.FECHACOBRO <= CAST(@fechahasta AS DATETIME))), 0) AS PENDIENTE, " & _
+              " ISNULL(MAX(VE.PORCENCOMI), 0) AS PORCENTAJE " & _
+              " FROM VENDEDOR VE INNER JOIN VENTAS V ON VE.CODVENDEDOR = V.CODVENDEDOR " & _
+              " INNER JOIN SUCURSAL S ON S.CODSUCURSAL = V.CODSUCURSAL " & _
+              " INNER JOIN FACTURAAFECTADA FA ON FA.CODVENTA = V.CODVENTA " & _
+              " INNER JOIN COBRANZAS C ON C.CODCOBRANZA = FA.CODCOBRANZA " & _
+              " AND C.MON_CODMONEDA = FA.CODMONEDA " & _
+              " AND C.CODFORCOBRO = FA.CODFORCOBRO " & _
+              " INNER JOIN TIPOCOMPROBANTE TC ON TC.CODCOMPROBANTE = C.CODCOMPROBANTE " & _
+              " INNER JOIN CLIENTES CL ON CL.CODCLIENTE = V.CODCLIENTE " & _
+              " WHERE VE.CODEMPRESA = @codempresa " & condicionescobranza & " AND VE.NUMVENDEDOR = @numvendedor " & _
+              " GROUP BY VE.NUMVENDEDOR, V.FECHAVENTA, V.CODVENTA, C.CODCOBRANZA " & _
+              " UNION ALL " & _
+              " /*TODO LO COBRADO POR PAGARE EN EL PERIODO*/ " & _
+              " SELECT MAX(RTRIM(VE.NUMVENDEDOR)) AS NUMVENDEDOR, MAX(RTRIM(VE.DESVENDEDOR)) AS DESVENDEDOR, " & _
+              " 2 AS ORDEN, " & _
+              " CAST(MAX(P.FECHAEMISION) AS DATETIME) AS FECHAORDEN, " & _
+              " CONVERT(VARCHAR(10), MAX(P.FECHAEMISION), 103) AS FECHA, " & _
+              " MONTH(MAX(P.FECHAEMISION)) AS MESVENTA, " & _
+              " 'COBRANZA DE PAGARE' AS COMPROBANTE, '' AS VENTA, MAX(RTRIM(P.NUMPAGARE)) AS PAGARE, " & _
+              " MAX(RTRIM(CL.NUMCLIENTE)) AS NUMCLIENTE, MAX(RTRIM(CL.APELLIDO)) AS CLIENTE, " & _
+              " MAX(P.IMPORTE * P.COTIZACION1) AS TOTAL, " & _
+              " ISNULL(((SELECT SUM(FAF2.IMPORTE) FROM FACTURAAFECTADA2 FAF2 WHERE FAF2.CODPAGARE = P.CODPAGARE) " & _
+              " /(SELECT SUM(FAF2.IMPORTE) FROM FACTURAAFECTADA2 FAF2 WHERE FAF2.CODCOBRANZA = C.CODCOBRANZA) " & _
+              " *(SELECT MAX(CB.IMPORTECOBRO * CB.COTIZACION1) " & _
+              " FROM COBRANZAS CB INNER JOIN TIPOFORMACOBRO TF ON TF.CODFORCOBRO = CB.CODFORCOBRO " & _
+              " WHERE RTRIM(TF.NUMFORCOBRO) = 'DES' " & _
+              " AND CB.CODCOBRANZA = C.CODCOBRANZA) " & _
+              " ),0) AS DESCUENTO, " & _
+              " (CASE MAX(RTRIM(TC.NUMTIPOCOMPRO)) WHEN 'DEV' THEN ISNULL(SUM(FA2.IMPORTE * C.COTIZACION1MR), 0) ELSE 0 END) AS DEVOLUCION, " & _
+              " MAX(RTRIM(C.NUMCOMPROBANTE)) AS NUMERO, " & _
+              " (CASE MAX(RTRIM(TC.NUMTIPOCOMPRO)) WHEN 'DEV' THEN 0 ELSE ISNULL((SELECT SUM(FAF2.IMPORTE) FROM FACTURAAFECTADA2 FAF2 WHERE FAF2.CODPAGARE = P.CODPAGARE AND FAF2.CODCOBRANZA = C.CODCOBRANZA), 0) END) AS MONTO, " & _
+              " ISNULL((MAX(P.IMPORTE * P.COTIZACION1) " & _
+              " -(SELECT SUM(FAF2.IMPORTE) " & _
+              " FROM FACTURAAFECTADA2 FAF2 INNER JOIN COBRANZAS CB ON CB.CODCOBRANZA = FAF2.CODCOBRANZA " & _
+              " AND CB.MON_CODMONEDA = FAF2.CODMONEDA " & _
+              " AND CB.CODFORCOBRO = FAF2.CODFORCOBRO " & _
+              " WHERE FAF2.CODPAGARE = P.CODPAGARE " & _
+              " AND CB.FECHACOBRO <= CAST(@fechahasta AS DATETIME))), 0) AS PENDIENTE, " & _
+              " ISNULL(MAX(VE.PORCENCOMI), 0) AS PORCENTAJE " & _
+              " FROM VENDEDOR VE INNER JOIN VENTAS V ON VE.CODVENDEDOR = V.CODVENDEDOR " & _
+              " INNER JOIN FACTURACOBRAR FC ON FC.CODVENTA = V.CODVENTA " & _
+              " INNER JOIN PAGAREFACTURA PF ON PF.CODVENTA = FC.CODVENTA " & _
+              " AND PF.CODNUMEROCUOTA = FC.CODNUMEROCUOTA " & _
+              " INNER JOIN PAGARECUOTAS PC ON PC.CODPAGARE = PF.CODPAGARE " & _
+              " AND PC.NUMEROCUOTA = PF.NUMEROCUOTAPAGARE " & _
+              " INNER JOIN PAGARE P ON P.CODPAGARE = PC.CODPAGARE " & _
+              " INNER JOIN SUCURSAL S ON S.CODSUCURSAL = P.CODSUCURSAL " & _
+              " INNER JOIN FACTURAAFECTADA2 FA2 ON FA2.CODPAGARE = P.CODPAGARE " & _
+              " INNER JOIN COBRANZAS C ON C.CODCOBRANZA = FA2.CODCOBRANZA " & _
+              " AND C.MON_CODMONEDA = FA2.CODMONEDA " & _
+              " AND C.CODFORCOBRO = FA2.CODFORCOBRO " & _
+              " INNER JOIN TIPOCOMPROBANTE TC ON TC.CODCOMPROBANTE = C.CODCOMPROBANTE " & _
+              " INNER JOIN CLIENTES CL ON CL.CODCLIENTE = V.CODCLIENTE " & _
+              " WHERE P.CODEMPRESA = @codempresa " & condicionescobranza & " AND VE.NUMVENDEDOR = @numvendedor " & _
+              " GROUP BY VE.NUMVENDEDOR, P.FECHAEMISION, P.CODPAGARE, C.CODCOBRANZA " & _
+              " UNION ALL " & _
+              " /*TODO LO PENDIENTE HASTA FECHA EN VENTA*/ " & _
+              " SELECT MAX(RTRIM(VE.NUMVENDEDOR)) AS NUMVENDEDOR, MAX(RTRIM(VE.DESVENDEDOR)) AS DESVENDEDOR, " & _
+              " 1 AS ORDEN, " & _
+              " CAST(MAX(V.FECHAVENTA) AS DATETIME) AS FECHAORDEN, " & _
+              " CONVERT(VARCHAR(10), MAX(V.FECHAVENTA), 103) AS FECHA, " & _
+              " MONTH(MAX(V.FECHAVENTA)) AS MESVENTA, " & _
+              " 'VENTA' AS COMPROBANTE, MAX(RTRIM(V.NUMVENTA)) AS VENTA, '' AS PAGARE, " & _
+              " MAX(RTRIM(CL.NUMCLIENTE)) AS NUMCLIENTE, MAX(RTRIM(CL.APELLIDO)) AS CLIENTE, " & _
+              " MAX((V.TOTALEXENTA + V.TOTALGRAVADA + V.TOTALIVA - V.TOTALDESCUENTO) * V.COTIZACION1) AS TOTAL, " & _
+              " 0 AS DESCUENTO, " & _
+              " ISNULL((SELECT SUM(D.TOTALDEVOLUCION * D.COTIZACION1) FROM DEVOLUCION D WHERE D.CODVENTA = V.CODVENTA), 0) AS DEVOLUCION, " & _
+              " '' AS NUMERO, " & _
+              " 0 AS MONTO, " & _
+              " MAX((V.TOTALEXENTA + V.TOTALGRAVADA + V.TOTALIVA - V.TOTALDESCUENTO) * V.COTIZACION1) - " & _
+              " ISNULL((SELECT SUM(FAF.IMPORTE) FROM FACTURAAFECTADA FAF INNER JOIN COBRANZAS CB ON CB.CODCOBRANZA = FAF.CODCOBRANZA " & _
+              " AND CB.MON_CODMONEDA = FAF.CODMONEDA " & _
+              " AND CB.CODFORCOBRO = FAF.CODFORCOBRO " & _
+              " WHERE FAF.CODVENTA = V.CODVENTA " & _
+              " AND CB.FECHACOBRO <= CAST(@fechahasta AS DATETIME)), 0) AS PENDIENTE, " & _
+              " ISNULL(MAX(VE.PORCENCOMI), 0) AS PORCENTAJE " & _
+              " FROM VENDEDOR VE INNER JOIN VENTAS V ON VE.CODVENDEDOR = V.CODVENDEDOR " & _
+              " INNER JOIN SUCURSAL S ON S.CODSUCURSAL = V.CODSUCURSAL " & _
+              " INNER JOIN FACTURACOBRAR FC ON FC.CODVENTA = V.CODVENTA " & _
+              " INNER JOIN CLIENTES CL ON CL.CODCLIENTE = V.CODCLIENTE " & _
+              " WHERE V.FECHAVENTA <= CAST(@fechahasta AS DATETIME) " & _
+              " AND VE.CODEMPRESA = @codempresa " & condicionespendiente & " AND VE.NUMVENDEDOR = @numvendedor " & _
+              " AND V.CODVENTA NOT IN(SELECT CODVENTA FROM PAGAREFACTURA) AND (SELECT COUNT(FAF.CODVENTA) FROM FACTURAAFECTADA FAF INNER JOIN COBRANZAS CB ON CB.CODCOBRANZA = FAF.CODCOBRANZA " & _
+              " AND CB.MON_CODMONEDA = FAF.CODMONEDA " & _
+              " AND CB.CODFORCOBRO = FAF.CODFORCOBRO " & _
+              " WHERE FAF.CODVENTA = V.CODVENTA " & _
+              " AND CB.FECHACOBRO BETWEEN CAST(@fechadesde AS DATETIME) AND CAST(@fechahasta AS DATETIME)) = 0 " & _
+              " GROUP BY VE.NUMVENDEDOR, V.FECHAVENTA, V.CODVENTA " & _
+              " HAVING MAX((V.TOTALEXENTA + V.TOTALGRAVADA + V.TOTALIVA - V.TOTALDESCUENTO) * V.COTIZACION1) - " & _
+              " ISNULL((SELECT SUM(FAF.IMPORTE) FROM FACTURAAFECTADA FAF INNER JOIN COBRANZAS CB ON CB.CODCOBRANZA = FAF.CODCOBRANZA " & _
+              " AND CB.MON_CODMONEDA = FAF.CODMONEDA " & _
+              " AND CB.CODFORCOBRO = FAF.CODFORCOBRO " & _
+              " WHERE FAF.CODVENTA = V.CODVENTA " & _
+              " AND CB.FECHACOBRO <= CAST(@fechahasta AS DATETIME)), 0) > 0 " & _
+              " UNION ALL " & _
+              " /*TODO LO PENDIENTE HASTA FECHA EN PAGARE*/ " & _
+              " SELECT MAX(RTRIM(VE.NUMVENDEDOR)) AS NUMVENDEDOR, MAX(RTRIM(VE.DESVENDEDOR)) AS DESVENDEDOR, " & _
+              " 2 AS ORDEN, " & _
+              " CAST(MAX(P.FECHAEMISION) AS DATETIME) AS FECHAORDEN, " & _
+              " CONVERT(VARCHAR(10), MAX(P.FECHAEMISION), 103) AS FECHA, " & _
+              " MONTH(MAX(P.FECHAEMISION)) AS MESVENTA, " & _
+              " 'PAGARE' AS COMPROBANTE, '' AS VENTA, MAX(RTRIM(P.NUMPAGARE)) AS PAGARE, " & _
+              " MAX(RTRIM(CL.NUMCLIENTE)) AS NUMCLIENTE, MAX(RTRIM(CL.APELLIDO)) AS CLIENTE, " & _
+              " MAX(P.IMPORTE * P.COTIZACION1) AS TOTAL, " & _
+              " 0 AS DESCUENTO, " & _
+              " ISNULL((SELECT SUM(D.TOTALDEVOLUCION * D.COTIZACION1) FROM DEVOLUCION D WHERE D.CODVENTA = MAX(V.CODVENTA)), 0) AS DEVOLUCION, " & _
+              " '' AS NUMERO, " & _
+              " 0 AS MONTO, " & _
+              " MAX(P.IMPORTE * P.COTIZACION1) - " & _
+              " ISNULL((SELECT SUM(FAF2.IMPORTE) FROM FACTURAAFECTADA2 FAF2 INNER JOIN COBRANZAS CB ON CB.CODCOBRANZA = FAF2.CODCOBRANZA " & _
+              " AND CB.MON_CODMONEDA = FAF2.CODMONEDA " & _
+              " AND CB.CODFORCOBRO = FAF2.CODFORCOBRO " & _
+              " WHERE FAF2.CODPAGARE = P.CODPAGARE " & _
+              " AND CB.FECHACOBRO <= CAST(@fechahasta AS DATETIME)), 0) AS PENDIENTE, " & _
+              " ISNULL(MAX(VE.PORCENCOMI), 0) AS PORCENTAJE " & _
+              " FROM VENDEDOR VE INNER JOIN VENTAS V ON VE.CODVENDEDOR = V.CODVENDEDOR " & _
+              " INNER JOIN FACTURACOBRAR FC ON FC.CODVENTA = V.CODVENTA " & _
+              " INNER JOIN PAGAREFACTURA PF ON PF.CODVENTA = FC.CODVENTA " & _
+              " AND PF.CODNUMEROCUOTA = FC.CODNUMEROCUOTA " & _
+              " INNER JOIN PAGARECUOTAS PC ON PC.CODPAGARE = PF.CODPAGARE " & _
+              " AND PC.NUMEROCUOTA = PF.NUMEROCUOTAPAGARE " & _
+              " INNER JOIN PAGARE P ON P.CODPAGARE = PC.CODPAGARE " & _
+              " INNER JOIN SUCURSAL S ON S.CODSUCURSAL = P.CODSUCURSAL " & _
+              " INNER JOIN CLIENTES CL ON CL.CODCLIENTE = V.CODCLIENTE " & _
+              " WHERE P.FECHAEMISION <= CAST(@fechahasta AS DATETIME) " & _
+              " AND P.CODEMPRESA = @codempresa " & condicionespendiente & " AND VE.NUMVENDEDOR = @numvendedor " & _
+              " AND (SELECT COUNT(FAF2.CODPAGARE) FROM FACTURAAFECTADA2 FAF2 INNER JOIN COBRANZAS CB ON CB.CODCOBRANZA = FAF2.CODCOBRANZA " & _
+              " AND CB.MON_CODMONEDA = FAF2.CODMONEDA " & _
+              " AND CB.CODFORCOBRO = FAF2.CODFORCOBRO " & _
+              " WHERE FAF2.CODPAGARE = P.CODPAGARE " & _
+              " AND CB.FECHACOBRO BETWEEN CAST(@fechadesde AS DATETIME) AND CAST(@fechahasta AS DATETIME)) = 0 " & _
+              " GROUP BY VE.NUMVENDEDOR, P.FECHAEMISION, P.CODPAGARE " & _
+              " HAVING MAX(P.IMPORTE * P.COTIZACION1) - " & _
+              " ISNULL((SELECT SUM(FAF2.IMPORTE) FROM FACTURAAFECTADA2 FAF2 INNER JOIN COBRANZAS CB ON CB.CODCOBRANZA = FAF2.CODCOBRANZA " & _
+              " AND CB.MON_CODMONEDA = FAF2.CODMONEDA " & _
+              " AND CB.CODFORCOBRO = FAF2.CODFORCOBRO " & _
+              " WHERE FAF2.CODPAGARE = P.CODPAGARE " & _
+              " AND CB.FECHACOBRO <= CAST(@fechahasta AS DATETIME)), 0) > 0 " & _
+              " UNION ALL " & _
+              " /*TODO LO COBRADO POR FACTURAS CONTADO EN EL PERIODO*/ " & _
+              " SELECT MAX(RTRIM(VE.NUMVENDEDOR)) AS NUMVENDEDOR, MAX(RTRIM(VE.DESVENDEDOR)) AS DESVENDEDOR, " & _
+              " 1 AS ORDEN, " & _
+              " CAST(MAX(V.FECHAVENTA) AS DATETIME) AS FECHAORDEN, " & _
+              " CONVERT(VARCHAR(10), MAX(V.FECHAVENTA), 103) AS FECHA, " & _
+              " MONTH(MAX(V.FECHAVENTA)) AS MESVENTA, " & _
+              " 'COBRANZA CONTADO' AS COMPROBANTE, MAX(RTRIM(V.NUMVENTA)) AS VENTA, '' AS PAGARE, " & _
+              " MAX(RTRIM(CL.NUMCLIENTE)) AS NUMCLIENTE, MAX(RTRIM(CL.APELLIDO)) AS CLIENTE, " & _
+              " MAX((V.TOTALEXENTA + V.TOTALGRAVADA + V.TOTALIVA - V.TOTALDESCUENTO) * V.COTIZACION1) AS TOTAL, " & _
+              " 0 AS DESCUENTO, " & _
+              " ISNULL((SELECT SUM(D.TOTALDEVOLUCION * D.COTIZACION1) FROM DEVOLUCION D WHERE D.CODVENTA = V.CODVENTA), 0) AS DEVOLUCION, " & _
+              " '' AS NUMERO, " & _
+              " (SUM(CFC.IMPORTE * CFC.COTIZACION1) - MAX(CI.VUELTO * CI.COTIZACION1)) AS MONTO, " & _
+              " 0 AS PENDIENTE, ISNULL(MAX(VE.PORCENCOMI), 0) AS PORCENTAJE " & _
+              " FROM VENDEDOR VE INNER JOIN VENTAS V ON VE.CODVENDEDOR = V.CODVENDEDOR " & _
+              " INNER JOIN SUCURSAL S ON S.CODSUCURSAL = V.CODSUCURSAL " & _
+              " INNER JOIN CAJAFACTURASCOBRADAS CF ON CF.CODVENTA = V.CODVENTA " & _
+              " INNER JOIN CAJAINGRESOS CI ON CI.CODINGRESO = CF.CODINGRESO " & _
+              " INNER JOIN CAJAFORMACOBRO CFC ON CFC.CODINGRESO = CI.CODINGRESO " & _
+              " INNER JOIN CLIENTES CL ON CL.CODCLIENTE = V.CODCLIENTE " & _
+              " WHERE MODALIDADPAGO = 0 " & _
+              " AND VE.CODEMPRESA = @codempresa " & condicionesventa & " AND VE.NUMVENDEDOR = @numvendedor " & _
+              " GROUP BY VE.NUMVENDEDOR, V.FECHAVENTA, V.CODVENTA, CI.CODINGRESO " & _
+              " ORDER BY NUMVENDEDOR, ORDEN, FECHAORDEN, MESVENTA, VENTA, PAGARE "
+
+        Try
+            Me.cmd.CommandText = Me.sql
+            Me.cmd.Parameters.Clear()
+            Me.cmd.Parameters.AddWithValue("@fechadesde", If(fechadesde, String.Empty))
+            Me.cmd.Parameters.AddWithValue("@fechahasta", If(fechahasta, String.Empty))
+            Me.cmd.Parameters.AddWithValue("@numvendedor", If(numvendedor, String.Empty))
+            Me.cmd.Parameters.AddWithValue("@codempresa", If(codempresa, String.Empty))
+            Me.dr = Me.cmd.ExecuteReader
+
+            Dim cantotal As Decimal = 0
+            Dim neto As Decimal = 0
+            Dim total As Decimal = 0
+
+            Do While Me.dr.Read
+                cantotal = Math.Round((Me.dr.Item("MONTO") - Me.dr.Item("DESCUENTO")), candecimales)
+                neto = neto + cantotal
+            Loop
+
+            If Me.dr.HasRows Then
+
+                Me.dr.Read()
+
+                total = neto
+
+                Me.importe = total
+                Return Me.importe
+
+            Else
+
+                Return 0
+
+            End If
+
+        Catch ex As Exception
+            MsgBox(ex.ToString)
+        Finally
+            Me.dr.Close()
+            If Me.cmd IsNot Nothing Then Me.cmd.Parameters.Clear()
+        End Try
+
+        Return 0
+
+    End Function
+
+End Class
