@@ -39,6 +39,12 @@ Public Class Auditoria
         Return "[" & nombre.Replace("]", "]]") & "]"
     End Function
 
+    Public Sub InsertarTabla(ByVal tabla As String, ByVal codigo As String, ByVal descripcion As String, ByVal insertar As Byte, ByVal modificar As Byte, ByVal eliminar As Byte, ByVal codUsuario As Long, ByVal codEmpresa As Long, ByVal cmd As SqlClient.SqlCommand)
+        InsertarTabla(tabla, codigo, descripcion, insertar, modificar, eliminar, "", "", codUsuario, codEmpresa, cmd)
+    End Sub
+    Public Sub InsertarTabla(ByVal tabla As String, ByVal codigo As String, ByVal descripcion As String, ByVal insertar As Byte, ByVal modificar As Byte, ByVal eliminar As Byte, ByVal codUsuario As Long, ByVal codEmpresa As Long, ByVal cmd As SqlClient.SqlCommand, ByVal ip As String, ByVal mac As String)
+        InsertarTabla(tabla, codigo, descripcion, insertar, modificar, eliminar, ip, mac, codUsuario, codEmpresa, cmd)
+    End Sub
     Public Sub InsertarTabla(ByVal tabla As String, ByVal codigo As String, ByVal descripcion As String, ByVal insertar As Byte, ByVal modificar As Byte, ByVal eliminar As Byte, ByVal ip As String, ByVal mac As String, ByVal codUsuario As Long, ByVal codEmpresa As Long, ByVal cmd As SqlClient.SqlCommand)
         usuario = funcion.Descripcion_Tabla("DESUSUARIO", "USUARIO", "CODUSUARIO", codUsuario, codEmpresa)
 

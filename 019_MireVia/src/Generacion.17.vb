@@ -20,7 +20,7 @@ Partial Public Class Generacion
 
         Dim fechahasta As String
         Dim S As DateTime = fechafin
-        fechahasta = DateTime.DaysInMonth(Year(S), Month(S))
+        fechahasta = Date.DaysInMonth(Year(S), Month(S))
         fechahasta = fechahasta & "/" & fechafin.Substring(3, 2) & "/" & fechafin.Substring(6, 4)
         Try
 

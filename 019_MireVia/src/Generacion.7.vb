@@ -304,7 +304,7 @@ Partial Public Class Generacion
                 strHorasTrabajo = strHorasTrabajo.Replace(",", ".")
 
                 'INSERTAR SALARIO
-                If dt(i)("ORDEN") = 0 Then
+                If dt.Rows(i)("ORDEN") = 0 Then
                     strCotizacion1 = cotizacion1
                     strCotizacion1 = strCotizacion1.Replace(".", "")
                     strCotizacion1 = strCotizacion1.Replace(",", ".")
@@ -316,10 +316,10 @@ Partial Public Class Generacion
                     importeips = 0
                     ss = funcion.Descripcion_Tabla("MOVI7", "SUELDOCONFIG", "CODEMPRESA", empcodigo, empcodigo)
 
-                    If dt(i)("TIPOSALARIO") = mensual Then
-                        importesalario = dt(i)("SALARIONETO")
+                    If dt.Rows(i)("TIPOSALARIO") = mensual Then
+                        importesalario = dt.Rows(i)("SALARIONETO")
                     Else
-                        importesalario = dt(i)("SALARIO")
+                        importesalario = dt.Rows(i)("SALARIO")
                     End If
 
 
@@ -328,7 +328,7 @@ Partial Public Class Generacion
                     neto = Math.Round(s - x)
                     z = Math.Round(z + importesalario)
 
-                    strHoras = dt(i)("HORAS")
+                    strHoras = dt.Rows(i)("HORAS")
                     strHoras = strHoras.Replace(".", "")
                     strHoras = strHoras.Replace(",", ".")
 
@@ -346,12 +346,12 @@ Partial Public Class Generacion
 
                     sqlInsertar = sqlInsertar & "INSERT INTO PROCESOCIERRE(CODCIERRE, FECHADESDE, FECHAHASTA, FECHAIPS, CODLIQUIDACION, CODEMPLEADO, CODTIPOMOV, HORAMOV, IMPORTEMOV, CODMONEDA, COTIZACION1, " & _
                                                  " COTIZACION2, SALARIO, NETO, SUMARESTA, CODCATEGORIA, CODSUCURSAL, HORASLABORALES, CODEMPRESA, CODUSUARIO, FECGRA, CODTIPOSALARIO, TIPOCIERRE, CODPAGO)" & _
-                                                 " VALUES(@CODIGO, @PFECHAINICIO, @PFECHAFIN, '" & dt(i)("FECHAIPS") & "', " & " " & dt(i)("CODLIQUIDACION") & ", " & dt(i)("CODEMPLEADO") & ", " & _
+                                                 " VALUES(@CODIGO, @PFECHAINICIO, @PFECHAFIN, '" & dt.Rows(i)("FECHAIPS") & "', " & " " & dt.Rows(i)("CODLIQUIDACION") & ", " & dt.Rows(i)("CODEMPLEADO") & ", " & _
                                                  sueldos & ", " & strHoras & ",  " & " " & strsalario & ", " & codmoneda & ", " & strCotizacion1 & ", " & strCotizacion2 & ", " & _
-                                                 strsalario & ",  " & " " & strImporte & ",  " & dt(i)("SUMARESTA") & "," & " " & dt(i)("CODCATEGORIA") & ", " & dt(i)("CODSUCURSAL") & ", " & strHorasTrabajo & ", " & empcodigo & ", " & " " & codusuario & ", GETDATE(), " & dt(i)("TIPOSALARIO") & ", " & Tipo & ", " & CodPago & ") " & vbCrLf & vbCrLf
+                                                 strsalario & ",  " & " " & strImporte & ",  " & dt.Rows(i)("SUMARESTA") & "," & " " & dt.Rows(i)("CODCATEGORIA") & ", " & dt.Rows(i)("CODSUCURSAL") & ", " & strHorasTrabajo & ", " & empcodigo & ", " & " " & codusuario & ", GETDATE(), " & dt.Rows(i)("TIPOSALARIO") & ", " & Tipo & ", " & CodPago & ") " & vbCrLf & vbCrLf
                     sqlInsertar = sqlInsertar & "UPDATE PROCESOCIERRE " & _
                                                 " SET NETO = " & strImporteIps & "   " & _
-                                                " WHERE CODCIERRE = @CODIGO AND CODEMPLEADO = " & dt(i)("CODEMPLEADO") & _
+                                                " WHERE CODCIERRE = @CODIGO AND CODEMPLEADO = " & dt.Rows(i)("CODEMPLEADO") & _
                                                 " AND CODTIPOMOV = " & IPS & " " & vbCrLf & vbCrLf
 
                     totalHoras = 0
@@ -362,20 +362,20 @@ Partial Public Class Generacion
                     z = 0
                 Else
 
-                    strCotizacion1 = dt(i)("COTIZACION1")
+                    strCotizacion1 = dt.Rows(i)("COTIZACION1")
                     strCotizacion1 = strCotizacion1.Replace(".", "")
                     strCotizacion1 = strCotizacion1.Replace(",", ".")
-                    strCotizacion2 = dt(i)("COTIZACION2")
+                    strCotizacion2 = dt.Rows(i)("COTIZACION2")
                     strCotizacion2 = strCotizacion2.Replace(".", "")
                     strCotizacion2 = strCotizacion2.Replace(",", ".")
 
-                    CodTipomov = funcion.Descripcion_Tabla("CODTIPOMOV", "CONCEPTOTIPOMOVIMIENTOS", "CODTIPOMOVCABECERA = " & IPS & " AND CODTIPOMOV", dt(i)("CODTIPOMOV"), empcodigo)
+                    CodTipomov = funcion.Descripcion_Tabla("CODTIPOMOV", "CONCEPTOTIPOMOVIMIENTOS", "CODTIPOMOVCABECERA = " & IPS & " AND CODTIPOMOV", dt.Rows(i)("CODTIPOMOV"), empcodigo)
 
-                    If CodTipomov <> "0" And dt(i)("CODTIPOMOV") <> IPS Then
-                        If dt(i)("SUMARESTA") = 1 Then
-                            z = z + dt(i)("INGRESOS")
+                    If CodTipomov <> "0" And dt.Rows(i)("CODTIPOMOV") <> IPS Then
+                        If dt.Rows(i)("SUMARESTA") = 1 Then
+                            z = z + dt.Rows(i)("INGRESOS")
                         Else
-                            z = z - (dt(i)("DESCUENTOS"))
+                            z = z - (dt.Rows(i)("DESCUENTOS"))
                         End If
                     End If
 
@@ -383,12 +383,12 @@ Partial Public Class Generacion
                     strsalario = strsalario.Replace(".", "")
                     strsalario = strsalario.Replace(",", ".")
 
-                    If dt(i)("INGRESOS") > 0 Then
-                        strHoras = dt(i)("HORAS1")
+                    If dt.Rows(i)("INGRESOS") > 0 Then
+                        strHoras = dt.Rows(i)("HORAS1")
                         strHoras = strHoras.Replace(".", "")
                         strHoras = strHoras.Replace(",", ".")
 
-                        strImporte = dt(i)("INGRESOS")
+                        strImporte = dt.Rows(i)("INGRESOS")
                         strImporte = strImporte.Replace(".", "")
                         strImporte = strImporte.Replace(",", ".")
 
@@ -396,25 +396,25 @@ Partial Public Class Generacion
                                                       " COTIZACION2, SALARIO, " & _
                                                       " NETO, " & _
                                                       " SUMARESTA, CODCATEGORIA, CODSUCURSAL, HORASLABORALES, CODEMPRESA, CODUSUARIO, FECGRA, CODTIPOSALARIO, TIPOCIERRE, CODPAGO)" & _
-                                                      " VALUES(@CODIGO, @PFECHAINICIO, @PFECHAFIN, '" & dt(i)("FECHAIPS") & "', " & " " & dt(i)("CODLIQUIDACION") & ", " & dt(i)("CODEMPLEADO") & ", " & dt(i)("CODTIPOMOV") & ", " & " " & strHoras & ",  " & strImporte & ",  " & dt(i)("CODMONEDA") & ", " & " " & strCotizacion1 & ", " & strCotizacion2 & ", " & _
-                                                      strsalario & " , " & " 0 , " & dt(i)("SUMARESTA") & ", " & dt(i)("CODCATEGORIA") & ", " & dt(i)("CODSUCURSAL") & ", " & strHorasTrabajo & ", " & " " & empcodigo & ", " & codusuario & ", GETDATE(), " & dt(i)("TIPOSALARIO") & ", " & Tipo & ", " & CodPago & ") " & vbCrLf & vbCrLf
+                                                      " VALUES(@CODIGO, @PFECHAINICIO, @PFECHAFIN, '" & dt.Rows(i)("FECHAIPS") & "', " & " " & dt.Rows(i)("CODLIQUIDACION") & ", " & dt.Rows(i)("CODEMPLEADO") & ", " & dt.Rows(i)("CODTIPOMOV") & ", " & " " & strHoras & ",  " & strImporte & ",  " & dt.Rows(i)("CODMONEDA") & ", " & " " & strCotizacion1 & ", " & strCotizacion2 & ", " & _
+                                                      strsalario & " , " & " 0 , " & dt.Rows(i)("SUMARESTA") & ", " & dt.Rows(i)("CODCATEGORIA") & ", " & dt.Rows(i)("CODSUCURSAL") & ", " & strHorasTrabajo & ", " & " " & empcodigo & ", " & codusuario & ", GETDATE(), " & dt.Rows(i)("TIPOSALARIO") & ", " & Tipo & ", " & CodPago & ") " & vbCrLf & vbCrLf
 
-                        s = s + dt(i)("INGRESOS")
+                        s = s + dt.Rows(i)("INGRESOS")
                     Else
-                        strHoras = dt(i)("HORAS2")
+                        strHoras = dt.Rows(i)("HORAS2")
                         strHoras = strHoras.Replace(".", "")
                         strHoras = strHoras.Replace(",", ".")
 
-                        strImporte = dt(i)("DESCUENTOS")
+                        strImporte = dt.Rows(i)("DESCUENTOS")
                         strImporte = strImporte.Replace(".", "")
                         strImporte = strImporte.Replace(",", ".")
 
                         sqlInsertar = sqlInsertar & "INSERT INTO PROCESOCIERRE(CODCIERRE, FECHADESDE, FECHAHASTA, FECHAIPS, CODLIQUIDACION, CODEMPLEADO, CODTIPOMOV, HORAMOV, IMPORTEMOV, CODMONEDA, COTIZACION1, " & _
                                                       " COTIZACION2, SALARIO, " & _
                                                       " NETO, SUMARESTA, CODCATEGORIA, CODSUCURSAL, HORASLABORALES, CODEMPRESA, CODUSUARIO, FECGRA, CODTIPOSALARIO, TIPOCIERRE, CODPAGO)" & _
-                                                      " VALUES(@CODIGO, @PFECHAINICIO, @PFECHAFIN, '" & dt(i)("FECHAIPS") & "', " & " " & dt(i)("CODLIQUIDACION") & ", " & dt(i)("CODEMPLEADO") & ", " & dt(i)("CODTIPOMOV") & ", " & " " & strHoras & ", " & strImporte & ", " & dt(i)("CODMONEDA") & ", " & " " & strCotizacion1 & ", " & strCotizacion2 & ", " & _
-                                                      strsalario & " ,  " & " 0, " & dt(i)("SUMARESTA") & ", " & dt(i)("CODCATEGORIA") & ",  " & dt(i)("CODSUCURSAL") & ", " & strHorasTrabajo & ", " & " " & empcodigo & ", " & codusuario & ", GETDATE(), " & dt(i)("TIPOSALARIO") & ", " & Tipo & ", " & CodPago & ") " & vbCrLf & vbCrLf
-                        x = x + dt(i)("DESCUENTOS")
+                                                      " VALUES(@CODIGO, @PFECHAINICIO, @PFECHAFIN, '" & dt.Rows(i)("FECHAIPS") & "', " & " " & dt.Rows(i)("CODLIQUIDACION") & ", " & dt.Rows(i)("CODEMPLEADO") & ", " & dt.Rows(i)("CODTIPOMOV") & ", " & " " & strHoras & ", " & strImporte & ", " & dt.Rows(i)("CODMONEDA") & ", " & " " & strCotizacion1 & ", " & strCotizacion2 & ", " & _
+                                                      strsalario & " ,  " & " 0, " & dt.Rows(i)("SUMARESTA") & ", " & dt.Rows(i)("CODCATEGORIA") & ",  " & dt.Rows(i)("CODSUCURSAL") & ", " & strHorasTrabajo & ", " & " " & empcodigo & ", " & codusuario & ", GETDATE(), " & dt.Rows(i)("TIPOSALARIO") & ", " & Tipo & ", " & CodPago & ") " & vbCrLf & vbCrLf
+                        x = x + dt.Rows(i)("DESCUENTOS")
                     End If
 
                 End If
