@@ -289,9 +289,11 @@ Partial Public Class Funcion
         xlApp.Workbooks.Open(path)
         xlApp.Visible = True
 
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(xlWb)
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(xlWs)
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(xlApp)
+        If System.Runtime.InteropServices.Marshal.IsComObject(xlApp) Then
+            System.Runtime.InteropServices.Marshal.ReleaseComObject(xlWb)
+            System.Runtime.InteropServices.Marshal.ReleaseComObject(xlWs)
+            System.Runtime.InteropServices.Marshal.ReleaseComObject(xlApp)
+        End If
         GC.Collect()
         GC.WaitForPendingFinalizers()
     End Sub

@@ -1,6 +1,7 @@
 // Stand-in for Excel's interop types (Excel is not to be had here): the application object that the program creates with
-// New Excel.Application, New Excel.ApplicationClass or CreateObject("Excel.Application"). There is no window: Visible only
-// keeps the flag, and the workbooks live in memory until SaveAs writes them.
+// New Excel.Application, New Excel.ApplicationClass, CreateObject("Excel.Application") or
+// CreateObject("Microsoft.Office.Interop.Excel.Application"). There is no window: Visible only keeps the flag, and the
+// workbooks live in memory until SaveAs writes them.
 using System;
 using System.Runtime.InteropServices;
 
@@ -8,7 +9,7 @@ namespace Microsoft.Office.Interop.Excel
 {
     /// <summary>An Excel session: its open workbooks and the active sheet.</summary>
     [ProgId("Excel.Application")]
-    public class Application
+    public class Application : _Application
     {
         public Application()
         {
@@ -56,7 +57,24 @@ namespace Microsoft.Office.Interop.Excel
         }
     }
 
-    /// <summary>The creatable class behind Application.</summary>
+    /// <summary>
+    /// Application's base: it holds the member named Application (the application itself, as ObjetoXLS.Application gives it),
+    /// which a C# class can't declare under its own name.
+    /// </summary>
+    public class _Application
+    {
+        internal _Application()
+        {
+        }
+
+        public Application Application => (Application)this;
+    }
+
+    /// <summary>
+    /// The creatable class behind Application. Its ProgId is Application's full name, which one caller hands to CreateObject:
+    /// the run-time matches a class with a ProgId by that ProgId alone.
+    /// </summary>
+    [ProgId("Microsoft.Office.Interop.Excel.Application")]
     public class ApplicationClass : Application
     {
     }

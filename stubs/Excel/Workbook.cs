@@ -40,7 +40,7 @@ namespace Microsoft.Office.Interop.Excel
         /// </summary>
         public void SaveAs(object Filename)
         {
-            string path = Path.GetFullPath(Filename.ToString());
+            string path = Filename.ToString();
             if (Path.GetExtension(path) == string.Empty)
                 path += ".xlsx";
             WorkbookFile.Write(this, path);

@@ -143,7 +143,7 @@ namespace Microsoft.Office.Interop.Excel
             return weight == (int)XlBorderWeight.xlThin ? BorderStyle.Thin : BorderStyle.Medium;
         }
 
-        /// <summary>Reads a workbook's sheets, their cell values and merged areas.</summary>
+        /// <summary>Reads a workbook's sheets, their cells' values (not their formats) and merged areas.</summary>
         public static Workbook Read(Application application, string path)
         {
             IWorkbook file;
@@ -162,9 +162,8 @@ namespace Microsoft.Office.Interop.Excel
                         continue;
                     foreach (ICell cell in row.Cells)
                     {
-                        object value = CellValue(cell, cell.CellType);
-                        if (value != null)
-                            sheet.GetOrAddCell(r + 1, cell.ColumnIndex + 1).Value = value;
+                        // A blank cell is kept too: it holds a format, so it counts for SpecialCells(xlCellTypeLastCell).
+                        sheet.GetOrAddCell(r + 1, cell.ColumnIndex + 1).Value = CellValue(cell, cell.CellType);
                     }
                 }
                 for (int m = 0; m < fileSheet.NumMergedRegions; m++)

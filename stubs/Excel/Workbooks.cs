@@ -1,7 +1,6 @@
 // Stand-in for Excel's interop types (Excel is not to be had here): the collection of open workbooks.
 using System;
 using System.Collections.Generic;
-using System.IO;
 
 namespace Microsoft.Office.Interop.Excel
 {
@@ -31,7 +30,7 @@ namespace Microsoft.Office.Interop.Excel
         /// <summary>Reads the workbook at Filename (.xls, .xlsx or .xlsm) and makes it active.</summary>
         public Workbook Open(string Filename)
         {
-            var book = WorkbookFile.Read(application, Path.GetFullPath(Filename));
+            var book = WorkbookFile.Read(application, Filename);
             Register(book);
             return book;
         }
