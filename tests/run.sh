@@ -6,7 +6,7 @@ cd "$(dirname "$0")/.."
 export MONO_IOMAP=all LANG=es_PY.UTF-8
 dotnet build RRHH.slnx -c Release -v q -nologo || exit 1
 work=$(mktemp -d)
-dotnet stubs/SqlServer/bin/Release/net10.0/SqlServer.dll --port 14330 --db "$work/test.db" \
+dotnet stubs/SqlServer/bin/Release/net10.0/SqlServerStandIn.dll --port 14330 --db "$work/test.db" \
   --script 001_RRHH/sql/RRHH.sql > "$work/sqlserver.log" 2>&1 &
 server=$!
 trap 'kill $server 2>/dev/null; rm -rf "$work"' EXIT

@@ -24,9 +24,6 @@ namespace CrystalDecisions.CrystalReports.Engine
         /// <summary>The report's sections, by position.</summary>
         public ReportDefinition ReportDefinition => reportDefinition ?? (reportDefinition = new ReportDefinition());
 
-        /// <summary>What the last SetDataSource gave: a DataSet or a DataTable (Nothing before).</summary>
-        public object DataSource => dataSource;
-
         /// <summary>The report's name: the file given to Load, else the report class's name.</summary>
         internal string Name => fileName != null ? Path.GetFileNameWithoutExtension(fileName) : GetType().Name;
 

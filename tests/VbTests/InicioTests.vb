@@ -1,0 +1,52 @@
+''' <summary>The start: the login with its checks, and Zona opened from the menu, saved and reported.</summary>
+Public Class InicioTests
+
+    Private Function Login(ByVal usuario As String, ByVal clave As String) As frmLogin
+        CargarConfiguracion()
+        Dim f As New frmLogin
+        f.Show()
+        f.txtUsuario.Text = usuario
+        f.txtPassword.Text = clave
+        f.cmdAceptar.PerformClick()
+        f.Close()
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub LoginRechazaUsuarioVacioClaveErradaYClaveCaducada()
+        Assert.Equal("Ingrese el usuario", Login("", "admin").lblMensaje.Text)
+        Assert.Equal("Usuario o contraseña incorrectos", Login("ADMIN", "otra").lblMensaje.Text)
+        Dim f As New Funcion.Funcion
+        f.Insertar("INSERT INTO USUARIO(CODUSUARIO, CODEMPRESA, DESUSUARIO, CONTRASEÑA, NIVELCUENTA, HABILITADO, CADUCA, FECHACADUCIDAD) " &
+                   "VALUES (90, 1, 'VIEJO', 'clave', '3', 1, 1, DATEADD(DAY, -1, GETDATE()))")
+        Assert.Equal("La contraseña ha caducado", Login("VIEJO", "clave").lblMensaje.Text)
+    End Sub
+
+    <Fact>
+    Public Sub ZonaSeGuardaDesdeElMenuYUnaNuevaPantallaLaLee()
+        Dim zona As Zona = Abrir(Of Zona)("Maestros", "Zona")
+        zona.cmdNuevo.PerformClick()
+        zona.cmdGrabar.PerformClick()
+        Assert.Equal("Ingrese un código", MDI.lblMensaje.Text)
+        zona.TextBox1.Text = "N1"
+        zona.TextBox2.Text = "ZONA NORTE"
+        zona.TextBox3.Tag = 1
+        zona.cmdGrabar.PerformClick()
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        zona.cmdReporte.PerformClick()
+        Dim ver As VerInformes = Application.OpenForms.OfType(Of VerInformes).Last()
+        Dim informe As CrystalDecisions.CrystalReports.Engine.ReportDocument = ver.MyCrystalReportViewer1.ReportSource
+        Dim ruta As String = IO.Path.Combine(IO.Path.GetTempPath(), "zonas_" & Guid.NewGuid.ToString("N") & ".xls")
+        informe.ExportToDisk(CrystalDecisions.Shared.ExportFormatType.Excel, ruta)
+        Using fs As New IO.FileStream(ruta, IO.FileMode.Open, IO.FileAccess.Read)
+            Dim hoja As NPOI.SS.UserModel.ISheet = NPOI.SS.UserModel.WorkbookFactory.Create(fs).GetSheetAt(0)
+            Assert.Equal("ZONA NORTE", hoja.GetRow(1).GetCell(1).StringCellValue)
+        End Using
+        ver.Close()
+        zona.Close()
+        Dim otra As Zona = Abrir(Of Zona)("Maestros", "Zona")
+        Assert.Equal("ZONA NORTE", otra.TextBox2.Text)
+        otra.Close()
+    End Sub
+
+End Class
