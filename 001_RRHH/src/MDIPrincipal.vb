@@ -25,7 +25,16 @@ Public Class MDIPrincipal
         Controls.Add(MenuPrincipal)
         MainMenuStrip = MenuPrincipal
         ' Each current screen, under its job and the title it gives itself.
+        ' Master data and simple listings
         Pantalla("Maestros", "Zona", Function() New Zona)
+        ' Employee records, salaries and schedules
+        ' Payroll movements, clock imports and corrections
+        ' Payroll generation and period closing
+        ' Vacations
+        ' Loans, advances and final settlement
+        ' Bank payments
+        ' Payroll settlement reports, receipts and envelopes
+        ' Legal registers, staff summaries and Excel exports
         Dim salir As New ToolStripMenuItem("Salir")
         AddHandler salir.Click, Sub() Close()
         MenuPrincipal.Items.Add(salir)

@@ -2,7 +2,7 @@
 ''' The data sets that the payroll reports show. Each method opens the connection, fills a new
 ''' data set named INFORME whose table Detalle holds the report's rows, and closes it again.
 ''' </summary>
-Public Class Informes
+Partial Public Class Informes
 
     Dim ser As New BD.ABD
 
