@@ -4,17 +4,20 @@
 set -u
 cd "$(dirname "$0")/.."
 export MONO_IOMAP=all LANG=es_PY.UTF-8
+# The stand-in's port: TEST_PORT, else the one in tests/ElriVo.xml. Arguments go to the xunit runner.
+port=${TEST_PORT:-14330}
 dotnet build RRHH.slnx -c Release -v q -nologo || exit 1
+sed -i "s/127.0.0.1,[0-9]*;/127.0.0.1,$port;/" tests/*/bin/Release/net48/ElriVo.xml
 work=$(mktemp -d)
-dotnet stubs/SqlServer/bin/Release/net10.0/SqlServerStandIn.dll --port 14330 --db "$work/test.db" \
+dotnet stubs/SqlServer/bin/Release/net10.0/SqlServerStandIn.dll --port $port --db "$work/test.db" \
   --script 001_RRHH/sql/RRHH.sql > "$work/sqlserver.log" 2>&1 &
 server=$!
 trap 'kill $server 2>/dev/null; rm -rf "$work"' EXIT
-for i in $(seq 1 60); do (echo > /dev/tcp/127.0.0.1/14330) 2>/dev/null && break; sleep 1; done
+for i in $(seq 1 60); do (echo > /dev/tcp/127.0.0.1/$port) 2>/dev/null && break; sleep 1; done
 runner=$(find ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48 -name xunit.console.exe | head -1)
 status=0
 for t in tests/VbTests/bin/Release/net48/VbTests.dll tests/CsTests/bin/Release/net48/CsTests.dll; do
-  xvfb-run -a -s "-screen 0 1024x768x24" mono "$runner" "$t" -noshadow -parallel none -xml "$work/$(basename "$t").xml" || status=1
+  xvfb-run -a -s "-screen 0 1024x768x24" mono "$runner" "$t" -noshadow -parallel none -xml "$work/$(basename "$t").xml" "$@" || status=1
 done
 python3 - "$work" <<'PY'
 import glob, sys, xml.etree.ElementTree as ET
