@@ -44,8 +44,23 @@ Public Class InicioTests
         End Using
         ver.Close()
         zona.Close()
+
         Dim otra As Zona = Abrir(Of Zona)("Maestros", "Zona")
         Assert.Equal("ZONA NORTE", otra.TextBox2.Text)
+        AlAbrirseDialogo(Sub(d)
+                             Dim b As BuscadoresGrilla = d
+                             b.txtBuscar.Text = "NORTE"
+                             b.cmdAceptar.PerformClick()
+                         End Sub)
+        otra.cmdBuscar.PerformClick()
+        Assert.Equal("N1", otra.TextBox1.Text)
+        otra.cmdModificar.PerformClick()
+        otra.TextBox2.Text = "ZONA NORESTE"
+        otra.cmdGrabar.PerformClick()
+        Assert.Equal("Registro Modificado", MDI.lblMensaje.Text)
+        AlAbrirseDialogo(Sub(d) Responder(d, DialogResult.Yes))
+        otra.cmdEliminar.PerformClick()
+        Assert.Equal("Registro Eliminado", MDI.lblMensaje.Text)
         otra.Close()
     End Sub
 

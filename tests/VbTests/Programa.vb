@@ -28,4 +28,24 @@ Public Module Programa
         Return MDI.MdiChildren.OfType(Of T).Last()
     End Function
 
+    ''' <summary>
+    ''' Answers the next modal dialog (a search, a MsgBox, frmMensaje) that a click opens: starts a
+    ''' timer before the click, and when the dialog is up runs accion on it.
+    ''' </summary>
+    Public Sub AlAbrirseDialogo(ByVal accion As Action(Of Form))
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim d As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal)
+                               If d Is Nothing Then Return
+                               t.Stop()
+                               accion(d)
+                           End Sub
+        t.Start()
+    End Sub
+
+    ''' <summary>Gives the dialog's answer (Yes, OK...), as its button would.</summary>
+    Public Sub Responder(ByVal dialogo As Form, ByVal respuesta As DialogResult)
+        dialogo.DialogResult = respuesta
+    End Sub
+
 End Module
