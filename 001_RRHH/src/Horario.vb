@@ -544,24 +544,24 @@ Public Class Horario
     ''' </summary>
     Private Sub Fuente()
         If DateTimePicker1.Checked = False Then
-            DateTimePicker1.Font = New Font("Microsoft Sans Serif", CDbl(TAMANO1) + 0.25, (FontStyle.Strikeout))
+            DateTimePicker1.Font = New Font("Microsoft Sans Serif", CSng(TAMANO1 + 0.25), (FontStyle.Strikeout))
         Else
-            DateTimePicker1.Font = New Font("Microsoft Sans Serif", CDbl(TAMANO1) + 0.25, (FontStyle.Regular))
+            DateTimePicker1.Font = New Font("Microsoft Sans Serif", CSng(TAMANO1 + 0.25), (FontStyle.Regular))
         End If
         If DateTimePicker2.Checked = False Then
-            DateTimePicker2.Font = New Font("Microsoft Sans Serif", CDbl(TAMANO1) + 0.25, (FontStyle.Strikeout))
+            DateTimePicker2.Font = New Font("Microsoft Sans Serif", CSng(TAMANO1 + 0.25), (FontStyle.Strikeout))
         Else
-            DateTimePicker2.Font = New Font("Microsoft Sans Serif", CDbl(TAMANO1) + 0.25, (FontStyle.Regular))
+            DateTimePicker2.Font = New Font("Microsoft Sans Serif", CSng(TAMANO1 + 0.25), (FontStyle.Regular))
         End If
         If DateTimePicker3.Checked = False Then
-            DateTimePicker3.Font = New Font("Microsoft Sans Serif", CDbl(TAMANO1) + 0.25, (FontStyle.Strikeout))
+            DateTimePicker3.Font = New Font("Microsoft Sans Serif", CSng(TAMANO1 + 0.25), (FontStyle.Strikeout))
         Else
-            DateTimePicker3.Font = New Font("Microsoft Sans Serif", CDbl(TAMANO1) + 0.25, (FontStyle.Regular))
+            DateTimePicker3.Font = New Font("Microsoft Sans Serif", CSng(TAMANO1 + 0.25), (FontStyle.Regular))
         End If
         If DateTimePicker4.Checked = False Then
-            DateTimePicker4.Font = New Font("Microsoft Sans Serif", CDbl(TAMANO1) + 0.25, (FontStyle.Strikeout))
+            DateTimePicker4.Font = New Font("Microsoft Sans Serif", CSng(TAMANO1 + 0.25), (FontStyle.Strikeout))
         Else
-            DateTimePicker4.Font = New Font("Microsoft Sans Serif", CDbl(TAMANO1) + 0.25, (FontStyle.Regular))
+            DateTimePicker4.Font = New Font("Microsoft Sans Serif", CSng(TAMANO1 + 0.25), (FontStyle.Regular))
         End If
     End Sub
     Private Sub DateTimePicker_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DateTimePicker1.ValueChanged, DateTimePicker2.ValueChanged, DateTimePicker3.ValueChanged, DateTimePicker4.ValueChanged

@@ -28,6 +28,14 @@ Public Class MDIPrincipal
         ' Master data and simple listings
         Pantalla("Maestros", "Zona", Function() New Zona)
         ' Employee records, salaries and schedules
+        Pantalla("Legajos", "Horario de Entrada/Salida", Function() New Horario)
+        Pantalla("Legajos", "Dias Libres", Function() New Horario1)
+        Pantalla("Legajos", "Horas Compensadas", Function() New HorasCompensadas)
+        Pantalla("Legajos", "Asignación de Nomenclaturas por Día", Function() New VariablePorDia)
+        Pantalla("Legajos", "Carga de Conceptos Fijos", Function() New ConceptosFijos)
+        Pantalla("Legajos", "Actualizar Salario", Function() New ActualizaSalario)
+        Pantalla("Legajos", "Actualizar Sucursal Empleado", Function() New ActualizaSucursal)
+        Pantalla("Legajos", "Proceso Sueldo", Function() New ProcesoSueldo)
         ' Payroll movements, clock imports and corrections
         ' Payroll generation and period closing
         ' Vacations

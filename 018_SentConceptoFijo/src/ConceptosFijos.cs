@@ -213,6 +213,148 @@ namespace SentConceptoFijo
         }
 
 
+
+        /// <summary>
+        /// Adds a fixed concept of movement type codigo for employee codEmpleado: validity from
+        /// desde (dd/MM/yyyy) to hasta (empty: open-ended), the amount, the note, whether it is in
+        /// force (tipoConcepto) and its kind (tipo 0 or 1). The new CODCONCEPTOFIJO is MAX + 1.
+        /// </summary>
+        public bool Insertar(long codigo, long codEmpleado, string desde, string hasta, string importe, string observacion,
+            bool tipoConcepto, int tipo, long codUsuario, long codEmpresa)
+        {
+            this.ser.Abrir(ref this.sqlc);
+            this.myTrans = this.sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "InsertarConceptoFijo");
+            this.cmd.Connection = this.sqlc;
+            this.cmd.Transaction = this.myTrans;
+            try
+            {
+                this.sql = "DECLARE @CODIGO AS NUMERIC(18) SET @CODIGO = (SELECT ISNULL(MAX(CODCONCEPTOFIJO), 0) + 1 FROM CONCEPTOSFIJOS) " +
+                           "INSERT INTO CONCEPTOSFIJOS(CODCONCEPTOFIJO, CODTIPOMOV, CODEMPLEADO, FECHADESDE, FECHAHASTA, IMPORTE, OBSERVACION, " +
+                           "TIPOCONCEPTO, TIPO, CODEMPRESA, FECGRA) VALUES (@CODIGO, @CODTIPOMOV, @CODEMPLEADO, @FECHADESDE, @FECHAHASTA, @IMPORTE, " +
+                           "@OBSERVACION, @TIPOCONCEPTO, @TIPO, @CODEMPRESA, GETDATE())";
+                this.cmd.CommandText = this.sql;
+                this.cmd.Parameters.Clear();
+                this.cmd.Parameters.AddWithValue("@CODTIPOMOV", codigo);
+                this.Parametros(codEmpleado, desde, hasta, importe, observacion, tipoConcepto, tipo, codEmpresa);
+                this.cmd.ExecuteNonQuery();
+                this.cmd.Parameters.Clear();
+                this.auditoria.InsertarTabla("CONCEPTOSFIJOS", "EMPLEADO " + this.funcion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", Conversions.ToString(codEmpleado), codEmpresa) + " - Concepto Fijo -",
+                    "Tipo de movimiento " + Conversions.ToString(codigo) + ", importe " + importe + " desde " + desde + " hasta " + hasta, 1, 0, 0, codUsuario, codEmpresa, this.cmd);
+                this.myTrans.Commit();
+                return true;
+            }
+            catch (Exception)
+            {
+                this.Deshacer("InsertarConceptoFijo");
+                return false;
+            }
+            finally
+            {
+                this.ser.Cerrar(ref this.sqlc);
+            }
+        }
+
+        /// <summary>Rewrites the fixed concept codConceptoFijo of movement type codigo with the values given, as Insertar takes them.</summary>
+        public bool Modificar(long codigo, long codConceptoFijo, long codEmpleado, string desde, string hasta, string importe, string observacion,
+            bool tipoConcepto, int tipo, long codUsuario, long codEmpresa)
+        {
+            this.ser.Abrir(ref this.sqlc);
+            this.myTrans = this.sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "ModificarConceptoFijo");
+            this.cmd.Connection = this.sqlc;
+            this.cmd.Transaction = this.myTrans;
+            try
+            {
+                this.sql = "UPDATE CONCEPTOSFIJOS SET CODEMPLEADO = @CODEMPLEADO, FECHADESDE = @FECHADESDE, FECHAHASTA = @FECHAHASTA, IMPORTE = @IMPORTE, " +
+                           "OBSERVACION = @OBSERVACION, TIPOCONCEPTO = @TIPOCONCEPTO, TIPO = @TIPO, FECGRA = GETDATE() " +
+                           "WHERE CODCONCEPTOFIJO = @CODCONCEPTOFIJO AND CODTIPOMOV = @CODTIPOMOV AND CODEMPRESA = @CODEMPRESA";
+                this.cmd.CommandText = this.sql;
+                this.cmd.Parameters.Clear();
+                this.cmd.Parameters.AddWithValue("@CODTIPOMOV", codigo);
+                this.cmd.Parameters.AddWithValue("@CODCONCEPTOFIJO", codConceptoFijo);
+                this.Parametros(codEmpleado, desde, hasta, importe, observacion, tipoConcepto, tipo, codEmpresa);
+                this.cmd.ExecuteNonQuery();
+                this.cmd.Parameters.Clear();
+                this.auditoria.InsertarTabla("CONCEPTOSFIJOS", "EMPLEADO " + this.funcion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", Conversions.ToString(codEmpleado), codEmpresa) + " - Concepto Fijo -",
+                    "Tipo de movimiento " + Conversions.ToString(codigo) + ", importe " + importe + " desde " + desde + " hasta " + hasta, 0, 1, 0, codUsuario, codEmpresa, this.cmd);
+                this.myTrans.Commit();
+                return true;
+            }
+            catch (Exception)
+            {
+                this.Deshacer("ModificarConceptoFijo");
+                return false;
+            }
+            finally
+            {
+                this.ser.Cerrar(ref this.sqlc);
+            }
+        }
+
+        /// <summary>
+        /// Deletes from movement type codigo the fixed concept codConceptoFijo (modo 1), or all of
+        /// its fixed concepts (modo 0). The dates and amount only go into the audit entry.
+        /// </summary>
+        public bool Eliminar(long codigo, long codConceptoFijo, string desde, string hasta, string importe, int modo, long codUsuario, long codEmpresa)
+        {
+            this.ser.Abrir(ref this.sqlc);
+            this.myTrans = this.sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "EliminarConceptoFijo");
+            this.cmd.Connection = this.sqlc;
+            this.cmd.Transaction = this.myTrans;
+            try
+            {
+                this.sql = "DELETE FROM CONCEPTOSFIJOS WHERE CODTIPOMOV = @CODTIPOMOV AND CODEMPRESA = @CODEMPRESA";
+                if (modo != 0)
+                    this.sql += " AND CODCONCEPTOFIJO = @CODCONCEPTOFIJO";
+                this.cmd.CommandText = this.sql;
+                this.cmd.Parameters.Clear();
+                this.cmd.Parameters.AddWithValue("@CODTIPOMOV", codigo);
+                this.cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa);
+                this.cmd.Parameters.AddWithValue("@CODCONCEPTOFIJO", codConceptoFijo);
+                this.cmd.ExecuteNonQuery();
+                this.cmd.Parameters.Clear();
+                this.auditoria.InsertarTabla("CONCEPTOSFIJOS", "TIPO DE MOVIMIENTO " + Conversions.ToString(codigo) + " - Concepto Fijo -",
+                    (modo == 0 ? "Todos los conceptos fijos" : "Concepto fijo " + Conversions.ToString(codConceptoFijo) + ", importe " + importe + " desde " + desde), 0, 0, 1, codUsuario, codEmpresa, this.cmd);
+                this.myTrans.Commit();
+                return true;
+            }
+            catch (Exception)
+            {
+                this.Deshacer("EliminarConceptoFijo");
+                return false;
+            }
+            finally
+            {
+                this.ser.Cerrar(ref this.sqlc);
+            }
+        }
+
+        /// <summary>The values that Insertar and Modificar write, as parameters of the shared command.</summary>
+        private void Parametros(long codEmpleado, string desde, string hasta, string importe, string observacion, bool tipoConcepto, int tipo, long codEmpresa)
+        {
+            this.cmd.Parameters.AddWithValue("@CODEMPLEADO", codEmpleado);
+            this.cmd.Parameters.AddWithValue("@FECHADESDE", desde ?? "");
+            this.cmd.Parameters.AddWithValue("@FECHAHASTA", string.IsNullOrEmpty(hasta) ? (object)DBNull.Value : hasta);
+            this.cmd.Parameters.AddWithValue("@IMPORTE", string.IsNullOrEmpty(importe) ? 0m : Conversions.ToDecimal(importe));
+            this.cmd.Parameters.AddWithValue("@OBSERVACION", observacion ?? "");
+            this.cmd.Parameters.AddWithValue("@TIPOCONCEPTO", tipoConcepto ? 1 : 0);
+            this.cmd.Parameters.AddWithValue("@TIPO", tipo);
+            this.cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa);
+        }
+
+        /// <summary>Undoes the named transaction; a failed rollback leaves the answer false all the same.</summary>
+        private void Deshacer(string nombre)
+        {
+            try
+            {
+                this.myTrans.Rollback(nombre);
+            }
+            catch (Exception ex)
+            {
+                ProjectData.SetProjectError(ex);
+                ProjectData.ClearProjectError();
+            }
+        }
+
         private Funcion.Funcion funcion;
 
         private Auditoria auditoria;

@@ -124,5 +124,147 @@ namespace SentHorario
             }
             return dtHorario;
         }
+
+        /// <summary>
+        /// Adds a schedule line for employee codigo: validity from fechadesde (dd/MM/yyyy) to
+        /// fechahasta (empty: open-ended), the four clock times (their time of day is kept), the
+        /// daily hours and whether the line marks an absence. The new CODHORARIO is MAX + 1.
+        /// </summary>
+        public bool Insertar(long codigo, string fechadesde, string fechahasta, DateTime entradaAM, DateTime salidaAM,
+            DateTime entradaPM, DateTime salidaPM, string horas, bool tipoAusencia, long codUsuario, long codEmpresa)
+        {
+            ser.Abrir(ref sqlc);
+            myTrans = sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "InsertarHorario");
+            cmd.Connection = sqlc;
+            cmd.Transaction = myTrans;
+            try
+            {
+                sql = "DECLARE @CODIGO AS NUMERIC(18) SET @CODIGO = (SELECT ISNULL(MAX(CODHORARIO), 0) + 1 FROM HORARIO) " +
+                      "INSERT INTO HORARIO(CODHORARIO, CODEMPLEADO, FECHADESDE, FECHAHASTA, ENTRADAAM, SALIDAAM, ENTRADAPM, SALIDAPM, " +
+                      "HORASLABORALES, TIPOAUSENCIA, CODUSUARIO, CODEMPRESA, FECGRA) VALUES (@CODIGO, @CODEMPLEADO, @FECHADESDE, @FECHAHASTA, " +
+                      "@ENTRADAAM, @SALIDAAM, @ENTRADAPM, @SALIDAPM, @HORAS, @TIPO, @CODUSUARIO, @CODEMPRESA, GETDATE())";
+                cmd.CommandText = sql;
+                cmd.Parameters.Clear();
+                cmd.Parameters.AddWithValue("@CODEMPLEADO", codigo);
+                Parametros(fechadesde, fechahasta, entradaAM, salidaAM, entradaPM, salidaPM, horas, tipoAusencia, codUsuario, codEmpresa);
+                cmd.ExecuteNonQuery();
+                cmd.Parameters.Clear();
+                auditoria.InsertarTabla("HORARIO", "EMPLEADO " + funcion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", Conversions.ToString(codigo), codEmpresa) + " - Horario -",
+                    "Desde " + fechadesde + " hasta " + fechahasta + ": " + entradaAM.ToString("HH:mm") + "-" + salidaAM.ToString("HH:mm") + " " + entradaPM.ToString("HH:mm") + "-" + salidaPM.ToString("HH:mm"),
+                    1, 0, 0, codUsuario, codEmpresa, cmd);
+                myTrans.Commit();
+                return true;
+            }
+            catch (Exception)
+            {
+                Deshacer("InsertarHorario");
+                return false;
+            }
+            finally
+            {
+                ser.Cerrar(ref sqlc);
+            }
+        }
+
+        /// <summary>Rewrites the schedule line codigo (CODHORARIO) with the values given, as Insertar takes them.</summary>
+        public bool Modificar(long codigo, string fechadesde, string fechahasta, DateTime entradaAM, DateTime salidaAM,
+            DateTime entradaPM, DateTime salidaPM, string horas, bool tipoAusencia, long codUsuario, long codEmpresa)
+        {
+            ser.Abrir(ref sqlc);
+            myTrans = sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "ModificarHorario");
+            cmd.Connection = sqlc;
+            cmd.Transaction = myTrans;
+            try
+            {
+                sql = "UPDATE HORARIO SET FECHADESDE = @FECHADESDE, FECHAHASTA = @FECHAHASTA, ENTRADAAM = @ENTRADAAM, SALIDAAM = @SALIDAAM, " +
+                      "ENTRADAPM = @ENTRADAPM, SALIDAPM = @SALIDAPM, HORASLABORALES = @HORAS, TIPOAUSENCIA = @TIPO, CODUSUARIO = @CODUSUARIO, " +
+                      "FECGRA = GETDATE() WHERE CODHORARIO = @CODHORARIO AND CODEMPRESA = @CODEMPRESA";
+                cmd.CommandText = sql;
+                cmd.Parameters.Clear();
+                cmd.Parameters.AddWithValue("@CODHORARIO", codigo);
+                Parametros(fechadesde, fechahasta, entradaAM, salidaAM, entradaPM, salidaPM, horas, tipoAusencia, codUsuario, codEmpresa);
+                cmd.ExecuteNonQuery();
+                cmd.Parameters.Clear();
+                auditoria.InsertarTabla("HORARIO", "HORARIO " + Conversions.ToString(codigo),
+                    "Desde " + fechadesde + " hasta " + fechahasta + ": " + entradaAM.ToString("HH:mm") + "-" + salidaAM.ToString("HH:mm") + " " + entradaPM.ToString("HH:mm") + "-" + salidaPM.ToString("HH:mm"),
+                    0, 1, 0, codUsuario, codEmpresa, cmd);
+                myTrans.Commit();
+                return true;
+            }
+            catch (Exception)
+            {
+                Deshacer("ModificarHorario");
+                return false;
+            }
+            finally
+            {
+                ser.Cerrar(ref sqlc);
+            }
+        }
+
+        /// <summary>
+        /// Deletes the schedule line codHorario of employee codigo; the times and hours only go
+        /// into the audit entry.
+        /// </summary>
+        public bool Eliminar(long codigo, long codHorario, DateTime entradaAM, DateTime salidaAM, DateTime entradaPM, DateTime salidaPM,
+            string horas, long codUsuario, long codEmpresa)
+        {
+            ser.Abrir(ref sqlc);
+            myTrans = sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "EliminarHorario");
+            cmd.Connection = sqlc;
+            cmd.Transaction = myTrans;
+            try
+            {
+                sql = "DELETE FROM HORARIO WHERE CODEMPLEADO = @CODEMPLEADO AND CODHORARIO = @CODHORARIO";
+                cmd.CommandText = sql;
+                cmd.Parameters.Clear();
+                cmd.Parameters.AddWithValue("@CODEMPLEADO", codigo);
+                cmd.Parameters.AddWithValue("@CODHORARIO", codHorario);
+                cmd.ExecuteNonQuery();
+                cmd.Parameters.Clear();
+                auditoria.InsertarTabla("HORARIO", "EMPLEADO " + funcion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", Conversions.ToString(codigo), codEmpresa) + " - Horario -",
+                    entradaAM.ToString("HH:mm") + "-" + salidaAM.ToString("HH:mm") + " " + entradaPM.ToString("HH:mm") + "-" + salidaPM.ToString("HH:mm") + " (" + horas + " horas)",
+                    0, 0, 1, codUsuario, codEmpresa, cmd);
+                myTrans.Commit();
+                return true;
+            }
+            catch (Exception)
+            {
+                Deshacer("EliminarHorario");
+                return false;
+            }
+            finally
+            {
+                ser.Cerrar(ref sqlc);
+            }
+        }
+
+        /// <summary>The values that Insertar and Modificar write, as parameters of the shared command.</summary>
+        private void Parametros(string fechadesde, string fechahasta, DateTime entradaAM, DateTime salidaAM, DateTime entradaPM,
+            DateTime salidaPM, string horas, bool tipoAusencia, long codUsuario, long codEmpresa)
+        {
+            cmd.Parameters.AddWithValue("@FECHADESDE", fechadesde ?? "");
+            cmd.Parameters.AddWithValue("@FECHAHASTA", string.IsNullOrEmpty(fechahasta) ? (object)DBNull.Value : fechahasta);
+            cmd.Parameters.AddWithValue("@ENTRADAAM", entradaAM);
+            cmd.Parameters.AddWithValue("@SALIDAAM", salidaAM);
+            cmd.Parameters.AddWithValue("@ENTRADAPM", entradaPM);
+            cmd.Parameters.AddWithValue("@SALIDAPM", salidaPM);
+            cmd.Parameters.AddWithValue("@HORAS", string.IsNullOrEmpty(horas) ? 0m : Conversions.ToDecimal(horas));
+            cmd.Parameters.AddWithValue("@TIPO", tipoAusencia ? 1 : 0);
+            cmd.Parameters.AddWithValue("@CODUSUARIO", codUsuario);
+            cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa);
+        }
+
+        /// <summary>Undoes the named transaction; a failed rollback leaves the answer false all the same.</summary>
+        private void Deshacer(string nombre)
+        {
+            try
+            {
+                myTrans.Rollback(nombre);
+            }
+            catch (Exception)
+            {
+            }
+        }
     }
 }

@@ -1,0 +1,79 @@
+''' <summary>
+''' The data sets of the employee record screens' reports: file notes, documents, salaries,
+''' schedules, division and branch history, fixed movements and concepts, salary updates.
+''' </summary>
+Partial Public Class Informes
+
+    ''' <summary>Fills a new INFORME data set whose table Detalle holds what the query gives for the values.</summary>
+    Private Function Detalle(ByVal consulta As String, ByVal ParamArray valores() As Object) As DataSet
+        Dim ds As New DataSet("INFORME")
+        Dim dtDetalle As New DataTable("Detalle")
+        ds.Tables.Add(dtDetalle)
+        Try
+            ser.Abrir(sqlc)
+            cmd.Connection = sqlc
+            cmd.CommandText = consulta
+            cmd.Parameters.Clear()
+            For i As Integer = 0 To valores.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, If(valores(i), DBNull.Value))
+            Next
+            da = New SqlDataAdapter(cmd)
+            da.Fill(dtDetalle)
+        Catch ex As System.Exception
+            MsgBox(ex.ToString)
+        Finally
+            ser.Cerrar(sqlc)
+        End Try
+        Return ds
+    End Function
+
+    ''' <summary>
+    ''' Work schedules: of every employee (tipo 0) or of employee codEmpleado only (tipo 1), with
+    ''' validity dates, the four clock times and the daily hours.
+    ''' </summary>
+    Public Function infHorario(ByVal tipo As Integer, ByVal codEmpleado As Long) As DataSet
+        Return Detalle("SELECT RTRIM(E.NUMEMPLEADO) AS NUMEMPLEADO, LTRIM(RTRIM(E.APELLIDO) + ' ' + RTRIM(E.NOMBRE)) AS EMPLEADO, " & vbCrLf & _
+        " ISNULL(CONVERT(VARCHAR(10), H.FECHADESDE, 103), '') AS FECHADESDE, ISNULL(CONVERT(VARCHAR(10), H.FECHAHASTA, 103), '') AS FECHAHASTA, " & vbCrLf & _
+        " ISNULL(CONVERT(VARCHAR(5), H.ENTRADAAM, 108), '') AS ENTRADAAM, ISNULL(CONVERT(VARCHAR(5), H.SALIDAAM, 108), '') AS SALIDAAM, " & vbCrLf & _
+        " ISNULL(CONVERT(VARCHAR(5), H.ENTRADAPM, 108), '') AS ENTRADAPM, ISNULL(CONVERT(VARCHAR(5), H.SALIDAPM, 108), '') AS SALIDAPM, " & vbCrLf & _
+        " ISNULL(H.HORASLABORALES, 0) AS HORAS, ISNULL(H.TIPOAUSENCIA, 0) AS TIPOAUSENCIA" & vbCrLf & _
+        " FROM HORARIO H INNER JOIN EMPLEADO E ON E.CODEMPLEADO = H.CODEMPLEADO" & vbCrLf & _
+        " WHERE @p0 = 0 OR H.CODEMPLEADO = @p1" & vbCrLf & _
+        " ORDER BY E.APELLIDO, E.NOMBRE, H.FECHADESDE", tipo, codEmpleado)
+    End Function
+
+    ''' <summary>
+    ''' The fixed concepts of movement type codTipoMov (named desTipoMov): those in force (tipo 0)
+    ''' or all of them (tipo 1), amounts rounded to canDecimales.
+    ''' </summary>
+    Public Function InfConceptosFijos(ByVal codTipoMov As Long, ByVal desTipoMov As String, ByVal canDecimales As Integer, ByVal tipo As Integer, ByVal codigo As Long) As DataSet
+        Return Detalle("SELECT @p0 AS DESTIPOMOV, RTRIM(E.NUMEMPLEADO) AS NUMEMPLEADO, LTRIM(RTRIM(E.APELLIDO) + ' ' + RTRIM(E.NOMBRE)) AS EMPLEADO, " & vbCrLf & _
+        " ROUND(ISNULL(CF.IMPORTE, 0), @p1) AS IMPORTE, CONVERT(VARCHAR(10), CF.FECHADESDE, 103) AS FECHADESDE, " & vbCrLf & _
+        " ISNULL(CONVERT(VARCHAR(10), CF.FECHAHASTA, 103), '') AS FECHAHASTA, ISNULL(CF.TIPOCONCEPTO, 0) AS TIPOCONCEPTO, " & vbCrLf & _
+        " ISNULL(CF.TIPO, 0) AS TIPO, ISNULL(CF.OBSERVACION, '') AS OBSERVACION" & vbCrLf & _
+        " FROM CONCEPTOSFIJOS CF INNER JOIN EMPLEADO E ON CF.CODEMPLEADO = E.CODEMPLEADO" & vbCrLf & _
+        " WHERE CF.CODTIPOMOV = @p2 AND (@p3 = 1 OR CF.TIPOCONCEPTO = 1)" & vbCrLf & _
+        " ORDER BY E.APELLIDO, E.NOMBRE", If(desTipoMov, ""), canDecimales, codTipoMov, tipo)
+    End Function
+
+    ''' <summary>
+    ''' Control of a salary-type change: the employees whose salary type is numTipoAnterior or
+    ''' numTipoNuevo, with their type, the salary in force at fechaDesde (the latest one when none
+    ''' is) and the amount of the new type, beside the dates of the change.
+    ''' </summary>
+    Public Function infCONTROLACTUALIZACIONSALARIO(ByVal fechaDesde As String, ByVal fechaHasta As String, ByVal numTipoNuevo As String, ByVal numTipoAnterior As String, ByVal codEmpresa As Long) As DataSet
+        Return Detalle("DECLARE @DESDE DATETIME" & vbCrLf & _
+        " IF ISNULL(@p0, '') <> '' SET @DESDE = CAST(@p0 AS DATETIME) ELSE SET @DESDE = GETDATE()" & vbCrLf & _
+        " SELECT RTRIM(E.NUMEMPLEADO) AS NUMEMPLEADO, LTRIM(RTRIM(E.APELLIDO) + ' ' + RTRIM(E.NOMBRE)) AS EMPLEADO, " & vbCrLf & _
+        " RTRIM(T.NUMTIPOSALARIO) AS NUMTIPOSALARIO, RTRIM(T.DESTIPOSALARIO) AS DESTIPOSALARIO, " & vbCrLf & _
+        " ISNULL((SELECT TOP 1 S.IMPORTE FROM SALARIO S WHERE S.CODEMPLEADO = E.CODEMPLEADO AND S.FECHAVIGENCIADESDE <= @DESDE " & vbCrLf & _
+        "   AND (S.FECHAVIGENCIAHASTA IS NULL OR S.FECHAVIGENCIAHASTA >= @DESDE) ORDER BY S.FECHAVIGENCIADESDE DESC), " & vbCrLf & _
+        "  ISNULL((SELECT TOP 1 S.IMPORTE FROM SALARIO S WHERE S.CODEMPLEADO = E.CODEMPLEADO ORDER BY S.FECHAVIGENCIADESDE DESC), 0)) AS IMPORTEACTUAL, " & vbCrLf & _
+        " ISNULL((SELECT MAX(N.IMPORTE) FROM TIPOSALARIO N WHERE N.NUMTIPOSALARIO = @p2 AND N.CODEMPRESA = @p4), 0) AS IMPORTENUEVO, " & vbCrLf & _
+        " ISNULL(@p0, '') AS FECHADESDE, ISNULL(@p1, '') AS FECHAHASTA" & vbCrLf & _
+        " FROM EMPLEADO E INNER JOIN TIPOSALARIO T ON E.CODTIPOSALARIO = T.CODTIPOSALARIO" & vbCrLf & _
+        " WHERE E.CODEMPRESA = @p4 AND T.NUMTIPOSALARIO IN (@p2, @p3)" & vbCrLf & _
+        " ORDER BY E.APELLIDO, E.NOMBRE", fechaDesde, fechaHasta, If(numTipoNuevo, "").Trim, If(numTipoAnterior, "").Trim, codEmpresa)
+    End Function
+
+End Class
