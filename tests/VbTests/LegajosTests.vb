@@ -1,0 +1,212 @@
+Imports System.Reflection
+''' <summary>
+''' The employee record screens (menu "Legajos"), each opened from the menu and driven as a user
+''' does, on employees 9001-9099.
+''' </summary>
+Public Class LegajosTests
+
+    ''' <summary>Clicks a picture button (the screens' add and delete images).</summary>
+    Private Shared Sub Clic(ByVal control As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Answers the next modal dialog (a MsgBox or frmMensaje) with the given result.</summary>
+    Private Shared Sub Responder(ByVal resultado As DialogResult)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                   If f.Modal Then
+                                       t.Stop()
+                                       f.DialogResult = resultado
+                                       Return
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+    End Sub
+
+    ''' <summary>The rows of the report just opened, as its workbook export gives them (column name to text).</summary>
+    Private Shared Function Informe() As List(Of Dictionary(Of String, String))
+        Dim ver As VerInformes = Application.OpenForms.OfType(Of VerInformes).Last()
+        Dim reporte As CrystalDecisions.CrystalReports.Engine.ReportDocument = ver.MyCrystalReportViewer1.ReportSource
+        Dim ruta As String = IO.Path.Combine(IO.Path.GetTempPath(), "legajos_" & Guid.NewGuid.ToString("N") & ".xls")
+        reporte.ExportToDisk(CrystalDecisions.Shared.ExportFormatType.Excel, ruta)
+        ver.Close()
+        Dim filas As New List(Of Dictionary(Of String, String))
+        Using fs As New IO.FileStream(ruta, IO.FileMode.Open, IO.FileAccess.Read)
+            Dim hoja As NPOI.SS.UserModel.ISheet = NPOI.SS.UserModel.WorkbookFactory.Create(fs).GetSheetAt(0)
+            Dim titulos As NPOI.SS.UserModel.IRow = hoja.GetRow(0)
+            For r As Integer = 1 To hoja.LastRowNum
+                Dim fila As New Dictionary(Of String, String)
+                For c As Integer = 0 To titulos.LastCellNum - 1
+                    Dim celda As NPOI.SS.UserModel.ICell = hoja.GetRow(r).GetCell(c)
+                    fila(titulos.GetCell(c).StringCellValue) = If(celda Is Nothing, "", celda.ToString)
+                Next
+                filas.Add(fila)
+            Next
+        End Using
+        Return filas
+    End Function
+
+    <Fact>
+    Public Sub HorarioSeGuardaSeLeeYSeInforma()
+        Empleado(9001, "HORARIO", #1/2/2024#, 3000000)
+        Dim f As Horario = Abrir(Of Horario)("Legajos", "Horario de Entrada/Salida")
+        f.TextBox1.Text = "9001"
+        f.TextBox1.Tag = 9001
+        Clic(f.volcar2)
+        Assert.Equal("Ingrese una Fecha de Vigencia", MDI.lblMensaje.Text)
+        f.Fecha1.Text = "01/03/2024"
+        f.DateTimePicker1.Checked = True
+        f.DateTimePicker1.Value = New Date(1900, 1, 1, 7, 0, 0)
+        f.DateTimePicker2.Value = New Date(1900, 1, 1, 11, 30, 0)
+        f.DateTimePicker3.Value = New Date(1900, 1, 1, 13, 0, 0)
+        f.DateTimePicker4.Value = New Date(1900, 1, 1, 17, 0, 0)
+        f.TxtMoneda1.Text = "8"
+        Clic(f.volcar2)
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        Dim fila As DataRow = New SentHorario.Horario().DsRecorrerHorario(9001).Rows.Cast(Of DataRow).Single()
+        Assert.Equal("01/03/2024", fila("FECHADESDE"))
+        Assert.Equal("07:00:00", fila("ENTRADASAM"))
+        Assert.Equal("17:00:00", fila("SALIDASPM"))
+        Assert.Equal(8D, CDec(fila("HORAS")))
+        f.cmdReporte.PerformClick()
+        Dim linea As Dictionary(Of String, String) = Informe().Single(Function(r) r("NUMEMPLEADO") = "9001")
+        Assert.Equal("07:00", linea("ENTRADAAM"))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ConceptoFijoSeGuardaYSeInforma()
+        Empleado(9002, "CONCEPTO", #1/2/2024#, 3000000)
+        Dim f As ConceptosFijos = Abrir(Of ConceptosFijos)("Legajos", "Carga de Conceptos Fijos")
+        Dim tipoMov As Long = CLng(f.TextBox1.Tag)
+        Assert.NotEqual(0L, tipoMov)
+        f.TextBox4.Text = "9002"
+        f.TextBox4.Tag = 9002
+        f.TxtMoneda3.Text = "150000"
+        Clic(f.Volcar2)
+        Assert.Equal("Ingrese la Fecha Desde para este empleado", MDI.lblMensaje.Text)
+        f.Fecha2.Text = "01/03/2024"
+        f.TextBox6.Text = "CUOTA CLUB"
+        Clic(f.Volcar2)
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        Dim fila As DataRow = New SentConceptoFijo.ConceptosFijos().DsRecorrerConceptosFijos(tipoMov).Rows.Cast(Of DataRow).Single(Function(r) CLng(r("CODEMPLEADO")) = 9002)
+        Assert.Equal(150000D, CDec(fila("IMPORTE")))
+        Assert.Equal("CUOTA CLUB", fila("OBSERVACION"))
+        f.cmdReporte.PerformClick()
+        Assert.Equal("CUOTA CLUB", Informe().Single(Function(r) r("NUMEMPLEADO") = "9002")("OBSERVACION"))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub DiaLibreSeGuarda()
+        Empleado(9003, "DIALIBRE", #1/2/2024#, 3000000)
+        Dim f As Horario1 = Abrir(Of Horario1)("Legajos", "Dias Libres")
+        f.TextBox1.Text = "9003"
+        f.TextBox1.Tag = 9003
+        f.Fecha1.Text = "04/03/2024"
+        Clic(f.volcar2)
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        Assert.Equal(1, CInt(Ejecutar("SELECT COUNT(*) FROM DIASLIBRES WHERE CODEMPLEADO = 9003 AND FECHADESDE = '04/03/2024'")))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub HorasCompensadasSeGuardan()
+        Empleado(9004, "COMPENSA", #1/2/2024#, 3000000)
+        Dim f As HorasCompensadas = Abrir(Of HorasCompensadas)("Legajos", "Horas Compensadas")
+        f.TextBox1.Text = "9004"
+        f.TextBox1.Tag = 9004
+        f.Fecha1.Text = "05/03/2024"
+        f.TextBox27.Text = "02:30"
+        Clic(f.volcar2)
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        Assert.Equal(1, CInt(Ejecutar("SELECT COUNT(*) FROM HORASCOMPENSADAS WHERE CODEMPLEADO = 9004 AND FECHA = '05/03/2024'")))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub NomenclaturaPorDiaPideLaNomenclaturaYSeGuarda()
+        Empleado(9005, "NOMENCLA", #1/2/2024#, 3000000)
+        Dim f As VariablePorDia = Abrir(Of VariablePorDia)("Legajos", "Asignación de Nomenclaturas por Día")
+        f.TextBox1.Text = "9005"
+        f.TextBox1.Tag = 9005
+        f.Fecha1.Text = "06/03/2024"
+        Clic(f.volcar2)
+        Assert.Equal("Debe ingresar una nomenclatura", MDI.lblMensaje.Text)
+        f.TextBox27.Text = "VAC"
+        Clic(f.volcar2)
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        Assert.Equal("VAC", CStr(Ejecutar("SELECT RTRIM(DESNOMENCLATURADIA) FROM NOMENCLATURAPORDIA WHERE CODEMPLEADO = 9005")))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ActualizaSalarioPasaLosEmpleadosAlTipoNuevo()
+        Ejecutar("INSERT INTO TIPOSALARIO(CODTIPOSALARIO, NUMTIPOSALARIO, DESTIPOSALARIO, IMPORTE, CODEMPRESA) VALUES (9001, 'T9A', 'TIPO NUEVE A', 1000000, 1)")
+        Ejecutar("INSERT INTO TIPOSALARIO(CODTIPOSALARIO, NUMTIPOSALARIO, DESTIPOSALARIO, IMPORTE, CODEMPRESA) VALUES (9002, 'T9B', 'TIPO NUEVE B', 2500000, 1)")
+        Empleado(9006, "ACTUALIZA", #1/2/2024#, 1000000)
+        Ejecutar("UPDATE EMPLEADO SET CODTIPOSALARIO = 9001 WHERE CODEMPLEADO = 9006")
+        Dim f As ActualizaSalario = Abrir(Of ActualizaSalario)("Legajos", "Actualizar Salario")
+        f.TextBox1.Text = "T9A"
+        f.Fecha1.Text = "29/02/2024"
+        f.TextBox4.Text = "T9B"
+        f.Fecha2.Text = "01/03/2024"
+        Responder(DialogResult.Yes)
+        f.cmdNuevo.PerformClick()
+        Assert.Equal("Se han actualizado los registros....", MDI.lblMensaje.Text)
+        Assert.Equal(9002, CInt(Ejecutar("SELECT CODTIPOSALARIO FROM EMPLEADO WHERE CODEMPLEADO = 9006")))
+        Assert.Equal(2500000D, CDec(Ejecutar("SELECT IMPORTE FROM SALARIO WHERE CODEMPLEADO = 9006 AND FECHAVIGENCIAHASTA IS NULL")))
+        f.TextBox1.Text = "T9A"
+        f.TextBox4.Text = "T9B"
+        f.Fecha2.Text = "01/03/2024"
+        f.cmdReporte.PerformClick()
+        Dim linea As Dictionary(Of String, String) = Informe().Single(Function(r) r("NUMEMPLEADO") = "9006")
+        Assert.Equal("T9B", linea("NUMTIPOSALARIO"))
+        Assert.Equal(2500000D, CDec(linea("IMPORTEACTUAL")))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ActualizaSucursalMueveAlEmpleadoYSusCierres()
+        Ejecutar("INSERT INTO SUCURSAL(CODSUCURSAL, NUMSUCURSAL, DESSUCURSAL, CODEMPRESA) VALUES (9009, '99', 'SUCURSAL NUEVE', 1)")
+        Empleado(9008, "SUCURSAL", #1/2/2024#, 3000000)
+        Ejecutar("INSERT INTO PROCESOCIERRE(CODCIERRE, CODEMPLEADO, CODEMPRESA, FECHADESDE, FECHAHASTA, CODSUCURSAL, CODTIPOMOV, IMPORTEMOV) " &
+                 "VALUES (9008, 9008, 1, '01/04/2024', '30/04/2024', 1, 1, 3000000)")
+        Dim f As ActualizaSucursal = Abrir(Of ActualizaSucursal)("Legajos", "Actualizar Sucursal Empleado")
+        f.TextBox1.Text = "9008"
+        f.TextBox1.Tag = 9008
+        f.Fecha1.Text = "01/04/2024"
+        f.TextBox4.Text = "99"
+        f.TextBox4.Tag = 9009
+        Responder(DialogResult.Yes)
+        f.cmdNuevo.PerformClick()
+        Assert.Equal("Se ha actualizado la sucursal del empleado", MDI.lblMensaje.Text)
+        Assert.Equal(9009, CInt(Ejecutar("SELECT CODSUCURSAL FROM EMPLEADO WHERE CODEMPLEADO = 9008")))
+        Assert.Equal(9009, CInt(Ejecutar("SELECT CODSUCURSAL FROM PROCESOCIERRE WHERE CODCIERRE = 9008")))
+        Assert.Equal(1, CInt(Ejecutar("SELECT COUNT(*) FROM HISTORICOSUCURSAL WHERE CODEMPLEADO = 9008 AND CODSUCURSAL = 9009 AND FECHAVIGENCIADESDE = '01/04/2024'")))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ProcesoSueldoDaElSueldoNuevoALaCategoriaUnaSolaVez()
+        Ejecutar("INSERT INTO CATEGORIASALARIO(CODCATEGORIASALARIO, NUMCATEGORIA, DESCATEGORIA, IMPORTE, CODEMPRESA) VALUES (9001, 'C9', 'CATEGORIA NUEVE', 2000000, 1)")
+        Empleado(9009, "PROCESO", #1/2/2024#, 2000000)
+        Ejecutar("UPDATE EMPLEADO SET CODCATEGORIASALARIO = 9001 WHERE CODEMPLEADO = 9009")
+        Dim f As ProcesoSueldo = Abrir(Of ProcesoSueldo)("Legajos", "Proceso Sueldo")
+        f.TextBox7.Text = "C9"
+        f.Label15.Text = "CATEGORIA NUEVE"
+        f.Fecha3.Text = "01/05/2024"
+        f.TxtMoneda1.Text = "2200000"
+        f.cmdgenerar.PerformClick()
+        Assert.Equal("Se ha generado el sueldo de 1 empleado(s)", MDI.lblMensaje.Text)
+        Assert.Equal(2200000D, CDec(Ejecutar("SELECT IMPORTE FROM SALARIO WHERE CODEMPLEADO = 9009 AND FECHAVIGENCIAHASTA IS NULL")))
+        Assert.Equal(#4/30/2024#, CDate(Ejecutar("SELECT FECHAVIGENCIAHASTA FROM SALARIO WHERE CODEMPLEADO = 9009 AND IMPORTE = 2000000")))
+        Assert.Equal(2200000D, CDec(Ejecutar("SELECT IMPORTE FROM CATEGORIASALARIO WHERE CODCATEGORIASALARIO = 9001")))
+        f.cmdgenerar.PerformClick()
+        Assert.Equal("Ya existe un Salario Vigente en este Periodo", MDI.lblMensaje.Text)
+        f.Close()
+    End Sub
+
+End Class
