@@ -267,7 +267,7 @@ Public Class HistoricoDivision
             Dim Msg = New frmMensaje
             Msg.lblMensaje.Text = "¿Está seguro de eliminar el/los registro/s ... Recuerde que son necesarios?"
             Msg.ShowDialog()
-            If Msg.DialogResult = Windows.Forms.DialogResult.Cancel Then
+            If Msg.DialogResult = Windows.Forms.DialogResult.Yes Then
                 If SentHistoricoDivision.Eliminar(Fecha1.Tag, Val(TextBox1.Tag), Fecha1.FechaCadena, Fecha2.FechaCadena, UsuCodigo, EmpCodigo) = True Then
                     Mensaje("Registros Eliminados")
                     CargarSalarios()

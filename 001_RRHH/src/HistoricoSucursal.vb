@@ -263,7 +263,7 @@ Public Class HistoricoSucursal
             Dim Dialogo As New frmMensaje
             Dialogo.lblMensaje.Text = "¿Está seguro de eliminar el/los registro/s ... Recuerde que son necesarios?"
             Dialogo.ShowDialog()
-            If Dialogo.DialogResult = Windows.Forms.DialogResult.Cancel Then
+            If Dialogo.DialogResult = Windows.Forms.DialogResult.Yes Then
                 If SentHistoricoSucursal.Eliminar(Fecha1.Tag, Val(TextBox1.Tag), Fecha1.FechaCadena, Fecha2.FechaCadena, UsuCodigo, EmpCodigo) = True Then
                     Mensaje("Registros Eliminados", Nothing)
                     CargarSalarios()

@@ -28,6 +28,9 @@ Public Class MDIPrincipal
         ' Master data and simple listings
         Pantalla("Maestros", "Zona", Function() New Zona)
         ' Employee records, salaries and schedules
+        Pantalla("Legajos", "Legajo", Function() New Legajo)
+        Pantalla("Legajos", "DivisiónEmpleado", Function() New HistoricoDivision)
+        Pantalla("Legajos", "SucursalEmpleado", Function() New HistoricoSucursal)
         Pantalla("Legajos", "Horario de Entrada/Salida", Function() New Horario)
         Pantalla("Legajos", "Dias Libres", Function() New Horario1)
         Pantalla("Legajos", "Horas Compensadas", Function() New HorasCompensadas)

@@ -76,4 +76,43 @@ Partial Public Class Informes
         " ORDER BY E.APELLIDO, E.NOMBRE", fechaDesde, fechaHasta, If(numTipoNuevo, "").Trim, If(numTipoAnterior, "").Trim, codEmpresa)
     End Function
 
+    ''' <summary>
+    ''' File notes: of every employee (tipo 0) or of employee codEmpleado only (tipo 1), by
+    ''' employee and in the order they were written.
+    ''' </summary>
+    Public Function infLegajo(ByVal tipo As Integer, ByVal codEmpleado As Long) As DataSet
+        Return Detalle("SELECT RTRIM(E.NUMEMPLEADO) AS NUMEMPLEADO, LTRIM(RTRIM(E.APELLIDO) + ' ' + RTRIM(E.NOMBRE)) AS EMPLEADO, " & vbCrLf & _
+        " ISNULL(CONVERT(VARCHAR(10), L.FECHA, 103), '') AS FECHA, ISNULL(L.OBSERVACION, '') AS OBSERVACION" & vbCrLf & _
+        " FROM LEGAJOEMPLEADO L INNER JOIN EMPLEADO E ON E.CODEMPLEADO = L.CODEMPLEADO" & vbCrLf & _
+        " WHERE @p0 = 0 OR L.CODEMPLEADO = @p1" & vbCrLf & _
+        " ORDER BY E.APELLIDO, E.NOMBRE, L.CODLEGAJO", tipo, codEmpleado)
+    End Function
+
+    ''' <summary>
+    ''' Branch history: of every employee (tipo 0) or of employee codEmpleado only (tipo 1); with
+    ''' vigente other than 0 only the periods in force. canDecimales is the screen's amount setting.
+    ''' </summary>
+    Public Function infHistoricoSucursal(ByVal vigente As Integer, ByVal canDecimales As Integer, ByVal tipo As Integer, ByVal codEmpleado As Long) As DataSet
+        Return Detalle("SELECT RTRIM(E.NUMEMPLEADO) AS NUMEMPLEADO, LTRIM(RTRIM(E.APELLIDO) + ' ' + RTRIM(E.NOMBRE)) AS EMPLEADO, " & vbCrLf & _
+        " ISNULL(RTRIM(S.NUMSUCURSAL), '') AS NUMSUCURSAL, ISNULL(RTRIM(S.DESSUCURSAL), '') AS DESSUCURSAL, " & vbCrLf & _
+        " ISNULL(CONVERT(VARCHAR(10), H.FECHAVIGENCIADESDE, 103), '') AS FECHAVIGENCIADESDE, " & vbCrLf & _
+        " ISNULL(CONVERT(VARCHAR(10), H.FECHAVIGENCIAHASTA, 103), '') AS FECHAVIGENCIAHASTA, ISNULL(H.TIPO, 0) AS TIPO" & vbCrLf & _
+        " FROM HISTORICOSUCURSAL H INNER JOIN EMPLEADO E ON E.CODEMPLEADO = H.CODEMPLEADO" & vbCrLf & _
+        " LEFT JOIN SUCURSAL S ON S.CODSUCURSAL = H.CODSUCURSAL" & vbCrLf & _
+        " WHERE (@p0 = 0 OR H.CODEMPLEADO = @p1) AND (@p2 = 0 OR H.TIPO = 1)" & vbCrLf & _
+        " ORDER BY E.APELLIDO, E.NOMBRE, H.FECHAVIGENCIADESDE", tipo, codEmpleado, vigente)
+    End Function
+
+    ''' <summary>Division history, as infHistoricoSucursal gives the branch history.</summary>
+    Public Function infHistoricoDivision(ByVal vigente As Integer, ByVal canDecimales As Integer, ByVal tipo As Integer, ByVal codEmpleado As Long) As DataSet
+        Return Detalle("SELECT RTRIM(E.NUMEMPLEADO) AS NUMEMPLEADO, LTRIM(RTRIM(E.APELLIDO) + ' ' + RTRIM(E.NOMBRE)) AS EMPLEADO, " & vbCrLf & _
+        " ISNULL(RTRIM(D.NUMDIVISION), '') AS NUMDIVISION, ISNULL(RTRIM(D.DESDIVISION), '') AS DESDIVISION, " & vbCrLf & _
+        " ISNULL(CONVERT(VARCHAR(10), H.FECHAVIGENCIADESDE, 103), '') AS FECHAVIGENCIADESDE, " & vbCrLf & _
+        " ISNULL(CONVERT(VARCHAR(10), H.FECHAVIGENCIAHASTA, 103), '') AS FECHAVIGENCIAHASTA, ISNULL(H.TIPO, 0) AS TIPO" & vbCrLf & _
+        " FROM HISTORICODIVISION H INNER JOIN EMPLEADO E ON E.CODEMPLEADO = H.CODEMPLEADO" & vbCrLf & _
+        " LEFT JOIN DIVISIONEMPRESA D ON D.CODDIVISION = H.CODDIVISION" & vbCrLf & _
+        " WHERE (@p0 = 0 OR H.CODEMPLEADO = @p1) AND (@p2 = 0 OR H.TIPO = 1)" & vbCrLf & _
+        " ORDER BY E.APELLIDO, E.NOMBRE, H.FECHAVIGENCIADESDE", tipo, codEmpleado, vigente)
+    End Function
+
 End Class

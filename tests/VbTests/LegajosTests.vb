@@ -209,4 +209,83 @@ Public Class LegajosTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub LegajoGuardaNotasSeInformanYSeBorranTodas()
+        Empleado(9010, "LEGAJO", #1/2/2024#, 3000000)
+        Dim f As Legajo = Abrir(Of Legajo)("Legajos", "Legajo")
+        f.TextBox1.Text = "9010"
+        f.TextBox1.Tag = 9010
+        Clic(f.Volcar2)
+        Assert.Equal("Ingrese una observación", MDI.lblMensaje.Text)
+        f.TextBox2.Text = "INGRESO CON CONTRATO"
+        Clic(f.Volcar2)
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        f.TextBox2.Text = "AMONESTACION"
+        Clic(f.Volcar2)
+        Dim notas As DataTable = New SentLegajo.Legajo().DsRecorrerLegajo(9010)
+        Assert.Equal({"INGRESO CON CONTRATO", "AMONESTACION"}, notas.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("OBSERVACION"))).ToArray())
+        Assert.Equal(Date.Today.ToString("dd/MM/yyyy"), notas.Rows(0)("FECHA"))
+        f.cmdReporte.PerformClick()
+        Assert.Equal(2, Informe().Where(Function(r) r("NUMEMPLEADO") = "9010").Count())
+        Responder(DialogResult.Yes)
+        f.cmdEliminar.PerformClick()
+        Assert.Equal("Registros Eliminados", MDI.lblMensaje.Text)
+        Assert.Equal(0, New SentLegajo.Legajo().DsRecorrerLegajo(9010).Rows.Count)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub HistoricoSucursalGuardaElPeriodoYSiSeConfirmaLoBorra()
+        Empleado(9011, "HISTSUC", #1/2/2024#, 3000000)
+        Dim f As HistoricoSucursal = Abrir(Of HistoricoSucursal)("Legajos", "SucursalEmpleado")
+        f.TextBox1.Text = "9011"
+        f.TextBox1.Tag = 9011
+        f.Fecha1.Text = "01/02/2024"
+        f.Fecha2.Text = "31/01/2024"
+        f.TextBox2.Text = "1"
+        f.TextBox2.Tag = 1
+        Clic(f.Volcar2)
+        Assert.Equal("La fecha debe ser mayor", MDI.lblMensaje.Text)
+        f.Fecha2.Text = ""
+        f.FlatCheckBox1.Checked = True
+        Clic(f.Volcar2)
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        Dim fila As DataRow = New SentHistoricoSucursal.HistoricoSucursal().DsRecorrerHistoricoSucursal(0, 9011).Rows.Cast(Of DataRow).Single()
+        Assert.Equal("CASA MATRIZ", fila("DESSUCURSAL"))
+        Assert.Equal("", fila("FECHAVIGENCIAHASTA"))
+        f.cmdReporte.PerformClick()
+        Assert.Equal("01/02/2024", Informe().Single(Function(r) r("NUMEMPLEADO") = "9011")("FECHAVIGENCIADESDE"))
+        Responder(DialogResult.No)
+        f.cmdEliminar.PerformClick()
+        Assert.Equal(1, CInt(Ejecutar("SELECT COUNT(*) FROM HISTORICOSUCURSAL WHERE CODEMPLEADO = 9011")))
+        Responder(DialogResult.Yes)
+        f.cmdEliminar.PerformClick()
+        Assert.Equal("Registros Eliminados", MDI.lblMensaje.Text)
+        Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM HISTORICOSUCURSAL WHERE CODEMPLEADO = 9011")))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub HistoricoDivisionGuardaElPeriodoYLoInforma()
+        Ejecutar("INSERT INTO DIVISIONEMPRESA(CODDIVISION, NUMDIVISION, DESDIVISION, CODEMPRESA) VALUES (9001, '91', 'DIVISION NUEVE', 1)")
+        Empleado(9012, "HISTDIV", #1/2/2024#, 3000000)
+        Dim f As HistoricoDivision = Abrir(Of HistoricoDivision)("Legajos", "DivisiónEmpleado")
+        f.TextBox1.Text = "9012"
+        f.TextBox1.Tag = 9012
+        f.Fecha1.Text = "01/02/2024"
+        Clic(f.Volcar2)
+        Assert.Equal("Ingrese una División", MDI.lblMensaje.Text)
+        f.TextBox2.Text = "91"
+        f.TextBox2.Tag = 9001
+        f.Fecha2.Text = "30/06/2024"
+        Clic(f.Volcar2)
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        Dim fila As DataRow = New SentHistoricoDivision.HistoricoDivision().DsRecorrerHistoricoSucursal(0, 9012).Rows.Cast(Of DataRow).Single()
+        Assert.Equal("DIVISION NUEVE", fila("DESDIVISION"))
+        Assert.Equal("30/06/2024", fila("FECHAVIGENCIAHASTA"))
+        f.cmdReporte.PerformClick()
+        Assert.Equal("91", Informe().Single(Function(r) r("NUMEMPLEADO") = "9012")("NUMDIVISION"))
+        f.Close()
+    End Sub
+
 End Class
