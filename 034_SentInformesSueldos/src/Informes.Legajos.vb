@@ -115,4 +115,19 @@ Partial Public Class Informes
         " ORDER BY E.APELLIDO, E.NOMBRE, H.FECHAVIGENCIADESDE", tipo, codEmpleado, vigente)
     End Function
 
+    ''' <summary>
+    ''' Fixed movements: of every employee (tipo 0) or of employee codEmpleado only (tipo 1), with
+    ''' the movement type, VAT code, dates and the amount rounded to canDecimales.
+    ''' </summary>
+    Public Function infMovimientosFijos(ByVal canDecimales As Integer, ByVal tipo As Integer, ByVal codEmpleado As Long) As DataSet
+        Return Detalle("SELECT RTRIM(E.NUMEMPLEADO) AS NUMEMPLEADO, LTRIM(RTRIM(E.APELLIDO) + ' ' + RTRIM(E.NOMBRE)) AS EMPLEADO, " & vbCrLf & _
+        " ISNULL(RTRIM(T.NUMTIPOMOV), '') AS NUMTIPOMOV, ISNULL(RTRIM(T.DESTIPOMOV), '') AS DESTIPOMOV, ISNULL(RTRIM(I.DESIVA), '') AS DESIVA, " & vbCrLf & _
+        " ISNULL(CONVERT(VARCHAR(10), M.FECHAINICIO, 103), '') AS FECHAINICIO, ISNULL(CONVERT(VARCHAR(10), M.FECHAVENCIMIENTO, 103), '') AS FECHAVENCIMIENTO, " & vbCrLf & _
+        " ROUND(ISNULL(M.IMPORTE, 0), @p0) AS IMPORTE" & vbCrLf & _
+        " FROM MOVIMIENTOSFIJOS M INNER JOIN EMPLEADO E ON E.CODEMPLEADO = M.CODEMPLEADO" & vbCrLf & _
+        " LEFT JOIN TIPOMOVIMIENTOSUELDO T ON T.CODTIPOMOV = M.CODTIPOMOV LEFT JOIN IVA I ON I.CODIVA = M.CODIVA" & vbCrLf & _
+        " WHERE @p1 = 0 OR M.CODEMPLEADO = @p2" & vbCrLf & _
+        " ORDER BY E.APELLIDO, E.NOMBRE, M.FECHAINICIO", canDecimales, tipo, codEmpleado)
+    End Function
+
 End Class

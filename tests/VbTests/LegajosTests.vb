@@ -288,4 +288,32 @@ Public Class LegajosTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub MovimientoFijoPideElIvaSeGuardaYSeInforma()
+        Ejecutar("INSERT INTO IVA(CODIVA, NUMIVA, DESIVA, CODEMPRESA) VALUES (9001, 91, 'EXENTA NUEVE', 1)")
+        Empleado(9013, "MOVFIJO", #1/2/2024#, 3000000)
+        Dim f As MovimientosFijos = Abrir(Of MovimientosFijos)("Legajos", "Movimientos Fijos por Empleado")
+        f.TextBox1.Text = "9013"
+        f.TextBox1.Tag = 9013
+        f.TextBox3.Text = "2"
+        f.TextBox3.Tag = 2
+        f.Label8.Text = "AUSENCIAS"
+        f.Fecha1.Text = "01/03/2024"
+        f.Fecha2.Text = "31/12/2024"
+        f.TxtMoneda1.Text = "50000"
+        Clic(f.Volcar2)
+        Assert.Equal("Ingrese un IVA", MDI.lblMensaje.Text)
+        f.TextBox2.Text = "91"
+        f.TextBox2.Tag = 9001
+        Clic(f.Volcar2)
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        Dim fila As DataRow = New SentMovimientosFijos.MovimientosFijos().DsRecorrerMovimientosFijos(9013).Rows.Cast(Of DataRow).Single()
+        Assert.Equal("AUSENCIAS", fila("DESTIPOMOV"))
+        Assert.Equal("31/12/2024", fila("FECHAVENCIMIENTO"))
+        Assert.Equal(50000D, CDec(fila("IMPORTE")))
+        f.cmdReporte.PerformClick()
+        Assert.Equal("EXENTA NUEVE", Informe().Single(Function(r) r("NUMEMPLEADO") = "9013")("DESIVA"))
+        f.Close()
+    End Sub
+
 End Class
