@@ -32,6 +32,7 @@ Public Class MDIPrincipal
         Pantalla("Legajos", "DivisiónEmpleado", Function() New HistoricoDivision)
         Pantalla("Legajos", "SucursalEmpleado", Function() New HistoricoSucursal)
         Pantalla("Legajos", "Movimientos Fijos por Empleado", Function() New MovimientosFijos)
+        Pantalla("Legajos", "Salarios", Function() New Salarios)
         Pantalla("Legajos", "Horario de Entrada/Salida", Function() New Horario)
         Pantalla("Legajos", "Dias Libres", Function() New Horario1)
         Pantalla("Legajos", "Horas Compensadas", Function() New HorasCompensadas)

@@ -277,7 +277,7 @@ Public Class Salarios
             Dim confirmacion As New frmMensaje
             confirmacion.lblMensaje.Text = "¿Está seguro de eliminar el/los registro/s ... Recuerde que son necesarios?"
             confirmacion.ShowDialog()
-            If confirmacion.DialogResult = Windows.Forms.DialogResult.Cancel Then
+            If confirmacion.DialogResult = Windows.Forms.DialogResult.Yes Then
                 If sentSalarios.Eliminar(Val(FlatCheckBox2.Checked), Val(Me.TextBox1.Tag), Val(Fecha1.Tag), Fecha1.FechaCadena, Fecha2.FechaCadena, TxtMoneda1.TxtMonedaBase, UsuCodigo, EmpCodigo) Then
                     Mensaje("Registros Eliminados", Nothing)
                     Call CargarSalarios()

@@ -130,4 +130,21 @@ Partial Public Class Informes
         " ORDER BY E.APELLIDO, E.NOMBRE, M.FECHAINICIO", canDecimales, tipo, codEmpleado)
     End Function
 
+    ''' <summary>
+    ''' Salaries (adicional 0) or additional salaries: of every employee (tipo 0) or of employee
+    ''' codEmpleado only (tipo 1), with their period, VAT code, salary type and amounts rounded to
+    ''' canDecimales.
+    ''' </summary>
+    Public Function infSalarios(ByVal adicional As Integer, ByVal canDecimales As Integer, ByVal tipo As Integer, ByVal codEmpleado As Long) As DataSet
+        Return Detalle("SELECT RTRIM(E.NUMEMPLEADO) AS NUMEMPLEADO, LTRIM(RTRIM(E.APELLIDO) + ' ' + RTRIM(E.NOMBRE)) AS EMPLEADO, " & vbCrLf & _
+        " ISNULL(CONVERT(VARCHAR(10), S.FECHAVIGENCIADESDE, 103), '') AS FECHAVIGENCIADESDE, ISNULL(CONVERT(VARCHAR(10), S.FECHAVIGENCIAHASTA, 103), '') AS FECHAVIGENCIAHASTA, " & vbCrLf & _
+        " ISNULL(RTRIM(I.DESIVA), '') AS DESIVA, ISNULL(RTRIM(T.DESTIPOSALARIO), '') AS DESTIPOSALARIO, " & vbCrLf & _
+        " ROUND(ISNULL(S.IMPORTE, 0), @p0) AS IMPORTE, ISNULL(S.DIASTRABAJADOS, 0) AS DIASTRABAJADOS, " & vbCrLf & _
+        " ROUND(ISNULL(S.IMPORTEDIARIO, 0), @p0) AS IMPORTEDIARIO, ISNULL(S.TIPOSALARIO, 0) AS TIPOSALARIO" & vbCrLf & _
+        " FROM " & If(adicional <> 0, "SALARIOADICIONAL", "SALARIO") & " S INNER JOIN EMPLEADO E ON E.CODEMPLEADO = S.CODEMPLEADO" & vbCrLf & _
+        " LEFT JOIN IVA I ON I.CODIVA = S.CODIVA LEFT JOIN TIPOSALARIO T ON T.CODTIPOSALARIO = S.CODTIPOSALARIO" & vbCrLf & _
+        " WHERE @p1 = 0 OR S.CODEMPLEADO = @p2" & vbCrLf & _
+        " ORDER BY E.APELLIDO, E.NOMBRE, S.FECHAVIGENCIADESDE", canDecimales, tipo, codEmpleado)
+    End Function
+
 End Class

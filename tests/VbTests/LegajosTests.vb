@@ -316,4 +316,39 @@ Public Class LegajosTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub SalarioSeGuardaSeInformaYAdicionalVaAparte()
+        Ejecutar("INSERT INTO IVA(CODIVA, NUMIVA, DESIVA, CODEMPRESA) VALUES (9002, 92, 'IVA NUEVE', 1)")
+        Empleado(9014, "SALARIO", #1/2/2024#, 3000000)
+        Dim f As Salarios = Abrir(Of Salarios)("Legajos", "Salarios")
+        f.TextBox1.Text = "9014"
+        f.TextBox1.Tag = 9014
+        f.Fecha1.Text = "01/06/2024"
+        f.TxtMoneda1.Text = "3500000"
+        f.FlatCheckBox1.Checked = True
+        Clic(f.Volcar2)
+        Assert.Equal("Ingrese un IVA", MDI.lblMensaje.Text)
+        f.TextBox2.Text = "92"
+        f.TextBox2.Tag = 9002
+        Clic(f.Volcar2)
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        Dim fila As DataRow = New SentSalarios.Salarios().DsRecorrerSalarios(0, 9014).Rows.Cast(Of DataRow).Single(Function(r) CStr(r("FECHAVIGENCIADESDE")) = "01/06/2024")
+        Assert.Equal(3500000D, CDec(fila("IMPORTE")))
+        Assert.Equal("IVA NUEVE", fila("DESIVA"))
+        f.cmdReporte.PerformClick()
+        Assert.Equal(2, Informe().Where(Function(r) r("NUMEMPLEADO") = "9014").Count())
+        f.FlatCheckBox2.Checked = True
+        f.TextBox1.Text = "9014"
+        f.TextBox1.Tag = 9014
+        f.Fecha1.Text = "01/06/2024"
+        f.TxtMoneda1.Text = "200000"
+        f.TextBox2.Text = "92"
+        f.TextBox2.Tag = 9002
+        Clic(f.Volcar2)
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        Assert.Equal(200000D, CDec(Ejecutar("SELECT IMPORTE FROM SALARIOADICIONAL WHERE CODEMPLEADO = 9014")))
+        Assert.Equal(2, CInt(Ejecutar("SELECT COUNT(*) FROM SALARIO WHERE CODEMPLEADO = 9014")))
+        f.Close()
+    End Sub
+
 End Class
