@@ -9,6 +9,7 @@ Public Class MDIPrincipal
     Friend WithEvents BarraEstado As New StatusStrip
     Friend WithEvents lblMensaje As New ToolStripStatusLabel
     Friend WithEvents ProgressBar1 As New ProgressBar
+    Friend WithEvents PanelProgreso As New Panel
 
     Public Sub New()
         Text = "Recursos Humanos"
@@ -18,9 +19,13 @@ Public Class MDIPrincipal
         lblMensaje.Spring = True
         lblMensaje.TextAlign = ContentAlignment.MiddleLeft
         BarraEstado.Items.Add(lblMensaje)
-        ProgressBar1.Dock = DockStyle.Bottom
-        ProgressBar1.Height = 14
-        Controls.Add(ProgressBar1)
+        ' The generation processes show the bar's parent while they run and hide it when done.
+        ProgressBar1.Dock = DockStyle.Fill
+        PanelProgreso.Dock = DockStyle.Bottom
+        PanelProgreso.Height = 14
+        PanelProgreso.Visible = False
+        PanelProgreso.Controls.Add(ProgressBar1)
+        Controls.Add(PanelProgreso)
         Controls.Add(BarraEstado)
         Controls.Add(MenuPrincipal)
         MainMenuStrip = MenuPrincipal
@@ -30,6 +35,7 @@ Public Class MDIPrincipal
         ' Employee records, salaries and schedules
         ' Payroll movements, clock imports and corrections
         ' Payroll generation and period closing
+        Pantalla("Generación", "Proceso Cierre", Function() New GeneracionProcesoCierre)
         ' Vacations
         ' Loans, advances and final settlement
         ' Bank payments

@@ -1,0 +1,57 @@
+''' <summary>Proceso Cierre: the monthly closing of two employees, its revert, and the empty period.</summary>
+Public Class GeneracionCierreTests
+
+    Private Function Cerrado(ByVal empleado As Long) As Object
+        Return Ejecutar("SELECT SUM(IMPORTEMOV) FROM PROCESOCIERRE WHERE CODEMPLEADO = @p0 AND CODTIPOMOV = 1 " &
+                        "AND FECHADESDE = '01/03/2024' AND TIPOCIERRE = 1", empleado)
+    End Function
+
+    <Fact>
+    Public Sub CierraElMesConElSalarioDeCadaEmpleadoYLoRevierte()
+        PrepararEmpleados()
+        Dim f As GeneracionProcesoCierre = Abrir(Of GeneracionProcesoCierre)("Generación", "Proceso Cierre")
+        f.Fecha1.Text = "01/03/2024"
+        f.Fecha2.Text = "31/03/2024"
+        f.TextBox3.Text = "11001"
+        f.TextBox4.Text = "11002"
+        Responder(DialogResult.Yes)
+        f.cmdprocesar.Focus()
+        f.cmdprocesar.PerformClick()
+        Assert.Equal("El Proceso de Generación ha terminado", MDI.lblMensaje.Text)
+        ' A whole month pays the monthly salary: FNIMPORTESALARIO = IMPORTE / 30 * 30 days.
+        Assert.Equal(3000000D, CDec(Cerrado(11001)))
+        Assert.Equal(4500000D, CDec(Cerrado(11002)))
+
+        f.Fecha1.Text = "01/03/2024"
+        f.Fecha2.Text = "31/03/2024"
+        f.TextBox3.Text = "11001"
+        f.TextBox4.Text = "11002"
+        Responder(DialogResult.Yes)
+        f.cmdrevertir.Focus()
+        f.cmdrevertir.PerformClick()
+        Assert.Equal("El Proceso se ha revertido correctamente", MDI.lblMensaje.Text)
+        Assert.True(IsDBNull(Cerrado(11001)))
+        Assert.True(IsDBNull(Cerrado(11002)))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SinFechaOSinEmpleadosDaSuMensaje()
+        PrepararEmpleados()
+        Dim f As GeneracionProcesoCierre = Abrir(Of GeneracionProcesoCierre)("Generación", "Proceso Cierre")
+        f.Fecha2.Text = "31/03/2024"
+        f.cmdrevertir.Focus()
+        f.cmdrevertir.PerformClick()
+        Assert.Equal("Debe Ingresar la Fecha Inicial en el que se efectuará el cierre", MDI.lblMensaje.Text)
+        ' A month with none of the employees asked for closes nothing.
+        f.Fecha1.Text = "01/03/2024"
+        f.TextBox3.Text = "11990"
+        f.TextBox4.Text = "11999"
+        Responder(DialogResult.Yes)
+        f.cmdprocesar.Focus()
+        f.cmdprocesar.PerformClick()
+        Assert.Equal("No existen registros de Empleados para realizar la generación", MDI.lblMensaje.Text)
+        f.Close()
+    End Sub
+
+End Class
