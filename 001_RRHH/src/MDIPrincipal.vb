@@ -36,6 +36,8 @@ Public Class MDIPrincipal
         ' Payroll movements, clock imports and corrections
         ' Payroll generation and period closing
         Pantalla("Generación", "Proceso Cierre", Function() New GeneracionProcesoCierre)
+        Pantalla("Generación", "Generación de Anticipo de Salarios", Function() New AnticipoSalario)
+        Pantalla("Generación", "Generación de Cuotas Social", Function() New CuotaSocial)
         ' Vacations
         ' Loans, advances and final settlement
         ' Bank payments

@@ -1,0 +1,49 @@
+''' <summary>Generación de Anticipo de Salarios and Generación de Cuotas Social, for division 11.</summary>
+Public Class GeneracionAnticipoCuotaTests
+
+    <Fact>
+    Public Sub AnticipoEsElPorcentajeDelSalarioDelMes()
+        PrepararEmpleados()
+        Dim f As AnticipoSalario = Abrir(Of AnticipoSalario)("Generación", "Generación de Anticipo de Salarios")
+        f.Fecha1.Text = "01/04/2024"
+        f.Fecha3.Text = "30/04/2024"
+        f.TextBox5.Text = "11"
+        f.TextBox6.Text = "11"
+        f.cmdGenerar.Focus()
+        f.cmdGenerar.PerformClick()
+        Assert.Equal("Ingrese el Porcentaje de Adelanto", MDI.lblMensaje.Text)
+        f.TxtMoneda3.Text = "50"
+        f.cmdGenerar.PerformClick()
+        Assert.Equal("El Proceso de Generación ha terminado", MDI.lblMensaje.Text)
+        ' 50 % of a whole month's salary: 3.000.000 and 4.500.000.
+        Assert.Equal(1500000D, Movido(11001, ANTICIPO, #4/1/2024#, #4/30/2024#))
+        Assert.Equal(2250000D, Movido(11002, ANTICIPO, #4/1/2024#, #4/30/2024#))
+        ' Closing would validate the empty employee boxes, whose query fails on ''.
+        f.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub CuotaSocialEsElMontoDadoACadaEmpleado()
+        PrepararEmpleados()
+        Dim f As CuotaSocial = Abrir(Of CuotaSocial)("Generación", "Generación de Cuotas Social")
+        f.Fecha1.Text = "01/05/2024"
+        f.Fecha3.Text = "31/05/2024"
+        f.TextBox5.Text = "11"
+        f.TextBox6.Text = "11"
+        f.TxtMoneda3.Text = "50.000"
+        f.cmdGenerar.Focus()
+        f.cmdGenerar.PerformClick()
+        Assert.Equal("El Proceso de Generación ha terminado", MDI.lblMensaje.Text)
+        Assert.Equal(50000D, Movido(11001, CUOTA, #5/1/2024#, #5/31/2024#))
+        Assert.Equal(50000D, Movido(11002, CUOTA, #5/1/2024#, #5/31/2024#))
+        ' The same period again is refused.
+        f.Fecha1.Text = "01/05/2024"
+        f.TextBox5.Text = "11"
+        f.TextBox6.Text = "11"
+        f.TxtMoneda3.Text = "50.000"
+        f.cmdGenerar.PerformClick()
+        Assert.Equal("Ya existe un movimiento generado en el periodo. 05/2024", MDI.lblMensaje.Text)
+        f.Dispose()
+    End Sub
+
+End Class
