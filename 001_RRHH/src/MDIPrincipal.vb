@@ -38,6 +38,8 @@ Public Class MDIPrincipal
         Pantalla("Generación", "Proceso Cierre", Function() New GeneracionProcesoCierre)
         Pantalla("Generación", "Generación de Anticipo de Salarios", Function() New AnticipoSalario)
         Pantalla("Generación", "Generación de Cuotas Social", Function() New CuotaSocial)
+        Pantalla("Generación", "Generación - Movimientos", Function() New GeneracionMovimientosFijosVital)
+        Pantalla("Generación", "Generación Conceptos Fijos", Function() New GeneracionMovimientosFijos2)
         ' Vacations
         ' Loans, advances and final settlement
         ' Bank payments

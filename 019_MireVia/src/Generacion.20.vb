@@ -27,9 +27,15 @@ Partial Public Class Generacion
         " CASE WHEN E.FECHAINGRESO > @DESDE THEN E.FECHAINGRESO ELSE @DESDE END, @HASTA, " &
         " @HORASLABORALES, @DIASLABORALES, @CANDECIMALES, @HASTA), 0)"
 
-    Private Function Numero(ByVal texto As String) As Decimal
-        If texto Is Nothing OrElse texto.Trim = "" OrElse Not IsNumeric(texto) Then Return 0
-        Return CDec(texto)
+    ''' <summary>
+    ''' A number as the screens give it ("1.500.000", "5,5", "9"), read as the other generators
+    ''' read their rates: the dots dropped and the comma taken as the decimal sign; 0 if none.
+    ''' </summary>
+    Private Function Numero(ByVal texto As Object) As Decimal
+        Dim valor As Decimal
+        Dim limpio As String = CStr(If(texto, "")).Trim.Replace(".", "").Replace(",", ".")
+        If Decimal.TryParse(limpio, Globalization.NumberStyles.Number, Globalization.CultureInfo.InvariantCulture, valor) Then Return valor
+        Return 0
     End Function
 
     ''' <summary>
@@ -40,7 +46,9 @@ Partial Public Class Generacion
                                        ByVal fechadesde As String, ByVal fechahasta As String, ByVal valor As Decimal,
                                        ByVal codusuario As Long, ByVal codempresa As Long, ByVal codmoneda As Long,
                                        ByVal cotizacion1 As String, ByVal cotizacion2 As String, ByVal canDecimales As Integer,
-                                       ByVal consulta As String, ByVal barra As ProgressBar) As String
+                                       ByVal consulta As String, ByVal barra As ProgressBar,
+                                       Optional ByVal extras As Dictionary(Of String, Object) = Nothing,
+                                       Optional ByVal porLinea As Action(Of DataRow, Long) = Nothing) As String
         Dim lineas As New DataTable("LINEAS")
         ser.Abrir(sqlc)
         Try
@@ -55,6 +63,12 @@ Partial Public Class Generacion
             cmd.Parameters.AddWithValue("@VALOR", valor)
             cmd.Parameters.AddWithValue("@CANDECIMALES", canDecimales)
             cmd.Parameters.AddWithValue("@CODEMPRESA", codempresa)
+            cmd.Parameters.AddWithValue("@TIPO", tipo)
+            If extras IsNot Nothing Then
+                For Each extra As KeyValuePair(Of String, Object) In extras
+                    cmd.Parameters.AddWithValue(extra.Key, extra.Value)
+                Next
+            End If
             cmd.CommandText = " DECLARE @DESDE DATETIME, @HASTA DATETIME, @FECHA DATETIME, " &
                 " @DIASLABORALES NUMERIC(18,5), @HORASLABORALES NUMERIC(18,5) " &
                 " SET @DESDE = CAST(@pDesde AS DATETIME) " &
@@ -77,44 +91,62 @@ Partial Public Class Generacion
                 barra.Parent.Visible = True
             End If
 
-            cmd.CommandText = " DECLARE @CODIGO NUMERIC(18) " &
-                " SET @CODIGO = (SELECT ISNULL(MAX(CODMOVI), 0) + 1 FROM MOVISUELDO) " &
-                " INSERT INTO MOVISUELDO(CODMOVI, NUMMOVI, CODTIPOMOV, FECHAMOVI, CODMONEDA, COTIZACION1, COTIZACION2, TIPO, " &
-                " CODEMPRESA, CODSUCURSAL, CODUSUARIO, FECGRA, OBSERVACION) " &
-                " VALUES(@CODIGO, @CODIGO, @pTipo, CAST(@pFecha AS DATETIME), @pMoneda, @pCotizacion1, @pCotizacion2, 1, " &
-                " @pEmpresa, (SELECT MIN(CODSUCURSAL) FROM SUCURSAL WHERE CODEMPRESA = @pEmpresa AND TIPO = 0), @pUsuario, GETDATE(), @pObservacion) " &
-                " SELECT @CODIGO AS CODIGO "
-            cmd.Parameters.AddWithValue("@pTipo", tipo)
-            cmd.Parameters.AddWithValue("@pFecha", If(fecha, ""))
-            cmd.Parameters.AddWithValue("@pMoneda", codmoneda)
-            cmd.Parameters.AddWithValue("@pCotizacion1", If(Numero(cotizacion1) = 0, 1D, Numero(cotizacion1)))
-            cmd.Parameters.AddWithValue("@pCotizacion2", If(Numero(cotizacion2) = 0, 1D, Numero(cotizacion2)))
-            cmd.Parameters.AddWithValue("@pEmpresa", codempresa)
-            cmd.Parameters.AddWithValue("@pUsuario", codusuario)
-            cmd.Parameters.AddWithValue("@pObservacion", "GENERACION - " & nombre)
-            Dim codigo As Long = CLng(cmd.ExecuteScalar())
-
-            For l As Integer = 0 To lineas.Rows.Count - 1
-                barra.Value = l
-                cmd.Parameters.Clear()
-                cmd.CommandText = " INSERT INTO MOVISUELDODETALLE(CODMOVIDETALLE, CODMOVI, CODEMPLEADO, IMPORTE, HORAS, DIAS, " &
-                    " FECHADESDE, FECHAHASTA, OBSERVACION, GENERADO, CODIVA, CODEMPRESA, FECGRA) " &
-                    " VALUES(@pLinea, @pCodigo, @pEmpleado, @pImporte, @pHoras, @pDias, " &
-                    " CAST(@pDesde AS DATETIME), CAST(@pHasta AS DATETIME), @pObservacion, 1, 1, @pEmpresa, GETDATE()) "
-                cmd.Parameters.AddWithValue("@pLinea", l + 1)
-                cmd.Parameters.AddWithValue("@pCodigo", codigo)
-                cmd.Parameters.AddWithValue("@pEmpleado", lineas.Rows(l)("CODEMPLEADO"))
-                cmd.Parameters.AddWithValue("@pImporte", lineas.Rows(l)("IMPORTE"))
-                cmd.Parameters.AddWithValue("@pHoras", lineas.Rows(l)("HORAS"))
-                cmd.Parameters.AddWithValue("@pDias", lineas.Rows(l)("DIAS"))
-                cmd.Parameters.AddWithValue("@pDesde", If(fechadesde, ""))
-                cmd.Parameters.AddWithValue("@pHasta", If(fechahasta, ""))
-                cmd.Parameters.AddWithValue("@pObservacion", "GENERACION - " & nombre)
-                cmd.Parameters.AddWithValue("@pEmpresa", codempresa)
-                cmd.ExecuteNonQuery()
+            ' One movement per concept: the query's CODTIPOMOV when it gives one, else tipo.
+            Dim porConcepto As Boolean = lineas.Columns.Contains("CODTIPOMOV")
+            Dim conceptos As New List(Of Long)
+            For Each fila As DataRow In lineas.Rows
+                Dim concepto As Long = If(porConcepto, CLng(fila("CODTIPOMOV")), tipo)
+                If Not conceptos.Contains(concepto) Then conceptos.Add(concepto)
             Next
-            cmd.Parameters.Clear()
-            auditoria.InsertarTabla("MOVISUELDO", CStr(codigo), "GENERACION - " & nombre, 1, 0, 0, codusuario, codempresa, cmd)
+            Dim avance As Integer = 0
+            For Each concepto As Long In conceptos
+                cmd.Parameters.Clear()
+                cmd.CommandText = " DECLARE @CODIGO NUMERIC(18) " &
+                    " SET @CODIGO = (SELECT ISNULL(MAX(CODMOVI), 0) + 1 FROM MOVISUELDO) " &
+                    " INSERT INTO MOVISUELDO(CODMOVI, NUMMOVI, CODTIPOMOV, FECHAMOVI, CODMONEDA, COTIZACION1, COTIZACION2, TIPO, " &
+                    " CODEMPRESA, CODSUCURSAL, CODUSUARIO, FECGRA, OBSERVACION) " &
+                    " VALUES(@CODIGO, @CODIGO, @pTipo, CAST(@pFecha AS DATETIME), @pMoneda, @pCotizacion1, @pCotizacion2, 1, " &
+                    " @pEmpresa, (SELECT MIN(CODSUCURSAL) FROM SUCURSAL WHERE CODEMPRESA = @pEmpresa AND TIPO = 0), @pUsuario, GETDATE(), @pObservacion) " &
+                    " SELECT @CODIGO AS CODIGO "
+                cmd.Parameters.AddWithValue("@pTipo", concepto)
+                cmd.Parameters.AddWithValue("@pFecha", If(fecha, ""))
+                cmd.Parameters.AddWithValue("@pMoneda", codmoneda)
+                cmd.Parameters.AddWithValue("@pCotizacion1", If(Numero(cotizacion1) = 0, 1D, Numero(cotizacion1)))
+                cmd.Parameters.AddWithValue("@pCotizacion2", If(Numero(cotizacion2) = 0, 1D, Numero(cotizacion2)))
+                cmd.Parameters.AddWithValue("@pEmpresa", codempresa)
+                cmd.Parameters.AddWithValue("@pUsuario", codusuario)
+                cmd.Parameters.AddWithValue("@pObservacion", "GENERACION - " & nombre)
+                Dim codigo As Long = CLng(cmd.ExecuteScalar())
+                Dim linea As Integer = 0
+                For Each fila As DataRow In lineas.Rows
+                    If If(porConcepto, CLng(fila("CODTIPOMOV")), tipo) <> concepto Then Continue For
+                    linea += 1
+                    barra.Value = Math.Min(avance, barra.Maximum)
+                    avance += 1
+                    cmd.Parameters.Clear()
+                    cmd.CommandText = " INSERT INTO MOVISUELDODETALLE(CODMOVIDETALLE, CODMOVI, CODEMPLEADO, IMPORTE, HORAS, DIAS, " &
+                        " FECHADESDE, FECHAHASTA, OBSERVACION, GENERADO, CODIVA, CODEMPRESA, FECGRA) " &
+                        " VALUES(@pLinea, @pCodigo, @pEmpleado, @pImporte, @pHoras, @pDias, " &
+                        " CAST(@pDesde AS DATETIME), CAST(@pHasta AS DATETIME), @pObservacion, 1, 1, @pEmpresa, GETDATE()) "
+                    cmd.Parameters.AddWithValue("@pLinea", linea)
+                    cmd.Parameters.AddWithValue("@pCodigo", codigo)
+                    cmd.Parameters.AddWithValue("@pEmpleado", fila("CODEMPLEADO"))
+                    cmd.Parameters.AddWithValue("@pImporte", fila("IMPORTE"))
+                    cmd.Parameters.AddWithValue("@pHoras", fila("HORAS"))
+                    cmd.Parameters.AddWithValue("@pDias", fila("DIAS"))
+                    cmd.Parameters.AddWithValue("@pDesde", If(fechadesde, ""))
+                    cmd.Parameters.AddWithValue("@pHasta", If(fechahasta, ""))
+                    cmd.Parameters.AddWithValue("@pObservacion", "GENERACION - " & nombre)
+                    cmd.Parameters.AddWithValue("@pEmpresa", codempresa)
+                    cmd.ExecuteNonQuery()
+                    If porLinea IsNot Nothing Then
+                        cmd.Parameters.Clear()
+                        porLinea(fila, codigo)
+                    End If
+                Next
+                cmd.Parameters.Clear()
+                auditoria.InsertarTabla("MOVISUELDO", CStr(codigo), "GENERACION - " & nombre, 1, 0, 0, codusuario, codempresa, cmd)
+            Next
             myTrans.Commit()
             Return Terminado
         Catch ex As Exception
@@ -170,6 +202,169 @@ Partial Public Class Generacion
             " WHERE E.CODEMPRESA = @CODEMPRESA AND E.FECHAINGRESO <= @HASTA " & condicion
         Return GenerarMovimiento("CUOTA SOCIAL", tipomovimiento, fechadesde, fechadesde, fechahasta, Numero(monto),
                                  codusuario, codempresa, codmoneda, cotizacion1, cotizacion2, canDecimales, consulta, barra)
+    End Function
+#End Region
+
+#Region "MOVIMIENTOS FIJOS DEL MES"
+    ''' <summary>
+    ''' The fixed lines (CONCEPTOSFIJOS) in force in the period, active (TIPOCONCEPTO = 1) and of
+    ''' the period kind asked for (TIPO: 0 fortnight, 1 month end), with their concept.
+    ''' </summary>
+    Private Const LineasFijas As String = " INNER JOIN CONCEPTOSFIJOS CF ON CF.CODEMPLEADO = E.CODEMPLEADO " &
+        " INNER JOIN TIPOMOVIMIENTOSUELDO T ON T.CODTIPOMOV = CF.CODTIPOMOV " &
+        " WHERE E.CODEMPRESA = @CODEMPRESA AND E.FECHAINGRESO <= @HASTA " &
+        " AND ISNULL(CF.TIPOCONCEPTO, 0) = 1 AND ISNULL(CF.TIPO, 0) = @PERIODO " &
+        " AND ISNULL(CF.FECHADESDE, @DESDE) <= @HASTA AND ISNULL(CF.FECHAHASTA, @HASTA) >= @DESDE "
+
+    Private Function Periodo(ByVal mes As Integer) As Dictionary(Of String, Object)
+        Dim extras As New Dictionary(Of String, Object)
+        extras.Add("@PERIODO", If(mes = 0, 0, 1))
+        Return extras
+    End Function
+
+    ''' <summary>
+    ''' Advances of the period (screen GeneracionMovimientosFijosVital): the amount of each
+    ''' employee's fixed line of the advance concept for the period kind mes (0 fortnight, 1 month
+    ''' end), as one movement of that concept dated fechahasta.
+    ''' </summary>
+    Public Function ADELANTOSANTELL(ByVal mes As Integer, ByVal anticipo As Long, ByVal fechadesde As String, ByVal fechahasta As String,
+                                    ByVal codusuario As Long, ByVal codempresa As Long, ByVal codmoneda As Long,
+                                    ByVal cotizacion1 As String, ByVal cotizacion2 As String, ByVal condicion As String,
+                                    ByVal opcion1 As Integer, ByVal opcion2 As Integer, ByVal canDecimales As Integer,
+                                    ByVal barra As ProgressBar) As String
+        Dim consulta As String = " SELECT E.CODEMPLEADO, ROUND(SUM(ISNULL(CF.IMPORTE, 0)), @CANDECIMALES) AS IMPORTE, 0 AS HORAS, 0 AS DIAS " &
+            DeEmpleados & LineasFijas & " AND CF.CODTIPOMOV = @TIPO " & condicion & " GROUP BY E.CODEMPLEADO "
+        Return GenerarMovimiento("ADELANTOS", anticipo, fechahasta, fechadesde, fechahasta, 0, codusuario, codempresa, codmoneda,
+                                 cotizacion1, cotizacion2, canDecimales, consulta, barra, Periodo(mes))
+    End Function
+
+    ''' <summary>
+    ''' The other fixed concepts (screens GeneracionMovimientosFijosVital and
+    ''' GeneracionMovimientosFijos2): every employee's fixed lines of the period kind mes, of any
+    ''' concept but the company's advance (SUELDOCONFIG.MOVI15, generated by ADELANTOSANTELL),
+    ''' one movement per concept dated fechahasta. condicionConceptos filters the concepts (alias T).
+    ''' </summary>
+    Public Function OTROSCONCEPTOSFIJOS(ByVal mes As Integer, ByVal fechadesde As String, ByVal fechahasta As String,
+                                        ByVal codusuario As Long, ByVal codempresa As Long, ByVal codmoneda As Long,
+                                        ByVal cotizacion1 As String, ByVal cotizacion2 As String, ByVal condicion As String,
+                                        ByVal opcion1 As Integer, ByVal opcion2 As Integer, ByVal canDecimales As Integer,
+                                        ByVal condicionConceptos As String, ByVal barra As ProgressBar) As String
+        Dim consulta As String = " SELECT E.CODEMPLEADO, CF.CODTIPOMOV, ROUND(SUM(ISNULL(CF.IMPORTE, 0)), @CANDECIMALES) AS IMPORTE, " &
+            " 0 AS HORAS, 0 AS DIAS " & DeEmpleados & LineasFijas &
+            " AND CF.CODTIPOMOV <> ISNULL((SELECT MAX(MOVI15) FROM SUELDOCONFIG WHERE CODEMPRESA = @CODEMPRESA), 0) " &
+            condicion & " " & condicionConceptos & " GROUP BY E.CODEMPLEADO, CF.CODTIPOMOV "
+        Return GenerarMovimiento("CONCEPTOS FIJOS", 0, fechahasta, fechadesde, fechahasta, 0, codusuario, codempresa, codmoneda,
+                                 cotizacion1, cotizacion2, canDecimales, consulta, barra, Periodo(mes))
+    End Function
+
+    Public Function OTROSCONCEPTOSFIJOS(ByVal mes As Integer, ByVal fechadesde As String, ByVal fechahasta As String,
+                                        ByVal codusuario As Long, ByVal codempresa As Long, ByVal codmoneda As Long,
+                                        ByVal cotizacion1 As String, ByVal cotizacion2 As String, ByVal condicion As String,
+                                        ByVal opcion1 As Integer, ByVal opcion2 As Integer, ByVal canDecimales As Integer,
+                                        ByVal barra As ProgressBar) As String
+        Return OTROSCONCEPTOSFIJOS(mes, fechadesde, fechahasta, codusuario, codempresa, codmoneda, cotizacion1, cotizacion2,
+                                   condicion, opcion1, opcion2, canDecimales, "", barra)
+    End Function
+
+    ''' <summary>
+    ''' Loan instalments (screen GeneracionMovimientosFijosVital): every instalment of the
+    ''' employees' loans due in the period and still owed (PRESTAMOEMPLEADODETALLE.SALDOCUOTA),
+    ''' in the main currency (a loan in another currency at cotizacionPrestamo), as one movement of
+    ''' each loan's concept dated fechahasta. Each instalment taken is written to PRESTAMOAFECTADO,
+    ''' which the closing (PROCESARAPLICACION) applies to the instalment's balance.
+    ''' </summary>
+    Public Function DescuentosPrestamosConceptos(ByVal fechadesde As String, ByVal fechahasta As String, ByVal codusuario As Long,
+                                                 ByVal codempresa As Long, ByVal codsucursal As Long, ByVal mensual As Long,
+                                                 ByVal destajo As Long, ByVal jornal As Long, ByVal codmoneda As Long,
+                                                 ByVal cotizacion1 As String, ByVal cotizacionPrestamo As String, ByVal condicion As String,
+                                                 ByVal opcion1 As Integer, ByVal canDecimales As Integer, ByVal opcion2 As Integer,
+                                                 ByVal barra As ProgressBar) As String
+        Dim extras As New Dictionary(Of String, Object)
+        extras.Add("@COTIZACIONPRESTAMO", If(Numero(cotizacionPrestamo) = 0, 1D, Numero(cotizacionPrestamo)))
+        Dim consulta As String = " SELECT E.CODEMPLEADO, P.CODTIPOMOV, P.CODPRESTAMO, PD.NUMEROCUOTA, PD.SALDOCUOTA, " &
+            " ROUND(PD.SALDOCUOTA * CASE WHEN P.CODMONEDA = (SELECT MIN(CODMONEDA) FROM MONEDA WHERE CODEMPRESA = @CODEMPRESA AND PRIORIDAD = 1) " &
+            " THEN 1 ELSE @COTIZACIONPRESTAMO END, @CANDECIMALES) AS IMPORTE, 0 AS HORAS, 0 AS DIAS " & DeEmpleados &
+            " INNER JOIN PRESTAMOEMPLEADO P ON P.CODEMPLEADO = E.CODEMPLEADO " &
+            " INNER JOIN PRESTAMOEMPLEADODETALLE PD ON PD.CODPRESTAMO = P.CODPRESTAMO " &
+            " WHERE E.CODEMPRESA = @CODEMPRESA AND P.CODEMPRESA = @CODEMPRESA AND PD.SALDOCUOTA > 0 " &
+            " AND PD.FECHAVCTO BETWEEN @DESDE AND @HASTA " &
+            " AND NOT EXISTS (SELECT PA.CODPRESTAMO FROM PRESTAMOAFECTADO PA WHERE PA.CODPRESTAMO = P.CODPRESTAMO " &
+            " AND PA.CODNUMEROCUOTA = PD.NUMEROCUOTA AND PA.GENERADO <> 2) " & condicion
+        Dim afectar As Action(Of DataRow, Long) =
+            Sub(fila As DataRow, codigo As Long)
+                cmd.CommandText = " INSERT INTO PRESTAMOAFECTADO(CODAFECTADO, CODEMPLEADO, CODPRESTAMO, CODNUMEROCUOTA, NUMMOVI, CODTIPOMOVI, " &
+                    " IMPORTETOTAL, IMPORTEAFECTADO, FECHAGENERACION, GENERADO, CODEMPRESA) " &
+                    " VALUES((SELECT ISNULL(MAX(CODAFECTADO), 0) + 1 FROM PRESTAMOAFECTADO), @pEmpleado, @pPrestamo, @pCuota, @pMovimiento, " &
+                    " @pTipo, @pSaldo, @pSaldo, CAST(@pFecha AS DATETIME), 0, @pEmpresa) "
+                cmd.Parameters.AddWithValue("@pEmpleado", fila("CODEMPLEADO"))
+                cmd.Parameters.AddWithValue("@pPrestamo", fila("CODPRESTAMO"))
+                cmd.Parameters.AddWithValue("@pCuota", fila("NUMEROCUOTA"))
+                cmd.Parameters.AddWithValue("@pMovimiento", codigo)
+                cmd.Parameters.AddWithValue("@pTipo", fila("CODTIPOMOV"))
+                cmd.Parameters.AddWithValue("@pSaldo", fila("SALDOCUOTA"))
+                cmd.Parameters.AddWithValue("@pFecha", If(fechahasta, ""))
+                cmd.Parameters.AddWithValue("@pEmpresa", codempresa)
+                cmd.ExecuteNonQuery()
+            End Sub
+        Return GenerarMovimiento("PRESTAMOS", 0, fechahasta, fechadesde, fechahasta, 0, codusuario, codempresa, codmoneda,
+                                 cotizacion1, cotizacion1, canDecimales, consulta, barra, extras, afectar)
+    End Function
+
+    ''' <summary>
+    ''' Family bonus (screens GeneracionMovimientosFijosVital, LiquidacionFinal), on the rule of
+    ''' TipoImporteBonificacion: an employee whose salary of the month is above zero and below
+    ''' two minimum salaries (SALARIOSMINIMOS in force at the month's end) gets porcentaje per cent
+    ''' of the minimum salary for each child under 18 (HIJOS), as one movement dated fecha.
+    ''' </summary>
+    Public Function BONIFICACION(ByVal tipomovimiento As Long, ByVal fecha As String, ByVal codusuario As Long,
+                                 ByVal codempresa As Long, ByVal codmoneda As Long, ByVal cotizacion1 As String,
+                                 ByVal cotizacion2 As String, ByVal condicion As String, ByVal porcentaje As Object,
+                                 ByVal opcion As Integer, ByVal canDecimales As Integer, ByVal barra As ProgressBar) As String
+        Dim dia As Date = CDate(fecha)
+        Dim desde As String = New Date(dia.Year, dia.Month, 1).ToString("dd/MM/yyyy")
+        Dim hasta As String = New Date(dia.Year, dia.Month, Date.DaysInMonth(dia.Year, dia.Month)).ToString("dd/MM/yyyy")
+        Dim consulta As String = " SELECT B.CODEMPLEADO, ROUND(B.MINIMO * @VALOR / 100, @CANDECIMALES) * B.HIJOS AS IMPORTE, " &
+            " 0 AS HORAS, 0 AS DIAS FROM (SELECT E.CODEMPLEADO, " & SalarioPeriodo & " AS SALARIO, " &
+            " ISNULL((SELECT MAX(IMPORTE) FROM SALARIOSMINIMOS WHERE CODEMPRESA = @CODEMPRESA AND FECHADESDE <= @HASTA " &
+            " AND ISNULL(FECHAHASTA, @HASTA) >= @HASTA), 0) AS MINIMO, " &
+            " (SELECT COUNT(*) FROM HIJOS H WHERE H.CODEMPLEADO = E.CODEMPLEADO AND H.FECHANACIMIENTO <= @HASTA " &
+            " AND DATEADD(YEAR, 18, H.FECHANACIMIENTO) > @HASTA) AS HIJOS " & DeEmpleados &
+            " WHERE E.CODEMPRESA = @CODEMPRESA AND E.FECHAINGRESO <= @HASTA " & condicion & ") AS B " &
+            " WHERE B.SALARIO > 0 AND B.SALARIO < B.MINIMO * 2 "
+        Return GenerarMovimiento("BONIFICACION FAMILIAR", tipomovimiento, hasta, desde, hasta, Numero(porcentaje), codusuario, codempresa,
+                                 codmoneda, cotizacion1, cotizacion2, canDecimales, consulta, barra)
+    End Function
+
+    ''' <summary>
+    ''' Social security (IPS) of the period fechadesde..fecha (screens GeneracionMovimientosFijosVital,
+    ''' LiquidacionFinal, the bank payment screens): for each employee insured (FECHAINGRESOIPS),
+    ''' porcentaje per cent of his IPS base, rounded to canDecimales, as one movement dated fecha.
+    ''' The base, as the closings keep it in the IPS row's NETO: the salary earned from his IPS
+    ''' entry (or fechadesde) to his exit (or fecha), plus the incomes and minus the discounts of the
+    ''' period of the concepts that CONCEPTOTIPOMOVIMIENTOS ties to the IPS concept.
+    ''' </summary>
+    Public Function IPS(ByVal tipomovimiento As Long, ByVal fecha As String, ByVal codusuario As Long, ByVal codempresa As Long,
+                        ByVal codmoneda As Long, ByVal cotizacion1 As String, ByVal cotizacion2 As String,
+                        ByVal condicion As String, ByVal porcentaje As Object, ByVal canDecimales As Integer,
+                        ByVal horasLaborales As Object, ByVal diasLaborales As Object, ByVal vacaciones As Long,
+                        ByVal mensual As Long, ByVal destajo As Long, ByVal jornal As Long, ByVal sueldo As Long,
+                        ByVal horasextras30 As Long, ByVal opcion1 As Integer, ByVal opcion2 As Integer,
+                        ByVal fechadesde As String, ByVal barra As ProgressBar) As String
+        Dim consulta As String = " SELECT E.CODEMPLEADO, ROUND((ISNULL(DBO.FNIMPORTESALARIO(E.CODEMPLEADO, " &
+            " CASE WHEN E.FECHAINGRESOIPS > @DESDE THEN E.FECHAINGRESOIPS ELSE @DESDE END, " &
+            " CASE WHEN E.FECHASALIDA < @HASTA THEN E.FECHASALIDA ELSE @HASTA END, " &
+            " @HORASLABORALES, @DIASLABORALES, @CANDECIMALES, @HASTA), 0) " &
+            " + ISNULL((SELECT SUM(CASE WHEN T.SUMARESTA = 1 THEN 1 ELSE -1 END * MD.IMPORTE * ISNULL(M.COTIZACION1, 1)) " &
+            " FROM MOVISUELDO M INNER JOIN MOVISUELDODETALLE MD ON M.CODMOVI = MD.CODMOVI " &
+            " INNER JOIN TIPOMOVIMIENTOSUELDO T ON T.CODTIPOMOV = M.CODTIPOMOV " &
+            " WHERE MD.CODEMPLEADO = E.CODEMPLEADO AND M.FECHAMOVI BETWEEN @DESDE AND @HASTA " &
+            " AND M.CODTIPOMOV IN (SELECT C.CODTIPOMOV FROM CONCEPTOTIPOMOVIMIENTOS C " &
+            " WHERE C.CODTIPOMOVCABECERA = @TIPO AND C.CODTIPOMOV <> @TIPO)), 0)) * @VALOR / 100, @CANDECIMALES) AS IMPORTE, " &
+            " 0 AS HORAS, 0 AS DIAS " & DeEmpleados &
+            " WHERE E.CODEMPRESA = @CODEMPRESA AND E.FECHAINGRESOIPS IS NOT NULL AND E.FECHAINGRESOIPS <= @HASTA " &
+            " AND (E.FECHASALIDA IS NULL OR E.FECHASALIDA >= @DESDE) " & condicion
+        Return GenerarMovimiento("IPS", tipomovimiento, fecha, fechadesde, fecha, Numero(porcentaje), codusuario, codempresa, codmoneda,
+                                 cotizacion1, cotizacion2, canDecimales, consulta, barra)
     End Function
 #End Region
 
