@@ -547,7 +547,7 @@ Public Class GeneracionDescuentoCtaCte2
             message.lblMensaje.Text = "Ya existe un movimiento generado en el período " & Fecha1.FechaCadena.Substring(3, 7) & vbNewLine &
                 "¿Desea generar este movimiento de todos modos?"
             message.ShowDialog()
-            If message.DialogResult = DialogResult.Cancel Then
+            If message.DialogResult <> DialogResult.Yes Then
                 Exit Sub
             End If
         End If

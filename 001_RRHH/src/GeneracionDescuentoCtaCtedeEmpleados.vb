@@ -880,7 +880,7 @@ Public Class GeneracionDescuentoCtaCtedeEmpleados
 
             ' Each generation call returns a text result that is shown through Mensaje. Progress
             ' is reported on the MDI parent's progress bar.
-            Mensaje(sentGenerar.MovimientoCtaCteClientes(CTACTE, Fecha2.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, UsuCodigo, EmpCodigo, Val(TextBox8.Tag), TxtMoneda1.TxtMonedaBase, TxtMoneda2.TxtMonedaBase, condicion, canDecimales, item, MDI.ProgressBar1))
+            Mensaje(sentGenerar.MovimientoCtaCteClientes(CTACTE, Fecha2.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, UsuCodigo, EmpCodigo, Val(TextBox8.Tag), TxtMoneda1.TxtMonedaBase, TxtMoneda2.TxtMonedaBase, condicion & " AND SS.TIPO = 0 ", canDecimales, item, MDI.ProgressBar1))
 
             Mensaje(sentGenerar.MovimientoCtaCteClientes(CTACTE, Fecha2.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, UsuCodigo, EmpCodigo, Val(TextBox8.Tag), TxtMoneda1.TxtMonedaBase, TxtMoneda2.TxtMonedaBase, condicion & " AND SS.TIPO = 1 ", canDecimales, item, MDI.ProgressBar1))
 

@@ -40,6 +40,10 @@ Public Class MDIPrincipal
         Pantalla("Generación", "Generación de Cuotas Social", Function() New CuotaSocial)
         Pantalla("Generación", "Generación - Movimientos", Function() New GeneracionMovimientosFijosVital)
         Pantalla("Generación", "Generación Conceptos Fijos", Function() New GeneracionMovimientosFijos2)
+        Pantalla("Generación", "Generación de Aguinaldo", Function() New NUEVOGeneracionAguinaldo)
+        Pantalla("Generación", "Generación de Aguinaldo por Comisión", Function() New GeneracionAguinaldoComision)
+        Pantalla("Generación", "Generación de Descuentos: Cta Cte - Adelantos - Prestamos", Function() New GeneracionDescuentoCtaCte2)
+        Pantalla("Generación", "Generación de Descuentos: Cta Cte Clientes", Function() New GeneracionDescuentoCtaCtedeEmpleados)
         ' Vacations
         ' Loans, advances and final settlement
         ' Bank payments

@@ -7,7 +7,8 @@ Partial Public Class Generacion
     ' The generators below write one payroll movement (MOVISUELDO) of one concept, dated on the
     ' day they are given, with one line (MOVISUELDODETALLE) per employee of the company that the
     ' screen's condition lets through and whose amount is not zero. Each works out its amounts in
-    ' one query that gives CODEMPLEADO, IMPORTE, HORAS and DIAS per employee; the condition uses
+    ' one query that gives CODEMPLEADO, IMPORTE, HORAS and DIAS per employee (and CODTIPOMOV when
+    ' each line has its concept); lines of amount zero are left out. The condition uses
     ' the aliases E (EMPLEADO), SS (SUCURSAL), D (DEPARTAMENTOEMPRESA) and DI (DIVISIONEMPRESA).
     ' The query reads @DESDE, @HASTA and @FECHA as dates, @VALOR as the number the screen gives,
     ' @CANDECIMALES, and @DIASLABORALES and @HORASLABORALES from the company's SUELDOCONFIG.
@@ -48,7 +49,8 @@ Partial Public Class Generacion
                                        ByVal cotizacion1 As String, ByVal cotizacion2 As String, ByVal canDecimales As Integer,
                                        ByVal consulta As String, ByVal barra As ProgressBar,
                                        Optional ByVal extras As Dictionary(Of String, Object) = Nothing,
-                                       Optional ByVal porLinea As Action(Of DataRow, Long) = Nothing) As String
+                                       Optional ByVal porLinea As Action(Of DataRow, Long) = Nothing,
+                                       Optional ByVal calcular As Action(Of DataRow) = Nothing) As String
         Dim lineas As New DataTable("LINEAS")
         ser.Abrir(sqlc)
         Try
@@ -76,10 +78,20 @@ Partial Public Class Generacion
                 " SET @FECHA = CAST(@pFecha AS DATETIME) " &
                 " SET @DIASLABORALES = ISNULL((SELECT MAX(DIASLABORALES) FROM SUELDOCONFIG WHERE CODEMPRESA = @CODEMPRESA), 30) " &
                 " SET @HORASLABORALES = ISNULL((SELECT MAX(HORASLABORALES) FROM SUELDOCONFIG WHERE CODEMPRESA = @CODEMPRESA), 8) " &
-                " SELECT * FROM (" & consulta & ") AS L WHERE L.IMPORTE <> 0 ORDER BY L.CODEMPLEADO "
+                " SELECT * FROM (" & consulta & ") AS L ORDER BY L.CODEMPLEADO "
             da = New SqlDataAdapter(cmd)
             da.Fill(lineas)
             cmd.Parameters.Clear()
+            ' Amounts that the helpers beside these methods work out one employee at a time.
+            If calcular IsNot Nothing Then
+                lineas.Columns("IMPORTE").ReadOnly = False
+                For Each fila As DataRow In lineas.Rows
+                    calcular(fila)
+                Next
+            End If
+            For l As Integer = lineas.Rows.Count - 1 To 0 Step -1
+                If IsDBNull(lineas.Rows(l)("IMPORTE")) OrElse CDec(lineas.Rows(l)("IMPORTE")) = 0 Then lineas.Rows.RemoveAt(l)
+            Next
             If lineas.Rows.Count = 0 Then
                 myTrans.Rollback(nombre)
                 Return SinEmpleados

@@ -26,6 +26,14 @@ Public Module GeneracionDatos
                              "WHERE MD.CODEMPLEADO = @p0 AND M.CODTIPOMOV = @p1 AND M.FECHAMOVI BETWEEN @p2 AND @p3", empleado, tipo, desde, hasta))
     End Function
 
+    ''' <summary>A movement of one concept with one line, as the movement screen would save it.</summary>
+    Public Sub Movimiento(ByVal tipo As Long, ByVal fecha As Date, ByVal empleado As Long, ByVal importe As Decimal)
+        Ejecutar("INSERT INTO MOVISUELDO(CODMOVI, NUMMOVI, CODTIPOMOV, FECHAMOVI, CODMONEDA, COTIZACION1, COTIZACION2, TIPO, CODEMPRESA) " &
+                 "SELECT ISNULL(MAX(CODMOVI), 0) + 1, ISNULL(MAX(CODMOVI), 0) + 1, @p0, @p1, 1, 1, 1, 1, 1 FROM MOVISUELDO", tipo, fecha)
+        Ejecutar("INSERT INTO MOVISUELDODETALLE(CODMOVIDETALLE, CODMOVI, CODEMPLEADO, IMPORTE, HORAS, DIAS, CODEMPRESA) " &
+                 "SELECT 1, MAX(CODMOVI), @p0, @p1, 0, 0, 1 FROM MOVISUELDO", empleado, importe)
+    End Sub
+
     ''' <summary>
     ''' Answers the next modal dialog (a MsgBox or frmMensaje) with the given result, from a timer
     ''' started before the click that opens it.
