@@ -44,6 +44,7 @@ Public Class MDIPrincipal
         Pantalla("Generación", "Generación de Aguinaldo por Comisión", Function() New GeneracionAguinaldoComision)
         Pantalla("Generación", "Generación de Descuentos: Cta Cte - Adelantos - Prestamos", Function() New GeneracionDescuentoCtaCte2)
         Pantalla("Generación", "Generación de Descuentos: Cta Cte Clientes", Function() New GeneracionDescuentoCtaCtedeEmpleados)
+        Pantalla("Generación", "Informe Cierre Mensual", Function() New InformeCierre)
         ' Vacations
         ' Loans, advances and final settlement
         ' Bank payments

@@ -90,6 +90,14 @@ Public Module Principal
 
     ''' <summary>Reads the settings of ElriVo.xml beside the program into the fields of the same name.</summary>
     Public Sub CargarConfiguracion()
+        ' The screens compare FechaCadena (dd/MM/yyyy) with ToShortDateString, which is the
+        ' es-PY short date on Windows; Mono's es-PY data has d/M/yyyy.
+        If Threading.Thread.CurrentThread.CurrentCulture.Name = "es-PY" Then
+            Dim cultura As Globalization.CultureInfo = CType(Threading.Thread.CurrentThread.CurrentCulture.Clone(), Globalization.CultureInfo)
+            cultura.DateTimeFormat.ShortDatePattern = "dd/MM/yyyy"
+            Threading.Thread.CurrentThread.CurrentCulture = cultura
+            Globalization.CultureInfo.DefaultThreadCurrentCulture = cultura
+        End If
         Dim archivo As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ElriVo.xml")
         If Not IO.File.Exists(archivo) Then Return
         Dim doc As New Xml.XmlDocument
