@@ -9,6 +9,7 @@ Public Class MDIPrincipal
     Friend WithEvents BarraEstado As New StatusStrip
     Friend WithEvents lblMensaje As New ToolStripStatusLabel
     Friend WithEvents ProgressBar1 As New ProgressBar
+    Friend WithEvents PanelProgreso As New Panel
 
     Public Sub New()
         Text = "Recursos Humanos"
@@ -18,9 +19,13 @@ Public Class MDIPrincipal
         lblMensaje.Spring = True
         lblMensaje.TextAlign = ContentAlignment.MiddleLeft
         BarraEstado.Items.Add(lblMensaje)
-        ProgressBar1.Dock = DockStyle.Bottom
-        ProgressBar1.Height = 14
-        Controls.Add(ProgressBar1)
+        ' The generation processes show the bar's parent while they run and hide it when done.
+        ProgressBar1.Dock = DockStyle.Fill
+        PanelProgreso.Dock = DockStyle.Bottom
+        PanelProgreso.Height = 14
+        PanelProgreso.Visible = False
+        PanelProgreso.Controls.Add(ProgressBar1)
+        Controls.Add(PanelProgreso)
         Controls.Add(BarraEstado)
         Controls.Add(MenuPrincipal)
         MainMenuStrip = MenuPrincipal
@@ -43,6 +48,16 @@ Public Class MDIPrincipal
         Pantalla("Legajos", "Proceso Sueldo", Function() New ProcesoSueldo)
         ' Payroll movements, clock imports and corrections
         ' Payroll generation and period closing
+        Pantalla("Generación", "Proceso Cierre", Function() New GeneracionProcesoCierre)
+        Pantalla("Generación", "Generación de Anticipo de Salarios", Function() New AnticipoSalario)
+        Pantalla("Generación", "Generación de Cuotas Social", Function() New CuotaSocial)
+        Pantalla("Generación", "Generación - Movimientos", Function() New GeneracionMovimientosFijosVital)
+        Pantalla("Generación", "Generación Conceptos Fijos", Function() New GeneracionMovimientosFijos2)
+        Pantalla("Generación", "Generación de Aguinaldo", Function() New NUEVOGeneracionAguinaldo)
+        Pantalla("Generación", "Generación de Aguinaldo por Comisión", Function() New GeneracionAguinaldoComision)
+        Pantalla("Generación", "Generación de Descuentos: Cta Cte - Adelantos - Prestamos", Function() New GeneracionDescuentoCtaCte2)
+        Pantalla("Generación", "Generación de Descuentos: Cta Cte Clientes", Function() New GeneracionDescuentoCtaCtedeEmpleados)
+        Pantalla("Generación", "Informe Cierre Mensual", Function() New InformeCierre)
         ' Vacations
         ' Loans, advances and final settlement
         ' Bank payments
