@@ -34,23 +34,4 @@ Public Module GeneracionDatos
                  "SELECT 1, MAX(CODMOVI), @p0, @p1, 0, 0, 1 FROM MOVISUELDO", empleado, importe)
     End Sub
 
-    ''' <summary>
-    ''' Answers the next modal dialog (a MsgBox or frmMensaje) with the given result, from a timer
-    ''' started before the click that opens it.
-    ''' </summary>
-    Public Sub Responder(ByVal respuesta As DialogResult)
-        Dim t As New Timer With {.Interval = 200}
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms
-                                   If f.Modal Then
-                                       t.Stop()
-                                       t.Dispose()
-                                       f.DialogResult = respuesta
-                                       Return
-                                   End If
-                               Next
-                           End Sub
-        t.Start()
-    End Sub
-
 End Module

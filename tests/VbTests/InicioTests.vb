@@ -58,7 +58,7 @@ Public Class InicioTests
         otra.TextBox2.Text = "ZONA NORESTE"
         otra.cmdGrabar.PerformClick()
         Assert.Equal("Registro Modificado", MDI.lblMensaje.Text)
-        AlAbrirseDialogo(Sub(d) Responder(d, DialogResult.Yes))
+        Responder(DialogResult.Yes)
         otra.cmdEliminar.PerformClick()
         Assert.Equal("Registro Eliminado", MDI.lblMensaje.Text)
         otra.Close()

@@ -43,9 +43,9 @@ Public Module Programa
         t.Start()
     End Sub
 
-    ''' <summary>Gives the dialog's answer (Yes, OK...), as its button would.</summary>
-    Public Sub Responder(ByVal dialogo As Form, ByVal respuesta As DialogResult)
-        dialogo.DialogResult = respuesta
+    ''' <summary>Answers the next modal dialog (a MsgBox, frmMensaje) as its button would (Yes, No, OK...).</summary>
+    Public Sub Responder(ByVal respuesta As DialogResult)
+        AlAbrirseDialogo(Sub(d) d.DialogResult = respuesta)
     End Sub
 
 End Module
