@@ -27,6 +27,7 @@ Public Class MDIPrincipal
         ' Each current screen, under its job and the title it gives itself.
         ' Master data and simple listings
         Pantalla("Maestros", "Zona", Function() New Zona)
+        Pantalla("Maestros", "Sucursal", Function() New Sucursal)
         ' Employee records, salaries and schedules
         ' Payroll movements, clock imports and corrections
         ' Payroll generation and period closing

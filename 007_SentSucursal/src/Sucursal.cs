@@ -8,7 +8,7 @@ using System.Management;
  namespace SentSucursal
 {
 
-	public class Sucursal
+	public partial class Sucursal
 	{
 
 		private Funcion.Funcion funcion;
