@@ -28,6 +28,9 @@ Public Class MDIPrincipal
         ' Master data and simple listings
         Pantalla("Maestros", "Zona", Function() New Zona)
         Pantalla("Maestros", "Sucursal", Function() New Sucursal)
+        Pantalla("Maestros", "Categoria Salarial", Function() New CategoriaSalario)
+        Pantalla("Maestros", "Categoria Sueldo", Function() New CategoriaSueldo)
+        Pantalla("Maestros", "Grupo Sanguíneo", Function() New GrupoSanguineo)
         ' Employee records, salaries and schedules
         ' Payroll movements, clock imports and corrections
         ' Payroll generation and period closing

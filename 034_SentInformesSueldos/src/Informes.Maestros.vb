@@ -38,4 +38,25 @@ Partial Public Class Informes
         " ORDER BY " & If(tipo = 1, "S.NUMSUCURSAL", "S.DESSUCURSAL"))
     End Function
 
+    ''' <summary>The salary categories with their minimum salary: tipo 0 by name, 1 by number.</summary>
+    Public Function infCategoriaSalarial(ByVal tipo As Integer) As DataSet
+        Return LlenarDetalle("SELECT RTRIM(NUMCATEGORIA) AS NUMCATEGORIA, RTRIM(ISNULL(DESCATEGORIA,'')) AS DESCATEGORIA, ISNULL(SALARIOMINIMO,0) AS SALARIOMINIMO" & vbCrLf & _
+        " FROM CATEGORIASALARIAL WITH(NOLOCK)" & vbCrLf & _
+        " ORDER BY " & If(tipo = 1, "NUMCATEGORIA", "DESCATEGORIA"))
+    End Function
+
+    ''' <summary>The pay categories with their amount: tipo 0 by name, 1 by number.</summary>
+    Public Function infCategoriaSalario(ByVal tipo As Integer) As DataSet
+        Return LlenarDetalle("SELECT RTRIM(NUMCATEGORIA) AS NUMCATEGORIA, RTRIM(ISNULL(DESCATEGORIA,'')) AS DESCATEGORIA, ISNULL(IMPORTE,0) AS IMPORTE" & vbCrLf & _
+        " FROM CATEGORIASALARIO WITH(NOLOCK)" & vbCrLf & _
+        " ORDER BY " & If(tipo = 1, "NUMCATEGORIA", "DESCATEGORIA"))
+    End Function
+
+    ''' <summary>The blood groups: tipo 0 by name, 1 by number.</summary>
+    Public Function infGrupoSanguineo(ByVal tipo As Integer) As DataSet
+        Return LlenarDetalle("SELECT RTRIM(NUMGRUPOSAN) AS NUMGRUPOSAN, RTRIM(ISNULL(DESGRUPOSAN,'')) AS DESGRUPOSAN" & vbCrLf & _
+        " FROM GRUPOSANGUINEO WITH(NOLOCK)" & vbCrLf & _
+        " ORDER BY " & If(tipo = 1, "NUMGRUPOSAN", "DESGRUPOSAN"))
+    End Function
+
 End Class

@@ -26,6 +26,11 @@ Public Class MaestrosTests
         AlAbrirse(Of frmMensaje)(Sub(m) m.cmdSi.PerformClick())
     End Sub
 
+    ''' <summary>Clicks a control that has no PerformClick (a picture used as a button).</summary>
+    Private Shared Sub Pulsar(ByVal c As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, New Object() {EventArgs.Empty})
+    End Sub
+
     ''' <summary>The rows of the last report shown, as exported to a workbook (first row: the column names).</summary>
     Private Shared Function Informe() As List(Of String())
         Dim ver As VerInformes = Application.OpenForms.OfType(Of VerInformes).Last()
@@ -75,6 +80,91 @@ Public Class MaestrosTests
         f.cmdEliminar.PerformClick()
         Assert.Equal("Registro Eliminado", MDI.lblMensaje.Text)
         Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM SUCURSAL WHERE NUMSUCURSAL = 'S8'")))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub CategoriaSalarialSeGuardaSeBuscaSeModificaSeInformaYSeElimina()
+        Dim f As CategoriaSalario = Abrir(Of CategoriaSalario)("Maestros", "Categoria Salarial")
+        f.cmdNuevo.PerformClick()
+        f.TextBox1.Text = "CS8"
+        f.TextBox2.Text = "CATEGORIA OCHO"
+        f.TextBox2.Focus()
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Ingrese un Importe", MDI.lblMensaje.Text)
+        f.TxtMoneda1.Text = "2500000"
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        Buscar("CATEGORIA OCHO")
+        f.cmdBuscar.PerformClick()
+        Assert.Equal("CS8", f.TextBox1.Text)
+        Assert.Equal(2500000D, CDec(f.TxtMoneda1.TxtMonedaBase))
+        f.cmdModificar.PerformClick()
+        f.TxtMoneda1.Text = "2600000"
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro Modificado", MDI.lblMensaje.Text)
+        f.cmdReporte.PerformClick()
+        Assert.Contains(Informe(), Function(r) r.Contains("CATEGORIA OCHO") AndAlso r.Contains("2600000"))
+        Confirmar()
+        f.cmdEliminar.PerformClick()
+        Assert.Equal("Registro Eliminado", MDI.lblMensaje.Text)
+        Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM CATEGORIASALARIAL WHERE NUMCATEGORIA = 'CS8'")))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub CategoriaSueldoSeGuardaSeBuscaSeModificaSeInformaYSeElimina()
+        Dim f As CategoriaSueldo = Abrir(Of CategoriaSueldo)("Maestros", "Categoria Sueldo")
+        f.cmdNuevo.PerformClick()
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Ingrese un código", MDI.lblMensaje.Text)
+        f.TextBox1.Text = "CQ8"
+        f.TextBox2.Text = "SUELDO OCHO"
+        f.TxtMoneda1.Text = "3100000"
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        Buscar("CQ8")
+        f.cmdBuscar.PerformClick()
+        Assert.Equal("SUELDO OCHO", f.TextBox2.Text)
+        Assert.Equal(3100000D, CDec(f.TxtMoneda1.TxtMonedaBase))
+        f.cmdModificar.PerformClick()
+        f.TextBox2.Text = "SUELDO OCHO BIS"
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro Modificado", MDI.lblMensaje.Text)
+        f.cmdReporte.PerformClick()
+        Assert.Contains(Informe(), Function(r) r.Contains("SUELDO OCHO BIS") AndAlso r.Contains("3100000"))
+        Confirmar()
+        f.cmdEliminar.PerformClick()
+        Assert.Equal("Registro Eliminado", MDI.lblMensaje.Text)
+        Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM CATEGORIASALARIO WHERE NUMCATEGORIA = 'CQ8'")))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub GrupoSanguineoSeGuardaSeBuscaSeModificaSeInformaYSeElimina()
+        Dim f As GrupoSanguineo = Abrir(Of GrupoSanguineo)("Maestros", "Grupo Sanguíneo")
+        f.cmdNuevo.PerformClick()
+        f.TextBox1.Text = "G8"
+        f.TextBox2.Focus()
+        Assert.Equal("Código Nuevo!!!", MDI.lblMensaje.Text)
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Ingrese una Descripción", MDI.lblMensaje.Text)
+        f.TextBox2.Text = "AB OCHO"
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        Buscar("AB OCHO")
+        f.cmdBuscarCodigo.PerformClick()
+        Assert.Equal("G8", f.TextBox1.Text)
+        f.cmdModificar.PerformClick()
+        f.TextBox2.Text = "AB OCHO NEG"
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro Modificado", MDI.lblMensaje.Text)
+        Pulsar(f.cmdReporte)
+        Assert.Contains(Informe(), Function(r) r.Contains("G8") AndAlso r.Contains("AB OCHO NEG"))
+        Confirmar()
+        f.cmdEliminar.PerformClick()
+        Assert.Equal("Registro Eliminado", MDI.lblMensaje.Text)
+        Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM GRUPOSANGUINEO WHERE NUMGRUPOSAN = 'G8'")))
         f.Close()
     End Sub
 
