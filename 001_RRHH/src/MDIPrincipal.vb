@@ -31,6 +31,17 @@ Public Class MDIPrincipal
         Pantalla("Maestros", "Categoria Salarial", Function() New CategoriaSalario)
         Pantalla("Maestros", "Categoria Sueldo", Function() New CategoriaSueldo)
         Pantalla("Maestros", "Grupo Sanguíneo", Function() New GrupoSanguineo)
+        Pantalla("Maestros", "Tipo de Analisis", Function() New TipoAnalisis)
+        Pantalla("Maestros", "Analisis Clinico", Function() New AnalisisClinico)
+        Pantalla("Maestros", "Feriados", Function() New Feriados)
+        Pantalla("Maestros", "Escala de Vacaciones", Function() New EscalaVacaciones)
+        Pantalla("Maestros", "Salarios Minimos", Function() New SalariosMinimos)
+        Pantalla("Maestros", "Tipo de Forma de Pago", Function() New TipoPago)
+        Pantalla("Maestros", "Dias Hábiles por Mes", Function() New DiasHabilesMes)
+        Pantalla("Maestros", "Madre", Function() New DireccionReiwin)
+        Pantalla("Maestros", "Rango de Monedas y Cotizaciones", Function() New RangoMonedaCotizacion)
+        Pantalla("Maestros", "Listado de Cuenta Bancaria", Function() New RangoListadoCuenta)
+        Pantalla("Maestros", "Listado de Empleado por Fecha de Nacimiento", Function() New RangoEmpleadoCumple)
         ' Employee records, salaries and schedules
         ' Payroll movements, clock imports and corrections
         ' Payroll generation and period closing

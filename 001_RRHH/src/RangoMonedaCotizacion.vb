@@ -6,7 +6,7 @@ Public Class RangoMonedaCotizacion
     Inherits System.Windows.Forms.Form
     ''' <summary>
     ''' Filter form for the currency exchange rate report. The user sets optional currency and date
-    ''' bounds, and window state and gradient colours are saved per form name in OndaNet.xml.
+    ''' bounds, and window state and gradient colours are saved per form name in ElriVo.xml.
     ''' </summary>
     Dim Moneda As New sentMonedas.Monedas
     Dim ds1, ds2 As DataSet
@@ -69,7 +69,7 @@ Public Class RangoMonedaCotizacion
     Private Sub Configuraciones()
         Dim assem As Assembly = Assembly.GetExecutingAssembly()
         Dim sPath As String = assem.Location
-        Dim f As New FileInfo(Path.GetDirectoryName(sPath) & "\OndaNet.xml")
+        Dim f As New FileInfo(Path.GetDirectoryName(sPath) & "\ElriVo.xml")
         Dim docCiudad As New XmlDocument
         docCiudad.Load(f.FullName)
         Dim usuario As XmlNode
@@ -93,13 +93,13 @@ Public Class RangoMonedaCotizacion
     End Sub
 
     ''' <summary>
-    ''' Rewrites OndaNet.xml next to the assembly on every close. Values are updated only for keys
+    ''' Rewrites ElriVo.xml next to the assembly on every close. Values are updated only for keys
     ''' already present; no entry is ever added.
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles MyBase.Closing
         Dim assem As Assembly = Assembly.GetExecutingAssembly()
         Dim sPath As String = assem.Location
-        Dim f As New FileInfo(Path.GetDirectoryName(sPath) & "\OndaNet.xml")
+        Dim f As New FileInfo(Path.GetDirectoryName(sPath) & "\ElriVo.xml")
         Dim docCiudad As New XmlDocument
         docCiudad.Load(f.FullName)
 

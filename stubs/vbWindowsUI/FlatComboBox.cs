@@ -1,4 +1,6 @@
 // Stand-in for vbWindowsUI's FlatComboBox (no package to be had here): a combo box drawn flat.
+using System;
+using System.Data;
 using System.Windows.Forms;
 
 namespace vbWindowsUI
@@ -8,6 +10,45 @@ namespace vbWindowsUI
         public FlatComboBox()
         {
             FlatStyle = FlatStyle.Flat;
+        }
+
+        // The screens bind a data set with members "Table.COLUMN"; Mono's list controls do not
+        // follow that path, so the combo is bound to the table itself with the column names.
+        protected override void OnDisplayMemberChanged(EventArgs e)
+        {
+            base.OnDisplayMemberChanged(e);
+            SeguirTabla();
+        }
+
+        protected override void OnValueMemberChanged(EventArgs e)
+        {
+            base.OnValueMemberChanged(e);
+            SeguirTabla();
+        }
+
+        private void SeguirTabla()
+        {
+            DataTable tabla = DataSource as DataTable;
+            if (tabla != null)
+            {
+                if (DisplayMember.StartsWith(tabla.TableName + ".")) DisplayMember = Columna(DisplayMember);
+                if (ValueMember.StartsWith(tabla.TableName + ".")) ValueMember = Columna(ValueMember);
+                return;
+            }
+            DataSet ds = DataSource as DataSet;
+            if (ds == null) return;
+            string miembro = ValueMember != "" ? ValueMember : DisplayMember;
+            int punto = miembro.IndexOf('.');
+            if (punto <= 0 || !ds.Tables.Contains(miembro.Substring(0, punto))) return;
+            string mostrar = Columna(DisplayMember), valor = Columna(ValueMember);
+            DataSource = ds.Tables[miembro.Substring(0, punto)];
+            DisplayMember = mostrar;
+            ValueMember = valor;
+        }
+
+        private static string Columna(string miembro)
+        {
+            return miembro.Substring(miembro.IndexOf('.') + 1);
         }
     }
 }

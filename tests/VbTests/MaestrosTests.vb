@@ -18,6 +18,7 @@ Public Class MaestrosTests
         AlAbrirse(Of BuscadoresGrilla)(Sub(b)
                                            b.txtBuscar.Text = texto
                                            b.cmdAceptar.PerformClick()
+                                           If b.Visible Then b.Close()
                                        End Sub)
     End Sub
 
@@ -165,6 +166,273 @@ Public Class MaestrosTests
         f.cmdEliminar.PerformClick()
         Assert.Equal("Registro Eliminado", MDI.lblMensaje.Text)
         Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM GRUPOSANGUINEO WHERE NUMGRUPOSAN = 'G8'")))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub TipoAnalisisSeGuardaSeBuscaSeModificaYSeElimina()
+        Dim f As TipoAnalisis = Abrir(Of TipoAnalisis)("Maestros", "Tipo de Analisis")
+        f.cmdNuevo.PerformClick()
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Ingrese un código", MDI.lblMensaje.Text)
+        f.TextBox1.Text = "TA8"
+        f.TextBox2.Text = "HEMOGRAMA OCHO"
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        Buscar("HEMOGRAMA OCHO")
+        f.cmdBuscarCodigo.PerformClick()
+        Assert.Equal("TA8", f.TextBox1.Text)
+        f.cmdModificar.PerformClick()
+        f.TextBox2.Text = "HEMOGRAMA COMPLETO"
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro Modificado", MDI.lblMensaje.Text)
+        Assert.Equal("HEMOGRAMA COMPLETO", CStr(Ejecutar("SELECT DESCRIPCION FROM TIPOANALISIS WHERE NUMTIPOANALISIS = 'TA8'")))
+        Confirmar()
+        f.cmdEliminar.PerformClick()
+        Assert.Equal("Registro Eliminado", MDI.lblMensaje.Text)
+        Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM TIPOANALISIS WHERE NUMTIPOANALISIS = 'TA8'")))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub AnalisisClinicoSeGuardaParaUnEmpleadoYSeInforma()
+        Empleado(8010, "LUIS ANALISIS", #3/1/2020#, 3000000)
+        Ejecutar("INSERT INTO TIPOANALISIS(CODTIPOANALISIS, NUMTIPOANALISIS, DESCRIPCION, CODEMPRESA) VALUES (8010, 'TA80', 'GLUCEMIA', 1)")
+        Dim f As AnalisisClinico = Abrir(Of AnalisisClinico)("Maestros", "Analisis Clinico")
+        f.cmdNuevo.PerformClick()
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Ingrese un código", MDI.lblMensaje.Text)
+        f.TextBox1.Text = "8010"
+        f.TextBox2.Text = "TA80"
+        f.Fecha1.Text = "05/06/2031"
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        Buscar("TA80")
+        f.cmdBuscarCodigo.PerformClick()
+        Assert.Equal("8010", f.TextBox1.Text)
+        Assert.Equal("05/06/2031", f.Fecha1.Text)
+        f.cmdReporte.PerformClick()
+        Assert.Contains(Informe(), Function(r) r.Contains("8010") AndAlso r.Contains("GLUCEMIA") AndAlso r.Contains("05/06/2031"))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub FeriadoSeGuardaNoSeRepiteSeModificaSeInformaYSeElimina()
+        Dim f As Feriados = Abrir(Of Feriados)("Maestros", "Feriados")
+        f.cmdNuevo.PerformClick()
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Ingrese una Fecha...", MDI.lblMensaje.Text)
+        f.Fecha1.Text = "15/08/2031"
+        f.TextBox2.Text = "FUNDACION OCHO"
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        f.cmdNuevo.PerformClick()
+        f.Fecha1.Focus()
+        f.Fecha1.Text = "15/08/2031"
+        f.TextBox2.Focus()
+        Assert.Equal("Fecha de Feriado ya existe con el mismo Año...", MDI.lblMensaje.Text)
+        f.cmdCancelar.PerformClick()
+        Buscar("FUNDACION OCHO")
+        f.cmdBuscar.PerformClick()
+        Assert.Equal("15/08/2031", f.Fecha1.Text)
+        f.cmdModificar.PerformClick()
+        f.TextBox2.Text = "FUNDACION OCHO BIS"
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro Modificado", MDI.lblMensaje.Text)
+        f.cmdReporte.PerformClick()
+        Assert.Contains(Informe(), Function(r) r.Contains("15/08/2031") AndAlso r.Contains("FUNDACION OCHO BIS"))
+        Confirmar()
+        f.cmdEliminar.PerformClick()
+        Assert.Equal("Registro Eliminado", MDI.lblMensaje.Text)
+        Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM FERIADOS WHERE DESFERIADO LIKE 'FUNDACION OCHO%'")))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub EscalaDeVacacionesSeGuardaSeBuscaSeModificaSeInformaYSeElimina()
+        Dim f As EscalaVacaciones = Abrir(Of EscalaVacaciones)("Maestros", "Escala de Vacaciones")
+        f.cmdNuevo.PerformClick()
+        f.NumericUpDown1.Value = 40
+        f.NumericUpDown2.Value = 35
+        f.NumericUpDown3.Value = 30
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("El hasta debe ser mayor al desde", MDI.lblMensaje.Text)
+        f.NumericUpDown2.Value = 45
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        Buscar("40 a 45")
+        f.cmdBuscar.PerformClick()
+        Assert.Equal(30D, f.NumericUpDown3.Value)
+        f.cmdModificar.PerformClick()
+        f.NumericUpDown3.Value = 32
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro Modificado", MDI.lblMensaje.Text)
+        f.cmdReporte.PerformClick()
+        Assert.Contains(Informe(), Function(r) r.SequenceEqual({"40", "45", "32"}))
+        Confirmar()
+        f.cmdEliminar.PerformClick()
+        Assert.Equal("Registro Eliminado", MDI.lblMensaje.Text)
+        Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM ESCALAVACACIONES WHERE DESDE = 40")))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SalarioMinimoSeGuardaEnSuMonedaSeModificaSeInformaYSeElimina()
+        Dim f As SalariosMinimos = Abrir(Of SalariosMinimos)("Maestros", "Salarios Minimos")
+        f.cmdNuevo.PerformClick()
+        f.Fecha1.Text = "01/01/2031"
+        f.Fecha2.Text = "31/12/2031"
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Ingrese una Moneda", MDI.lblMensaje.Text)
+        f.TextBox1.Focus()
+        f.TextBox1.Text = "1"
+        f.TxtMoneda1.Focus()
+        Assert.Equal("GUARANIES", f.Label4.Text)
+        f.TxtMoneda1.Text = "2800000"
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        Buscar("01/01/2031")
+        f.cmdBuscar.PerformClick()
+        Assert.Equal("31/12/2031", f.Fecha2.Text)
+        Assert.Equal(2800000D, CDec(f.TxtMoneda1.TxtMonedaBase))
+        f.cmdModificar.PerformClick()
+        f.TxtMoneda1.Text = "2900000"
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro Modificado", MDI.lblMensaje.Text)
+        f.cmdReporte.PerformClick()
+        Assert.Contains(Informe(), Function(r) r.Contains("01/01/2031") AndAlso r.Contains("GUARANIES") AndAlso r.Contains("2900000"))
+        Confirmar()
+        f.cmdEliminar.PerformClick()
+        Assert.Equal("Registro Eliminado", MDI.lblMensaje.Text)
+        Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM SALARIOSMINIMOS WHERE IMPORTE = 2900000")))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub TipoDePagoSeGuardaConSuCuentaSeModificaSeInformaYSeElimina()
+        Ejecutar("INSERT INTO PLANCUENTAS(CODPLANCUENTA, NUMPLANCUENTA, DESPLANCUENTA, ASENTABLE, CODEMPRESA) VALUES (8001, '1010108', 'BANCO OCHO', 1, 1)")
+        Dim f As TipoPago = Abrir(Of TipoPago)("Maestros", "Tipo de Forma de Pago")
+        f.cmdNuevo.PerformClick()
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("El Código no puede quedar en blanco", f.WinPopup1.WinPopupMensaje)
+        f.TextBox2.Text = "TP8"
+        f.TextBox3.Text = "TRANSFERENCIA OCHO"
+        f.TxtConta1.Cuenta = "1010108"
+        f.Si.Checked = True
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro guardado correctamente", f.WinPopup1.WinPopupMensaje)
+        Buscar("TRANSFERENCIA OCHO")
+        f.cmdBuscar.PerformClick()
+        Assert.Equal("BANCO OCHO", f.Label4.Text)
+        Assert.True(f.Si.Checked)
+        f.cmdModificar.PerformClick()
+        f.TextBox3.Text = "TRANSFERENCIA OCHO BIS"
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro Modificado", f.WinPopup1.WinPopupMensaje)
+        f.cmdReporte.PerformClick()
+        Assert.Contains(Informe(), Function(r) r.Contains("TRANSFERENCIA OCHO BIS") AndAlso r.Contains("BANCO OCHO") AndAlso r.Contains("SI"))
+        Confirmar()
+        f.cmdEliminar.PerformClick()
+        Assert.Equal("Registro Eliminado", f.WinPopup1.WinPopupMensaje)
+        Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM TIPOPAGO WHERE NUMTIPOPAGO = 'TP8'")))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub DiasHabilesSeGuardanUnaVezPorMesSeModificanSeInformanYSeEliminan()
+        Dim f As DiasHabilesMes = Abrir(Of DiasHabilesMes)("Maestros", "Dias Hábiles por Mes")
+        f.cmdNuevo.PerformClick()
+        f.NumericUpDown1.Value = 2031
+        f.NumericUpDown2.Value = 8
+        f.NumericUpDown3.Value = 0
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Ingrese los días hábiles", MDI.lblMensaje.Text)
+        f.NumericUpDown3.Value = 21
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        f.cmdNuevo.PerformClick()
+        f.NumericUpDown1.Value = 2031
+        f.NumericUpDown2.Value = 8
+        f.NumericUpDown3.Value = 20
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Ya existe un registro para este año y para este mes", MDI.lblMensaje.Text)
+        f.cmdCancelar.PerformClick()
+        Buscar("8/2031")
+        f.cmdBuscar.PerformClick()
+        Assert.Equal(21D, f.NumericUpDown3.Value)
+        f.cmdModificar.PerformClick()
+        f.NumericUpDown3.Value = 22
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro Modificado", MDI.lblMensaje.Text)
+        f.cmdReporte.PerformClick()
+        Assert.Contains(Informe(), Function(r) r.SequenceEqual({"2031", "8", "22"}))
+        Confirmar()
+        f.cmdEliminar.PerformClick()
+        Assert.Equal("Registro Eliminado", MDI.lblMensaje.Text)
+        Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM DIASHABILESPORMES WHERE ANUAL = 2031")))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub DireccionReiwinQuedaEnLaConfiguracion()
+        Dim f As DireccionReiwin = Abrir(Of DireccionReiwin)("Maestros", "Madre")
+        Dim carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), "reiwin8")
+        f.TextBox1.Text = carpeta
+        f.cmdAceptar.PerformClick()
+        Assert.Equal("Direccion Registrada", MDI.lblMensaje.Text)
+        Assert.Equal(carpeta, Principal.REIWIN)
+        Dim otra As DireccionReiwin = Abrir(Of DireccionReiwin)("Maestros", "Madre")
+        Assert.Equal(carpeta, otra.TextBox1.Text)
+        otra.cmdCancelar.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub CotizacionesDeUnRangoDeFechas()
+        Ejecutar("INSERT INTO COTIZACION(FECHAMOVIMIENTO, CODMONEDA, FACTORVENTA, FACTORCOBRO, CODEMPRESA) VALUES ('10/03/2031', 2, 7300, 7250, 1)")
+        Ejecutar("INSERT INTO COTIZACION(FECHAMOVIMIENTO, CODMONEDA, FACTORVENTA, FACTORCOBRO, CODEMPRESA) VALUES ('10/04/2031', 2, 7400, 7350, 1)")
+        Dim f As RangoMonedaCotizacion = Abrir(Of RangoMonedaCotizacion)("Maestros", "Rango de Monedas y Cotizaciones")
+        f.Fecha1.Text = "31/03/2031"
+        f.Fecha2.Text = "01/03/2031"
+        f.cmdMostrar.PerformClick()
+        Assert.Equal("La fecha desde debe ser Menor", MDI.lblMensaje.Text)
+        f.Fecha1.Text = "01/03/2031"
+        f.Fecha2.Text = "31/03/2031"
+        f.cmdMostrar.PerformClick()
+        Dim filas As List(Of String()) = Informe()
+        Assert.Contains(filas, Function(r) r.Contains("10/03/2031") AndAlso r.Contains("7300"))
+        Assert.DoesNotContain(filas, Function(r) r.Contains("10/04/2031"))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ListadoDeCuentasSoloDeLosQueTienenCuenta()
+        Empleado(8001, "ANA CUENTA", #5/5/2019#, 3000000)
+        Empleado(8002, "JUAN SINCUENTA", #5/6/2019#, 3100000)
+        Ejecutar("UPDATE EMPLEADO SET NROCUENTA = '800100' WHERE CODEMPLEADO = 8001")
+        Dim f As RangoListadoCuenta = Abrir(Of RangoListadoCuenta)("Maestros", "Listado de Cuenta Bancaria")
+        f.Fecha1.Text = "01/05/2019"
+        f.Fecha2.Text = "31/05/2019"
+        f.RadioButton2.Checked = True
+        f.cmdMostrar.PerformClick()
+        Dim filas As List(Of String()) = Informe()
+        Assert.Contains(filas, Function(r) r.Contains("8001") AndAlso r.Contains("800100") AndAlso r.Contains("3000000"))
+        Assert.DoesNotContain(filas, Function(r) r.Contains("8002"))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub CumpleanosDelRangoDeFechas()
+        Empleado(8003, "EVA JULIO", #1/2/2020#, 3000000)
+        Empleado(8004, "PIA AGOSTO", #1/2/2020#, 3000000)
+        Ejecutar("UPDATE EMPLEADO SET FECHANACIMIENTO = '14/07/1990' WHERE CODEMPLEADO = 8003")
+        Ejecutar("UPDATE EMPLEADO SET FECHANACIMIENTO = '14/08/1990' WHERE CODEMPLEADO = 8004")
+        Dim f As RangoEmpleadoCumple = Abrir(Of RangoEmpleadoCumple)("Maestros", "Listado de Empleado por Fecha de Nacimiento")
+        f.Fecha1.Text = "10/07/2031"
+        f.Fecha2.Text = "20/07/2031"
+        f.cmdMostrar.PerformClick()
+        Dim filas As List(Of String()) = Informe()
+        Assert.Contains(filas, Function(r) r.Contains("8003") AndAlso r.Contains("14/07/1990"))
+        Assert.DoesNotContain(filas, Function(r) r.Contains("8004"))
         f.Close()
     End Sub
 
