@@ -195,7 +195,7 @@ Public Class MaestrosTests
     End Sub
 
     <Fact>
-    Public Sub AnalisisClinicoSeGuardaParaUnEmpleadoYSeInforma()
+    Public Sub AnalisisClinicoSeGuardaParaUnEmpleadoSeInformaSeModificaYSeElimina()
         Empleado(8010, "LUIS ANALISIS", #3/1/2020#, 3000000)
         Ejecutar("INSERT INTO TIPOANALISIS(CODTIPOANALISIS, NUMTIPOANALISIS, DESCRIPCION, CODEMPRESA) VALUES (8010, 'TA80', 'GLUCEMIA', 1)")
         Dim f As AnalisisClinico = Abrir(Of AnalisisClinico)("Maestros", "Analisis Clinico")
@@ -213,6 +213,15 @@ Public Class MaestrosTests
         Assert.Equal("05/06/2031", f.Fecha1.Text)
         f.cmdReporte.PerformClick()
         Assert.Contains(Informe(), Function(r) r.Contains("8010") AndAlso r.Contains("GLUCEMIA") AndAlso r.Contains("05/06/2031"))
+        f.cmdModificar.PerformClick()
+        f.Fecha1.Text = "06/06/2031"
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro Modificado", MDI.lblMensaje.Text)
+        Assert.Equal(#6/6/2031#, CDate(Ejecutar("SELECT FECHAANALISIS FROM ANALISISCLINICO WHERE CODEMPLEADO = 8010")))
+        Confirmar()
+        f.cmdEliminar.PerformClick()
+        Assert.Equal("Registro Eliminado", MDI.lblMensaje.Text)
+        Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM ANALISISCLINICO WHERE CODEMPLEADO = 8010")))
         f.Close()
     End Sub
 
