@@ -53,7 +53,7 @@ Public Class ImportarMovimientos
         Dim assem As [Assembly] = [Assembly].GetExecutingAssembly
         Dim AsmName = assem.Location
         Dim Ruta = AsmName
-        Ruta = IO.Path.GetDirectoryName(AsmName)
+        Ruta = System.IO.Path.GetDirectoryName(AsmName)
         Dim archivo As New System.IO.FileInfo(Ruta & "\ElriVo.xml")
         Dim xmldoc As New Xml.XmlDocument
 
@@ -82,7 +82,7 @@ Public Class ImportarMovimientos
         Dim assem As [Assembly] = [Assembly].GetExecutingAssembly
         Dim AsmName = assem.Location
         Dim Ruta = AsmName
-        Ruta = IO.Path.GetDirectoryName(AsmName)
+        Ruta = System.IO.Path.GetDirectoryName(AsmName)
         Dim archivo As New System.IO.FileInfo(Ruta & "\ElriVo.xml")
         Dim xmldoc As New Xml.XmlDocument
 
@@ -320,7 +320,7 @@ Public Class ImportarMovimientos
         If File.ShowDialog = Windows.Forms.DialogResult.OK Then
             TextBox2.Text = File.FileName
             ' Checked again after the dialog, and the path is cleared if the file is gone.
-            If Not IO.File.Exists(TextBox2.Text) Then
+            If Not System.IO.File.Exists(TextBox2.Text) Then
                 MsgBox("Seleccione un archivo válido", MsgBoxStyle.Critical)
                 TextBox2.Text = ""
                 TextBox2.Focus()
@@ -660,7 +660,7 @@ Public Class ImportarMovimientos
         End If
 
         ' Typed paths are checked here, and a missing file clears the box.
-        If IO.File.Exists(TextBox2.Text) = False Then
+        If System.IO.File.Exists(TextBox2.Text) = False Then
             Principal.Mensaje("El directorio especificado no existe", Nothing) : TextBox2.Text = ""
             Exit Sub
         Else

@@ -29,6 +29,12 @@ Public Class MDIPrincipal
         Pantalla("Maestros", "Zona", Function() New Zona)
         ' Employee records, salaries and schedules
         ' Payroll movements, clock imports and corrections
+        Pantalla("Movimientos", "Carga de Movimientos", Function() New Movimiento)
+        Pantalla("Movimientos", "Importar Movimientos", Function() New ImportarMovimientos)
+        Pantalla("Movimientos", "Obtener Marcación de Horario", Function() New InterfazMarcacionReloj)
+        Pantalla("Movimientos", "CorreccionRewin", Function() New CorreccionRewin)
+        Pantalla("Movimientos", "CorreccionRewinDetalle", Function() New CorreccionRewinDetalle)
+        Pantalla("Movimientos", "Importar Datos de Excel Productos", Function() New productosplanilla)
         ' Payroll generation and period closing
         ' Vacations
         ' Loans, advances and final settlement

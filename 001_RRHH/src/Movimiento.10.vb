@@ -125,7 +125,7 @@ Partial Public Class Movimiento
             ' The Tag carries CODMOVI. CargarDetalleCompras and CargarDetalleRetencion read it
             ' back with Val(TextBox1.Tag).
             TextBox1.Tag = Campo_clave_tablas
-            vCampo1 = funcion.Validar_Tabla("CODEMPLEADO", "EMPLEADO", "NUMEMPLEADO", Campo2_clave, EmpCodigo) 'Buscar codigo de empleaod
+            vCampo1 = funcion.Validar_Tabla("CODEMPLEADO", "EMPLEADO", "NUMEMPLEADO", MdBuscador.Campo2_clave, EmpCodigo) 'Buscar codigo de empleaod
             AsignarDataBindsBuscar()
             ' If the employee number does not resolve, Val gives 0, and Buscar_Empleado then shows
             ' the not-found message instead of positioning.

@@ -618,7 +618,7 @@ Partial Class Movimiento
         Else
             'modifico
 
-            Dim hora As Integer = funcion.Descripcion_Tabla("MAX(ISNULL(GENERADO,0))", "MOVISUELDODETALLE", "CODMOVI", Val(TextBox1.Tag) & "'---", EmpCodigo)
+            Dim hora As Integer = funcion.Descripcion_Tabla("MAX(ISNULL(GENERADO,0))", "MOVISUELDODETALLE", "CODMOVI", Val(TextBox1.Tag), EmpCodigo)
 
             Dim sCodTipMov As String = funcion.Descripcion_Tabla("NUMTIPOMOV", "TIPOMOVIMIENTOSUELDO", "NUMTIPOMOV", TextBox2.Text, EmpCodigo)
 

@@ -211,7 +211,7 @@ Partial Public Class Movimiento
                         TxtMoneda5.TextoSQL(Math.Round(importe * TxtMoneda4.Text, canDecimales))
                     Case REPOSO
                         TxtMoneda5.TextoSQL(Math.Round(importe * TxtMoneda4.Text, canDecimales))
-                    Case PERMISOEMPLEADO
+                    Case PERMISOS
                         TxtMoneda5.TextoSQL(Math.Round(importe * TxtMoneda4.Text, canDecimales))
                     Case Else
                         If porcentaje > 0 Then

@@ -677,4 +677,259 @@ Public Class Movimiento
         Return dtDetalle
     End Function
 
+    '/*********************************************/'
+    '/*		  Alta, modificación y baja          */'
+    '/*********************************************/'
+
+    ''' <summary>
+    ''' Saves a new movement: the header in MOVISUELDO, with the next CODMOVI of the table and the
+    ''' next NUMMOVI of the company (the number the screen shows on Nuevo), and one MOVISUELDODETALLE
+    ''' line per row of dtDetalle (CODIGO = employee; DIAS, HORAS and IMPORTE as the screen shows
+    ''' them; empty dates stay NULL). iva is kept in TIPO.
+    ''' </summary>
+    Public Function Insertar(ByVal codTipoMov As Long, ByVal fecha As String, ByVal codMoneda As Long, _
+                             ByVal cotizacion1 As Decimal, ByVal cotizacion2 As Decimal, ByVal dtDetalle As DataTable, _
+                             ByVal iva As Integer, ByVal codUsuario As Long, ByVal codEmpresa As Long) As Boolean
+        ser.Abrir(sqlc)
+        myTrans = sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "InsertarMovimiento")
+        cmd.Connection = sqlc
+        cmd.Transaction = myTrans
+        Try
+            sql = " DECLARE @CODIGO AS NUMERIC(18), @NUMERO AS NUMERIC(18) " _
+                & " SET @CODIGO = (SELECT ISNULL(MAX(CODMOVI), 0) + 1 FROM MOVISUELDO) " _
+                & " SET @NUMERO = (SELECT ISNULL(MAX(NUMMOVI), 0) + 1 FROM MOVISUELDO WHERE CODEMPRESA = @pCodEmpresa) " _
+                & " INSERT INTO MOVISUELDO(CODMOVI, NUMMOVI, CODTIPOMOV, FECHAMOVI, CODMONEDA, COTIZACION1, COTIZACION2, TIPO, CODUSUARIO, CODEMPRESA, FECGRA) " _
+                & " VALUES(@CODIGO, @NUMERO, @pCodTipoMov, @pFecha, @pCodMoneda, @pCotizacion1, @pCotizacion2, @pTipo, @pCodUsuario, @pCodEmpresa, GETDATE()) " _
+                & " SELECT @CODIGO AS CODIGO, @NUMERO AS NUMERO "
+            cmd.CommandText = sql
+            cmd.Parameters.Clear()
+            cmd.Parameters.AddWithValue("@pCodTipoMov", codTipoMov)
+            cmd.Parameters.AddWithValue("@pFecha", If(fecha, ""))
+            cmd.Parameters.AddWithValue("@pCodMoneda", codMoneda)
+            cmd.Parameters.AddWithValue("@pCotizacion1", cotizacion1)
+            cmd.Parameters.AddWithValue("@pCotizacion2", cotizacion2)
+            cmd.Parameters.AddWithValue("@pTipo", iva)
+            cmd.Parameters.AddWithValue("@pCodUsuario", codUsuario)
+            cmd.Parameters.AddWithValue("@pCodEmpresa", codEmpresa)
+            Dim codigo As Long, numero As Long
+            dr = cmd.ExecuteReader
+            dr.Read()
+            codigo = dr.Item("CODIGO")
+            numero = dr.Item("NUMERO")
+            dr.Close()
+
+            InsertarDetalle(codigo, dtDetalle, 0, codEmpresa)
+            cmd.Parameters.Clear()
+            auditoria.InsertarTabla("MOVISUELDO", CStr(numero), "Movimiento " & codTipoMov & " - Fecha " & fecha, 1, 0, 0, codUsuario, codEmpresa, cmd)
+            myTrans.Commit()
+            Return True
+        Catch ex As Exception
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
+            Try
+                myTrans.Rollback("InsertarMovimiento")
+            Catch ex_1 As Exception
+                If myTrans.Connection IsNot Nothing Then
+                    Return False
+                End If
+            End Try
+            MsgBox(ex.ToString)
+            Return False
+        Finally
+            ser.Cerrar(sqlc)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Saves the changes of a movement: the header, its detail lines again (with the GENERADO mark
+    ''' the lines had, hora), and what its side panels show: the amounts taken from invoices and
+    ''' notes (dtpanel, FACTURAAFECTADARRHH) for a CTACTE movement, from advances and loans
+    ''' (dtPrestamo, PRESTAMOAFECTADO) for an ANTICIPO or PRESTAMOS one, and the purchases and
+    ''' withholdings (dtCompras, dtRetencion, COMPRASRRHH). Lines taken out of a panel are freed.
+    ''' </summary>
+    Public Function Modificar(ByVal codMovi As Long, ByVal codTipoMov As Long, ByVal numMovi As String, ByVal fecha As String, _
+                              ByVal codMoneda As Long, ByVal cotizacion1 As Decimal, ByVal cotizacion2 As Decimal, _
+                              ByVal dtDetalle As DataTable, ByVal dtpanel As DataTable, ByVal dtPrestamo As DataTable, _
+                              ByVal iva As Integer, ByVal codUsuario As Long, ByVal codEmpresa As Long, _
+                              ByVal CTACTE As Long, ByVal ANTICIPO As Long, ByVal PRESTAMOS As Long, ByVal hora As Integer, _
+                              ByVal dtCompras As DataTable, ByVal dtRetencion As DataTable, ByVal descripcion As String) As Boolean
+        ser.Abrir(sqlc)
+        myTrans = sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "ModificarMovimiento")
+        cmd.Connection = sqlc
+        cmd.Transaction = myTrans
+        Try
+            sql = " UPDATE MOVISUELDO SET CODTIPOMOV = @pCodTipoMov, FECHAMOVI = @pFecha, CODMONEDA = @pCodMoneda, " _
+                & " COTIZACION1 = @pCotizacion1, COTIZACION2 = @pCotizacion2, TIPO = @pTipo, CODUSUARIO = @pCodUsuario, FECGRA = GETDATE() " _
+                & " WHERE CODMOVI = @pCodMovi " _
+                & " DELETE FROM MOVISUELDODETALLE WHERE CODMOVI = @pCodMovi "
+            cmd.CommandText = sql
+            cmd.Parameters.Clear()
+            cmd.Parameters.AddWithValue("@pCodTipoMov", codTipoMov)
+            cmd.Parameters.AddWithValue("@pFecha", If(fecha, ""))
+            cmd.Parameters.AddWithValue("@pCodMoneda", codMoneda)
+            cmd.Parameters.AddWithValue("@pCotizacion1", cotizacion1)
+            cmd.Parameters.AddWithValue("@pCotizacion2", cotizacion2)
+            cmd.Parameters.AddWithValue("@pTipo", iva)
+            cmd.Parameters.AddWithValue("@pCodUsuario", codUsuario)
+            cmd.Parameters.AddWithValue("@pCodMovi", codMovi)
+            cmd.ExecuteNonQuery()
+
+            InsertarDetalle(codMovi, dtDetalle, hora, codEmpresa)
+
+            If codTipoMov = CTACTE AndAlso dtpanel IsNot Nothing Then
+                ActualizarAfectados("FACTURAAFECTADARRHH", "CODAFECTADA", "CODMOVI = @pCodMovi AND CODTIPOMOV = @pCodTipoMov", dtpanel, "CODAFECTADA", "AFECTADO", codMovi, codTipoMov)
+            End If
+            If (codTipoMov = ANTICIPO OrElse codTipoMov = PRESTAMOS) AndAlso dtPrestamo IsNot Nothing Then
+                ActualizarAfectados("PRESTAMOAFECTADO", "CODAFECTADO", "NUMMOVI = @pNumMovi AND CODTIPOMOVI = @pCodTipoMov AND CODEMPRESA = @pCodEmpresa", dtPrestamo, "CODAFECTADA", "AFECTADO", codMovi, codTipoMov, numMovi, codEmpresa)
+            End If
+            If dtCompras IsNot Nothing Then
+                ActualizarAfectados("COMPRASRRHH", "CODCOMPRA", "CODMOVI = @pCodMovi AND CODEMPRESA = @pCodEmpresa", dtCompras, "CODCOMPRA", "IMPORTE", codMovi, codTipoMov, numMovi, codEmpresa, "IMPORTECOMPRA")
+            End If
+            If dtRetencion IsNot Nothing Then
+                ActualizarAfectados("COMPRASRRHH", "CODRETEN", "CODMOVIRETEN = @pCodMovi AND CODEMPRESA = @pCodEmpresa", dtRetencion, "CODRETEN", "IMPORTE", codMovi, codTipoMov, numMovi, codEmpresa, "IMPORTERETENCION")
+            End If
+
+            cmd.Parameters.Clear()
+            auditoria.InsertarTabla("MOVISUELDO", numMovi, descripcion, 0, 1, 0, codUsuario, codEmpresa, cmd)
+            myTrans.Commit()
+            Return True
+        Catch ex As Exception
+            Try
+                myTrans.Rollback("ModificarMovimiento")
+            Catch ex_1 As Exception
+                If myTrans.Connection IsNot Nothing Then
+                    Return False
+                End If
+            End Try
+            MsgBox(ex.ToString)
+            Return False
+        Finally
+            ser.Cerrar(sqlc)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Deletes a movement with its detail lines and what it took from other tables: the invoices
+    ''' and notes of a CTACTE movement, the advance and loan instalments of an ANTICIPO or PRESTAMOS
+    ''' one, its purchases, and the withholdings it carried (freed for a new generation).
+    ''' </summary>
+    Public Function Eliminar(ByVal codMovi As Long, ByVal codTipoMov As Long, ByVal numMovi As String, ByVal fecha As String, _
+                             ByVal codMoneda As Long, ByVal cotizacion1 As Decimal, ByVal cotizacion2 As Decimal, _
+                             ByVal dtDetalle As DataTable, ByVal codUsuario As Long, ByVal codEmpresa As Long, _
+                             ByVal CTACTE As Long, ByVal ANTICIPO As Long, ByVal PRESTAMOS As Long, _
+                             ByVal dtCompras As DataTable, ByVal dtRetencion As DataTable, ByVal descripcion As String) As Boolean
+        ser.Abrir(sqlc)
+        myTrans = sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "EliminarMovimiento")
+        cmd.Connection = sqlc
+        cmd.Transaction = myTrans
+        Try
+            sql = " DELETE FROM MOVISUELDODETALLE WHERE CODMOVI = @pCodMovi " _
+                & " DELETE FROM MOVISUELDO WHERE CODMOVI = @pCodMovi " _
+                & " DELETE FROM COMPRASRRHH WHERE CODMOVI = @pCodMovi AND CODEMPRESA = @pCodEmpresa " _
+                & " UPDATE COMPRASRRHH SET CODMOVIRETEN = NULL, CODRETEN = NULL, IMPORTERETENCION = 0 " _
+                & " WHERE CODMOVIRETEN = @pCodMovi AND CODEMPRESA = @pCodEmpresa "
+            If codTipoMov = CTACTE Then
+                sql = sql & " DELETE FROM FACTURAAFECTADARRHH WHERE CODMOVI = @pCodMovi AND CODTIPOMOV = @pCodTipoMov "
+            End If
+            If codTipoMov = ANTICIPO OrElse codTipoMov = PRESTAMOS Then
+                sql = sql & " DELETE FROM PRESTAMOAFECTADO WHERE NUMMOVI = @pNumMovi AND CODTIPOMOVI = @pCodTipoMov AND CODEMPRESA = @pCodEmpresa "
+            End If
+            cmd.CommandText = sql
+            cmd.Parameters.Clear()
+            AgregarClaves(codMovi, codTipoMov, numMovi, codEmpresa)
+            cmd.ExecuteNonQuery()
+            cmd.Parameters.Clear()
+            auditoria.InsertarTabla("MOVISUELDO", numMovi, descripcion, 0, 0, 1, codUsuario, codEmpresa, cmd)
+            myTrans.Commit()
+            Return True
+        Catch ex As Exception
+            Try
+                myTrans.Rollback("EliminarMovimiento")
+            Catch ex_1 As Exception
+                If myTrans.Connection IsNot Nothing Then
+                    Return False
+                End If
+            End Try
+            MsgBox(ex.ToString)
+            Return False
+        Finally
+            ser.Cerrar(sqlc)
+        End Try
+    End Function
+
+    ''' <summary>The detail lines of a movement, inside the caller's transaction.</summary>
+    Private Sub InsertarDetalle(ByVal codMovi As Long, ByVal dtDetalle As DataTable, ByVal generado As Integer, ByVal codEmpresa As Long)
+        Dim linea As Integer = 0
+        For Each fila As DataRow In dtDetalle.Rows
+            If fila.RowState = DataRowState.Deleted Then Continue For
+            linea = linea + 1
+            sql = " INSERT INTO MOVISUELDODETALLE(CODMOVIDETALLE, CODMOVI, CODEMPLEADO, DIAS, HORAS, IMPORTE, CODIVA, FECHADESDE, FECHAHASTA, OBSERVACION, GENERADO, CODEMPRESA, FECGRA) " _
+                & " VALUES(@pLinea, @pCodMovi, @pCodEmpleado, @pDias, @pHoras, @pImporte, @pCodIva, @pFechaDesde, @pFechaHasta, @pObservacion, @pGenerado, @pCodEmpresa, GETDATE()) "
+            cmd.CommandText = sql
+            cmd.Parameters.Clear()
+            cmd.Parameters.AddWithValue("@pLinea", linea)
+            cmd.Parameters.AddWithValue("@pCodMovi", codMovi)
+            cmd.Parameters.AddWithValue("@pCodEmpleado", CLng(Numero(fila("CODIGO"))))
+            cmd.Parameters.AddWithValue("@pDias", Numero(fila("DIAS")))
+            cmd.Parameters.AddWithValue("@pHoras", Numero(fila("HORAS")))
+            cmd.Parameters.AddWithValue("@pImporte", Numero(fila("IMPORTE")))
+            cmd.Parameters.AddWithValue("@pCodIva", CLng(Numero(fila("CODIVA"))))
+            cmd.Parameters.AddWithValue("@pFechaDesde", FechaONulo(fila("FECHADESDE")))
+            cmd.Parameters.AddWithValue("@pFechaHasta", FechaONulo(fila("FECHAHASTA")))
+            cmd.Parameters.AddWithValue("@pObservacion", If(IsDBNull(fila("OBSERVACION")), "", CStr(fila("OBSERVACION"))))
+            cmd.Parameters.AddWithValue("@pGenerado", generado)
+            cmd.Parameters.AddWithValue("@pCodEmpresa", codEmpresa)
+            cmd.ExecuteNonQuery()
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Writes the amounts of a side panel back to the rows it was loaded from (columnaClave of
+    ''' tabla = the panel's clave column) and frees, by deleting, the rows of this movement that
+    ''' the panel no longer holds.
+    ''' </summary>
+    Private Sub ActualizarAfectados(ByVal tabla As String, ByVal columnaClave As String, ByVal condicion As String, _
+                                    ByVal panel As DataTable, ByVal clave As String, ByVal importe As String, _
+                                    ByVal codMovi As Long, ByVal codTipoMov As Long, _
+                                    Optional ByVal numMovi As String = "0", Optional ByVal codEmpresa As Long = 0, _
+                                    Optional ByVal columnaImporte As String = "IMPORTEAFECTADO")
+        Dim claves As New List(Of String)
+        For Each fila As DataRow In panel.Rows
+            If fila.RowState = DataRowState.Deleted Then Continue For
+            claves.Add(CStr(CLng(Numero(fila(clave)))))
+            sql = " UPDATE " & tabla & " SET " & columnaImporte & " = @pImporte WHERE " & columnaClave & " = @pClave AND " & condicion
+            cmd.CommandText = sql
+            cmd.Parameters.Clear()
+            cmd.Parameters.AddWithValue("@pImporte", Numero(fila(importe)))
+            cmd.Parameters.AddWithValue("@pClave", CLng(Numero(fila(clave))))
+            AgregarClaves(codMovi, codTipoMov, numMovi, codEmpresa)
+            cmd.ExecuteNonQuery()
+        Next
+        sql = " DELETE FROM " & tabla & " WHERE " & condicion
+        If claves.Count > 0 Then
+            sql = sql & " AND ISNULL(" & columnaClave & ", 0) NOT IN (" & String.Join(", ", claves) & ")"
+        End If
+        cmd.CommandText = sql
+        cmd.Parameters.Clear()
+        AgregarClaves(codMovi, codTipoMov, numMovi, codEmpresa)
+        cmd.ExecuteNonQuery()
+    End Sub
+
+    Private Sub AgregarClaves(ByVal codMovi As Long, ByVal codTipoMov As Long, ByVal numMovi As String, ByVal codEmpresa As Long)
+        cmd.Parameters.AddWithValue("@pCodMovi", codMovi)
+        cmd.Parameters.AddWithValue("@pCodTipoMov", codTipoMov)
+        cmd.Parameters.AddWithValue("@pNumMovi", Val(numMovi))
+        cmd.Parameters.AddWithValue("@pCodEmpresa", codEmpresa)
+    End Sub
+
+    ''' <summary>An amount as the screens show it ("1.500,50"), or 0 when empty.</summary>
+    Private Shared Function Numero(ByVal valor As Object) As Decimal
+        If valor Is Nothing OrElse IsDBNull(valor) OrElse Not IsNumeric(valor) Then Return 0
+        Return CDec(valor)
+    End Function
+
+    Private Shared Function FechaONulo(ByVal valor As Object) As Object
+        If valor Is Nothing OrElse IsDBNull(valor) OrElse CStr(valor).Trim = "" Then Return DBNull.Value
+        Return CStr(valor)
+    End Function
+
 End Class

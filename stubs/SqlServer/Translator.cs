@@ -263,8 +263,9 @@ public sealed class Translator
         {
             string sql; TType t;
             int ai = -1;
-            if (el.Expression is ColumnReferenceExpression cr && cr.MultiPartIdentifier.Identifiers.Count == 1)
-                ai = cols.FindIndex(c => Eq(c.Name, cr.MultiPartIdentifier.Identifiers[0].Value));
+            // Under a UNION a qualified name (RH.CODAFECTADA) orders by the first select's column of that name.
+            if (el.Expression is ColumnReferenceExpression cr && (cr.MultiPartIdentifier.Identifiers.Count == 1 || sc == null))
+                ai = cols.FindIndex(c => Eq(c.Name, cr.MultiPartIdentifier.Identifiers[cr.MultiPartIdentifier.Identifiers.Count - 1].Value));
             if (ai >= 0 && (sc == null || !TryColumn((ColumnReferenceExpression)el.Expression, sc, out _) || cols.Count(c => Eq(c.Name, cols[ai].Name)) == 1))
             {
                 sql = sc == null ? (ai + 1).ToString() : Q(cols[ai].Name); t = cols[ai].Type;
