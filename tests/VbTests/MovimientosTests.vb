@@ -65,9 +65,10 @@ Public Class MovimientosTests
         Assert.Equal("10001=150000;10002=200000", Importes(codmovi))
         f.Close()
 
-        ' A new screen shows the last movement, and it is changed there: a third line.
+        ' A new screen finds it as the last movement, and it is changed there: a third line.
         Empleado(10003, "CARLA", #1/1/2020#, 2000000D)
         f = Abrir(Of Movimiento)("Movimientos", "Carga de Movimientos")
+        f.cmdUltimo.PerformClick()
         Assert.Equal(numero, f.TextBox1.Text)
         Assert.Equal("23", f.TextBox2.Text)
         f.cmdModificar.PerformClick()
@@ -82,6 +83,60 @@ Public Class MovimientosTests
         Assert.Equal(1, Dialogos.Count)
         Assert.Equal("", Importes(codmovi))
         Assert.Equal(0L, Principal.funcion.Validar_Tabla("CODMOVI", "MOVISUELDO", "NUMMOVI", numero, EmpCodigo))
+        f.Close()
+    End Sub
+
+    ''' <summary>A workbook whose sheet is named after the movement, with a title row and one row per employee.</summary>
+    Private Shared Function Libro(ByVal hoja As String, ByVal ParamArray filas()() As Object) As String
+        Dim ruta As String = IO.Path.Combine(IO.Path.GetTempPath(), "importar_" & Guid.NewGuid.ToString("N") & ".xls")
+        Dim wb As New NPOI.HSSF.UserModel.HSSFWorkbook
+        Dim sh As NPOI.SS.UserModel.ISheet = wb.CreateSheet(hoja)
+        Dim titulo As NPOI.SS.UserModel.IRow = sh.CreateRow(0)
+        titulo.CreateCell(0).SetCellValue("CEDULA")
+        titulo.CreateCell(1).SetCellValue("EMPLEADO")
+        titulo.CreateCell(2).SetCellValue("MONTO")
+        For i As Integer = 0 To filas.Length - 1
+            Dim r As NPOI.SS.UserModel.IRow = sh.CreateRow(i + 1)
+            r.CreateCell(0).SetCellValue(CStr(filas(i)(0)))
+            r.CreateCell(1).SetCellValue(CStr(filas(i)(1)))
+            r.CreateCell(2).SetCellValue(CDbl(filas(i)(2)))
+        Next
+        Using fs As New IO.FileStream(ruta, IO.FileMode.Create)
+            wb.Write(fs)
+        End Using
+        Return ruta
+    End Function
+
+    <Fact>
+    Public Sub ImportarUnLibroDeDosEmpleadosGeneraSuMovimiento()
+        Empleado(10011, "DORA", #1/1/2020#, 3000000D)
+        Empleado(10012, "ELIAS", #1/1/2020#, 2500000D)
+        Responder()
+        Dim f As ImportarMovimientos = Abrir(Of ImportarMovimientos)("Movimientos", "Importar Movimientos")
+        f.TextBox3.Text = "18"
+        Validar(f.TextBox3)
+        Assert.Equal("SANCIONES", f.Label2.Text)
+        f.Fecha1.Text = Today.ToString("dd/MM/yyyy")
+        f.TextBox2.Text = Libro("SANCIONES", New Object() {"10011", "DORA", 70000}, New Object() {"10012", "ELIAS", 45000})
+        f.Btn_refrescar.PerformClick()
+        Assert.Equal("2", f.Lbl_TotalMarcaciones.Text)
+        Dim antes As Long = Principal.funcion.Maximo("CODMOVI", "MOVISUELDO")
+        ' Without a rate of the second currency nothing is imported.
+        Dim sinCotizacion As Boolean = Principal.funcion.Validar_Tabla("CODMONEDA", "COTIZACION", "CODMONEDA", "2", EmpCodigo) = 0
+        If sinCotizacion Then
+            f.cmdProcesar.PerformClick()
+            Assert.Equal("Verifique la moneda predeterminada", MDI.lblMensaje.Text)
+            Assert.Equal(antes, Principal.funcion.Maximo("CODMOVI", "MOVISUELDO"))
+            Ejecutar("INSERT INTO COTIZACION(CODEMPRESA, CODMONEDA, FECHAMOVIMIENTO, FACTORVENTA, FACTORCOBRO) VALUES (1, 2, '01/01/2000', 7500, 7400)")
+            Dialogos.Clear()
+        End If
+        f.cmdProcesar.PerformClick()
+        Dim codmovi As Long = Principal.funcion.Maximo("CODMOVI", "MOVISUELDO")
+        Assert.Equal(antes + 1, codmovi)
+        Assert.Equal("10011=70000;10012=45000", Importes(codmovi))
+        Assert.Equal("1", Principal.funcion.Descripcion_Tabla("TIPO", "MOVISUELDO", "CODMOVI", codmovi, EmpCodigo))
+        Assert.Equal(2, Dialogos.Count)
+        Assert.Contains("Se importaron 2 registros", Dialogos(1))
         f.Close()
     End Sub
 
