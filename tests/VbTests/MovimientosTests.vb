@@ -140,4 +140,61 @@ Public Class MovimientosTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub CorreccionRewinCambiaLosMinutosImportadosDelMes()
+        Empleado(10021, "FABIO", #1/1/2020#, 3000000D)
+        Dim desde As New Date(Today.Year, Today.Month, 1)
+        Ejecutar("INSERT INTO HORAIMPORTACION(CODHORAIMPORTACION, CODEMPLEADO, CODMOVI, FECHADESDE, FECHAHASTA, CANTIDADMINUTOS, CODEMPRESA) VALUES (10021, 10021, 3, @p0, @p1, 120, 1)", desde, desde.AddMonths(1).AddDays(-1))
+        Responder()
+        Dim f As CorreccionRewin = Abrir(Of CorreccionRewin)("Movimientos", "CorreccionRewin")
+        f.TextBox3.Text = "10021"
+        Validar(f.TextBox3)
+        f.TextBox4.Text = "3"
+        Validar(f.TextBox4)
+        Assert.Equal("120", f.TextBox1.Text)
+        f.TextBox1.Text = "90"
+        f.cmdGenerar.PerformClick()
+        Assert.Equal("Registro Modificado", MDI.lblMensaje.Text)
+        Assert.Equal("90", Principal.funcion.TraerHorasResumen(desde.ToString("dd/MM/yyyy"), desde.AddMonths(1).AddDays(-1).ToString("dd/MM/yyyy"), 10021, 3))
+        Assert.Empty(Dialogos)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub CorreccionRewinDetalleCambiaLosMinutosDeUnDia()
+        Empleado(10022, "GINA", #1/1/2020#, 3000000D)
+        Dim desde As New Date(Today.Year, Today.Month, 1)
+        Dim hasta As Date = desde.AddMonths(1).AddDays(-1)
+        Ejecutar("INSERT INTO HORAIMPORTACIONDIARIO(CODHORADIARIO, CODEMPLEADO, CODMOVI, FECHADESDE, FECHAHASTA, FECHA, CANTIDADMINUTOS, CODEMPRESA) VALUES (10022, 10022, 15, @p0, @p1, @p2, 30, 1)", desde, hasta, desde.AddDays(1))
+        Responder()
+        Dim f As CorreccionRewinDetalle = Abrir(Of CorreccionRewinDetalle)("Movimientos", "CorreccionRewinDetalle")
+        f.TextBox3.Text = "10022"
+        Validar(f.TextBox3)
+        f.TextBox4.Text = "15"
+        Validar(f.TextBox4)
+        f.Fecha3.Text = desde.AddDays(1).ToString("dd/MM/yyyy")
+        f.TextBox1.Text = "10"
+        f.cmdGenerar.PerformClick()
+        Assert.Equal("Registro Modificado", MDI.lblMensaje.Text)
+        Assert.Equal(10D, CDec(Ejecutar("SELECT CANTIDADMINUTOS FROM HORAIMPORTACIONDIARIO WHERE CODHORADIARIO = 10022")))
+        Assert.Empty(Dialogos)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub InterfazMarcacionRelojMuestraLasEntradasDelReloj()
+        Empleado(10031, "HUGO", #1/1/2020#, 3000000D)
+        Ejecutar("INSERT INTO MARCACIONES(CODMARCACION, CODEMPLEADO, CODEMPRESA, FECHAMARCACION, HORAMARCACION, TIPO) VALUES (10031, 10031, 1, '02/03/2024', '02/03/2024 07:55', 'I')")
+        Ejecutar("INSERT INTO MARCACIONES(CODMARCACION, CODEMPLEADO, CODEMPRESA, FECHAMARCACION, HORAMARCACION, TIPO) VALUES (10032, 10031, 1, '02/03/2024', '02/03/2024 17:05', 'O')")
+        Dim f As InterfazMarcacionReloj = Abrir(Of InterfazMarcacionReloj)("Movimientos", "Obtener Marcación de Horario")
+        f.RadioButton2.Checked = True
+        f.cmdObtener.PerformClick()
+        Dim filas As DataRow() = CType(f.dgMarcacion.DataSource, DataTable).Select("CODEMPLEADO = 10031")
+        Assert.Single(filas)
+        Assert.Equal("PRUEBA HUGO", filas(0)("EMPLEADO"))
+        Assert.Equal(#3/2/2024#, CDate(filas(0)("FECHA")))
+        Assert.Equal("Entrada", filas(0)("TIPO"))
+        f.Close()
+    End Sub
+
 End Class
