@@ -62,6 +62,12 @@ Public Class MDIPrincipal
         Pantalla("Legajos", "Actualizar Sucursal Empleado", Function() New ActualizaSucursal)
         Pantalla("Legajos", "Proceso Sueldo", Function() New ProcesoSueldo)
         ' Payroll movements, clock imports and corrections
+        Pantalla("Movimientos", "Carga de Movimientos", Function() New Movimiento)
+        Pantalla("Movimientos", "Importar Movimientos", Function() New ImportarMovimientos)
+        Pantalla("Movimientos", "Obtener Marcación de Horario", Function() New InterfazMarcacionReloj)
+        Pantalla("Movimientos", "CorreccionRewin", Function() New CorreccionRewin)
+        Pantalla("Movimientos", "CorreccionRewinDetalle", Function() New CorreccionRewinDetalle)
+        Pantalla("Movimientos", "Importar Datos de Excel Productos", Function() New productosplanilla)
         ' Payroll generation and period closing
         Pantalla("Generación", "Proceso Cierre", Function() New GeneracionProcesoCierre)
         Pantalla("Generación", "Generación de Anticipo de Salarios", Function() New AnticipoSalario)
