@@ -3,26 +3,6 @@ Imports System.Data.SqlClient
 Partial Public Class Funcion
 
     ''' <summary>
-    ''' Whether the company's main currency (MONEDA with PRIORIDAD 1) is kept with decimals, so the
-    ''' amount boxes show CANDECIMALESIMPORTE decimals; False when it has none or is not set.
-    ''' </summary>
-    Public Function DecimalPrincipal(ByVal codigo_empresa As Long) As Boolean
-        ser = New BD.ABD
-        cnn = ser.Abrir
-        sql = "SELECT ISNULL(MAX(DECIMALES), 0) AS DECIMALES FROM MONEDA WHERE CODEMPRESA = @empresa AND PRIORIDAD = 1"
-        Try
-            cmd = New SqlCommand(sql, cnn)
-            cmd.Parameters.AddWithValue("@empresa", codigo_empresa)
-            Return CDec(cmd.ExecuteScalar()) > 0
-        Catch ex As Exception
-            MsgBox(ex.ToString)
-            Return False
-        Finally
-            ser.Cerrar(cnn)
-        End Try
-    End Function
-
-    ''' <summary>
     ''' The smallest value of a field in a table, as Maximo gives the largest; 0 when the table is
     ''' empty.
     ''' </summary>
