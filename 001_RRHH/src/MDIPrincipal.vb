@@ -31,6 +31,13 @@ Public Class MDIPrincipal
         ' Payroll movements, clock imports and corrections
         ' Payroll generation and period closing
         ' Vacations
+        Pantalla("Vacaciones", "CARGA DE VACACIONES DE EMPLEADOS", Function() New CargaVacaciones)
+        Pantalla("Vacaciones", "Generación de Vacaciones", Function() New GenerarVacaciones)
+        Pantalla("Vacaciones", "Generación de Vacaciones Anticipadas", Function() New GenerarVacacionesAnticipadas)
+        Pantalla("Vacaciones", "Solicitud de Vacaciones", Function() New SolicitudDeVacaciones)
+        Pantalla("Vacaciones", "Notificacion de Vacaciones", Function() New NotificacionVacaciones)
+        Pantalla("Vacaciones", "DíasPendientesVacaciones", Function() New DíasPendientesVacaciones)
+        Pantalla("Vacaciones", "Vacaciones Anuales", Function() New RegistroVacacionesAnuales)
         ' Loans, advances and final settlement
         ' Bank payments
         ' Payroll settlement reports, receipts and envelopes

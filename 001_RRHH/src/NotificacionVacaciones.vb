@@ -13,7 +13,7 @@ Imports System.Data.SqlClient
 Public Class NotificacionVacaciones
 
     Private NotificacionVacaciones1 As New SentNotificaciónVacaciones.calvetra.NotificacionVacaciones
-    Dim informe As New TalnoTec.Informes
+    Dim informe As New SentNotificaciónVacaciones.calvetra.NotificacionVacaciones
     Dim dsRecorrer As New DataSet
     Dim dsMoverVentas As New DataSet
     Dim dtDescripcion As New DataTable

@@ -38,6 +38,8 @@ Public Module Principal
     Public SUPERVISOR, OBRERO, EMPLEADOS, MENOR, MASCULINO, FEMENINO, CONFIGMEN, TIPOPAGASTO, PARACALCULO As Long
     Public PERMISOS, SANCIONES, SUSPENCIONTEMPORAL, AISLAMIENTO, DESCUENTOFIJO, COBROPREAVISO, TIPOPAGO, ANTICIPOCOMISIONISTA, TIPOMOVIMIENTO As Long
     Public CODEMPRESABANCO, CODEMPRESABANCOOTROS, CODCONTRATOEMPRESA As String
+    ' The concept of advance vacations (GenerarVacacionesAnticipadas sets it).
+    Public VACACIONESANTICIPADAS As Long
 
     Private Function CaracteresImprimibles() As String
         Dim s As New System.Text.StringBuilder

@@ -393,18 +393,18 @@ Public Class RegistroVacacionesAnuales
     End Sub
 
     Private Sub TextBox3_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox3.Validated
-        Mensaje(funcion.descripcion_rango(TextBox3, Label12, "NUMEMPLEADO", "EMPLEADO", "APELLIDO +' '+ NOMBRE"))
+        Mensaje(funcion.descripcion_rango(TextBox3, Label12, "NUMEMPLEADO", "EMPLEADO", "APELLIDO +' '+ NOMBRE", EmpCodigo))
     End Sub
 
     Private Sub TextBox4_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox4.Validated
-        Mensaje(funcion.descripcion_rango(TextBox4, Label13, "NUMEMPLEADO", "EMPLEADO", "APELLIDO +' '+ NOMBRE"))
+        Mensaje(funcion.descripcion_rango(TextBox4, Label13, "NUMEMPLEADO", "EMPLEADO", "APELLIDO +' '+ NOMBRE", EmpCodigo))
     End Sub
 
     Private Sub TextBox5_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox5.Validated
-        Mensaje(funcion.descripcion_rango(TextBox5, Label3, "NUMSUCURSAL", "SUCURSAL", "DESSUCURSAL"))
+        Mensaje(funcion.descripcion_rango(TextBox5, Label3, "NUMSUCURSAL", "SUCURSAL", "DESSUCURSAL", EmpCodigo))
     End Sub
     Private Sub TextBox6_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox6.Validated
-        Mensaje(funcion.descripcion_rango(TextBox6, Label2, "NUMSUCURSAL", "SUCURSAL", "DESSUCURSAL"))
+        Mensaje(funcion.descripcion_rango(TextBox6, Label2, "NUMSUCURSAL", "SUCURSAL", "DESSUCURSAL", EmpCodigo))
     End Sub
 
     Function Validaciones() As Boolean

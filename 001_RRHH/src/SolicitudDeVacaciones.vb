@@ -6,8 +6,8 @@ Imports System.Linq
 Imports SentNumeroRecibo
 Imports Reportes
 Public Class SolicitudDeVacaciones
-    Dim NotificacionVacaciones1 As New NotificacionVacaciones
-    Dim informe As New Informes
+    Dim NotificacionVacaciones1 As New SentNotificaciónVacaciones.calvetra.NotificacionVacaciones
+    Dim informe As New SentInformesSueldos.Informes
     Dim dsRecorrer As New DataSet
     Dim dsMoverVentas As New DataSet
     Dim dtDescripcion As New DataTable

@@ -476,13 +476,15 @@ Public Class NotificacionVacaciones
 
     End Function
 
-    Public Function NotificacionVacacionesimps(desdefechauso As String, hastafechauso As String, fecharetorno As String, periodo As String) As DataSet
+    Public Function NotificacionVacacionesimps(fechanotificacion As String, periodo As String, codigo As String, empresa As String) As DataSet
         Dim ds As New DataSet
         ds.Clear()
 
-        ' ReadXml must provide a Detalle table with columns Campo1 to Campo12. The dates and the
-        ' period come from the arguments and are the same on every row.
-        Dim sqldetalle As String = "SELECT ISNULL(E.CODEMPLEADO,'') AS CODEMPLEADO, ISNULL(E.NUMEMPLEADO, '') AS CODIGOEMPLEADO, ISNULL(E.NOMBRE + ' ' + E.APELLIDO, '') AS EMPLEADO, ISNULL(D.DESDEPARTAMENTO, '') AS DEPARTAMENTO, ISNULL(DE.DESDIVISION, '') AS SECCION, ISNULL(C.DESCARGO, '') AS CARGO, ISNULL(NV.PERIODO,'') AS PERIODO, ISNULL(E.FECHAINGRESOIPS,'') AS FECHAINGRESOIPS, ISNULL(NV.CANTDIA,0) AS CANTIDADDIA FROM EMPLEADO E INNER JOIN DEPARTAMENTOEMPRESA D ON D.CODDEPARTAMENTO = E.CODDEPARTAMENTO INNER JOIN DIVISIONEMPRESA DE ON DE.CODDIVISION = E.CODDIVISION INNER JOIN CARGO C ON C.CODCARGO = E.CODCARGO INNER JOIN NOTIFICACIONVACACIONES NV ON NV.CODEMPLEADO = E.CODEMPLEADO WHERE NV.CODNOTIFICACION = 2"
+        ' ReadXml must provide a Detalle table with columns Campo1 to Campo12. The usage dates are
+        ' those of the notice codigo; the period comes from the argument.
+        Dim sqldetalle As String = "SELECT ISNULL(E.CODEMPLEADO,'') AS CODEMPLEADO, ISNULL(E.NUMEMPLEADO, '') AS CODIGOEMPLEADO, ISNULL(E.NOMBRE + ' ' + E.APELLIDO, '') AS EMPLEADO, ISNULL(D.DESDEPARTAMENTO, '') AS DEPARTAMENTO, ISNULL(DE.DESDIVISION, '') AS SECCION, ISNULL(C.DESCARGO, '') AS CARGO, ISNULL(NV.PERIODO,'') AS PERIODO, ISNULL(E.FECHAINGRESOIPS,'') AS FECHAINGRESOIPS, ISNULL(NV.CANTDIA,0) AS CANTIDADDIA, CONVERT(VARCHAR(10), NVD.DESDEFECHAUSO, 103) AS DESDEFECHAUSO, CONVERT(VARCHAR(10), NVD.HASTAFECHAUSO, 103) AS HASTAFECHAUSO, CONVERT(VARCHAR(10), NVD.FECHARETORNO, 103) AS FECHARETORNO FROM EMPLEADO E INNER JOIN DEPARTAMENTOEMPRESA D ON D.CODDEPARTAMENTO = E.CODDEPARTAMENTO INNER JOIN DIVISIONEMPRESA DE ON DE.CODDIVISION = E.CODDIVISION INNER JOIN CARGO C ON C.CODCARGO = E.CODCARGO INNER JOIN NOTIFICACIONVACACIONES NV ON NV.CODEMPLEADO = E.CODEMPLEADO" & _
+            " INNER JOIN NOTIFICACIONVACACIONESDETALLE NVD ON NVD.CODNOTIFICACION = NV.CODNOTIFICACION" & _
+            " WHERE NV.CODNOTIFICACION = @CODIGO"
         Try
             ds.ReadXml(direccion)
 
@@ -491,6 +493,8 @@ Public Class NotificacionVacaciones
             cmd.Connection = sqlc
 
             cmd.CommandText = sqldetalle
+            cmd.Parameters.Clear()
+            AgregarParametro(cmd, "@CODIGO", codigo)
             dr = cmd.ExecuteReader
             While dr.Read
                 Dim dr2 As DataRow = ds.Tables("Detalle").NewRow
@@ -500,9 +504,9 @@ Public Class NotificacionVacaciones
                 dr2("Campo4") = dr.Item("SECCION")
                 dr2("Campo5") = dr.Item("CARGO")
                 dr2("Campo6") = dr.Item("FECHAINGRESOIPS")
-                dr2("Campo7") = desdefechauso
-                dr2("Campo8") = hastafechauso
-                dr2("Campo9") = fecharetorno
+                dr2("Campo7") = dr.Item("DESDEFECHAUSO")
+                dr2("Campo8") = dr.Item("HASTAFECHAUSO")
+                dr2("Campo9") = dr.Item("FECHARETORNO")
                 dr2("Campo10") = periodo
                 ' Campo11 and Campo12 both receive CANTIDADDIA.
                 dr2("Campo11") = dr.Item("CANTIDADDIA")
