@@ -80,6 +80,13 @@ Public Class MDIPrincipal
         Pantalla("Generación", "Generación de Descuentos: Cta Cte Clientes", Function() New GeneracionDescuentoCtaCtedeEmpleados)
         Pantalla("Generación", "Informe Cierre Mensual", Function() New InformeCierre)
         ' Vacations
+        Pantalla("Vacaciones", "CARGA DE VACACIONES DE EMPLEADOS", Function() New CargaVacaciones)
+        Pantalla("Vacaciones", "Generación de Vacaciones", Function() New GenerarVacaciones)
+        Pantalla("Vacaciones", "Generación de Vacaciones Anticipadas", Function() New GenerarVacacionesAnticipadas)
+        Pantalla("Vacaciones", "Solicitud de Vacaciones", Function() New SolicitudDeVacaciones)
+        Pantalla("Vacaciones", "Notificacion de Vacaciones", Function() New NotificacionVacaciones)
+        Pantalla("Vacaciones", "DíasPendientesVacaciones", Function() New DíasPendientesVacaciones)
+        Pantalla("Vacaciones", "Vacaciones Anuales", Function() New RegistroVacacionesAnuales)
         ' Loans, advances and final settlement
         ' Bank payments
         ' Payroll settlement reports, receipts and envelopes

@@ -39,6 +39,8 @@ Public Module Principal
     Public PERMISOS, SANCIONES, SUSPENCIONTEMPORAL, AISLAMIENTO, DESCUENTOFIJO, COBROPREAVISO, TIPOPAGO, ANTICIPOCOMISIONISTA, TIPOMOVIMIENTO As Long
     Public CODEMPRESABANCO, CODEMPRESABANCOOTROS, CODCONTRATOEMPRESA As String
     Public COMISION, CTACTECLIENTES As Long
+    ' The concept of advance vacations (GenerarVacacionesAnticipadas sets it).
+    Public VACACIONESANTICIPADAS As Long
 
     Private Function CaracteresImprimibles() As String
         Dim s As New System.Text.StringBuilder
