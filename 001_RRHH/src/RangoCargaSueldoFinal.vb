@@ -460,7 +460,7 @@ Public Class RangoCargaSueldoFinal
             condicion4 = condicion4 & "AND CFP.FECHADESDE >= " & "CAST('" & Fecha1.FechaCadena & " 00:00:00 '" & " AS DATETIME) "
         End If
         If Fecha1.FechaCadena = "" And Fecha2.FechaCadena <> "" Then
-            condicion = condicion & "AND ls2.FECHALIQUIDACION <= " & "CAST('" & Fecha2.FechaCadena & " 23:59:59 '" & " AS DATETIME) "
+            condicion = condicion & "AND L.FECHALIQUIDACION <= " & "CAST('" & Fecha2.FechaCadena & " 23:59:59 '" & " AS DATETIME) "
             condicion2 = condicion2 & "AND ls2.FECHALIQUIDACION <= " & "CAST('" & Fecha2.FechaCadena & " 23:59:59 '" & " AS DATETIME) "
             condicion3 = condicion3 & "AND LF2.FECHAHASTA <= " & "CAST('" & Fecha2.FechaCadena & " 23:59:59 '" & " AS DATETIME) "
             condicion4 = condicion4 & "AND CFP.FECHAHASTA <= " & "CAST('" & Fecha2.FechaCadena & " 23:59:59 '" & " AS DATETIME) "
