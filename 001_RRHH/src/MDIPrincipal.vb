@@ -32,6 +32,7 @@ Public Class MDIPrincipal
         ' Payroll generation and period closing
         ' Vacations
         ' Loans, advances and final settlement
+        Pantalla("Préstamos y liquidación final", "Cuotas", Function() New Prestamo)
         Pantalla("Préstamos y liquidación final", "Cambio de Vencimiento", Function() New CambioVencimientoPrestamo)
         Pantalla("Préstamos y liquidación final", "Listado de Movimientos - Emitidos en Cuotas", Function() New RangoPrestamos)
         Pantalla("Préstamos y liquidación final", "Control de Liquidaciones Finales", Function() New RangoCargaSueldoFinal)

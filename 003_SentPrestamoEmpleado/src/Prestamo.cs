@@ -373,5 +373,186 @@ namespace SentPrestamoEmpleado
 
             return dtDetalle;
         }
+        /// <summary>
+        /// Saves a new loan of company codEmpresa with its instalments (rows with LIN, VENCIMIENTO
+        /// as dd/mm/yyyy text and CUOTA; each starts with its whole amount as balance) and the
+        /// forms in which it is paid out (rows with CODTIPOPAGO, CODMONEDA, COTIZACION1,
+        /// COTIZACION2, IMPORTE, CODBANCO, NUMCUENTA, NUMEROCHEQUE, VENCIMIENTO, BENEFICIARIO). A
+        /// form with a cheque number also records the cheque in DEBITOS, where DsRecorrerPago
+        /// reads its due date and payee. The loan code and number are the next free ones; all of
+        /// it is one transaction.
+        /// </summary>
+        public bool Insertar(long codEmpleado, long codTipoMov, string fechaPrestamo, long codMoneda, decimal cotizacion1, decimal cotizacion2,
+                             decimal capital, int cantidadCuotas, string primerVencimiento, int periodo, decimal porInteres, decimal interes,
+                             decimal total, DataTable dtCuotas, DataTable dtFormaPago, long codSucursal, long codUsuario, long codEmpresa)
+        {
+            ser.Abrir(ref sqlc);
+            myTrans = sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "InsertarPrestamo");
+            cmd.Connection = sqlc;
+            cmd.Transaction = myTrans;
+            try
+            {
+                cmd.Parameters.Clear();
+                cmd.CommandText = "SELECT ISNULL(MAX(CODPRESTAMO),0) + 1 FROM PRESTAMOEMPLEADO";
+                long codigo = Convert.ToInt64(cmd.ExecuteScalar());
+                cmd.CommandText = "SELECT ISNULL(MAX(NUMPRESTAMO),0) + 1 FROM PRESTAMOEMPLEADO WHERE CODEMPRESA = @CODEMPRESA";
+                cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa);
+                long numero = Convert.ToInt64(cmd.ExecuteScalar());
+
+                sql = "INSERT INTO PRESTAMOEMPLEADO(CODPRESTAMO, NUMPRESTAMO, CODEMPLEADO, CODEMPRESA, CODSUCURSAL, CODTIPOMOV, FECHAPRESTAMO, " +
+                      " CODMONEDA, COTIZACION1, COTIZACION2, CAPITAL, CANTIDADCUOTAS, PRIMERVENCIMIENTO, PERIODO, PORINTERES, INTERES, TOTALPRESTAMO) " +
+                      " VALUES (@CODPRESTAMO, @NUMPRESTAMO, @CODEMPLEADO, @CODEMPRESA, @CODSUCURSAL, @CODTIPOMOV, CAST(@FECHAPRESTAMO AS DATETIME), " +
+                      " @CODMONEDA, @COTIZACION1, @COTIZACION2, @CAPITAL, @CANTIDADCUOTAS, CAST(@PRIMERVENCIMIENTO AS DATETIME), @PERIODO, @PORINTERES, @INTERES, @TOTAL)";
+                cmd.CommandText = sql;
+                cmd.Parameters.Clear();
+                cmd.Parameters.AddWithValue("@CODPRESTAMO", codigo);
+                cmd.Parameters.AddWithValue("@NUMPRESTAMO", numero);
+                cmd.Parameters.AddWithValue("@CODEMPLEADO", codEmpleado);
+                cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa);
+                cmd.Parameters.AddWithValue("@CODSUCURSAL", codSucursal);
+                cmd.Parameters.AddWithValue("@CODTIPOMOV", codTipoMov);
+                cmd.Parameters.AddWithValue("@FECHAPRESTAMO", (object)fechaPrestamo ?? string.Empty);
+                cmd.Parameters.AddWithValue("@CODMONEDA", codMoneda);
+                cmd.Parameters.AddWithValue("@COTIZACION1", cotizacion1);
+                cmd.Parameters.AddWithValue("@COTIZACION2", cotizacion2);
+                cmd.Parameters.AddWithValue("@CAPITAL", capital);
+                cmd.Parameters.AddWithValue("@CANTIDADCUOTAS", cantidadCuotas);
+                cmd.Parameters.AddWithValue("@PRIMERVENCIMIENTO", (object)primerVencimiento ?? string.Empty);
+                cmd.Parameters.AddWithValue("@PERIODO", periodo);
+                cmd.Parameters.AddWithValue("@PORINTERES", porInteres);
+                cmd.Parameters.AddWithValue("@INTERES", interes);
+                cmd.Parameters.AddWithValue("@TOTAL", total);
+                cmd.ExecuteNonQuery();
+
+                for (i = 0; i <= dtCuotas.Rows.Count - 1; i++)
+                {
+                    cmd.CommandText = "INSERT INTO PRESTAMOEMPLEADODETALLE(CODPRESTAMO, LIN, NUMEROCUOTA, FECHAVCTO, IMPORTECUOTA, SALDOCUOTA, CODEMPRESA) " +
+                                      " VALUES (@CODPRESTAMO, @LIN, @LIN, CAST(@VENCIMIENTO AS DATETIME), @CUOTA, @CUOTA, @CODEMPRESA)";
+                    cmd.Parameters.Clear();
+                    cmd.Parameters.AddWithValue("@CODPRESTAMO", codigo);
+                    cmd.Parameters.AddWithValue("@LIN", Convert.ToInt64(dtCuotas.Rows[i]["LIN"]));
+                    cmd.Parameters.AddWithValue("@VENCIMIENTO", Convert.ToString(dtCuotas.Rows[i]["VENCIMIENTO"]));
+                    cmd.Parameters.AddWithValue("@CUOTA", Convert.ToDecimal(dtCuotas.Rows[i]["CUOTA"]));
+                    cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa);
+                    cmd.ExecuteNonQuery();
+                }
+
+                for (ii = 0; ii <= dtFormaPago.Rows.Count - 1; ii++)
+                {
+                    DataRow pago = dtFormaPago.Rows[ii];
+                    if (pago.RowState == DataRowState.Deleted) continue;
+                    string cheque = Convert.ToString(pago["NUMEROCHEQUE"]).Trim();
+                    cmd.CommandText = "INSERT INTO PRESTAMOFORMAPAGO(CODPRESTAMO, CODPAGO, CODTIPOPAGO, CODMONEDA, IMPORTE, CODBANCO, NUMCUENTA, NUMEROCHEQUE, " +
+                                      " CODSUCURSAL, CODUSUARIO, CODEMPRESA) " +
+                                      " VALUES (@CODPRESTAMO, @CODPAGO, @CODTIPOPAGO, @CODMONEDA, @IMPORTE, @CODBANCO, @NUMCUENTA, @NUMEROCHEQUE, " +
+                                      " @CODSUCURSAL, @CODUSUARIO, @CODEMPRESA)";
+                    cmd.Parameters.Clear();
+                    cmd.Parameters.AddWithValue("@CODPRESTAMO", codigo);
+                    cmd.Parameters.AddWithValue("@CODPAGO", ii + 1);
+                    cmd.Parameters.AddWithValue("@CODTIPOPAGO", Convert.ToInt64(pago["CODTIPOPAGO"]));
+                    cmd.Parameters.AddWithValue("@CODMONEDA", Convert.ToInt64(pago["CODMONEDA"]));
+                    cmd.Parameters.AddWithValue("@IMPORTE", Convert.ToDecimal(pago["IMPORTE"]));
+                    cmd.Parameters.AddWithValue("@CODBANCO", Convert.ToInt64(Conversion.Val(pago["CODBANCO"])));
+                    cmd.Parameters.AddWithValue("@NUMCUENTA", Convert.ToString(pago["NUMCUENTA"]));
+                    // A payment without a cheque keeps no cheque number (NULL), so it joins no row of DEBITOS.
+                    cmd.Parameters.AddWithValue("@NUMEROCHEQUE", cheque != "" ? (object)cheque : DBNull.Value);
+                    cmd.Parameters.AddWithValue("@CODSUCURSAL", codSucursal);
+                    cmd.Parameters.AddWithValue("@CODUSUARIO", codUsuario);
+                    cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa);
+                    cmd.ExecuteNonQuery();
+                    if (cheque != "")
+                    {
+                        cmd.CommandText = "INSERT INTO DEBITOS(CODDEBITO, CODBANCO, NUMBOLETA, NUMCUENTA, IMPORTE, COTIZACION1, COTIZACION2, " +
+                                          " FECHAVENCIMIENTO, NOMBREBENE, ANULADO, CODEMPRESA) " +
+                                          " VALUES ((SELECT ISNULL(MAX(CODDEBITO),0) + 1 FROM DEBITOS), @CODBANCO, @NUMBOLETA, @NUMCUENTA, @IMPORTE, " +
+                                          " @COTIZACION1, @COTIZACION2, CAST(@VENCIMIENTO AS DATETIME), @BENEFICIARIO, 0, @CODEMPRESA)";
+                        cmd.Parameters.Clear();
+                        cmd.Parameters.AddWithValue("@CODBANCO", Convert.ToInt64(Conversion.Val(pago["CODBANCO"])));
+                        cmd.Parameters.AddWithValue("@NUMBOLETA", Convert.ToInt64(Conversion.Val(cheque)));
+                        cmd.Parameters.AddWithValue("@NUMCUENTA", Convert.ToString(pago["NUMCUENTA"]));
+                        cmd.Parameters.AddWithValue("@IMPORTE", Convert.ToDecimal(pago["IMPORTE"]));
+                        cmd.Parameters.AddWithValue("@COTIZACION1", Convert.ToDecimal(pago["COTIZACION1"]));
+                        cmd.Parameters.AddWithValue("@COTIZACION2", Convert.ToDecimal(pago["COTIZACION2"]));
+                        cmd.Parameters.AddWithValue("@VENCIMIENTO", Convert.ToString(pago["VENCIMIENTO"]));
+                        cmd.Parameters.AddWithValue("@BENEFICIARIO", Convert.ToString(pago["BENEFICIARIO"]));
+                        cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa);
+                        cmd.ExecuteNonQuery();
+                    }
+                }
+
+                auditoria.InsertarTabla("PRESTAMOEMPLEADO", numero.ToString(), "Préstamo del empleado " + codEmpleado + " por " + total, 1, 0, 0, codUsuario, codEmpresa, cmd);
+                myTrans.Commit();
+                return true;
+            }
+            catch (Exception ex)
+            {
+                try
+                {
+                    myTrans.Rollback("InsertarPrestamo");
+                }
+                catch (Exception ex2)
+                {
+                    if (myTrans.Connection != null)
+                    {
+                        return false;
+                    }
+                }
+                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, null);
+                return false;
+            }
+            finally
+            {
+                ser.Cerrar(ref sqlc);
+            }
+        }
+
+        /// <summary>
+        /// Deletes loan codigo with its instalments, its payment forms and the cheques they issued,
+        /// in one transaction.
+        /// </summary>
+        public bool Eliminar(long codigo, string numero, long codUsuario, long codEmpresa)
+        {
+            ser.Abrir(ref sqlc);
+            myTrans = sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "EliminarPrestamo");
+            cmd.Connection = sqlc;
+            cmd.Transaction = myTrans;
+            try
+            {
+                cmd.Parameters.Clear();
+                cmd.Parameters.AddWithValue("@CODPRESTAMO", codigo);
+                cmd.CommandText = "DELETE FROM DEBITOS WHERE EXISTS (SELECT 1 FROM PRESTAMOFORMAPAGO PP WHERE PP.CODPRESTAMO = @CODPRESTAMO " +
+                                  " AND PP.CODBANCO = DEBITOS.CODBANCO AND PP.NUMEROCHEQUE = DEBITOS.NUMBOLETA)";
+                cmd.ExecuteNonQuery();
+                cmd.CommandText = "DELETE FROM PRESTAMOFORMAPAGO WHERE CODPRESTAMO = @CODPRESTAMO";
+                cmd.ExecuteNonQuery();
+                cmd.CommandText = "DELETE FROM PRESTAMOEMPLEADODETALLE WHERE CODPRESTAMO = @CODPRESTAMO";
+                cmd.ExecuteNonQuery();
+                cmd.CommandText = "DELETE FROM PRESTAMOEMPLEADO WHERE CODPRESTAMO = @CODPRESTAMO";
+                cmd.ExecuteNonQuery();
+                auditoria.InsertarTabla("PRESTAMOEMPLEADO", numero, "Préstamo eliminado", 0, 0, 1, codUsuario, codEmpresa, cmd);
+                myTrans.Commit();
+                return true;
+            }
+            catch (Exception ex)
+            {
+                try
+                {
+                    myTrans.Rollback("EliminarPrestamo");
+                }
+                catch (Exception ex2)
+                {
+                    if (myTrans.Connection != null)
+                    {
+                        return false;
+                    }
+                }
+                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, null);
+                return false;
+            }
+            finally
+            {
+                ser.Cerrar(ref sqlc);
+            }
+        }
     }
 }

@@ -133,4 +133,34 @@ Partial Public Class Informes
         Return ds
     End Function
 
+    ''' <summary>
+    ''' The loan receipt: one row per instalment of loan codigo, each with the loan's header (number,
+    ''' date, employee and document, movement type, currency, capital, interest and total), the total
+    ''' in words and the instalment's number, due date and amount.
+    ''' </summary>
+    Public Function InfImpresionPrestamo(ByVal codigo As String) As DataSet
+        Dim ds As New DataSet("INFORME")
+        sql = "SELECT P.NUMPRESTAMO, CONVERT(VARCHAR(10), P.FECHAPRESTAMO, 103) AS FECHAPRESTAMO," & vbCrLf & _
+        " RTRIM(E.NUMEMPLEADO) AS NUMEMPLEADO, RTRIM(E.APELLIDO) + ' ' + RTRIM(E.NOMBRE) AS EMPLEADO," & vbCrLf & _
+        " ISNULL(RTRIM(E.DOCUMENTOIDENTIDAD),'') AS DOCUMENTOIDENTIDAD, ISNULL(RTRIM(TM.DESTIPOMOV),'') AS DESTIPOMOV," & vbCrLf & _
+        " ISNULL(RTRIM(M.DESMONEDA),'') AS DESMONEDA, ISNULL(RTRIM(M.SIMBOLO),'') AS SIMBOLO," & vbCrLf & _
+        " ISNULL(P.CAPITAL,0) AS CAPITAL, ISNULL(P.PORINTERES,0) AS PORINTERES, ISNULL(P.INTERES,0) AS INTERES," & vbCrLf & _
+        " ISNULL(P.TOTALPRESTAMO,0) AS TOTALPRESTAMO, ISNULL(P.CANTIDADCUOTAS,0) AS CANTIDADCUOTAS," & vbCrLf & _
+        " PD.NUMEROCUOTA, CONVERT(VARCHAR(10), PD.FECHAVCTO, 103) AS FECHAVCTO, ISNULL(PD.IMPORTECUOTA,0) AS IMPORTECUOTA," & vbCrLf & _
+        " ISNULL(PD.SALDOCUOTA,0) AS SALDOCUOTA" & vbCrLf & _
+        " FROM PRESTAMOEMPLEADO P WITH(NOLOCK)" & vbCrLf & _
+        " INNER JOIN EMPLEADO E WITH(NOLOCK) ON P.CODEMPLEADO = E.CODEMPLEADO" & vbCrLf & _
+        " INNER JOIN PRESTAMOEMPLEADODETALLE PD WITH(NOLOCK) ON P.CODPRESTAMO = PD.CODPRESTAMO" & vbCrLf & _
+        " LEFT JOIN TIPOMOVIMIENTOSUELDO TM WITH(NOLOCK) ON P.CODTIPOMOV = TM.CODTIPOMOV" & vbCrLf & _
+        " LEFT JOIN MONEDA M WITH(NOLOCK) ON P.CODMONEDA = M.CODMONEDA" & vbCrLf & _
+        " WHERE P.CODPRESTAMO = @CODPRESTAMO" & vbCrLf & _
+        " ORDER BY PD.NUMEROCUOTA"
+        Dim dt As DataTable = LlenarPrestamos(ds, "Detalle", sql, "@CODPRESTAMO", Val(codigo))
+        dt.Columns.Add("TOTALLETRAS", GetType(String))
+        For Each fila As DataRow In dt.Rows
+            fila("TOTALLETRAS") = Funcion.Funcion.NumeroaLetras(CDec(fila("TOTALPRESTAMO")))
+        Next
+        Return ds
+    End Function
+
 End Class

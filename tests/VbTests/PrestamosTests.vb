@@ -138,4 +138,46 @@ Public Class PrestamosTests
         Assert.Equal({"15/02/2024", "31/05/2024", "30/06/2024"}, cuotas.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("VENCIMIENTO"))).ToArray())
     End Sub
 
+    <Fact>
+    Public Sub PrestamoSeGuardaConSusCuotasYSuFormaDePagoYSeImprime()
+        Empleado(13031, "PRESTATARIO", #1/2/2020#, 3000000)
+        Ejecutar("INSERT INTO TIPOPAGO(CODTIPOPAGO, NUMTIPOPAGO, DESTIPOPAGO, CODEMPRESA) VALUES (13031, 'EFE', 'EFECTIVO DE CAJA', 1)")
+        Ejecutar("INSERT INTO CAJA(NUMCAJA, NUMEROCAJA, CODSUCURSAL, CODEMPRESA) VALUES ('13031', 13031, 1, 1)")
+        Dim f As Prestamo = Abrir(Of Prestamo)(Grupo, "Cuotas")
+        f.cmdNuevo.PerformClick()
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Ingrese el Tipo de Movimiento", MDI.lblMensaje.Text)
+        f.TextBox5.Text = "16"
+        Dejar(f.TextBox5)
+        f.TextBox3.Text = "13031"
+        Dejar(f.TextBox3)
+        f.TxtMoneda1.Text = "1000000"
+        f.TextBox2.Text = "3"
+        f.Fecha2.Text = "10/02/2024"
+        f.TxtMoneda3.Text = "10"
+        f.cmdcuotas.PerformClick()
+        f.cmdpagos.PerformClick()
+        f.TextBox51.Text = "EFE"
+        Dejar(f.TextBox51)
+        f.TxtMoneda14.Text = "1000000"
+        f.TextBox4.Text = "13031"
+        Tecla(f.TextBox4, ChrW(13))
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        Dim codigo As Long = CLng(f.TextBox1.Tag)
+        Dim prestamo As New SentPrestamoEmpleado.Prestamo
+        Assert.Equal("1100000", CDec(prestamo.DsRecorrerDescripcion(codigo).Rows(0)("TOTAL")).ToString("0"))
+        Dim cuotas As DataTable = prestamo.DsRecorrerDetalle(codigo)
+        Assert.Equal({"366667 10/02/2024", "366667 10/03/2024", "366666 10/04/2024"},
+                     cuotas.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("CUOTA")).ToString("0") & " " & CStr(r("VENCIMIENTO"))).ToArray())
+        Dim pagos As DataTable = prestamo.DsRecorrerPago(codigo)
+        Assert.Equal(1, pagos.Rows.Count)
+        Assert.Equal(1000000D, CDec(pagos.Rows(0)("IMPORTE")))
+        f.cmdimprimir.PerformClick()
+        Dim recibo As NPOI.SS.UserModel.ISheet = Informe().GetSheet("Detalle")
+        Assert.Equal(3, recibo.LastRowNum)
+        Assert.Equal("PRUEBA PRESTATARIO", Celda(recibo, 1, "EMPLEADO"))
+        f.Close()
+    End Sub
+
 End Class
