@@ -88,6 +88,10 @@ Public Class MDIPrincipal
         Pantalla("Vacaciones", "DíasPendientesVacaciones", Function() New DíasPendientesVacaciones)
         Pantalla("Vacaciones", "Vacaciones Anuales", Function() New RegistroVacacionesAnuales)
         ' Loans, advances and final settlement
+        Pantalla("Préstamos y liquidación final", "Cuotas", Function() New Prestamo)
+        Pantalla("Préstamos y liquidación final", "Cambio de Vencimiento", Function() New CambioVencimientoPrestamo)
+        Pantalla("Préstamos y liquidación final", "Listado de Movimientos - Emitidos en Cuotas", Function() New RangoPrestamos)
+        Pantalla("Préstamos y liquidación final", "Control de Liquidaciones Finales", Function() New RangoCargaSueldoFinal)
         ' Bank payments
         ' Payroll settlement reports, receipts and envelopes
         ' Legal registers, staff summaries and Excel exports
