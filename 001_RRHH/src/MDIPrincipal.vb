@@ -33,6 +33,20 @@ Public Class MDIPrincipal
         ' Vacations
         ' Loans, advances and final settlement
         ' Bank payments
+        ' (the titles that several of these screens share get their bank after them)
+        Pantalla("Pagos bancarios", "Proceso - Acreditación de Anticipos - Continental", Function() New RangoPagoAdelanto)
+        Pantalla("Pagos bancarios", "Acreditación Adelanto por Bco Continental", Function() New RangoPagoAdelantoContinental)
+        Pantalla("Pagos bancarios", "Proceso - Acreditación de Anticipos - Banco Familiar", Function() New RANGOPAGOADELANTOBANCOFAMILIAR)
+        Pantalla("Pagos bancarios", "Proceso - Acreditación de Anticipos - Banco Regional", Function() New RangoPagoAdelantoBancoRegional)
+        Pantalla("Pagos bancarios", "Proceso - Acreditación de Anticipos - ITAU", Function() New RangoPagoAdelantoITAU)
+        Pantalla("Pagos bancarios", "Proceso - Acreditación de Anticipos - IXBEVO", Function() New RangoPagoAdelantoIXBEVO)
+        Pantalla("Pagos bancarios", "Proceso - Acreditación de Anticipos - Sudameris", Function() New RangoPagoAdelantoSUDAMERIS)
+        Pantalla("Pagos bancarios", "Proceso - Acreditación de Aguinaldo - Continental", Function() New RangoPagoAguinaldo)
+        Pantalla("Pagos bancarios", "Proceso - Acreditación de Aguinaldo - Banco Familiar", Function() New RangoPagoAguinaldoCOPIA)
+        Pantalla("Pagos bancarios", "Proceso - Acreditación de Aguinaldo - Banco Regional", Function() New RangoPagoAguinaldoRegional)
+        Pantalla("Pagos bancarios", "Proceso - Acreditación de Aguinaldo - ITAU", Function() New RangoPagoAguinaldoItau)
+        Pantalla("Pagos bancarios", "Proceso - Acreditación de Aguinaldo - IXBEVO", Function() New RangoPagoAguinaldoIXBEVO)
+        Pantalla("Pagos bancarios", "Proceso - Acreditación de Aguinaldo - Sudameris", Function() New RangoPagoAguinaldoSudameris)
         ' Payroll settlement reports, receipts and envelopes
         ' Legal registers, staff summaries and Excel exports
         Dim salir As New ToolStripMenuItem("Salir")

@@ -822,9 +822,9 @@ Public Class RangoPagoAdelantoSUDAMERIS
 
     Private Sub Fuente()
         If Not DateTimePicker1.Checked Then
-            DateTimePicker1.Font = New Drawing.Font("Microsoft Sans Serif", CDbl(TAMANO1) + 0.25, FontStyle.Strikeout)
+            DateTimePicker1.Font = New Drawing.Font("Microsoft Sans Serif", CSng(CDbl(TAMANO1) + 0.25), FontStyle.Strikeout)
         Else
-            DateTimePicker1.Font = New Drawing.Font("Microsoft Sans Serif", CDbl(TAMANO1) + 0.25, FontStyle.Regular)
+            DateTimePicker1.Font = New Drawing.Font("Microsoft Sans Serif", CSng(CDbl(TAMANO1) + 0.25), FontStyle.Regular)
         End If
 
     End Sub

@@ -773,9 +773,9 @@ Public Class RangoPagoAguinaldoItau
     ''' </summary>
     Private Sub Fuente()
         If Not DateTimePicker1.Checked Then
-            DateTimePicker1.Font = New Font("Microsoft Sans Serif", TAMANO1 + 0.25, FontStyle.Strikeout)
+            DateTimePicker1.Font = New Font("Microsoft Sans Serif", CSng(TAMANO1 + 0.25), FontStyle.Strikeout)
         Else
-            DateTimePicker1.Font = New Font("Microsoft Sans Serif", TAMANO1 + 0.25, FontStyle.Regular)
+            DateTimePicker1.Font = New Font("Microsoft Sans Serif", CSng(TAMANO1 + 0.25), FontStyle.Regular)
         End If
     End Sub
     Private Sub DateTimePicker1_Validated(sender As System.Object, e As System.EventArgs) Handles DateTimePicker1.Validated

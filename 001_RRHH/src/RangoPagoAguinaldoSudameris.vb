@@ -735,9 +735,9 @@ Public Class RangoPagoAguinaldoSudameris
     Private Sub Fuente()
         ' Strikeout marks the time as not set. The size is TAMANO1 + 0.25, so 8 gives 8.25.
         If DateTimePicker1.Checked = False Then
-            DateTimePicker1.Font = New System.Drawing.Font("Microsoft Sans Serif", CDbl(TAMANO1) + 0.25, System.Drawing.FontStyle.Strikeout)
+            DateTimePicker1.Font = New System.Drawing.Font("Microsoft Sans Serif", CSng(CDbl(TAMANO1) + 0.25), System.Drawing.FontStyle.Strikeout)
         Else
-            DateTimePicker1.Font = New System.Drawing.Font("Microsoft Sans Serif", CDbl(TAMANO1) + 0.25, System.Drawing.FontStyle.Regular)
+            DateTimePicker1.Font = New System.Drawing.Font("Microsoft Sans Serif", CSng(CDbl(TAMANO1) + 0.25), System.Drawing.FontStyle.Regular)
         End If
     End Sub
 
