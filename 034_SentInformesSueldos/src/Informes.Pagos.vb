@@ -397,8 +397,10 @@ Partial Public Class Informes
     End Function
 
     ''' <summary>
-    ''' The Continental files of the advances between two dates (Aplipago and Webpago read the same
-    ''' table), narrowed by the screen's condition on M (MOVISUELDO) or E (EMPLEADO).
+    ''' The Continental web payment file of the advances between two dates (Webpago), narrowed by
+    ''' the screen's condition on M (MOVISUELDO) or E (EMPLEADO): one row per employee, whose account
+    ''' the screen writes as SUBCUENTADEBE, SUCURSALDEBE, NROCUENTADEBE and SUBCUENTADEBE2. The rows
+    ''' also hold the credit fields of the Aplipago layout.
     ''' </summary>
     Public Function InfPagoAdelantoContinental(ByVal fecha1 As String, ByVal fecha2 As String, ByVal fechaAcreditacion As String, ByVal fechaProceso As String, ByVal numero As String, _
                                                ByVal ausencia As Long, ByVal extraNormal As Long, ByVal extraNocturna As Long, ByVal extra30 As Long, ByVal bonificacion As Long, ByVal vacaciones As Long, ByVal vacacionesCausadas As Long, ByVal vacacionesVencidas As Long, ByVal aguinaldo As Long, ByVal horasLaborales As String, ByVal horas As Decimal, _
@@ -407,8 +409,7 @@ Partial Public Class Informes
                                                ByVal codMoneda As Long, ByVal cotizacion1 As String, ByVal cotizacion2 As String, ByVal condicion As String) As DataTable
         Dim pagos As DataTable = Acreditaciones(anticipo, fecha1, fecha2, "", banco, cuenta, "", condicion)
         Dim dt As DataTable = ArchivoContinental(pagos, DatosPagador(banco, cuenta, anticipo, codUsuario), cuenta, fechaAcreditacion, canDecimales)
-        ' The web file of this screen writes SUBCUENTADEBE, SUCURSALDEBE, NROCUENTADEBE and
-        ' SUBCUENTADEBE2: on the employees' rows they hold the employee's account.
+        dt.Rows.RemoveAt(dt.Rows.Count - 1)
         dt.Columns.Add("SUBCUENTADEBE2", GetType(String))
         For i As Integer = 0 To pagos.Rows.Count - 1
             Dim cuentaEmpleado As Object = pagos.Rows(i)("CUENTA")
@@ -417,6 +418,7 @@ Partial Public Class Informes
             dt.Rows(i)("NROCUENTADEBE") = ParteCuenta(cuentaEmpleado, 2)
             dt.Rows(i)("SUBCUENTADEBE2") = ParteCuenta(cuentaEmpleado, 3)
             dt.Rows(i)("MONTO") = Monto(CDec(pagos.Rows(i)("IMPORTE")), canDecimales)
+            dt.Rows(i)("CONCEPTO") = CStr(dt.Rows(i)("CONCEPTO")).Trim
         Next
         Return dt
     End Function
