@@ -93,6 +93,20 @@ Public Class MDIPrincipal
         Pantalla("Préstamos y liquidación final", "Listado de Movimientos - Emitidos en Cuotas", Function() New RangoPrestamos)
         Pantalla("Préstamos y liquidación final", "Control de Liquidaciones Finales", Function() New RangoCargaSueldoFinal)
         ' Bank payments
+        ' (the titles that several of these screens share get their bank after them)
+        Pantalla("Pagos bancarios", "Proceso - Acreditación de Anticipos - Continental", Function() New RangoPagoAdelanto)
+        Pantalla("Pagos bancarios", "Acreditación Adelanto por Bco Continental", Function() New RangoPagoAdelantoContinental)
+        Pantalla("Pagos bancarios", "Proceso - Acreditación de Anticipos - Banco Familiar", Function() New RANGOPAGOADELANTOBANCOFAMILIAR)
+        Pantalla("Pagos bancarios", "Proceso - Acreditación de Anticipos - Banco Regional", Function() New RangoPagoAdelantoBancoRegional)
+        Pantalla("Pagos bancarios", "Proceso - Acreditación de Anticipos - ITAU", Function() New RangoPagoAdelantoITAU)
+        Pantalla("Pagos bancarios", "Proceso - Acreditación de Anticipos - IXBEVO", Function() New RangoPagoAdelantoIXBEVO)
+        Pantalla("Pagos bancarios", "Proceso - Acreditación de Anticipos - Sudameris", Function() New RangoPagoAdelantoSUDAMERIS)
+        Pantalla("Pagos bancarios", "Proceso - Acreditación de Aguinaldo - Continental", Function() New RangoPagoAguinaldo)
+        Pantalla("Pagos bancarios", "Proceso - Acreditación de Aguinaldo - Banco Familiar", Function() New RangoPagoAguinaldoCOPIA)
+        Pantalla("Pagos bancarios", "Proceso - Acreditación de Aguinaldo - Banco Regional", Function() New RangoPagoAguinaldoRegional)
+        Pantalla("Pagos bancarios", "Proceso - Acreditación de Aguinaldo - ITAU", Function() New RangoPagoAguinaldoItau)
+        Pantalla("Pagos bancarios", "Proceso - Acreditación de Aguinaldo - IXBEVO", Function() New RangoPagoAguinaldoIXBEVO)
+        Pantalla("Pagos bancarios", "Proceso - Acreditación de Aguinaldo - Sudameris", Function() New RangoPagoAguinaldoSudameris)
         ' Payroll settlement reports, receipts and envelopes
         ' Legal registers, staff summaries and Excel exports
         Dim salir As New ToolStripMenuItem("Salir")
