@@ -687,6 +687,7 @@ Public Class InformeLiquidacionSueldoTesoreria
         End If
 
         Principal.reporte = New InfPlanillaSalarioTesoreria
+        Principal.reporte.SetDataSource(informe.InfPlanillaLiquidacionSueldoTesoreriaMensual(Fecha1.FechaCadena, Fecha2.FechaCadena, SUELDO, CStr(DIASLABORALES), CStr(HORASLABORALES), HORASLABORALES, CStr(ANTICIPO), AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, AGUINALDO, VACACIONES, MENSUAL, DESTAJO, JORNAL, SEMANAL, FAENA, 0, MONEDA2, "", tipo, CStr(SALARIOPROPORCIONAL), PRESTAMOS, IPS, codmoneda, cotizacion1, cotizacion2, 0, canDecimales, condicion, CondicionFija, 1, CStr(MUTUAL), TIGO, UNIFORME, ALTERNATIVA, PAGARE, FACU, MEDICO, UsuCodigo, SucCodigo, MDI.ProgressBar1, ADICIONALNOCTUNO, TextBox1.Text & " " & Label2.Text, TextBox2.Text & " " & Label4.Text, TextBox5.Text & " " & Label11.Text, TextBox6.Text & " " & Label13.Text, TextBox3.Text & " " & Label6.Text, TextBox4.Text & " " & Label8.Text, dep0, div0, incluir))
 
         Principal.Ver.MyCrystalReportViewer1.DisplayGroupTree = False
 

@@ -668,6 +668,7 @@ Public Class RangoImpresionAnticipo
         Ver = New VerInformes
         reporte = New Reportes.InfImpresionComision
 		Call DecimalMoneda()
+		reporte.SetDataSource(informe.InfReciboComision(ANTICIPOCOMISIONISTA, "", Fecha1.FechaCadena, Fecha2.FechaCadena, DIASLABORALES, HORASLABORALES, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, AGUINALDO, MENSUAL, DESTAJO, JORNAL, IPS, CTACTE, SUELDO, UsuCodigo, CByte(tipo), canDecimales, condicion, MDI.ProgressBar1))
 		Ver.MyCrystalReportViewer1.DisplayGroupTree = False
 		Ver.MyCrystalReportViewer1.ReportSource = reporte
 		Ver.WindowState = FormWindowState.Maximized
