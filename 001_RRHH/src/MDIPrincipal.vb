@@ -9,6 +9,8 @@ Public Class MDIPrincipal
     Friend WithEvents BarraEstado As New StatusStrip
     Friend WithEvents lblMensaje As New ToolStripStatusLabel
     Friend WithEvents ProgressBar1 As New ProgressBar
+    ''' <summary>The progress bar's container, which the generation processes show and hide.</summary>
+    Friend WithEvents PanelProgreso As New Panel
 
     Public Sub New()
         Text = "Recursos Humanos"
@@ -18,9 +20,11 @@ Public Class MDIPrincipal
         lblMensaje.Spring = True
         lblMensaje.TextAlign = ContentAlignment.MiddleLeft
         BarraEstado.Items.Add(lblMensaje)
-        ProgressBar1.Dock = DockStyle.Bottom
-        ProgressBar1.Height = 14
-        Controls.Add(ProgressBar1)
+        PanelProgreso.Dock = DockStyle.Bottom
+        PanelProgreso.Height = 14
+        ProgressBar1.Dock = DockStyle.Fill
+        PanelProgreso.Controls.Add(ProgressBar1)
+        Controls.Add(PanelProgreso)
         Controls.Add(BarraEstado)
         Controls.Add(MenuPrincipal)
         MainMenuStrip = MenuPrincipal
