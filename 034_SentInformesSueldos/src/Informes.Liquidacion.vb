@@ -359,15 +359,15 @@ Partial Public Class Informes
         Finally
             ser.Cerrar(sqlc)
         End Try
-        If descontar = 1 AndAlso ips > 0 Then AgregarIps(ds, ips, canDecimales)
+        If descontar = 1 AndAlso ips > 0 Then AgregarIps(ds, ips, sueldo, canDecimales)
         Return Totalizar(ds, fechaDesde, fechaHasta, False)
     End Function
 
     ''' <summary>
-    ''' One IPS row per employee: the IPS concept's percentage of his salary plus the incomes of the
+    ''' One IPS row per employee: the IPS concept's percentage of his salary (concept sueldo) plus the incomes of the
     ''' concepts tied to IPS (CONCEPTOTIPOMOVIMIENTOS under the IPS concept, '+' adding, '-' taking away).
     ''' </summary>
-    Private Sub AgregarIps(ByVal ds As DataSet, ByVal ips As Long, ByVal canDecimales As Integer)
+    Private Sub AgregarIps(ByVal ds As DataSet, ByVal ips As Long, ByVal sueldo As Long, ByVal canDecimales As Integer)
         Dim concepto As New DataTable
         Dim base As New DataTable
         Try
@@ -400,7 +400,7 @@ Partial Public Class Informes
                 bases(empleado) = fila
             End If
             Dim codigo As Decimal = CDec(fila("CODTIPOMOV"))
-            If Not IsDBNull(fila("SALARIO")) AndAlso CDec(fila("SALARIO")) <> 0 AndAlso fila("IMPORTE").Equals(fila("SALARIO")) Then
+            If codigo = sueldo Then
                 montos(empleado) += CDec(fila("IMPORTE"))
             ElseIf signos.ContainsKey(codigo) Then
                 montos(empleado) += signos(codigo) * CDec(fila("IMPORTE"))

@@ -35,16 +35,21 @@ Public Class LiquidacionTests
     End Sub
 
     ''' <summary>
-    ''' Opens the screen from the menu, fills the range (March 2016, employees 16001 to 16002 or
+    ''' Opens the screen from the menu, fills the range (October 2016, employees 16001 to 16002 or
     ''' branch 16), clicks the button and reads back the Detalle sheet of the report shown.
     ''' </summary>
     Private Function Generar(ByVal titulo As String, ByVal boton As String) As DataTable
         Dim f As Form = Pantalla(titulo)
         Rango(f, titulo, "01/10/2016", "31/10/2016")
+        Return Informe(f, boton)
+    End Function
+
+    ''' <summary>Clicks the button and reads back the Detalle sheet of the report shown.</summary>
+    Private Function Informe(ByVal f As Form, ByVal boton As String) As DataTable
         Dim antes As Integer = Application.OpenForms.OfType(Of VerInformes).Count
         CType(Campo(f, boton), Button).PerformClick()
         Application.DoEvents()
-        Assert.True(Application.OpenForms.OfType(Of VerInformes).Count > antes, titulo & ": " & MDI.lblMensaje.Text)
+        Assert.True(Application.OpenForms.OfType(Of VerInformes).Count > antes, f.Text & ": " & MDI.lblMensaje.Text)
         Dim ver As VerInformes = Application.OpenForms.OfType(Of VerInformes).Last()
         Dim documento As CrystalDecisions.CrystalReports.Engine.ReportDocument = ver.MyCrystalReportViewer1.ReportSource
         Dim ruta As String = IO.Path.Combine(IO.Path.GetTempPath(), "liquidacion_" & Guid.NewGuid.ToString("N") & ".xls")
@@ -154,6 +159,30 @@ Public Class LiquidacionTests
         Dim sueldo As DataRow = dt.Select("DESTIPOMOV = 'SUELDO'").Single()
         Assert.Equal(2D, CDec(sueldo("EMPLEADOS")))
         Assert.Equal(5400000D, CDec(sueldo("IMPORTE")))
+    End Sub
+
+    <Fact>
+    Public Sub LaPreliquidacionConDescontarIpsDescuentaElNuevePorCientoDeLaBase()
+        Dim f As Form = Pantalla("Liquidacion de Sueldos Mensuales")
+        Rango(f, "Liquidacion de Sueldos Mensuales", "01/10/2016", "31/10/2016")
+        CType(Campo(f, "CheckBox1"), CheckBox).Checked = True
+        Dim dt As DataTable = Informe(f, "cmdpreliquidacion")
+        ' Base: the salary 3.000.000, vacations 400.000 and the bonus 100.000 (the concepts tied to IPS).
+        Assert.Equal(315000D, CDec(dt.Select("CODEMPLEADO = 16001 AND DESTIPOMOV = 'IPS'").Single()("IMPORTE")))
+        Assert.Equal(3730000D - 315000D, CDec(De(dt, 16001)(0)("NETO")))
+    End Sub
+
+    <Fact>
+    Public Sub LaImpresionDirectaDeLaLiquidacionDeSalariosImprimeLosRecibos()
+        Dim f As Form = Pantalla("Liquidación de Salarios")
+        Rango(f, "Liquidación de Salarios", "01/10/2016", "31/10/2016")
+        Dim carpeta As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Impresiones")
+        Dim antes As String() = If(IO.Directory.Exists(carpeta), IO.Directory.GetFiles(carpeta), New String() {})
+        CType(Campo(f, "Button1"), Button).PerformClick()
+        f.Close()
+        Dim impreso As String = IO.File.ReadAllText(IO.Directory.GetFiles(carpeta).Except(antes).Single())
+        Assert.Contains("PRUEBA ANA", impreso)
+        Assert.Contains("PRUEBA BETO", impreso)
     End Sub
 
     <Theory>
