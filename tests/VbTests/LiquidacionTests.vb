@@ -9,7 +9,7 @@ Public Class LiquidacionTests
     Private Const GRUPO As String = "Liquidación de sueldos"
     Private Shared preparado As Boolean
 
-    ''' <summary>Movements of March 2016 for 16001 and 16002 (amounts of 16001, 16002), and the month closed.</summary>
+    ''' <summary>Movements of October 2016 for 16001 and 16002 (amounts of 16001, 16002), and the month closed.</summary>
     Private Shared Sub Preparar()
         Ingresar()
         If preparado Then Return
