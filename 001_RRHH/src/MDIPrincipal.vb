@@ -9,6 +9,7 @@ Public Class MDIPrincipal
     Friend WithEvents BarraEstado As New StatusStrip
     Friend WithEvents lblMensaje As New ToolStripStatusLabel
     Friend WithEvents ProgressBar1 As New ProgressBar
+    ''' <summary>The progress bar's container, which the generation processes show and hide.</summary>
     Friend WithEvents PanelProgreso As New Panel
 
     Public Sub New()
@@ -24,6 +25,9 @@ Public Class MDIPrincipal
         PanelProgreso.Dock = DockStyle.Bottom
         PanelProgreso.Height = 14
         PanelProgreso.Visible = False
+        PanelProgreso.Dock = DockStyle.Bottom
+        PanelProgreso.Height = 14
+        ProgressBar1.Dock = DockStyle.Fill
         PanelProgreso.Controls.Add(ProgressBar1)
         Controls.Add(PanelProgreso)
         Controls.Add(BarraEstado)
@@ -108,6 +112,29 @@ Public Class MDIPrincipal
         Pantalla("Pagos bancarios", "Proceso - Acreditación de Aguinaldo - IXBEVO", Function() New RangoPagoAguinaldoIXBEVO)
         Pantalla("Pagos bancarios", "Proceso - Acreditación de Aguinaldo - Sudameris", Function() New RangoPagoAguinaldoSudameris)
         ' Payroll settlement reports, receipts and envelopes
+        Pantalla("Liquidación de sueldos", "Liquidacion de Sueldos Mensuales", Function() New RangoLiquidacionSueldo)
+        Pantalla("Liquidación de sueldos", "Liquidacion de Sueldos Jornales y Destajo", Function() New RangoLiquidacionSueldo With {.Tag = 1})
+        Pantalla("Liquidación de sueldos", "Liquidación de Salarios", Function() New RangoLiquidacionSalarios)
+        Pantalla("Liquidación de sueldos", "Planilla Liquidación - Comision", Function() New RangoLiquidacionComision)
+        Pantalla("Liquidación de sueldos", "Planilla de Comisiones", Function() New RangoComisiones)
+        Pantalla("Liquidación de sueldos", "Informe de Liquidación", Function() New InformeLiquidacion)
+        Pantalla("Liquidación de sueldos", "Informe de Liquidación Sueldo-Tesoreria", Function() New InformeLiquidacionSueldoTesoreria)
+        Pantalla("Liquidación de sueldos", "Resumen - Liquidación de Salario Control", Function() New RangoPlanillaSueldoDetalle)
+        Pantalla("Liquidación de sueldos", "Resumen - Liquidación de Salario - Cuenta Contable", Function() New RangoPlanillaSueldoCuentadetalladoresumido)
+        Pantalla("Liquidación de sueldos", "Resumen - Liquidación de Salario - Cuenta Contable - Por Tipo de Salario", Function() New RangoPlanillaSueldoCuentaPorTipoSalario)
+        Pantalla("Liquidación de sueldos", "Planilla de Cuota Social", Function() New RangoPlanillaCuotaSocial)
+        Pantalla("Liquidación de sueldos", "Planilla de Premios-Adelantos", Function() New PlanillaPremiosAdelantos)
+        Pantalla("Liquidación de sueldos", "PLANILLA DE PREMIOS E INCENTIVOS", Function() New PlanillaPremiosIncentivos)
+        Pantalla("Liquidación de sueldos", "Impresión de Recibos", Function() New RangoImpresion)
+        Pantalla("Liquidación de sueldos", "Impresión de Recibos Comision - Adelanto", Function() New RangoImpresionAnticipo)
+        Pantalla("Liquidación de sueldos", "Recibo de Aguinaldo", Function() New RangoReciboAguinaldo2)
+        Pantalla("Liquidación de sueldos", "Recibo - Comisiones", Function() New RangoReciboComision)
+        Pantalla("Liquidación de sueldos", "Recibo - Premios e Incentivos", Function() New RangoReciboPremios)
+        Pantalla("Liquidación de sueldos", "Recibo -Vacaciones", Function() New RangoReciboVacaciones)
+        Pantalla("Liquidación de sueldos", "Imprimir Sobres Premios y Adelantos", Function() New RangoReciboSobre)
+        Pantalla("Liquidación de sueldos", "Imprimir Sobres Aguinaldo", Function() New RangoReciboSobreAguinaldo)
+        Pantalla("Liquidación de sueldos", "Imprimir Sobres para Premios-Incentivos-Comisiones", Function() New RangoReciboSobreComision)
+        Pantalla("Liquidación de sueldos", "Imprimir Sobres para Vacaciones", Function() New RangoReciboSobreVacaciones)
         ' Legal registers, staff summaries and Excel exports
         Dim salir As New ToolStripMenuItem("Salir")
         AddHandler salir.Click, Sub() Close()

@@ -41,6 +41,7 @@ Public Module Principal
     Public COMISION, CTACTECLIENTES As Long
     ' The concept of advance vacations (GenerarVacacionesAnticipadas sets it).
     Public VACACIONESANTICIPADAS As Long
+    Public COMISION, ADICIONALNOCTUNO, CLIENTES, MUESTRARIO, COMISIONVENTA, COMISIONADMINISTRACION, OTROS, CONTABILIDAD, NEGRO50, NEGRO100 As Long
 
     Private Function CaracteresImprimibles() As String
         Dim s As New System.Text.StringBuilder
