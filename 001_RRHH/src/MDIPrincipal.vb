@@ -48,6 +48,15 @@ Public Class MDIPrincipal
         ' Bank payments
         ' Payroll settlement reports, receipts and envelopes
         ' Legal registers, staff summaries and Excel exports
+        Pantalla("Registros e informes", "Registro de Empleados y Obreros", Function() New RegistroEmpleados)
+        Pantalla("Registros e informes", "Registro de Empleados y Obreros", Function() New RegistroEmpleadosyObrerosNuevo)
+        Pantalla("Registros e informes", "Datos de la Empresa", Function() New RegistroEmpresaExcel)
+        Pantalla("Registros e informes", "Registro de Sueldos y Jornales", Function() New RegistroSueldosJornales)
+        Pantalla("Registros e informes", "Sueldos y Jornales - Anual", Function() New RegistroSueldoJornalesSemestrales)
+        Pantalla("Registros e informes", "Resumen General", Function() New ResumenGeneral)
+        Pantalla("Registros e informes", "Resumen de Personas Ocupadas", Function() New ResumenPersonasOcupadas)
+        Pantalla("Registros e informes", "Resumen de Personas Ocupadas Excel", Function() New ResumenPersonasOcupadasExcel)
+        Pantalla("Registros e informes", "Resumen de Personas Ocupadas para Excell", Function() New ResumenPersonasOcupadas_Excell)
         Dim salir As New ToolStripMenuItem("Salir")
         AddHandler salir.Click, Sub() Close()
         MenuPrincipal.Items.Add(salir)
