@@ -116,4 +116,176 @@ Public Class RegistrosTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub DatosDeLaEmpresaPidenLaSucursalYVanAlLibro()
+        Ejecutar("UPDATE EMPRESA SET NOMCONTRIBUYENTE = 'EMPRESA PRUEBA SA', RUCCONTRIBUYENTE = '80012345-6' WHERE CODEMPRESA = 1")
+        Ejecutar("INSERT INTO SUCURSAL(CODSUCURSAL, NUMSUCURSAL, DESSUCURSAL, CODEMPRESA, NUMPATRONAL, NUMPATRONALIPS, DIRECCION, TELEFONO) " &
+                 "VALUES (17002, '1702', 'SUCURSAL DATOS', 1, 'MJT1702', 'IPS1702', 'AVDA ESPAÑA 1702', '021 1702')")
+        Dim f As RegistroEmpresaExcel = Pantalla(Of RegistroEmpresaExcel)("Datos de la Empresa")
+        f.TextBox1.Text = "2031"
+        f.cmdMostrar.PerformClick()
+        Assert.Equal("Ingrese la Sucursal", MDI.lblMensaje.Text)
+        f.TextBox9.Text = "1702"
+        f.TextBox9.Tag = 17002
+        f.TextBox3.Text = "MARIA PEREZ"
+        f.TextBox6.Text = "maria@empresa.com.py"
+        Dim ruta As String = NuevoArchivo("empresa")
+        GuardarComo(ruta)
+        f.cmdMostrar.PerformClick()
+        Dim h As ISheet = Hoja(ruta)
+        Assert.Equal("EMPRESA PRUEBA SA", h.GetRow(4).GetCell(2).StringCellValue)
+        Assert.Equal("MJT1702", h.GetRow(5).GetCell(2).StringCellValue)
+        Assert.Equal("IPS1702", h.GetRow(6).GetCell(2).StringCellValue)
+        Assert.Equal("80012345-6", h.GetRow(7).GetCell(2).StringCellValue)
+        Assert.Equal("AVDA ESPAÑA 1702", h.GetRow(10).GetCell(2).StringCellValue)
+        Assert.Equal("MARIA PEREZ", h.GetRow(13).GetCell(2).StringCellValue)
+        Assert.Equal("maria@empresa.com.py", h.GetRow(16).GetCell(2).StringCellValue)
+        f.Close()
+    End Sub
+
+    ''' <summary>The employees of branch 17003, employer number SJ17, whose wages the registers show.</summary>
+    Private Shared Sub EmpleadoSJ17(ByVal codigo As Long, ByVal nombre As String)
+        If CInt(Ejecutar("SELECT COUNT(*) FROM SUCURSAL WHERE CODSUCURSAL = 17003")) = 0 Then
+            Ejecutar("INSERT INTO SUCURSAL(CODSUCURSAL, NUMSUCURSAL, DESSUCURSAL, CODEMPRESA, NUMPATRONAL) VALUES (17003, '1703', 'SUCURSAL SJ17', 1, 'SJ17')")
+        End If
+        Empleado(codigo, nombre, #1/2/2034#, 3000000)
+        Ejecutar("UPDATE EMPLEADO SET CODSUCURSAL = 17003 WHERE CODEMPLEADO = @p0", codigo)
+    End Sub
+
+    <Fact>
+    Public Sub RegistroDeSueldosYJornalesDelMes()
+        EmpleadoSJ17(17021, "SUELDO")
+        EmpleadoSJ17(17022, "JORNAL")
+        Cierre(17021, #3/1/2034#, 1, 240, 3000000)
+        Cierre(17021, #3/1/2034#, 3, 10, 180000)
+        Cierre(17022, #3/1/2034#, 1, 240, 2400000)
+        Cierre(17022, #3/1/2034#, 9, 0, 216000)
+        Dim f As RegistroSueldosJornales = Pantalla(Of RegistroSueldosJornales)("Registro de Sueldos y Jornales")
+        f.cmdMostrar.PerformClick()
+        Assert.Equal("Ingrese las Fechas...", MDI.lblMensaje.Text)
+        f.Fecha1.Text = "01/03/2034"
+        f.Fecha2.Text = "31/03/2034"
+        f.FlatComboBox1.Text = "SJ17"
+        f.TextBox5.Text = "17021"
+        f.TextBox6.Text = "17022"
+        f.cmdMostrar.PerformClick()
+        Dim filas As List(Of Dictionary(Of String, String)) = Informe()
+        Assert.Equal(2, filas.Count)
+        Dim sueldo As Dictionary(Of String, String) = filas.Single(Function(r) r("NUMEMPLEADO") = "17021")
+        Assert.Equal(3000000D, CDec(sueldo("Numero8")))
+        Assert.Equal(180000D, CDec(sueldo("Numero31")))
+        Assert.Equal(3180000D, CDec(sueldo("Numero24")))
+        Assert.Equal(216000D, CDec(filas.Single(Function(r) r("NUMEMPLEADO") = "17022")("Numero25")))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SueldosYJornalesAnual()
+        EmpleadoSJ17(17031, "ANUAL")
+        EmpleadoSJ17(17032, "SEGUNDO")
+        Cierre(17031, #1/1/2034#, 1, 240, 3000000)
+        Cierre(17031, #8/1/2034#, 1, 240, 3100000)
+        Cierre(17032, #12/1/2034#, 8, 0, 2000000)
+        Dim f As RegistroSueldoJornalesSemestrales = Pantalla(Of RegistroSueldoJornalesSemestrales)("Sueldos y Jornales - Anual")
+        f.cmdMostrar.PerformClick()
+        Assert.Equal("Especifique el Año...", MDI.lblMensaje.Text)
+        f.TextBox1.Text = "2034"
+        f.FlatComboBox1.Text = "SJ17"
+        f.TextBox3.Text = "17031"
+        f.TextBox4.Text = "17032"
+        f.cmdMostrar.PerformClick()
+        Dim filas As List(Of Dictionary(Of String, String)) = Informe()
+        Dim anual As Dictionary(Of String, String) = filas.Single(Function(r) r("NUMEMPLEADO") = "17031")
+        Assert.Equal(3000000D, CDec(anual("Numero4")))
+        Assert.Equal(3100000D, CDec(anual("Numero28")))
+        Assert.Equal(6100000D, CDec(anual("Numero19")))
+        Assert.Equal(2000000D, CDec(filas.Single(Function(r) r("NUMEMPLEADO") = "17032")("Numero20")))
+        f.Close()
+    End Sub
+
+    ''' <summary>Two men and a woman, employees of the employer number P17 in 2033; one more who left in 2032.</summary>
+    Private Shared Sub PersonalP17()
+        If CInt(Ejecutar("SELECT COUNT(*) FROM SUCURSAL WHERE CODSUCURSAL = 17001")) > 0 Then Return
+        Ejecutar("INSERT INTO SUCURSAL(CODSUCURSAL, NUMSUCURSAL, DESSUCURSAL, CODEMPRESA, NUMPATRONAL) VALUES (17001, '1701', 'SUCURSAL P17', 1, 'P17')")
+        Empleado(17041, "VARON", #2/1/2033#, 3000000)
+        Empleado(17042, "MUJER", #2/1/2033#, 3000000)
+        Empleado(17043, "OTRO", #4/1/2030#, 3000000)
+        Empleado(17044, "IDO", #4/1/2030#, 3000000)
+        Ejecutar("UPDATE EMPLEADO SET CODSUCURSAL = 17001 WHERE CODEMPLEADO BETWEEN 17041 AND 17044")
+        Ejecutar("UPDATE EMPLEADO SET CODSEXO = 2 WHERE CODEMPLEADO = 17042")
+        Ejecutar("UPDATE EMPLEADO SET FECHASALIDA = '30/06/2032' WHERE CODEMPLEADO = 17044")
+    End Sub
+
+    <Fact>
+    Public Sub ResumenGeneralInformaYExportaLasPersonasOcupadas()
+        PersonalP17()
+        Dim f As ResumenGeneral = Pantalla(Of ResumenGeneral)("Resumen General")
+        f.cmdMostrar.PerformClick()
+        Assert.Equal("Especifique el Año...", MDI.lblMensaje.Text)
+        f.TextBox1.Text = "2033"
+        f.cmdMostrar.PerformClick()
+        Dim p17 As Dictionary(Of String, String) = Informe().Single(Function(r) r("Campo3") = "P17")
+        Assert.Equal(2D, CDec(p17("Numero3")))
+        Assert.Equal(1D, CDec(p17("Numero5")))
+        Dim ruta As String = NuevoArchivo("resumen")
+        GuardarComo(ruta)
+        f.cmdExportar.PerformClick()
+        Dim linea As IRow = Fila(Hoja(ruta), 0, "P17")
+        Assert.Equal("2033", linea.GetCell(1).ToString)
+        Assert.Equal(2.0, linea.GetCell(4).NumericCellValue)
+        Assert.Equal(1.0, linea.GetCell(5).NumericCellValue)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ResumenDePersonasOcupadasDelNumeroPatronal()
+        PersonalP17()
+        Dim f As ResumenPersonasOcupadas = Pantalla(Of ResumenPersonasOcupadas)("Resumen de Personas Ocupadas")
+        f.cmdMostrar.PerformClick()
+        Assert.Equal("Especifique el Año...", MDI.lblMensaje.Text)
+        f.TextBox1.Text = "2033"
+        f.FlatComboBox1.Text = "P17"
+        f.cmdMostrar.PerformClick()
+        Dim p17 As Dictionary(Of String, String) = Informe().Single()
+        Assert.Equal("P17", p17("Campo3"))
+        Assert.Equal(3D, CDec(p17("Numero10")))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ResumenDePersonasOcupadasAlLibro()
+        PersonalP17()
+        Dim f As ResumenPersonasOcupadasExcel = Pantalla(Of ResumenPersonasOcupadasExcel)("Resumen de Personas Ocupadas Excel")
+        f.cmdMostrar.PerformClick()
+        Assert.Equal("Especifique el Año...", MDI.lblMensaje.Text)
+        f.TextBox1.Text = "2033"
+        Dim ruta As String = NuevoArchivo("personas")
+        GuardarComo(ruta)
+        f.cmdMostrar.PerformClick()
+        Dim linea As IRow = Fila(Hoja(ruta), 0, "P17")
+        Assert.Equal(2.0, linea.GetCell(4).NumericCellValue)
+        Assert.Equal(1.0, linea.GetCell(5).NumericCellValue)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ResumenDePersonasOcupadasParaExcellAlLibro()
+        PersonalP17()
+        Dim f As ResumenPersonasOcupadas_Excell = Pantalla(Of ResumenPersonasOcupadas_Excell)("Resumen de Personas Ocupadas para Excell")
+        f.cmdMostrar.PerformClick()
+        Assert.Equal("Especifique el Año...", MDI.lblMensaje.Text)
+        f.TextBox1.Text = "2033"
+        f.cmdMostrar.PerformClick()
+        Assert.Equal("Ingrese una Sucursal...", MDI.lblMensaje.Text)
+        f.TextBox9.Text = "1701"
+        f.TextBox9.Tag = 17001
+        Dim ruta As String = NuevoArchivo("personas2")
+        GuardarComo(ruta)
+        f.cmdMostrar.PerformClick()
+        Dim linea As IRow = Fila(Hoja(ruta), 0, "P17")
+        Assert.Equal(2.0, linea.GetCell(4).NumericCellValue)
+        Assert.Equal(1.0, linea.GetCell(5).NumericCellValue)
+        f.Close()
+    End Sub
+
 End Class
