@@ -53,6 +53,8 @@ Public Class MDIPrincipal
         Pantalla("Registros e informes", "Datos de la Empresa", Function() New RegistroEmpresaExcel)
         Pantalla("Registros e informes", "Registro de Sueldos y Jornales", Function() New RegistroSueldosJornales)
         Pantalla("Registros e informes", "Sueldos y Jornales - Anual", Function() New RegistroSueldoJornalesSemestrales)
+        Pantalla("Registros e informes", "Registro de Sueldos y Jornales - Excel", Function() New RegistroSueldoJornalesExcel)
+        Pantalla("Registros e informes", "Sueldos y Jornales - Semestral - Excel", Function() New RegistroSueldoJornalesSemestralesNuevo2014Excel)
         Pantalla("Registros e informes", "Resumen General", Function() New ResumenGeneral)
         Pantalla("Registros e informes", "Resumen de Personas Ocupadas", Function() New ResumenPersonasOcupadas)
         Pantalla("Registros e informes", "Resumen de Personas Ocupadas Excel", Function() New ResumenPersonasOcupadasExcel)

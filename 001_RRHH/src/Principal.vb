@@ -38,6 +38,8 @@ Public Module Principal
     Public SUPERVISOR, OBRERO, EMPLEADOS, MENOR, MASCULINO, FEMENINO, CONFIGMEN, TIPOPAGASTO, PARACALCULO As Long
     Public PERMISOS, SANCIONES, SUSPENCIONTEMPORAL, AISLAMIENTO, DESCUENTOFIJO, COBROPREAVISO, TIPOPAGO, ANTICIPOCOMISIONISTA, TIPOMOVIMIENTO As Long
     Public CODEMPRESABANCO, CODEMPRESABANCOOTROS, CODCONTRATOEMPRESA As String
+    ' Suspension concepts that the wages register workbook hands to its data set; no SUELDOCONFIG column sets them.
+    Public SUSPENCION, AUSENCIASUSPENCION As Long
 
     Private Function CaracteresImprimibles() As String
         Dim s As New System.Text.StringBuilder

@@ -288,4 +288,55 @@ Public Class RegistrosTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub RegistroDeSueldosYJornalesAlLibro()
+        EmpleadoSJ17(17051, "ENERO")
+        EmpleadoSJ17(17052, "JULIO")
+        Cierre(17051, #1/1/2035#, 1, 240, 3000000)
+        Cierre(17052, #7/1/2035#, 1, 200, 2500000)
+        Dim f As RegistroSueldoJornalesExcel = Pantalla(Of RegistroSueldoJornalesExcel)("Registro de Sueldos y Jornales - Excel")
+        f.cmdMostrar.PerformClick()
+        Assert.Equal("Especifique el Año...", MDI.lblMensaje.Text)
+        f.TextBox1.Text = "2035"
+        f.TextBox3.Text = "17051"
+        f.TextBox4.Text = "17052"
+        Dim ruta As String = NuevoArchivo("sueldos")
+        GuardarComo(ruta)
+        f.cmdMostrar.PerformClick()
+        Dim h As ISheet = Hoja(ruta)
+        Assert.Equal("S_ENE", h.GetRow(0).GetCell(5).StringCellValue)
+        Assert.Equal(3000000.0, Fila(h, 1, "17051").GetCell(5).NumericCellValue)
+        Assert.Equal(200.0, Fila(h, 1, "17052").GetCell(16).NumericCellValue)
+        Assert.Equal(2500000.0, Fila(h, 1, "17052").GetCell(17).NumericCellValue)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SueldosYJornalesSemestralAlLibro()
+        EmpleadoSJ17(17061, "PRIMERO")
+        EmpleadoSJ17(17062, "SEGUNDO")
+        Cierre(17061, #2/1/2035#, 1, 240, 3000000)
+        Cierre(17062, #2/1/2035#, 1, 240, 2000000)
+        Cierre(17062, #2/1/2035#, 3, 5, 90000)
+        Dim f As RegistroSueldoJornalesSemestralesNuevo2014Excel = Pantalla(Of RegistroSueldoJornalesSemestralesNuevo2014Excel)("Sueldos y Jornales - Semestral - Excel")
+        f.TextBox1.Text = "2035"
+        f.cmdMostrar.PerformClick()
+        Assert.Equal("Ingrese la Sucursal", MDI.lblMensaje.Text)
+        f.TextBox9.Text = "1703"
+        f.TextBox9.Tag = 17003
+        f.FlatComboBox1.Text = "SJ17"
+        f.TextBox2.Text = "1"
+        f.TextBox3.Text = "17061"
+        f.TextBox4.Text = "17062"
+        Dim ruta As String = NuevoArchivo("semestral")
+        GuardarComo(ruta)
+        f.cmdMostrar.PerformClick()
+        Dim h As ISheet = Hoja(ruta)
+        Assert.Equal("SJ17", Fila(h, 1, "17061").GetCell(0).StringCellValue)
+        Assert.Equal(3000000.0, Fila(h, 1, "17061").GetCell(7).NumericCellValue)
+        Assert.Equal(5.0, Fila(h, 1, "17062").GetCell(28).NumericCellValue)
+        Assert.Equal(2090000.0, Fila(h, 1, "17062").GetCell(38).NumericCellValue)
+        f.Close()
+    End Sub
+
 End Class
