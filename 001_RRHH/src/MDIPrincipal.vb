@@ -59,6 +59,7 @@ Public Class MDIPrincipal
         Pantalla("Registros e informes", "Resumen de Personas Ocupadas", Function() New ResumenPersonasOcupadas)
         Pantalla("Registros e informes", "Resumen de Personas Ocupadas Excel", Function() New ResumenPersonasOcupadasExcel)
         Pantalla("Registros e informes", "Resumen de Personas Ocupadas para Excell", Function() New ResumenPersonasOcupadas_Excell)
+        Pantalla("Registros e informes", "Planilla de IPS", Function() New CopiaRangoPlanillaIPSREIWIN)
         Dim salir As New ToolStripMenuItem("Salir")
         AddHandler salir.Click, Sub() Close()
         MenuPrincipal.Items.Add(salir)

@@ -403,4 +403,115 @@ Partial Public Class Informes
 
 #End Region
 
+#Region " Social security (IPS) sheet "
+
+    ''' <summary>
+    ''' The monthly IPS sheet: one row per employee with closed payroll from fechaDesde to
+    ''' fechaHasta. PATRONAL the branch's IPS employer number (its labour ministry one when it has
+    ''' none), SEGURO the employee's IPS number, CEDULA the identity document, CATEGORIA his
+    ''' category, DIAS the days worked (the salary's hours over the working hours of a day, at most
+    ''' diasLaborales), SALARIO the taxable pay (the concepts that CONCEPTOTIPOMOVIMIENTOS puts
+    ''' under the IPS concept, adding or subtracting; the salary alone when it puts none), IPS the
+    ''' contribution withheld, FECHA the month (MMyyyy), ACTIVIDAD the branch's activity code.
+    ''' </summary>
+    Private Function PlanillaIPS(ByVal fechaDesde As String, ByVal fechaHasta As String, ByVal condicion As String, ByVal sueldo As Long, ByVal ips As Long, _
+                                 ByVal horasLaborales As Decimal, ByVal diasLaborales As Decimal, ByVal canDecimales As Integer) As DataTable
+        Dim desde As Date = CDate(fechaDesde)
+        Dim movimientos As DataTable = MovimientosCerrados(desde, CDate(fechaHasta), "", 0, " " & condicion)
+        Dim signos As New Dictionary(Of Long, Integer)
+        For Each c As DataRow In Detalle("SELECT CODTIPOMOVDET, OPERACION FROM CONCEPTOTIPOMOVIMIENTOS WHERE CODTIPOMOVCABECERA = @p0", ips).Tables(0).Rows
+            signos(CLng(c("CODTIPOMOVDET"))) = If(CStr(c("OPERACION")).Trim = "-", -1, 1)
+        Next
+        If signos.Count = 0 Then signos(sueldo) = 1
+        Dim dt As New DataTable("Detalle")
+        For Each nombre As String In New String() {"NUMEMPLEADO", "PATRONAL", "NUMPATRONAL", "SEGURO", "CEDULA", "APELLIDO", "NOMBRE", "CATEGORIA", "SUCURSAL", "FECHA"}
+            dt.Columns.Add(nombre, GetType(String))
+        Next
+        For Each nombre As String In New String() {"DIAS", "HORAS", "SALARIO", "IPS", "ACTIVIDAD"}
+            dt.Columns.Add(nombre, GetType(Decimal)).DefaultValue = 0D
+        Next
+        Dim fila As DataRow = Nothing
+        For Each m As DataRow In movimientos.Rows
+            If fila Is Nothing OrElse CStr(fila("NUMEMPLEADO")) <> CStr(m("NUMEMPLEADO")) Then
+                fila = dt.NewRow
+                fila("NUMEMPLEADO") = m("NUMEMPLEADO")
+                fila("PATRONAL") = If(CStr(m("NUMPATRONALIPS")) <> "", m("NUMPATRONALIPS"), m("NUMPATRONAL"))
+                fila("NUMPATRONAL") = m("NUMPATRONAL")
+                fila("SEGURO") = m("NUMEROIPS")
+                fila("CEDULA") = m("DOCUMENTO")
+                fila("APELLIDO") = m("APELLIDO")
+                fila("NOMBRE") = m("NOMBRE")
+                fila("CATEGORIA") = m("CATEGORIA")
+                fila("SUCURSAL") = m("SUCURSAL")
+                fila("FECHA") = desde.ToString("MMyyyy")
+                fila("ACTIVIDAD") = m("ACTIVIDAD")
+                dt.Rows.Add(fila)
+            End If
+            Dim concepto As Long = CLng(m("CODTIPOMOV"))
+            Dim importe As Decimal = Math.Round(CDec(m("IMPORTE")), canDecimales)
+            If concepto = sueldo Then fila("HORAS") = CDec(fila("HORAS")) + CDec(m("HORAS"))
+            If concepto = ips Then fila("IPS") = CDec(fila("IPS")) + importe
+            If signos.ContainsKey(concepto) Then fila("SALARIO") = CDec(fila("SALARIO")) + signos(concepto) * importe
+        Next
+        For Each f As DataRow In dt.Rows
+            f("DIAS") = If(horasLaborales > 0, Math.Min(Math.Round(CDec(f("HORAS")) / horasLaborales), If(diasLaborales > 0, diasLaborales, 30D)), 0D)
+        Next
+        Return dt
+    End Function
+
+    ''' <summary>The IPS sheet with the ranges asked for (code and name of each end) beside every row.</summary>
+    Private Function PlanillaIPSInforme(ByVal fechaDesde As String, ByVal fechaHasta As String, ByVal rangos As String(), ByVal condicion As String, ByVal sueldo As Long, ByVal ips As Long, _
+                                        ByVal horasLaborales As Decimal, ByVal diasLaborales As Decimal, ByVal canDecimales As String) As DataSet
+        Dim dt As DataTable = PlanillaIPS(fechaDesde, fechaHasta, condicion, sueldo, ips, horasLaborales, diasLaborales, CInt(Val(canDecimales)))
+        Dim nombres As String() = {"SUCURSALDESDE", "SUCURSALHASTA", "DEPARTAMENTODESDE", "DEPARTAMENTOHASTA", "DIVISIONDESDE", "DIVISIONHASTA", "EMPLEADODESDE", "EMPLEADOHASTA", "FECHADESDE", "FECHAHASTA"}
+        Dim valores(nombres.Length - 1) As String
+        rangos.CopyTo(valores, 0)
+        valores(8) = fechaDesde
+        valores(9) = fechaHasta
+        For i As Integer = 0 To nombres.Length - 1
+            dt.Columns.Add(nombres(i), GetType(String)).DefaultValue = If(valores(i), "").Trim
+            For Each f As DataRow In dt.Rows
+                f(nombres(i)) = If(valores(i), "").Trim
+            Next
+        Next
+        Return ComoInforme(dt)
+    End Function
+
+    ''' <summary>The IPS sheet in its simple layout.</summary>
+    Public Function InfPlanillaIPSCALDALIOSIMPLEcopiaREIWIN(ByVal fechaDesde As String, ByVal fechaHasta As String, ByVal sucursalDesde As String, ByVal sucursalHasta As String, ByVal departamentoDesde As String, ByVal departamentoHasta As String, _
+                                                            ByVal divisionDesde As String, ByVal divisionHasta As String, ByVal empleadoDesde As String, ByVal empleadoHasta As String, _
+                                                            ByVal diasLaborales As Decimal, ByVal horasLaborales As Decimal, ByVal horasLaborales2 As Decimal, ByVal ausencias As Long, ByVal horasExtrasNormales As Long, _
+                                                            ByVal horasExtrasNocturnas As Long, ByVal bonificacionFamiliar As Long, ByVal vacaciones As Long, ByVal aguinaldo As Long, ByVal ips As Long, ByVal anticipo As Long, _
+                                                            ByVal indemnizacion As Long, ByVal preaviso As Long, ByVal vacacionesCausadas As Long, ByVal vacacionesVencidas As Long, ByVal reposo As Long, ByVal llegadasTardias As Long, _
+                                                            ByVal horasExtras30 As Long, ByVal mensual As Long, ByVal destajo As Long, ByVal jornal As Long, ByVal aguinaldoProporcional As Long, ByVal sueldo As Long, _
+                                                            ByVal diasHabiles As Long, ByVal canDecimales As String, ByVal condicion As String, ByVal sucursalExiste As Long, ByVal departamentoExiste As Long, ByVal configMen As Long) As DataSet
+        Return PlanillaIPSInforme(fechaDesde, fechaHasta, {sucursalDesde, sucursalHasta, departamentoDesde, departamentoHasta, divisionDesde, divisionHasta, empleadoDesde, empleadoHasta}, _
+                                  condicion, sueldo, ips, horasLaborales, diasLaborales, canDecimales)
+    End Function
+
+    ''' <summary>The IPS sheet in its full layout. The salary concept is the company's (SUELDOCONFIG.MOVI7).</summary>
+    Public Function InfPlanillaIPSCALDALIOcopia(ByVal fechaDesde As String, ByVal fechaHasta As String, ByVal sucursalDesde As String, ByVal sucursalHasta As String, ByVal departamentoDesde As String, ByVal departamentoHasta As String, _
+                                                ByVal divisionDesde As String, ByVal divisionHasta As String, ByVal empleadoDesde As String, ByVal empleadoHasta As String, _
+                                                ByVal diasLaborales As Decimal, ByVal horasLaborales As Decimal, ByVal horasLaborales2 As Decimal, ByVal ausencias As Long, ByVal horasExtrasNormales As Long, _
+                                                ByVal horasExtrasNocturnas As Long, ByVal bonificacionFamiliar As Long, ByVal vacaciones As Long, ByVal aguinaldo As Long, ByVal ips As Long, ByVal anticipo As Long, _
+                                                ByVal indemnizacion As Long, ByVal preaviso As Long, ByVal vacacionesCausadas As Long, ByVal vacacionesVencidas As Long, ByVal reposo As Long, ByVal llegadasTardias As Long, _
+                                                ByVal horasExtras30 As Long, ByVal mensual As Long, ByVal destajo As Long, ByVal jornal As Long, ByVal aguinaldoProporcional As Long, _
+                                                ByVal diasHabiles As Long, ByVal canDecimales As String, ByVal condicion As String) As DataSet
+        Dim sueldo As Long = CLng(Val(CStr(Detalle("SELECT ISNULL(MAX(MOVI7), 0) FROM SUELDOCONFIG").Tables(0).Rows(0)(0))))
+        Return PlanillaIPSInforme(fechaDesde, fechaHasta, {sucursalDesde, sucursalHasta, departamentoDesde, departamentoHasta, divisionDesde, divisionHasta, empleadoDesde, empleadoHasta}, _
+                                  condicion, sueldo, ips, horasLaborales, diasLaborales, canDecimales)
+    End Function
+
+    ''' <summary>The rows of the IPS upload file (REIWIN), in PlanillaIPS' columns.</summary>
+    Public Function infRegistroSueldoJornalesArchivoREIWIN(ByVal fechaDesde As String, ByVal fechaHasta As String, ByVal condicion As String, ByVal ausencias As Long, ByVal horasExtrasNormales As Long, _
+                                                           ByVal horasExtrasNocturnas As Long, ByVal horasExtras30 As Long, ByVal bonificacionFamiliar As Long, ByVal vacaciones As Long, ByVal vacacionesCausadas As Long, _
+                                                           ByVal vacacionesVencidas As Long, ByVal aguinaldo As Long, ByVal horasLaborales As Decimal, ByVal horasLaborales2 As Decimal, ByVal diasLaborales As Decimal, _
+                                                           ByVal indemnizacion As Long, ByVal preaviso As Long, ByVal reposo As Long, ByVal llegadasTardias As Long, ByVal mensual As Long, _
+                                                           ByVal destajo As Long, ByVal jornal As Long, ByVal aguinaldoProporcional As Long, ByVal ips As Long, ByVal diasHabiles As Decimal, _
+                                                           ByVal canDecimales As Integer, ByVal sueldo As Long, ByVal configMen As Long, ByVal ausenciaConAviso As Long) As DataTable
+        Return PlanillaIPS(fechaDesde, fechaHasta, condicion, sueldo, ips, horasLaborales, diasLaborales, canDecimales)
+    End Function
+
+#End Region
+
 End Class

@@ -339,4 +339,41 @@ Public Class RegistrosTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub PlanillaDeIPSInformaYEscribeElArchivo()
+        EmpleadoSJ17(17071, "IPS UNO")
+        EmpleadoSJ17(17072, "IPS DOS")
+        Ejecutar("UPDATE EMPLEADO SET NUMEROIPS = 'S' + NUMEMPLEADO WHERE CODEMPLEADO IN (17071, 17072)")
+        Cierre(17071, #3/1/2036#, 1, 240, 3000000)
+        Cierre(17071, #3/1/2036#, 9, 0, 270000)
+        Cierre(17072, #3/1/2036#, 1, 240, 2400000)
+        Cierre(17072, #3/1/2036#, 3, 8, 100000)
+        Dim f As CopiaRangoPlanillaIPSREIWIN = Pantalla(Of CopiaRangoPlanillaIPSREIWIN)("Planilla de IPS")
+        f.Fecha1.Text = ""
+        f.cmdMostrar.PerformClick()
+        Assert.Equal("Ingrese una fecha", MDI.lblMensaje.Text)
+        f.Fecha1.Text = "01/03/2036"
+        f.Fecha2.Text = "31/03/2036"
+        f.TextBox3.Text = "17071"
+        f.TextBox4.Text = "17072"
+        f.cmdMostrar.PerformClick()
+        Dim filas As List(Of Dictionary(Of String, String)) = Informe()
+        Assert.Equal(2, filas.Count)
+        Dim uno As Dictionary(Of String, String) = filas.Single(Function(r) r("CEDULA") = "17071")
+        Assert.Equal(3000000D, CDec(uno("SALARIO")))
+        Assert.Equal(270000D, CDec(uno("IPS")))
+        Assert.Equal(30D, CDec(uno("DIAS")))
+        Assert.Equal(2500000D, CDec(filas.Single(Function(r) r("CEDULA") = "17072")("SALARIO")))
+        ' The file: the folder dialog accepted as it opens (no folder chosen) leaves it in the current folder.
+        f.FlatCheckBox1.Checked = True
+        AlAbrirseDialogo(Sub(d) Responder(d, DialogResult.OK))
+        f.cmdMostrar.PerformClick()
+        Assert.Equal("Exportación finalizada; Total Imponible = 5500000 ", MDI.lblMensaje.Text)
+        Dim lineas As String() = IO.File.ReadAllLines("ATDISKET[1].txt")
+        IO.File.Delete("ATDISKET[1].txt")
+        Assert.Equal(2, lineas.Length)
+        Assert.Contains(";S17071;17071;PRUEBA;IPS UNO;2;30;3000000;032036;0;3000000", lineas(0) & lineas(1))
+        f.Close()
+    End Sub
+
 End Class
