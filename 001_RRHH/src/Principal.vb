@@ -42,6 +42,8 @@ Public Module Principal
     ' The concept of advance vacations (GenerarVacacionesAnticipadas sets it).
     Public VACACIONESANTICIPADAS As Long
     Public COMISION, ADICIONALNOCTUNO, CLIENTES, MUESTRARIO, COMISIONVENTA, COMISIONADMINISTRACION, OTROS, CONTABILIDAD, NEGRO50, NEGRO100 As Long
+    ' Suspension concepts that the wages register workbook hands to its data set; no SUELDOCONFIG column sets them.
+    Public SUSPENCION, AUSENCIASUSPENCION As Long
 
     Private Function CaracteresImprimibles() As String
         Dim s As New System.Text.StringBuilder
