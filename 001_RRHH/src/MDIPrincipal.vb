@@ -137,7 +137,7 @@ Public Class MDIPrincipal
         Pantalla("Liquidación de sueldos", "Imprimir Sobres para Vacaciones", Function() New RangoReciboSobreVacaciones)
         ' Legal registers, staff summaries and Excel exports
         Pantalla("Registros e informes", "Registro de Empleados y Obreros", Function() New RegistroEmpleados)
-        Pantalla("Registros e informes", "Registro de Empleados y Obreros", Function() New RegistroEmpleadosyObrerosNuevo)
+        Pantalla("Registros e informes", "Registro de Empleados y Obreros - Excel", Function() New RegistroEmpleadosyObrerosNuevo)
         Pantalla("Registros e informes", "Datos de la Empresa", Function() New RegistroEmpresaExcel)
         Pantalla("Registros e informes", "Registro de Sueldos y Jornales", Function() New RegistroSueldosJornales)
         Pantalla("Registros e informes", "Sueldos y Jornales - Anual", Function() New RegistroSueldoJornalesSemestrales)

@@ -41,7 +41,7 @@ Public Module Principal
     Public COMISION, CTACTECLIENTES As Long
     ' The concept of advance vacations (GenerarVacacionesAnticipadas sets it).
     Public VACACIONESANTICIPADAS As Long
-    Public COMISION, ADICIONALNOCTUNO, CLIENTES, MUESTRARIO, COMISIONVENTA, COMISIONADMINISTRACION, OTROS, CONTABILIDAD, NEGRO50, NEGRO100 As Long
+    Public ADICIONALNOCTUNO, CLIENTES, MUESTRARIO, COMISIONVENTA, COMISIONADMINISTRACION, OTROS, CONTABILIDAD, NEGRO50, NEGRO100 As Long
     ' Suspension concepts that the wages register workbook hands to its data set; no SUELDOCONFIG column sets them.
     Public SUSPENCION, AUSENCIASUSPENCION As Long
 

@@ -280,17 +280,6 @@ Partial Public Class Funcion
 
     End Function
 #End Region
-#Region " Decimales de la Moneda Principal"
-    ''' <summary>True when the company's main currency (PRIORIDAD 1) is written with decimals.</summary>
-    Public Function DecimalPrincipal(ByVal codigo_empresa As Long) As Boolean
-        Using cn As SqlConnection = New BD.ABD().Abrir()
-            Using consulta As New SqlCommand("SELECT ISNULL(MAX(DECIMALES), 0) FROM MONEDA WHERE CODEMPRESA = @CODEMPRESA AND PRIORIDAD = 1", cn)
-                consulta.Parameters.AddWithValue("@CODEMPRESA", codigo_empresa)
-                Return CInt(consulta.ExecuteScalar()) > 0
-            End Using
-        End Using
-    End Function
-#End Region
 #Region " Ver Cotizaciones de Monedas"
     Public Function Moneda_Cotizacion(ByVal codigo_empresa As Long, ByVal codigo_moneda As Long, Optional ByVal fecha As String = "no hay") As DataSet
         cnn = New SqlConnection

@@ -1,5 +1,6 @@
 ''' <summary>Generación de Aguinaldo (four instalments) and Generación de Aguinaldo por Comisión.</summary>
 Public Class GeneracionAguinaldoTests
+    Inherits Prueba
 
     <Fact>
     Public Sub CadaCuotaCompletaLosCuartosDelAguinaldoDelAnio()

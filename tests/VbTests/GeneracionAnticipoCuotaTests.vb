@@ -1,5 +1,6 @@
 ''' <summary>Generación de Anticipo de Salarios and Generación de Cuotas Social, for division 11.</summary>
 Public Class GeneracionAnticipoCuotaTests
+    Inherits Prueba
 
     <Fact>
     Public Sub AnticipoEsElPorcentajeDelSalarioDelMes()

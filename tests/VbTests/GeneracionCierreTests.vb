@@ -1,5 +1,6 @@
 ''' <summary>Proceso Cierre: the monthly closing of two employees, its revert, and the empty period.</summary>
 Public Class GeneracionCierreTests
+    Inherits Prueba
 
     Private Function Cerrado(ByVal empleado As Long) As Object
         Return Ejecutar("SELECT SUM(IMPORTEMOV) FROM PROCESOCIERRE WHERE CODEMPLEADO = @p0 AND CODTIPOMOV = 1 " &

@@ -3,6 +3,7 @@
 ''' customer balances (11001 owes two invoice instalments, 11002 a promissory note instalment).
 ''' </summary>
 Public Class GeneracionDescuentosTests
+    Inherits Prueba
 
     Private Shared cargado As Boolean
 

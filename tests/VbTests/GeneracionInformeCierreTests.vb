@@ -1,5 +1,6 @@
 ''' <summary>Informe Cierre Mensual: the monthly and the annual report of a closing made from the menu.</summary>
 Public Class GeneracionInformeCierreTests
+    Inherits Prueba
 
     ''' <summary>The report's rows as the viewer exports them: column name to value, per row.</summary>
     Private Function Exportado() As List(Of Dictionary(Of String, String))

@@ -3,6 +3,7 @@
 ''' other fixed concepts) and Generación Conceptos Fijos (a fortnight's fixed concepts).
 ''' </summary>
 Public Class GeneracionMovimientosTests
+    Inherits Prueba
 
     <Fact>
     Public Sub FinDeMesGeneraAdelantosPrestamosBonificacionIpsYConceptosFijos()

@@ -1,5 +1,6 @@
 ''' <summary>The start: the login with its checks, and Zona opened from the menu, saved and reported.</summary>
 Public Class InicioTests
+    Inherits Prueba
 
     Private Function Login(ByVal usuario As String, ByVal clave As String) As frmLogin
         CargarConfiguracion()

@@ -4,6 +4,7 @@ Imports System.Reflection
 ''' does, on employees 9001-9099.
 ''' </summary>
 Public Class LegajosTests
+    Inherits Prueba
 
     ''' <summary>Clicks a picture button (the screens' add and delete images).</summary>
     Private Shared Sub Clic(ByVal control As Control)
@@ -12,7 +13,7 @@ Public Class LegajosTests
 
     ''' <summary>Answers the next modal dialog (a MsgBox or frmMensaje) with the given result.</summary>
     Private Shared Sub Responder(ByVal resultado As DialogResult)
-        Dim t As New Timer With {.Interval = 100}
+        Dim t As Timer = NuevoReloj(100)
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
                                    If f.Modal Then
@@ -171,13 +172,13 @@ Public Class LegajosTests
     <Fact>
     Public Sub ActualizaSucursalMueveAlEmpleadoYSusCierres()
         Ejecutar("INSERT INTO SUCURSAL(CODSUCURSAL, NUMSUCURSAL, DESSUCURSAL, CODEMPRESA) VALUES (9009, '99', 'SUCURSAL NUEVE', 1)")
-        Empleado(9008, "SUCURSAL", #1/2/2024#, 3000000)
+        Empleado(9008, "SUCURSAL", #1/2/2009#, 3000000)
         Ejecutar("INSERT INTO PROCESOCIERRE(CODCIERRE, CODEMPLEADO, CODEMPRESA, FECHADESDE, FECHAHASTA, CODSUCURSAL, CODTIPOMOV, IMPORTEMOV) " &
-                 "VALUES (9008, 9008, 1, '01/04/2024', '30/04/2024', 1, 1, 3000000)")
+                 "VALUES (9008, 9008, 1, '01/04/2009', '30/04/2009', 1, 1, 3000000)")
         Dim f As ActualizaSucursal = Abrir(Of ActualizaSucursal)("Legajos", "Actualizar Sucursal Empleado")
         f.TextBox1.Text = "9008"
         f.TextBox1.Tag = 9008
-        f.Fecha1.Text = "01/04/2024"
+        f.Fecha1.Text = "01/04/2009"
         f.TextBox4.Text = "99"
         f.TextBox4.Tag = 9009
         Responder(DialogResult.Yes)
@@ -185,7 +186,7 @@ Public Class LegajosTests
         Assert.Equal("Se ha actualizado la sucursal del empleado", MDI.lblMensaje.Text)
         Assert.Equal(9009, CInt(Ejecutar("SELECT CODSUCURSAL FROM EMPLEADO WHERE CODEMPLEADO = 9008")))
         Assert.Equal(9009, CInt(Ejecutar("SELECT CODSUCURSAL FROM PROCESOCIERRE WHERE CODCIERRE = 9008")))
-        Assert.Equal(1, CInt(Ejecutar("SELECT COUNT(*) FROM HISTORICOSUCURSAL WHERE CODEMPLEADO = 9008 AND CODSUCURSAL = 9009 AND FECHAVIGENCIADESDE = '01/04/2024'")))
+        Assert.Equal(1, CInt(Ejecutar("SELECT COUNT(*) FROM HISTORICOSUCURSAL WHERE CODEMPLEADO = 9008 AND CODSUCURSAL = 9009 AND FECHAVIGENCIADESDE = '01/04/2009'")))
         f.Close()
     End Sub
 

@@ -5,6 +5,7 @@
 ''' end gives the screen's message and no report.
 ''' </summary>
 Public Class LiquidacionTests
+    Inherits Prueba
 
     Private Const GRUPO As String = "Liquidación de sueldos"
     Private Shared preparado As Boolean

@@ -1,9 +1,10 @@
 ''' <summary>The master-data screens and simple listings, each opened from the main menu.</summary>
 Public Class MaestrosTests
+    Inherits Prueba
 
     ''' <summary>Answers the dialog of type T that the next click opens, from a timer started before it.</summary>
     Private Shared Sub AlAbrirse(Of T As Form)(ByVal accion As Action(Of T))
-        Dim reloj As New Timer With {.Interval = 100}
+        Dim reloj As Timer = NuevoReloj(100)
         AddHandler reloj.Tick, Sub()
                                    Dim dialogo As T = Application.OpenForms.OfType(Of T).LastOrDefault()
                                    If dialogo Is Nothing OrElse Not dialogo.Visible Then Return
@@ -351,7 +352,7 @@ Public Class MaestrosTests
     Public Sub DiasHabilesSeGuardanUnaVezPorMesSeModificanSeInformanYSeEliminan()
         Dim f As DiasHabilesMes = Abrir(Of DiasHabilesMes)("Maestros", "Dias Hábiles por Mes")
         f.cmdNuevo.PerformClick()
-        f.NumericUpDown1.Value = 2031
+        f.NumericUpDown1.Value = 2008
         f.NumericUpDown2.Value = 8
         f.NumericUpDown3.Value = 0
         f.cmdGrabar.PerformClick()
@@ -360,13 +361,13 @@ Public Class MaestrosTests
         f.cmdGrabar.PerformClick()
         Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
         f.cmdNuevo.PerformClick()
-        f.NumericUpDown1.Value = 2031
+        f.NumericUpDown1.Value = 2008
         f.NumericUpDown2.Value = 8
         f.NumericUpDown3.Value = 20
         f.cmdGrabar.PerformClick()
         Assert.Equal("Ya existe un registro para este año y para este mes", MDI.lblMensaje.Text)
         f.cmdCancelar.PerformClick()
-        Buscar("8/2031")
+        Buscar("8/2008")
         f.cmdBuscar.PerformClick()
         Assert.Equal(21D, f.NumericUpDown3.Value)
         f.cmdModificar.PerformClick()
@@ -374,11 +375,11 @@ Public Class MaestrosTests
         f.cmdGrabar.PerformClick()
         Assert.Equal("Registro Modificado", MDI.lblMensaje.Text)
         f.cmdReporte.PerformClick()
-        Assert.Contains(Informe(), Function(r) r.SequenceEqual({"2031", "8", "22"}))
+        Assert.Contains(Informe(), Function(r) r.SequenceEqual({"2008", "8", "22"}))
         Confirmar()
         f.cmdEliminar.PerformClick()
         Assert.Equal("Registro Eliminado", MDI.lblMensaje.Text)
-        Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM DIASHABILESPORMES WHERE ANUAL = 2031")))
+        Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM DIASHABILESPORMES WHERE ANUAL = 2008")))
         f.Close()
     End Sub
 

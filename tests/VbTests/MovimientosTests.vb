@@ -2,6 +2,7 @@ Imports System.Reflection
 
 ''' <summary>Payroll movements, clock imports and corrections, opened from the main menu.</summary>
 Public Class MovimientosTests
+    Inherits Prueba
 
     ''' <summary>Leaves a control as the user does, so its Validated handler runs.</summary>
     Private Shared Sub Validar(ByVal control As Control)
@@ -17,7 +18,7 @@ Public Class MovimientosTests
 
     Private Shared Sub Responder()
         Dialogos.Clear()
-        Dim t As New Timer With {.Interval = 200}
+        Dim t As Timer = NuevoReloj(200)
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
                                    If f.Modal Then

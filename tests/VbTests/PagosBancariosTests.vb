@@ -8,6 +8,7 @@ Imports CrystalDecisions.CrystalReports.Engine
 ''' Each test pays on its own date, so that it sees only its own movement.
 ''' </summary>
 Public Class PagosBancariosTests
+    Inherits Prueba
 
     Private Const Grupo As String = "Pagos bancarios"
 
@@ -52,7 +53,7 @@ Public Class PagosBancariosTests
     ''' </summary>
     Private Shared Sub Responder(ByVal ruta As String)
         If respuesta IsNot Nothing Then respuesta.Stop()
-        Dim reloj As New Timer With {.Interval = 100}
+        Dim reloj As Timer = NuevoReloj(100)
         respuesta = reloj
         AddHandler reloj.Tick,
             Sub()

@@ -2,6 +2,7 @@ Imports System.Reflection
 
 ''' <summary>Loans, their instalments and listings, and the final settlements' control list, from the menu.</summary>
 Public Class PrestamosTests
+    Inherits Prueba
 
     Private Const Grupo As String = "Préstamos y liquidación final"
 
@@ -17,7 +18,7 @@ Public Class PrestamosTests
 
     ''' <summary>Answers the next modal dialog (a MsgBox or frmMensaje) with the result given.</summary>
     Friend Shared Sub Responder(ByVal resultado As DialogResult)
-        Dim t As New Timer With {.Interval = 200}
+        Dim t As Timer = NuevoReloj(200)
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
                                    If f.Modal Then

@@ -17,6 +17,27 @@ Public Module Programa
         login.Close()
         MDI = New MDIPrincipal
         MDI.Show()
+        Vigilar()
+    End Sub
+
+    ''' <summary>
+    ''' A dialog that no test answers (a MsgBox of an unexpected error, say) would hang the run: one
+    ''' left open for five seconds is closed, so that its test fails instead.
+    ''' </summary>
+    Private Sub Vigilar()
+        Dim vistos As New Dictionary(Of Form, Date)
+        Dim t As New Timer With {.Interval = 1000}
+        AddHandler t.Tick, Sub()
+                               For Each d As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToList()
+                                   If Not vistos.ContainsKey(d) Then
+                                       vistos(d) = Now
+                                   ElseIf Now - vistos(d) > TimeSpan.FromSeconds(5) Then
+                                       Console.WriteLine("Dialog left unanswered, closed: " & d.Text)
+                                       d.DialogResult = DialogResult.Cancel
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
     End Sub
 
     ''' <summary>Opens a screen from the main window's menu and returns it.</summary>
@@ -33,7 +54,7 @@ Public Module Programa
     ''' timer before the click, and when the dialog is up runs accion on it.
     ''' </summary>
     Public Sub AlAbrirseDialogo(ByVal accion As Action(Of Form))
-        Dim t As New Timer With {.Interval = 100}
+        Dim t As Timer = NuevoReloj(100)
         AddHandler t.Tick, Sub()
                                Dim d As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal)
                                If d Is Nothing Then Return
@@ -43,9 +64,35 @@ Public Module Programa
         t.Start()
     End Sub
 
+    Private ReadOnly Pendientes As New List(Of Timer)
+
+    Public Sub CancelarRespuestas()
+        For Each r As Timer In Pendientes
+            r.Stop()
+        Next
+        Pendientes.Clear()
+    End Sub
+
+    ''' <summary>A timer for answering a dialog, stopped when the next test starts.</summary>
+    Public Function NuevoReloj(ByVal intervalo As Integer) As Timer
+        Dim t As New Timer With {.Interval = intervalo}
+        Pendientes.Add(t)
+        Return t
+    End Function
+
     ''' <summary>Answers the next modal dialog (a MsgBox, frmMensaje) as its button would (Yes, No, OK...).</summary>
     Public Sub Responder(ByVal respuesta As DialogResult)
         AlAbrirseDialogo(Sub(d) d.DialogResult = respuesta)
     End Sub
 
 End Module
+
+''' <summary>
+''' The base of the screen tests: a dialog answer that an earlier test set up and never used must
+''' not answer this test's dialogs.
+''' </summary>
+Public MustInherit Class Prueba
+    Protected Sub New()
+        CancelarRespuestas()
+    End Sub
+End Class

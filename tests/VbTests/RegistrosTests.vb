@@ -4,20 +4,7 @@ Imports NPOI.SS.UserModel
 ''' opened from the menu and driven as a user does, on employees 17001-17099.
 ''' </summary>
 Public Class RegistrosTests
-
-    ''' <summary>Opens the screen of type T among the menu's entries with that title (two screens share one).</summary>
-    Private Shared Function Pantalla(Of T As Form)(ByVal titulo As String) As T
-        Ingresar()
-        Dim menu As ToolStripMenuItem = MDI.MenuPrincipal.Items.Cast(Of ToolStripMenuItem).First(Function(m) m.Text = "Registros e informes")
-        For Each opcion As ToolStripMenuItem In menu.DropDownItems.Cast(Of ToolStripMenuItem).Where(Function(m) m.Text = titulo)
-            opcion.PerformClick()
-            Application.DoEvents()
-            Dim abierta As Form = MDI.MdiChildren.Last()
-            If TypeOf abierta Is T Then Return CType(abierta, T)
-            abierta.Close()
-        Next
-        Throw New InvalidOperationException(titulo)
-    End Function
+    Inherits Prueba
 
     ''' <summary>Answers the next save dialog with the file ruta, as a user types it and accepts.</summary>
     Private Shared Sub GuardarComo(ByVal ruta As String)
@@ -85,7 +72,7 @@ Public Class RegistrosTests
         Empleado(17001, "ANA", #3/1/2031#, 3000000)
         Empleado(17002, "LUIS", #5/2/2031#, 2800000)
         Empleado(17003, "TARDIO", #1/5/2032#, 2800000)
-        Dim f As RegistroEmpleados = Pantalla(Of RegistroEmpleados)("Registro de Empleados y Obreros")
+        Dim f As RegistroEmpleados = Abrir(Of RegistroEmpleados)("Registros e informes", "Registro de Empleados y Obreros")
         f.cmdMostrar.PerformClick()
         Assert.Equal("Especifique el Año...", MDI.lblMensaje.Text)
         f.TextBox1.Text = "2031"
@@ -101,7 +88,7 @@ Public Class RegistrosTests
     Public Sub RegistroDeEmpleadosNuevoEscribeElLibro()
         Empleado(17011, "CARLA", #2/1/2031#, 3000000)
         Empleado(17012, "PEDRO", #6/1/2031#, 2800000)
-        Dim f As RegistroEmpleadosyObrerosNuevo = Pantalla(Of RegistroEmpleadosyObrerosNuevo)("Registro de Empleados y Obreros")
+        Dim f As RegistroEmpleadosyObrerosNuevo = Abrir(Of RegistroEmpleadosyObrerosNuevo)("Registros e informes", "Registro de Empleados y Obreros - Excel")
         f.TextBox1.Text = ""
         f.cmdMostrar.PerformClick()
         Assert.Equal("Especifique el Año...", MDI.lblMensaje.Text)
@@ -121,7 +108,7 @@ Public Class RegistrosTests
         Ejecutar("UPDATE EMPRESA SET NOMCONTRIBUYENTE = 'EMPRESA PRUEBA SA', RUCCONTRIBUYENTE = '80012345-6' WHERE CODEMPRESA = 1")
         Ejecutar("INSERT INTO SUCURSAL(CODSUCURSAL, NUMSUCURSAL, DESSUCURSAL, CODEMPRESA, NUMPATRONAL, NUMPATRONALIPS, DIRECCION, TELEFONO) " &
                  "VALUES (17002, '1702', 'SUCURSAL DATOS', 1, 'MJT1702', 'IPS1702', 'AVDA ESPAÑA 1702', '021 1702')")
-        Dim f As RegistroEmpresaExcel = Pantalla(Of RegistroEmpresaExcel)("Datos de la Empresa")
+        Dim f As RegistroEmpresaExcel = Abrir(Of RegistroEmpresaExcel)("Registros e informes", "Datos de la Empresa")
         f.TextBox1.Text = "2031"
         f.cmdMostrar.PerformClick()
         Assert.Equal("Ingrese la Sucursal", MDI.lblMensaje.Text)
@@ -160,7 +147,7 @@ Public Class RegistrosTests
         Cierre(17021, #3/1/2034#, 3, 10, 180000)
         Cierre(17022, #3/1/2034#, 1, 240, 2400000)
         Cierre(17022, #3/1/2034#, 9, 0, 216000)
-        Dim f As RegistroSueldosJornales = Pantalla(Of RegistroSueldosJornales)("Registro de Sueldos y Jornales")
+        Dim f As RegistroSueldosJornales = Abrir(Of RegistroSueldosJornales)("Registros e informes", "Registro de Sueldos y Jornales")
         f.cmdMostrar.PerformClick()
         Assert.Equal("Ingrese las Fechas...", MDI.lblMensaje.Text)
         f.Fecha1.Text = "01/03/2034"
@@ -186,7 +173,7 @@ Public Class RegistrosTests
         Cierre(17031, #1/1/2034#, 1, 240, 3000000)
         Cierre(17031, #8/1/2034#, 1, 240, 3100000)
         Cierre(17032, #12/1/2034#, 8, 0, 2000000)
-        Dim f As RegistroSueldoJornalesSemestrales = Pantalla(Of RegistroSueldoJornalesSemestrales)("Sueldos y Jornales - Anual")
+        Dim f As RegistroSueldoJornalesSemestrales = Abrir(Of RegistroSueldoJornalesSemestrales)("Registros e informes", "Sueldos y Jornales - Anual")
         f.cmdMostrar.PerformClick()
         Assert.Equal("Especifique el Año...", MDI.lblMensaje.Text)
         f.TextBox1.Text = "2034"
@@ -219,7 +206,7 @@ Public Class RegistrosTests
     <Fact>
     Public Sub ResumenGeneralInformaYExportaLasPersonasOcupadas()
         PersonalP17()
-        Dim f As ResumenGeneral = Pantalla(Of ResumenGeneral)("Resumen General")
+        Dim f As ResumenGeneral = Abrir(Of ResumenGeneral)("Registros e informes", "Resumen General")
         f.cmdMostrar.PerformClick()
         Assert.Equal("Especifique el Año...", MDI.lblMensaje.Text)
         f.TextBox1.Text = "2033"
@@ -240,7 +227,7 @@ Public Class RegistrosTests
     <Fact>
     Public Sub ResumenDePersonasOcupadasDelNumeroPatronal()
         PersonalP17()
-        Dim f As ResumenPersonasOcupadas = Pantalla(Of ResumenPersonasOcupadas)("Resumen de Personas Ocupadas")
+        Dim f As ResumenPersonasOcupadas = Abrir(Of ResumenPersonasOcupadas)("Registros e informes", "Resumen de Personas Ocupadas")
         f.cmdMostrar.PerformClick()
         Assert.Equal("Especifique el Año...", MDI.lblMensaje.Text)
         f.TextBox1.Text = "2033"
@@ -255,7 +242,7 @@ Public Class RegistrosTests
     <Fact>
     Public Sub ResumenDePersonasOcupadasAlLibro()
         PersonalP17()
-        Dim f As ResumenPersonasOcupadasExcel = Pantalla(Of ResumenPersonasOcupadasExcel)("Resumen de Personas Ocupadas Excel")
+        Dim f As ResumenPersonasOcupadasExcel = Abrir(Of ResumenPersonasOcupadasExcel)("Registros e informes", "Resumen de Personas Ocupadas Excel")
         f.cmdMostrar.PerformClick()
         Assert.Equal("Especifique el Año...", MDI.lblMensaje.Text)
         f.TextBox1.Text = "2033"
@@ -271,7 +258,7 @@ Public Class RegistrosTests
     <Fact>
     Public Sub ResumenDePersonasOcupadasParaExcellAlLibro()
         PersonalP17()
-        Dim f As ResumenPersonasOcupadas_Excell = Pantalla(Of ResumenPersonasOcupadas_Excell)("Resumen de Personas Ocupadas para Excell")
+        Dim f As ResumenPersonasOcupadas_Excell = Abrir(Of ResumenPersonasOcupadas_Excell)("Registros e informes", "Resumen de Personas Ocupadas para Excell")
         f.cmdMostrar.PerformClick()
         Assert.Equal("Especifique el Año...", MDI.lblMensaje.Text)
         f.TextBox1.Text = "2033"
@@ -294,7 +281,7 @@ Public Class RegistrosTests
         EmpleadoSJ17(17052, "JULIO")
         Cierre(17051, #1/1/2035#, 1, 240, 3000000)
         Cierre(17052, #7/1/2035#, 1, 200, 2500000)
-        Dim f As RegistroSueldoJornalesExcel = Pantalla(Of RegistroSueldoJornalesExcel)("Registro de Sueldos y Jornales - Excel")
+        Dim f As RegistroSueldoJornalesExcel = Abrir(Of RegistroSueldoJornalesExcel)("Registros e informes", "Registro de Sueldos y Jornales - Excel")
         f.cmdMostrar.PerformClick()
         Assert.Equal("Especifique el Año...", MDI.lblMensaje.Text)
         f.TextBox1.Text = "2035"
@@ -318,7 +305,7 @@ Public Class RegistrosTests
         Cierre(17061, #2/1/2035#, 1, 240, 3000000)
         Cierre(17062, #2/1/2035#, 1, 240, 2000000)
         Cierre(17062, #2/1/2035#, 3, 5, 90000)
-        Dim f As RegistroSueldoJornalesSemestralesNuevo2014Excel = Pantalla(Of RegistroSueldoJornalesSemestralesNuevo2014Excel)("Sueldos y Jornales - Semestral - Excel")
+        Dim f As RegistroSueldoJornalesSemestralesNuevo2014Excel = Abrir(Of RegistroSueldoJornalesSemestralesNuevo2014Excel)("Registros e informes", "Sueldos y Jornales - Semestral - Excel")
         f.TextBox1.Text = "2035"
         f.cmdMostrar.PerformClick()
         Assert.Equal("Ingrese la Sucursal", MDI.lblMensaje.Text)
@@ -348,7 +335,7 @@ Public Class RegistrosTests
         Cierre(17071, #3/1/2036#, 9, 0, 270000)
         Cierre(17072, #3/1/2036#, 1, 240, 2400000)
         Cierre(17072, #3/1/2036#, 3, 8, 100000)
-        Dim f As CopiaRangoPlanillaIPSREIWIN = Pantalla(Of CopiaRangoPlanillaIPSREIWIN)("Planilla de IPS")
+        Dim f As CopiaRangoPlanillaIPSREIWIN = Abrir(Of CopiaRangoPlanillaIPSREIWIN)("Registros e informes", "Planilla de IPS")
         f.Fecha1.Text = ""
         f.cmdMostrar.PerformClick()
         Assert.Equal("Ingrese una fecha", MDI.lblMensaje.Text)
@@ -366,7 +353,7 @@ Public Class RegistrosTests
         Assert.Equal(2500000D, CDec(filas.Single(Function(r) r("CEDULA") = "17072")("SALARIO")))
         ' The file: the folder dialog accepted as it opens (no folder chosen) leaves it in the current folder.
         f.FlatCheckBox1.Checked = True
-        AlAbrirseDialogo(Sub(d) Responder(d, DialogResult.OK))
+        Responder(DialogResult.OK)
         f.cmdMostrar.PerformClick()
         Assert.Equal("Exportación finalizada; Total Imponible = 5500000 ", MDI.lblMensaje.Text)
         Dim lineas As String() = IO.File.ReadAllLines("ATDISKET[1].txt")

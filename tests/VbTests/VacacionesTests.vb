@@ -1,5 +1,6 @@
 ''' <summary>The vacation screens, opened from the menu: leave calculation, generation, notice and request, reports.</summary>
 Public Class VacacionesTests
+    Inherits Prueba
 
     ''' <summary>
     ''' An employee of issue 12's codes, monthly paid (3.000.000), with a department, division and
@@ -79,7 +80,7 @@ Public Class VacacionesTests
     ''' <summary>Runs accion while a timer closes the message boxes it opens; returns their texts.</summary>
     Private Function ConDialogos(ByVal accion As Action) As List(Of String)
         Dim textos As New List(Of String)
-        Dim reloj As New Timer With {.Interval = 300}
+        Dim reloj As Timer = NuevoReloj(300)
         AddHandler reloj.Tick, Sub()
                                    For Each dialogo As Form In Application.OpenForms.Cast(Of Form).ToList()
                                        If dialogo.Modal Then
