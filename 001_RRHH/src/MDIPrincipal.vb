@@ -21,12 +21,9 @@ Public Class MDIPrincipal
         lblMensaje.TextAlign = ContentAlignment.MiddleLeft
         BarraEstado.Items.Add(lblMensaje)
         ' The generation processes show the bar's parent while they run and hide it when done.
-        ProgressBar1.Dock = DockStyle.Fill
         PanelProgreso.Dock = DockStyle.Bottom
         PanelProgreso.Height = 14
         PanelProgreso.Visible = False
-        PanelProgreso.Dock = DockStyle.Bottom
-        PanelProgreso.Height = 14
         ProgressBar1.Dock = DockStyle.Fill
         PanelProgreso.Controls.Add(ProgressBar1)
         Controls.Add(PanelProgreso)

@@ -4,6 +4,9 @@ Namespace My
 
         Protected Overrides Function OnStartup(ByVal e As ApplicationServices.StartupEventArgs) As Boolean
             CargarConfiguracion()
+            ' An error that a screen does not catch is shown and the program goes on, as Windows
+            ' Forms does by default; Mono would close the program instead.
+            AddHandler System.Windows.Forms.Application.ThreadException, Sub(sender, ev) MsgBox(ev.Exception.Message, MsgBoxStyle.Critical)
             Using login As New frmLogin
                 If login.ShowDialog() <> DialogResult.OK Then Return False
             End Using
