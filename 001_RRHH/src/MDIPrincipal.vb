@@ -80,6 +80,7 @@ Public Class MDIPrincipal
         Pantalla("Generación", "Generación de Descuentos: Cta Cte - Adelantos - Prestamos", Function() New GeneracionDescuentoCtaCte2)
         Pantalla("Generación", "Generación de Descuentos: Cta Cte Clientes", Function() New GeneracionDescuentoCtaCtedeEmpleados)
         Pantalla("Generación", "Informe Cierre Mensual", Function() New InformeCierre)
+        Pantalla("Generación", "Generación - Facturas Compras, Retenciones", Function() New GeneracionCtaCteProveedores2)
         ' Vacations
         Pantalla("Vacaciones", "CARGA DE VACACIONES DE EMPLEADOS", Function() New CargaVacaciones)
         Pantalla("Vacaciones", "Generación de Vacaciones", Function() New GenerarVacaciones)

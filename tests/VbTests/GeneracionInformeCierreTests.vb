@@ -3,7 +3,7 @@ Public Class GeneracionInformeCierreTests
     Inherits Prueba
 
     ''' <summary>The report's rows as the viewer exports them: column name to value, per row.</summary>
-    Private Function Exportado() As List(Of Dictionary(Of String, String))
+    Friend Shared Function Exportado() As List(Of Dictionary(Of String, String))
         Dim ver As VerInformes = Application.OpenForms.OfType(Of VerInformes).Last()
         Dim informe As CrystalDecisions.CrystalReports.Engine.ReportDocument = ver.MyCrystalReportViewer1.ReportSource
         Dim ruta As String = IO.Path.Combine(IO.Path.GetTempPath(), "cierre_" & Guid.NewGuid.ToString("N") & ".xls")
