@@ -33,7 +33,7 @@ Partial Public Class LiquidacionFinal
                     Fecha3.Text = Fecha4.Text
                     ' The count includes both ends. Day 01 to day 15 gives DateDiff 14, plus 1,
                     ' which is 15 days. The string dates are parsed with the current culture.
-                    TxtMoneda3.Text = DateDiff(DateInterval.Day, Fecha2.Text, Fecha3.Text) + 1
+                    TxtMoneda3.Text = DateDiff(DateInterval.Day, CDate(Fecha2.Text), CDate(Fecha3.Text)) + 1
                     TxtMoneda3.TextoSQL(TxtMoneda3.Text)
             End Select
         End If
@@ -130,8 +130,8 @@ Partial Public Class LiquidacionFinal
         If CodLiquidacionEmpleado = Principal.MENSUAL Then
             ' Service in months is inclusive days / 365 × 12, rounded to 2 places. For example,
             ' 100 days gives 3.29 and 365 days gives 12.00.
-            TextBox9.Text = Math.Round((DateDiff(DateInterval.Day, Fecha1.Text, Fecha4.Text) + 1) / 365 * 12, 2)
-            TextBox10.Text = DateDiff(DateInterval.Day, Fecha1.Text, Fecha4.Text) + 1
+            TextBox9.Text = Math.Round((DateDiff(DateInterval.Day, CDate(Fecha1.Text), CDate(Fecha4.Text)) + 1) / 365 * 12, 2)
+            TextBox10.Text = DateDiff(DateInterval.Day, CDate(Fecha1.Text), CDate(Fecha4.Text)) + 1
         End If
     End Sub
     Private Sub CargarDetalle()

@@ -96,6 +96,7 @@ Public Class MDIPrincipal
         Pantalla("Préstamos y liquidación final", "Cambio de Vencimiento", Function() New CambioVencimientoPrestamo)
         Pantalla("Préstamos y liquidación final", "Listado de Movimientos - Emitidos en Cuotas", Function() New RangoPrestamos)
         Pantalla("Préstamos y liquidación final", "Control de Liquidaciones Finales", Function() New RangoCargaSueldoFinal)
+        Pantalla("Préstamos y liquidación final", "Liquidación Final", Function() New LiquidacionFinal)
         ' Bank payments
         ' (the titles that several of these screens share get their bank after them)
         Pantalla("Pagos bancarios", "Proceso - Acreditación de Anticipos - Continental", Function() New RangoPagoAdelanto)

@@ -44,6 +44,8 @@ Public Module Principal
     Public ADICIONALNOCTUNO, CLIENTES, MUESTRARIO, COMISIONVENTA, COMISIONADMINISTRACION, OTROS, CONTABILIDAD, NEGRO50, NEGRO100 As Long
     ' Suspension concepts that the wages register workbook hands to its data set; no SUELDOCONFIG column sets them.
     Public SUSPENCION, AUSENCIASUSPENCION As Long
+    ' 1 when the payments are integrated into the accounts: the payment-forms dialog (LiquidacionFormaPago) then only shows its lines.
+    Public Integrado As Integer
 
     Private Function CaracteresImprimibles() As String
         Dim s As New System.Text.StringBuilder

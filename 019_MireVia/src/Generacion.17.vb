@@ -11,6 +11,9 @@ Partial Public Class Generacion
         Dim TOTALINGRESOIPS, REALTOTALINGRESOIPS, REALTOTALNETOIPS As Decimal
         Dim SALARIODIARIO, SALARIOREAL As Decimal
         Dim codigo As Long
+        ' The loan instalments discounted in the settlement (PRESTAMOAFECTADO) lower the loans'
+        ' balances, as the monthly closing does.
+        PROCESARAPLICACION(fechafin, empcodigo, codusuario, barra)
         ser.Abrir(sqlc)
         Dim dt As New DataTable
         diasLaborales = diasLaborales.Replace(".", "")

@@ -12,7 +12,7 @@ namespace SentLiquidacionFinal
     /// Reads settlement data. Each public method opens the connection through ser, runs one query,
     /// and closes it in finally, so every call costs one open/close.
     /// </summary>
-    public class LiquidacionFinal
+    public partial class LiquidacionFinal
     {
         Funcion.Funcion funcion;
         VelneLin.Auditoria auditoria;
