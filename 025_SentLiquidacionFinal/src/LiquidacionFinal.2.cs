@@ -16,7 +16,9 @@ namespace SentLiquidacionFinal
     /// already has in the exit month (0 if none). The amounts come as the screen shows them.
     /// The salary line (concept sueldo) has no movement: the closing works the salary out itself.
     /// A line without a movement gets one, dated the exit day, whose employee line is marked
-    /// with Marca; a line with a movement gives that movement's line of the employee its amount.
+    /// with Marca; a line whose movement was generated elsewhere (loans, IPS...) keeps it as it
+    /// is. Saving again first takes away the movements the settlement wrote, then writes those
+    /// of its lines again.
     /// </summary>
     public partial class LiquidacionFinal
     {
@@ -147,12 +149,16 @@ namespace SentLiquidacionFinal
                 cmd.Parameters.AddWithValue("@REVISO", (object)reviso ?? string.Empty);
                 cmd.ExecuteNonQuery();
 
-                // Lines taken off the settlement lose the movement line that it wrote for them.
-                if (dtEliminar != null)
+                // The movements the settlement wrote before, of its lines and of those taken off.
+                System.Collections.Generic.List<long> propios = new System.Collections.Generic.List<long>();
+                foreach (DataTable tabla in new DataTable[] { dtDetalle, dtEliminar })
                 {
-                    for (i = 0; i <= dtEliminar.Rows.Count - 1; i++)
+                    if (tabla == null) continue;
+                    foreach (DataRow fila in tabla.Rows)
                     {
-                        BorrarMovimiento(Numero(dtEliminar.Rows[i]["CODMOVI"]), codEmpleado);
+                        if (fila.RowState == DataRowState.Deleted) continue;
+                        long movimiento = Convert.ToInt64(Numero(fila["CODMOVI"]));
+                        if (BorrarMovimiento(movimiento, codEmpleado)) propios.Add(movimiento);
                     }
                 }
 
@@ -188,18 +194,8 @@ namespace SentLiquidacionFinal
 
                     if (concepto == sueldo) continue;
                     long codMovi = Convert.ToInt64(Numero(fila["CODMOVI"]));
+                    if ((codMovi > 0 && !propios.Contains(codMovi)) || importeLinea == 0) continue;
                     cmd.Parameters.Clear();
-                    if (codMovi > 0)
-                    {
-                        cmd.CommandText = "UPDATE MOVISUELDODETALLE SET IMPORTE = @IMPORTE, DIAS = @DIAS WHERE CODMOVI = @CODMOVI AND CODEMPLEADO = @CODEMPLEADO";
-                        cmd.Parameters.AddWithValue("@IMPORTE", importeLinea);
-                        cmd.Parameters.AddWithValue("@DIAS", Numero(fila["DIAS"]));
-                        cmd.Parameters.AddWithValue("@CODMOVI", codMovi);
-                        cmd.Parameters.AddWithValue("@CODEMPLEADO", codEmpleado);
-                        cmd.ExecuteNonQuery();
-                        continue;
-                    }
-                    if (importeLinea == 0) continue;
                     cmd.CommandText = " DECLARE @CODIGO NUMERIC(18) " +
                         " SET @CODIGO = (SELECT ISNULL(MAX(CODMOVI), 0) + 1 FROM MOVISUELDO) " +
                         " INSERT INTO MOVISUELDO(CODMOVI, NUMMOVI, CODTIPOMOV, FECHAMOVI, CODMONEDA, COTIZACION1, COTIZACION2, TIPO, " +
@@ -256,19 +252,21 @@ namespace SentLiquidacionFinal
 
         /// <summary>
         /// Deletes the employee's line of the movement codMovi when the settlement wrote it, and
-        /// the movement when no line is left.
+        /// the movement when no line is left; true when there was such a line.
         /// </summary>
-        private void BorrarMovimiento(decimal codMovi, long codEmpleado)
+        private bool BorrarMovimiento(decimal codMovi, long codEmpleado)
         {
-            if (codMovi <= 0) return;
+            if (codMovi <= 0) return false;
             cmd.Parameters.Clear();
-            cmd.CommandText = "DELETE FROM MOVISUELDODETALLE WHERE CODMOVI = @CODMOVI AND CODEMPLEADO = @CODEMPLEADO AND OBSERVACION = @MARCA " +
-                              " IF NOT EXISTS (SELECT CODMOVI FROM MOVISUELDODETALLE WHERE CODMOVI = @CODMOVI) " +
-                              " DELETE FROM MOVISUELDO WHERE CODMOVI = @CODMOVI ";
+            cmd.CommandText = "DELETE FROM MOVISUELDODETALLE WHERE CODMOVI = @CODMOVI AND CODEMPLEADO = @CODEMPLEADO AND OBSERVACION = @MARCA";
             cmd.Parameters.AddWithValue("@CODMOVI", codMovi);
             cmd.Parameters.AddWithValue("@CODEMPLEADO", codEmpleado);
             cmd.Parameters.AddWithValue("@MARCA", Marca);
+            if (cmd.ExecuteNonQuery() <= 0) return false;
+            cmd.CommandText = "IF NOT EXISTS (SELECT CODMOVI FROM MOVISUELDODETALLE WHERE CODMOVI = @CODMOVI) " +
+                              " DELETE FROM MOVISUELDO WHERE CODMOVI = @CODMOVI ";
             cmd.ExecuteNonQuery();
+            return true;
         }
 
         /// <summary>

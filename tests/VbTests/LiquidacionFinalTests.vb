@@ -1,0 +1,117 @@
+''' <summary>The final settlement of an employee who leaves, and its payment forms, from the menu.</summary>
+Public Class LiquidacionFinalTests
+    Inherits Prueba
+
+    Private Const Grupo As String = "Préstamos y liquidación final"
+
+    ''' <summary>
+    ''' An employee of 3.000.000 a month, in since 01/02/2013, who leaves on 15/06/2013 owing two
+    ''' loan instalments of 500.000 (due 30/06 and 30/07/2013; an earlier one is paid).
+    ''' </summary>
+    Private Shared Sub EmpleadoSalido(ByVal codigo As Long, ByVal nombre As String)
+        Empleado(codigo, nombre, #2/1/2013#, 3000000)
+        Ejecutar("IF NOT EXISTS (SELECT 1 FROM TIPOSALARIO WHERE CODTIPOSALARIO = 1) " &
+                 "INSERT INTO TIPOSALARIO(CODTIPOSALARIO, NUMTIPOSALARIO, DESTIPOSALARIO, CODEMPRESA) VALUES (1, '1', 'MENSUAL', 1)")
+        Ejecutar("IF NOT EXISTS (SELECT 1 FROM CARGO WHERE CODCARGO = 13500) " &
+                 "INSERT INTO CARGO(CODCARGO, NUMCARGO, DESCARGO, CODEMPRESA) VALUES (13500, '13500', 'CAJERO', 1)")
+        Ejecutar("IF NOT EXISTS (SELECT 1 FROM DEPARTAMENTOEMPRESA WHERE CODDEPARTAMENTO = 13500) " &
+                 "INSERT INTO DEPARTAMENTOEMPRESA(CODDEPARTAMENTO, NUMDEPARTAMENTO, DESDEPARTAMENTO, CODEMPRESA) VALUES (13500, '13500', 'CAJAS', 1)")
+        Ejecutar("IF NOT EXISTS (SELECT 1 FROM DIVISIONEMPRESA WHERE CODDIVISION = 13500) " &
+                 "INSERT INTO DIVISIONEMPRESA(CODDIVISION, NUMDIVISION, DESDIVISION, CODEMPRESA) VALUES (13500, '13500', 'SALON', 1)")
+        Ejecutar("UPDATE EMPLEADO SET FECHASALIDA = '15/06/2013', CODCARGO = 13500, CODDEPARTAMENTO = 13500, CODDIVISION = 13500 WHERE CODEMPLEADO = @p0", codigo)
+        Ejecutar("INSERT INTO PRESTAMOEMPLEADO(CODPRESTAMO, CODEMPLEADO, CODEMPRESA, NUMPRESTAMO, CODMONEDA, FECHAPRESTAMO, CODTIPOMOV, " &
+                 "CANTIDADCUOTAS, CAPITAL, CODSUCURSAL, COTIZACION1, COTIZACION2, INTERES, PERIODO, PORINTERES, PRIMERVENCIMIENTO, TOTALPRESTAMO) " &
+                 "VALUES (@p0, @p0, 1, @p0, 1, '30/04/2013', 16, 3, 1500000, 1, 1, 1, 0, 1, 0, '30/05/2013', 1500000)", codigo)
+        For Each cuota As Object() In {New Object() {1, "30/05/2013", 0}, New Object() {2, "30/06/2013", 500000}, New Object() {3, "30/07/2013", 500000}}
+            Ejecutar("INSERT INTO PRESTAMOEMPLEADODETALLE(CODPRESTAMO, NUMEROCUOTA, LIN, FECHAVCTO, IMPORTECUOTA, SALDOCUOTA, CODEMPRESA) " &
+                     "VALUES (@p0, @p1, @p1, @p2, 500000, @p3, 1)", codigo, cuota(0), cuota(1), cuota(2))
+        Next
+    End Sub
+
+    ''' <summary>The loan instalments still owed, as the screen's movement generation discounts them at the exit.</summary>
+    Private Shared Function DescontarPrestamos(ByVal codigo As Long) As String
+        Return New MireVia.Generacion().DescuentosPrestamosConceptosPorSalida("01/01/1900", "15/06/2013", UsuCodigo, EmpCodigo, SucCodigo,
+                   MENSUAL, DESTAJO, JORNAL, 1, 1, 1, "AND E.CODEMPLEADO = " & codigo, 0, 0, 0, MDI.ProgressBar1)
+    End Function
+
+    <Fact>
+    Public Sub LiquidacionDelSalidoSeGuardaSeImprimeYSuFormaDePagoCierraYSaldaElPrestamo()
+        EmpleadoSalido(13501, "LIQFINAL")
+        Dim f As LiquidacionFinal = Abrir(Of LiquidacionFinal)(Grupo, "Liquidación Final")
+        Assert.Equal("El Proceso de Generación ha terminado", DescontarPrestamos(13501))
+        f.cmdNuevo.PerformClick()
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Ingrese un Empleado", MDI.lblMensaje.Text)
+        f.TextBox1.Text = "13501"
+        PrestamosTests.Dejar(f.TextBox1)
+        ' The salary of the exit month: 15 days of 3.000.000 / 30; the loan falls due whole.
+        Assert.Equal({"1 1500000 0", "16 0 500000", "16 0 500000"},
+                     CType(f.dgDetalle.DataSource, DataView).Cast(Of DataRowView).Select(Function(r) r("CODIGO") & " " & CDec(r("SUMA")) & " " & CDec(r("RESTA"))).ToArray())
+        f.Fecha5.Text = "20/06/2013"
+        PrestamosTests.Dejar(f.TextBox3)
+        f.TxtMoneda2.Text = "7300"
+        ' Proportional vacations: days × daily.
+        f.TextBox7.Text = "21"
+        PrestamosTests.Dejar(f.TextBox7)
+        f.TxtMoneda3.Text = "5"
+        f.TxtMoneda4.Text = "100000"
+        PrestamosTests.Dejar(f.TxtMoneda4)
+        Assert.Equal(500000D, CDec(f.TxtMoneda5.Text))
+        PrestamosTests.Tecla(f.TxtMoneda5, ChrW(13))
+        Assert.Equal(1000000D, CDec(f.TxtMoneda6.Text))
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        f.Close()
+
+        Dim codigo As Long = CLng(Ejecutar("SELECT MAX(CODLIQUIDACION) FROM LIQUIDACIONSUELDO WHERE CODEMPLEADO = 13501"))
+        Dim liquidacion As New SentLiquidacionFinal.LiquidacionFinal
+        Assert.Equal({"1 1500000", "21 500000", "16 500000", "16 500000"},
+                     liquidacion.DsRecorrerDetalle(codigo).Rows.Cast(Of DataRow).Select(Function(r) r("CODTIPOMOV") & " " & CDec(r("IMPORTE")).ToString("0")).ToArray())
+        ' The vacations line became the employee's movement of the exit month.
+        Assert.Equal(500000D, CDec(Ejecutar("SELECT SUM(MD.IMPORTE) FROM MOVISUELDO M INNER JOIN MOVISUELDODETALLE MD ON M.CODMOVI = MD.CODMOVI " &
+                                            "WHERE MD.CODEMPLEADO = 13501 AND M.CODTIPOMOV = 21 AND M.FECHAMOVI = '15/06/2013'")))
+
+        Dim g As LiquidacionFinal = Abrir(Of LiquidacionFinal)(Grupo, "Liquidación Final")
+        AlAbrirseDialogo(Sub(d)
+                             Dim b As BuscadoresGrilla = d
+                             b.txtBuscar.Text = "LIQFINAL"
+                             b.cmdAceptar.PerformClick()
+                         End Sub)
+        g.cmdBuscar.PerformClick()
+        Assert.Equal("13501", g.TextBox1.Text)
+        Assert.Equal(1000000D, CDec(g.TxtMoneda6.Text))
+        PrestamosTests.Responder(DialogResult.Yes)
+        g.cmdImprimir.PerformClick()
+        Dim recibo As NPOI.SS.UserModel.ISheet = PrestamosTests.Informe().GetSheet("Detalle")
+        Assert.Equal(4, recibo.LastRowNum)
+        Assert.Equal("1000000", PrestamosTests.Celda(recibo, 1, "NETO"))
+
+        ' The payment: one line in cash for the net, in the currency the dialog takes as the settlement's ("GS").
+        Ejecutar("IF NOT EXISTS (SELECT 1 FROM MONEDA WHERE CODMONEDA = 13500) " &
+                 "INSERT INTO MONEDA(CODMONEDA, NUMMONEDA, DESMONEDA, DECIMALES, PRIORIDAD, CODEMPRESA) VALUES (13500, 'GS', 'GUARANIES', 0, 0, 1)")
+        AlAbrirseDialogo(Sub(d)
+                             Dim p As LiquidacionFormaPago = d
+                             p.Fecha2.Text = "20/06/2013"
+                             p.TextBox5.Text = "1"
+                             PrestamosTests.Dejar(p.TextBox5)
+                             p.TextBox24.Text = "GS"
+                             PrestamosTests.Dejar(p.TextBox24)
+                             p.TxtMoneda36.Text = "1"
+                             p.TxtMoneda34.Text = "1"
+                             p.cmdAceptaFormaPago.PerformClick()
+                             p.cmdAceptar.PerformClick()
+                         End Sub)
+        g.cmdforma.PerformClick()
+        Assert.Equal("El Proceso de Generación ha terminado", MDI.lblMensaje.Text)
+        g.Close()
+        Dim pago As Long = CLng(Ejecutar("SELECT CODPAGO FROM LIQUIDACIONFORMAPAGO WHERE CODEMPLEADO = 13501 AND TIPOLIQUIDACION = 7"))
+        Dim lineas As DataTable = New SentLiquidacionFormaPago.LiquidacionFormaPago().DsRecorrerFormasPago(pago)
+        Assert.Equal(1, lineas.Rows.Count)
+        Assert.Equal(1000000D, CDec(lineas.Rows(0)("IMPORTE")))
+        Assert.Equal("20/06/2013", lineas.Rows(0)("FECHAPAGO"))
+        Assert.True(CInt(Ejecutar("SELECT COUNT(*) FROM PROCESOCIERRE WHERE CODEMPLEADO = 13501 AND TIPOCIERRE = 7 AND CODPAGO = @p0", pago)) > 0)
+        ' The close applied the instalments discounted at the exit: nothing is owed any more.
+        Assert.Equal(0D, CDec(Ejecutar("SELECT SUM(SALDOCUOTA) FROM PRESTAMOEMPLEADODETALLE WHERE CODPRESTAMO = 13501")))
+    End Sub
+
+End Class
