@@ -65,6 +65,8 @@ Public Class MDIPrincipal
         Pantalla("Legajos", "Actualizar Salario", Function() New ActualizaSalario)
         Pantalla("Legajos", "Actualizar Sucursal Empleado", Function() New ActualizaSucursal)
         Pantalla("Legajos", "Proceso Sueldo", Function() New ProcesoSueldo)
+        Pantalla("Legajos", "Documentos", Function() New Documentos)
+        Pantalla("Legajos", "Salario - Detalle", Function() New detalleSalario)
         ' Payroll movements, clock imports and corrections
         Pantalla("Movimientos", "Carga de Movimientos", Function() New Movimiento)
         Pantalla("Movimientos", "Importar Movimientos", Function() New ImportarMovimientos)

@@ -44,6 +44,8 @@ Public Module Principal
     Public ADICIONALNOCTUNO, CLIENTES, MUESTRARIO, COMISIONVENTA, COMISIONADMINISTRACION, OTROS, CONTABILIDAD, NEGRO50, NEGRO100 As Long
     ' Suspension concepts that the wages register workbook hands to its data set; no SUELDOCONFIG column sets them.
     Public SUSPENCION, AUSENCIASUSPENCION As Long
+    ' The date format of the screens' Fecha controls; its third character is the date separator.
+    Public FORMATOFECHA As String = "dd/MM/yyyy"
 
     Private Function CaracteresImprimibles() As String
         Dim s As New System.Text.StringBuilder

@@ -644,8 +644,8 @@ Public Class Documentos
     ''' <summary>
     ''' Loads grid row linea into the edit fields. The image bytes are written to a temp file named
     ''' after the employee number, and the file bytes to one named after the employee number and the
-    ''' document code. For example, employee 123 and document 45 give C:\WINDOWS\Temp\123.jpg and
-    ''' C:\WINDOWS\Temp\123-45.rtf.
+    ''' document code, in the system's temporary folder. For example, employee 123 and document 45
+    ''' give 123.jpg and 123-45.rtf there.
     ''' </summary>
     Private Sub CargarLineaDocumento()
         TextBox2.Tag = dtDocumento.Rows.Item(linea).Item("CODIGO")
@@ -661,7 +661,7 @@ Public Class Documentos
             PictureBox1.Image = System.Drawing.Image.FromStream(MemoryFile)
 
             If Not PictureBox1.Image Is Nothing Then
-                direccionImagen = "C:\WINDOWS\Temp\" & TextBox1.Text & ".jpg"
+                direccionImagen = IO.Path.GetTempPath() & TextBox1.Text & ".jpg"
                 direccionTemporal = direccionImagen
 
                 PictureBox1.Image.Save(direccionImagen)
@@ -671,8 +671,8 @@ Public Class Documentos
         End Try
         Try
             datos = CType(dtDocumento.Rows(linea)("ARCHIVO"), Byte())
-            TextBox3.Text = "C:\WINDOWS\Temp\" & TextBox1.Text & "-" & TextBox2.Tag & ".rtf"
-            direccionArchivo = "C:\WINDOWS\Temp\" & TextBox1.Text & "-" & TextBox2.Tag & ".rtf"
+            TextBox3.Text = IO.Path.GetTempPath() & TextBox1.Text & "-" & TextBox2.Tag & ".rtf"
+            direccionArchivo = IO.Path.GetTempPath() & TextBox1.Text & "-" & TextBox2.Tag & ".rtf"
             Dim Fichero As System.IO.FileStream
             ' File.Create overwrites a file already at that path, so reloading the same row
             ' rewrites it.

@@ -7,7 +7,7 @@ Public Class LegajosTests
     Inherits Prueba
 
     ''' <summary>Clicks a picture button (the screens' add and delete images).</summary>
-    Private Shared Sub Clic(ByVal control As Control)
+    Friend Shared Sub Clic(ByVal control As Control)
         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {EventArgs.Empty})
     End Sub
 
@@ -27,7 +27,7 @@ Public Class LegajosTests
     End Sub
 
     ''' <summary>The rows of the report just opened, as its workbook export gives them (column name to text).</summary>
-    Private Shared Function Informe() As List(Of Dictionary(Of String, String))
+    Friend Shared Function Informe() As List(Of Dictionary(Of String, String))
         Dim ver As VerInformes = Application.OpenForms.OfType(Of VerInformes).Last()
         Dim reporte As CrystalDecisions.CrystalReports.Engine.ReportDocument = ver.MyCrystalReportViewer1.ReportSource
         Dim ruta As String = IO.Path.Combine(IO.Path.GetTempPath(), "legajos_" & Guid.NewGuid.ToString("N") & ".xls")

@@ -7,7 +7,7 @@ Public Class RegistrosTests
     Inherits Prueba
 
     ''' <summary>Answers the next save dialog with the file ruta, as a user types it and accepts.</summary>
-    Private Shared Sub GuardarComo(ByVal ruta As String)
+    Friend Shared Sub GuardarComo(ByVal ruta As String)
         AlAbrirseDialogo(Sub(d)
                              Dim nombre As ComboBox = Controles(d).OfType(Of ComboBox).First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList)
                              nombre.Text = ruta
