@@ -46,6 +46,8 @@ Public Module Principal
     Public SUSPENCION, AUSENCIASUSPENCION As Long
     ' 1 when the payments are integrated into the accounts: the payment-forms dialog (LiquidacionFormaPago) then only shows its lines.
     Public Integrado As Integer
+    ' The date format of the screens' Fecha controls; its third character is the date separator.
+    Public FORMATOFECHA As String = "dd/MM/yyyy"
 
     Private Function CaracteresImprimibles() As String
         Dim s As New System.Text.StringBuilder
