@@ -65,4 +65,19 @@ Public Class InicioTests
         otra.Close()
     End Sub
 
+    <Fact>
+    Public Sub FechaYMontoTecleadosLleganComoLosLeeElSql()
+        Dim f As AnticipoSalario = Abrir(Of AnticipoSalario)("Generación", "Generación de Anticipo de Salarios")
+        f.Fecha1.Text = "31/02/2024"
+        PrestamosTests.Dejar(f.Fecha1)
+        Assert.Equal("La fecha 31/02/2024 no es válida, ingrésela como dd/mm/aaaa", MDI.lblMensaje.Text)
+        Assert.Equal("", f.Fecha1.FechaCadena)
+        f.Fecha1.Text = "5/3/24"
+        Assert.Equal("05/03/2024", f.Fecha1.FechaCadena)
+        f.TxtMoneda3.Text = "1500,5"
+        PrestamosTests.Dejar(f.TxtMoneda3)
+        Assert.Equal(1500.5D, CDec(f.TxtMoneda3.TxtMonedaBase))
+        f.Dispose()
+    End Sub
+
 End Class
