@@ -44,6 +44,10 @@ Public Module Principal
     Public ADICIONALNOCTUNO, CLIENTES, MUESTRARIO, COMISIONVENTA, COMISIONADMINISTRACION, OTROS, CONTABILIDAD, NEGRO50, NEGRO100 As Long
     ' Suspension concepts that the wages register workbook hands to its data set; no SUELDOCONFIG column sets them.
     Public SUSPENCION, AUSENCIASUSPENCION As Long
+    ' Concepts of the bank payment sheets and files (IXBEVO salary sheet, ITAU complement); no SUELDOCONFIG column sets them.
+    Public SERVICIOSPERSONALES, OTROSBENEFICIOS, RECARGONOCTURNO As Long
+    ' The name the user logged in with.
+    Public UsuDescripcion As String = ""
 
     Private Function CaracteresImprimibles() As String
         Dim s As New System.Text.StringBuilder

@@ -215,9 +215,9 @@ Public Class RangoPagoComplementoItau
     ''' </summary>
     Private Sub Fuente()
         If DateTimePicker1.Checked = False Then
-            DateTimePicker1.Font = New Font("Microsoft Sans Serif", TAMANO1 + 0.25, FontStyle.Strikeout)
+            DateTimePicker1.Font = New Font("Microsoft Sans Serif", CSng(TAMANO1 + 0.25), FontStyle.Strikeout)
         Else
-            DateTimePicker1.Font = New Font("Microsoft Sans Serif", TAMANO1 + 0.25, FontStyle.Regular)
+            DateTimePicker1.Font = New Font("Microsoft Sans Serif", CSng(TAMANO1 + 0.25), FontStyle.Regular)
         End If
     End Sub
 

@@ -184,9 +184,9 @@ Public Class RangoPagoSalarioSudameris
     ''' </summary>
     Private Sub Fuente()
         If DateTimePicker1.Checked = False Then
-            DateTimePicker1.Font = New Font("Microsoft Sans Serif", CDbl(Principal.TAMANO1) + 0.25, FontStyle.Strikeout)
+            DateTimePicker1.Font = New Font("Microsoft Sans Serif", CSng(CDbl(Principal.TAMANO1) + 0.25), FontStyle.Strikeout)
         Else
-            DateTimePicker1.Font = New Font("Microsoft Sans Serif", CDbl(Principal.TAMANO1) + 0.25, FontStyle.Regular)
+            DateTimePicker1.Font = New Font("Microsoft Sans Serif", CSng(CDbl(Principal.TAMANO1) + 0.25), FontStyle.Regular)
         End If
     End Sub
     Private Sub Texto()

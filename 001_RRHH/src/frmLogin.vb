@@ -79,6 +79,7 @@ Public Class frmLogin
             dr.Close()
         End Try
         CargarEmpresa(empresa, usuario)
+        UsuDescripcion = txtUsuario.Text.Trim
         Dim auditoria As New VelneLin.Auditoria
         auditoria.InsertarLogin(empresa, "RRHH", Now.ToString("dd/MM/yyyy HH:mm:ss"), usuario, nivel, IpMaquina, "", "RRHH")
         DialogResult = DialogResult.OK

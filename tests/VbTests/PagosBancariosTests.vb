@@ -18,7 +18,7 @@ Public Class PagosBancariosTests
 #Region "Datos y ayudas"
 
     ''' <summary>The bank (if not there yet) and a company account in it.</summary>
-    Private Shared Sub Banco(ByVal codigo As Long, ByVal numero As String, ByVal cuenta As String)
+    Friend Shared Sub Banco(ByVal codigo As Long, ByVal numero As String, ByVal cuenta As String)
         Ejecutar("IF NOT EXISTS (SELECT 1 FROM BANCO WHERE NUMBANCO = @p1) INSERT INTO BANCO(CODBANCO, NUMBANCO, DESBANCO, CODEMPRESA) VALUES (@p0, @p1, @p2, 1)",
                  codigo, numero, "BANCO " & numero)
         Ejecutar("INSERT INTO CUENTABANCARIA(CODBANCO, NUMCUENTA, DESCRIPCION, CODEMPRESA, CODMONEDA) " &
@@ -29,7 +29,7 @@ Public Class PagosBancariosTests
     ''' A movement of the given concept on the date, paying each employee (created with the account
     ''' in the given EMPLEADO column) the amount beside them.
     ''' </summary>
-    Private Shared Sub Movimiento(ByVal codigo As Long, ByVal tipo As Long, ByVal fecha As Date, ByVal columnaCuenta As String,
+    Friend Shared Sub Movimiento(ByVal codigo As Long, ByVal tipo As Long, ByVal fecha As Date, ByVal columnaCuenta As String,
                                   ByVal ParamArray empleados() As Object)
         Ejecutar("INSERT INTO MOVISUELDO(CODMOVI, NUMMOVI, FECHAMOVI, CODTIPOMOV, CODEMPRESA, CODMONEDA, COTIZACION1, COTIZACION2, CODSUCURSAL, CODUSUARIO) " &
                  "VALUES (@p0, @p0, @p1, @p2, 1, 1, 1, 1, 1, 1)", codigo, fecha, tipo)
@@ -43,7 +43,7 @@ Public Class PagosBancariosTests
     End Sub
 
     ''' <summary>Raises a control's Validated, as leaving it does.</summary>
-    Private Shared Sub Validar(ByVal control As Control)
+    Friend Shared Sub Validar(ByVal control As Control)
         GetType(Control).GetMethod("OnValidated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, New Object() {EventArgs.Empty})
     End Sub
 
@@ -51,7 +51,7 @@ Public Class PagosBancariosTests
     ''' Answers the next folder or file dialog that a click opens with the path given, as a user who
     ''' picks it and presses OK.
     ''' </summary>
-    Private Shared Sub Responder(ByVal ruta As String)
+    Friend Shared Sub Responder(ByVal ruta As String)
         If respuesta IsNot Nothing Then respuesta.Stop()
         Dim reloj As Timer = NuevoReloj(100)
         respuesta = reloj
@@ -75,14 +75,14 @@ Public Class PagosBancariosTests
         reloj.Start()
     End Sub
 
-    Private Shared Function Carpeta() As String
+    Friend Shared Function Carpeta() As String
         Dim ruta As String = IO.Path.Combine(IO.Path.GetTempPath(), "pagos_" & Guid.NewGuid.ToString("N"))
         IO.Directory.CreateDirectory(ruta)
         Return ruta
     End Function
 
     ''' <summary>The lines of a file the screen wrote, without empty ones.</summary>
-    Private Shared Function LineasDe(ByVal archivo As String) As String()
+    Friend Shared Function LineasDe(ByVal archivo As String) As String()
         Return IO.File.ReadAllLines(archivo).Where(Function(l) l.Trim <> "").ToArray()
     End Function
 
@@ -90,7 +90,7 @@ Public Class PagosBancariosTests
     ''' The sum of a column of the report last shown, read back from its Excel export (the first
     ''' sheet, the column named in its first row).
     ''' </summary>
-    Private Shared Function TotalInforme(ByVal columna As String) As Decimal
+    Friend Shared Function TotalInforme(ByVal columna As String) As Decimal
         Dim ver As VerInformes = Application.OpenForms.OfType(Of VerInformes).LastOrDefault()
         Assert.True(ver IsNot Nothing, "No report shown: " & MDI.lblMensaje.Text)
         Dim informe As ReportDocument = ver.MyCrystalReportViewer1.ReportSource
@@ -101,7 +101,7 @@ Public Class PagosBancariosTests
     End Function
 
     ''' <summary>The sum of the numbers under the cell that holds the header text, in a workbook.</summary>
-    Private Shared Function TotalHoja(ByVal ruta As String, ByVal filaTitulos As Integer, ByVal columna As String) As Decimal
+    Friend Shared Function TotalHoja(ByVal ruta As String, ByVal filaTitulos As Integer, ByVal columna As String) As Decimal
         Using fs As New IO.FileStream(ruta, IO.FileMode.Open, IO.FileAccess.Read)
             Dim hoja As NPOI.SS.UserModel.ISheet = NPOI.SS.UserModel.WorkbookFactory.Create(fs).GetSheetAt(0)
             Dim titulos As NPOI.SS.UserModel.IRow = hoja.GetRow(filaTitulos)
@@ -119,7 +119,7 @@ Public Class PagosBancariosTests
     ''' Fills the screen as the user does: movement date (and number), bank, company account, process
     ''' date a day later, crediting date two days later and the concept, leaving each field.
     ''' </summary>
-    Private Shared Sub Completar(ByVal f As Form, ByVal fecha As Date, ByVal banco As String, ByVal cuenta As String, Optional ByVal numero As String = "")
+    Friend Shared Sub Completar(ByVal f As Form, ByVal fecha As Date, ByVal banco As String, ByVal cuenta As String, Optional ByVal numero As String = "")
         Campo(f, "Fecha1").Text = fecha.ToString("dd/MM/yyyy")
         If numero <> "" Then
             Campo(f, "TextBox2").Text = numero
@@ -140,13 +140,13 @@ Public Class PagosBancariosTests
     End Sub
 
     ''' <summary>A control of the screen by its name, or Nothing.</summary>
-    Private Shared Function Campo(ByVal f As Form, ByVal nombre As String) As Control
+    Friend Shared Function Campo(ByVal f As Form, ByVal nombre As String) As Control
         Dim p As PropertyInfo = f.GetType().GetProperty(nombre, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic)
         Return If(p Is Nothing, Nothing, CType(p.GetValue(f, Nothing), Control))
     End Function
 
     ''' <summary>With a date in place (so that leaving the date says nothing), a bank that is not this screen's.</summary>
-    Private Shared Sub BancoErrado(ByVal f As Form, ByVal fecha As Date, ByVal banco As String, ByVal mensaje As String)
+    Friend Shared Sub BancoErrado(ByVal f As Form, ByVal fecha As Date, ByVal banco As String, ByVal mensaje As String)
         Campo(f, "Fecha1").Text = fecha.ToString("dd/MM/yyyy")
         Campo(f, "TextBox1").Text = banco
         Validar(Campo(f, "TextBox1"))
@@ -154,18 +154,18 @@ Public Class PagosBancariosTests
     End Sub
 
     ''' <summary>The working days of the month, which some control lists ask for.</summary>
-    Private Shared Sub DiasHabiles(ByVal fecha As Date)
+    Friend Shared Sub DiasHabiles(ByVal fecha As Date)
         Ejecutar("INSERT INTO DIASHABILESPORMES(ANUAL, MES, CODDIAS, CODEMPRESA) VALUES (@p0, @p1, 22, 1)", fecha.Year, fecha.Month)
     End Sub
 
     ''' <summary>A cell's value as text (a number as its plain digits, whatever its display format).</summary>
-    Private Shared Function Texto(ByVal c As NPOI.SS.UserModel.ICell) As String
+    Friend Shared Function Texto(ByVal c As NPOI.SS.UserModel.ICell) As String
         If c.CellType = NPOI.SS.UserModel.CellType.Numeric Then Return CDec(c.NumericCellValue).ToString(Globalization.CultureInfo.InvariantCulture)
         Return c.ToString
     End Function
 
     ''' <summary>The text of the cells of a workbook's first sheet, row by row, cells joined by "|".</summary>
-    Private Shared Function Hoja(ByVal ruta As String) As String()
+    Friend Shared Function Hoja(ByVal ruta As String) As String()
         Using fs As New IO.FileStream(ruta, IO.FileMode.Open, IO.FileAccess.Read)
             Dim h As NPOI.SS.UserModel.ISheet = NPOI.SS.UserModel.WorkbookFactory.Create(fs).GetSheetAt(0)
             Dim filas As New List(Of String)

@@ -1,0 +1,90 @@
+Imports P = VbTests.PagosBancariosTests
+
+''' <summary>
+''' The bank payment screens of salaries, complements and vacations, opened from the menu: two
+''' employees with an account in the bank and a month closed by the program's own closing (or its
+''' complement, or a vacation payment movement) give the bank's file with their accounts and net
+''' amounts and a control list with the same total; a wrong bank gives its message. Each test pays
+''' its own month of 2015, so that it sees only its own closing.
+''' </summary>
+Public Class PagosSueldoTests
+    Inherits Prueba
+
+    Private Const Grupo As String = "Pagos bancarios"
+
+#Region "Datos y ayudas"
+
+    ''' <summary>
+    ''' Employees in since the first of the month with the salary given (triples code, account in
+    ''' the EMPLEADO column named, salary).
+    ''' </summary>
+    Private Shared Sub Empleados(ByVal mes As Date, ByVal columnaCuenta As String, ByVal ParamArray empleados() As Object)
+        For i As Integer = 0 To empleados.Length - 1 Step 3
+            Dim codigo As Long = CLng(empleados(i))
+            Empleado(codigo, "EMPLEADO " & codigo, mes, CDec(empleados(i + 2)))
+            Ejecutar("UPDATE EMPLEADO SET " & columnaCuenta & " = @p1 WHERE CODEMPLEADO = @p0", codigo, empleados(i + 1))
+        Next
+    End Sub
+
+    ''' <summary>A movement of the concept on the date, paying the employee the amount (pairs employee, amount).</summary>
+    Private Shared Sub Movimiento(ByVal codigo As Long, ByVal tipo As Long, ByVal fecha As Date, ByVal ParamArray lineas() As Object)
+        Ejecutar("INSERT INTO MOVISUELDO(CODMOVI, NUMMOVI, FECHAMOVI, CODTIPOMOV, CODEMPRESA, CODMONEDA, COTIZACION1, COTIZACION2, CODSUCURSAL, CODUSUARIO) " &
+                 "VALUES (@p0, @p0, @p1, @p2, 1, 1, 1, 1, 1, 1)", codigo, fecha, tipo)
+        For i As Integer = 0 To lineas.Length - 1 Step 2
+            Ejecutar("INSERT INTO MOVISUELDODETALLE(CODMOVIDETALLE, CODMOVI, CODEMPLEADO, IMPORTE, HORAS, CODEMPRESA) VALUES (@p0, @p1, @p2, @p3, 0, 1)",
+                     i + 1, codigo, lineas(i), lineas(i + 1))
+        Next
+    End Sub
+
+    ''' <summary>The month closed as the payment of salaries closes it (TIPOCIERRE 3, P_CIERRE_MENSUAL).</summary>
+    Private Shared Sub Cerrar(ByVal mes As Date)
+        Dim generacion As New MireVia.Generacion
+        Assert.Equal("El Proceso de Generación ha terminado",
+                     CStr(generacion.InsertarprocesocierreMensualOtro(mes.ToString("dd/MM/yyyy"), UltimoDia(mes).ToString("dd/MM/yyyy"), SUELDO, "30", "8", 8, AUSENCIAS,
+                          HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, AGUINALDO, VACACIONES, MENSUAL, DESTAJO, JORNAL, 0, CByte(IPS), 0, 1, "1", "1",
+                          UsuCodigo, EmpCodigo, "", 0, 3, MDI.ProgressBar1)))
+    End Sub
+
+    Private Shared Function UltimoDia(ByVal mes As Date) As Date
+        Return New Date(mes.Year, mes.Month, Date.DaysInMonth(mes.Year, mes.Month))
+    End Function
+
+    ''' <summary>
+    ''' Fills a salary screen for the month as the user does: the month's first and last days, the
+    ''' bank and company account, process and crediting dates and the concept.
+    ''' </summary>
+    Private Shared Sub Completar(ByVal f As Form, ByVal mes As Date, ByVal banco As String, ByVal cuenta As String)
+        P.Completar(f, mes, banco, cuenta)
+        P.Campo(f, "Fecha2").Text = UltimoDia(mes).ToString("dd/MM/yyyy")
+    End Sub
+
+#End Region
+
+    <Fact>
+    Public Sub SalarioContinentalDaElArchivoAplipagoConLosNetosDelCierreYElListadoConElMismoTotal()
+        Ingresar()
+        P.Banco(15001, "CONTI", "001-23-1500100-01")
+        Empleados(#1/1/2015#, "NROCUENTA", 15001, "002-23-7770001-01", 3000000D, 15002, "003-23-7770002-01", 2400000D, 15003, "", 2000000D)
+        Movimiento(15001, ANTICIPO, #1/15/2015#, 15001, 500000D)
+        Cerrar(#1/1/2015#)
+        Dim f As RangoPagoSalario = Abrir(Of RangoPagoSalario)(Grupo, "Proceso - Pago Salario - Continental")
+        P.BancoErrado(f, #1/31/2015#, "ITAU", "El tipo de Banco elegido no corresponde a esta pantalla. Favor verificar, Continental")
+        Completar(f, #1/1/2015#, "CONTI", "001-23-1500100-01")
+        Dim ruta As String = P.Carpeta()
+        P.Responder(ruta)
+        f.cmdbanco.PerformClick()
+        Assert.Equal("Exportación finalizada", MDI.lblMensaje.Text)
+        Dim lineas() As String = P.LineasDe(IO.Path.Combine(ruta, "Aplipago.txt"))
+        Assert.Equal(3, lineas.Length)
+        Assert.StartsWith("00123" & "0001500100" & "001", lineas(0))
+        Assert.Contains("000000004900000" & "03012015" & "00002", lineas(0))
+        Assert.StartsWith("00223" & "0007770001" & "001", lineas(1))
+        Assert.Contains("000000002500000", lineas(1))
+        Assert.StartsWith("00323" & "0007770002" & "001", lineas(2))
+        Assert.Contains("000000002400000", lineas(2))
+        f.cmdcontrol.PerformClick()
+        Assert.Equal(4900000D, P.TotalInforme("IMPORTE"))
+        f.Close()
+    End Sub
+
+End Class
