@@ -15,14 +15,14 @@ Public Class PagosSueldoTests
 #Region "Datos y ayudas"
 
     ''' <summary>
-    ''' Employees in since the first of the month with the salary given (triples code, account in
-    ''' the EMPLEADO column named, salary).
+    ''' Employees in since the first of the month and out on its last day, so that only its closing
+    ''' pays them, with the salary given (triples code, account in the EMPLEADO column named, salary).
     ''' </summary>
     Private Shared Sub Empleados(ByVal mes As Date, ByVal columnaCuenta As String, ByVal ParamArray empleados() As Object)
         For i As Integer = 0 To empleados.Length - 1 Step 3
             Dim codigo As Long = CLng(empleados(i))
             Empleado(codigo, "EMPLEADO " & codigo, mes, CDec(empleados(i + 2)))
-            Ejecutar("UPDATE EMPLEADO SET " & columnaCuenta & " = @p1 WHERE CODEMPLEADO = @p0", codigo, empleados(i + 1))
+            Ejecutar("UPDATE EMPLEADO SET " & columnaCuenta & " = @p1, FECHASALIDA = @p2 WHERE CODEMPLEADO = @p0", codigo, empleados(i + 1), UltimoDia(mes))
         Next
     End Sub
 
@@ -84,6 +84,93 @@ Public Class PagosSueldoTests
         Assert.Contains("000000002400000", lineas(2))
         f.cmdcontrol.PerformClick()
         Assert.Equal(4900000D, P.TotalInforme("IMPORTE"))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SalarioBancoRegionalDaLaPlanillaDeCuentas()
+        Ingresar()
+        P.Banco(15003, "REGIONAL", "5001500")
+        Empleados(#2/1/2015#, "NROCUENTA", 15011, "6101500", 2000000D, 15012, "6201500", 1500000D)
+        Cerrar(#2/1/2015#)
+        Dim f As RangoPagoSalarioRegional = Abrir(Of RangoPagoSalarioRegional)(Grupo, "Proceso - Pago Salario - Banco Regional")
+        P.BancoErrado(f, #2/28/2015#, "NOHAY", "Codigo no existe...Verifique!!!")
+        Completar(f, #2/1/2015#, "REGIONAL", "5001500")
+        Dim hoja As String = IO.Path.Combine(P.Carpeta(), "regional.xls")
+        P.Responder(hoja)
+        f.cmdcontrol.PerformClick()
+        Dim filas() As String = P.Hoja(hoja)
+        Assert.Equal("Numero_de_cuenta|Importe_del_Movimiento|Tipo", filas(0))
+        Assert.Equal(New String() {"6101500|2000000", "6201500|1500000"}, filas.Skip(1).OrderBy(Function(l) l).ToArray())
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SalarioItauDaElArchivoTransferConSuTotal()
+        Ingresar()
+        P.Banco(15005, "ITAU", "3001500")
+        Empleados(#3/1/2015#, "NROCUENTAITAU", 15021, "9201", 1800000D, 15022, "9202", 1200000D)
+        Cerrar(#3/1/2015#)
+        Dim f As RangoPagoSalarioITAU = Abrir(Of RangoPagoSalarioITAU)(Grupo, "Proceso - Pago Salario - ITAU")
+        P.BancoErrado(f, #3/31/2015#, "NOHAY", "Codigo no existe...Verifique!!!")
+        Completar(f, #3/1/2015#, "ITAU", "3001500")
+        f.TextBox4.Text = ""
+        Dim ruta As String = P.Carpeta()
+        P.Responder(ruta)
+        f.cmdbanco.PerformClick()
+        Assert.Equal("Exportación finalizada", MDI.lblMensaje.Text)
+        Dim lineas() As String = P.LineasDe(IO.Path.Combine(ruta, "TRANSFER.txt"))
+        Assert.Equal(3, lineas.Length)
+        Assert.Contains("0000009201CPRUEBA, EMPLEADO 15021", lineas(0))
+        Assert.Contains("000000001800000", lineas(0))
+        Assert.Contains("0000009202CPRUEBA, EMPLEADO 15022", lineas(1))
+        Assert.StartsWith("C", lineas(2))
+        Assert.Contains("000000003000000", lineas(2))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SalarioIxbevoPideLosDiasHabilesYDaLaPlanilla()
+        Ingresar()
+        P.Banco(15006, "IXBEVO", "2001500")
+        Empleados(#4/1/2015#, "NROCUENTA", 15031, "1301", 2200000D, 15032, "1302", 2600000D)
+        Cerrar(#4/1/2015#)
+        Dim f As RangoPagoSalarioIXBEVO = Abrir(Of RangoPagoSalarioIXBEVO)(Grupo, "Proceso - Pago Salario - IXBEVO")
+        P.BancoErrado(f, #4/30/2015#, "NOHAY", "Codigo no existe...Verifique!!!")
+        Completar(f, #4/1/2015#, "IXBEVO", "2001500")
+        f.cmdbanco.PerformClick()
+        Assert.Equal("Debe ingresar la cantidad de días habiles para este periodo de fecha", MDI.lblMensaje.Text)
+        P.DiasHabiles(#4/1/2015#)
+        Dim ruta As String = IO.Path.Combine(P.Carpeta(), "ixbevo.xls")
+        P.Responder(ruta)
+        f.cmdbanco.PerformClick()
+        Dim filas() As String = P.Hoja(ruta)
+        Assert.Equal("NRO_CTA|IMPORTE|NOMBRE|NRO_DOC|CARGO", filas(0))
+        Assert.Equal(New String() {"1301|2200000|PRUEBA, EMPLEADO 15031|15031|", "1302|2600000|PRUEBA, EMPLEADO 15032|15032|"}, filas.Skip(1).ToArray())
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SalarioSudamerisDaElArchivoSueldosYElListadoConElMismoTotal()
+        Ingresar()
+        P.Banco(15007, "SUDA", "4001500")
+        Empleados(#5/1/2015#, "NROCUENTA", 15041, "7301", 1900000D, 15042, "7302", 2100000D)
+        Cerrar(#5/1/2015#)
+        Dim f As RangoPagoSalarioSudameris = Abrir(Of RangoPagoSalarioSudameris)(Grupo, "Proceso - Pago Salario - Sudameris")
+        P.BancoErrado(f, #5/31/2015#, "CONTI", "El tipo de Banco elegido no corresponde a esta pantalla. Favor verificar, Sudameris")
+        Completar(f, #5/1/2015#, "SUDA", "4001500")
+        Dim ruta As String = P.Carpeta()
+        P.Responder(ruta)
+        f.cmdbanco.PerformClick()
+        Assert.Equal("Exportación finalizada", MDI.lblMensaje.Text)
+        Dim lineas() As String = P.LineasDe(IO.Path.Combine(ruta, "SUELDOS20150501.txt"))
+        Assert.Equal(3, lineas.Length)
+        Assert.StartsWith("H;", lineas(0))
+        Assert.Contains(";4000000.00;2;03/05/2015;20150501;", lineas(0))
+        Assert.Contains(";1900000.00;03/05/2015;CTA;7301;", lineas(1))
+        Assert.Contains(";2100000.00;03/05/2015;CTA;7302;", lineas(2))
+        f.cmdcontrol.PerformClick()
+        Assert.Equal(4000000D, P.TotalInforme("IMPORTE"))
         f.Close()
     End Sub
 
