@@ -45,6 +45,19 @@ Public Class PagosSueldoTests
                           UsuCodigo, EmpCodigo, "", 0, 3, MDI.ProgressBar1)))
     End Sub
 
+    ''' <summary>
+    ''' The complement of the month's closing, as the payment of a complement closes it (TIPOCIERRE
+    ''' 4, P_CIERRE_COMPLEMENTO): what the month's movements owe beyond what its closing paid.
+    ''' </summary>
+    Private Shared Sub Complementar(ByVal mes As Date)
+        Dim cierre As Long = CLng(Ejecutar("SELECT MAX(CODCIERRE) FROM PROCESOCIERRE WHERE TIPOCIERRE = 3 AND FECHADESDE = @p0", mes))
+        Dim generacion As New MireVia.Generacion
+        Assert.Equal("El Proceso de Generación ha terminado",
+                     CStr(generacion.InsertarprocesocierreComplemento(mes.ToString("dd/MM/yyyy"), UltimoDia(mes).ToString("dd/MM/yyyy"), SUELDO, "30", "8", 8, AUSENCIAS,
+                          HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, AGUINALDO, VACACIONES, MENSUAL, DESTAJO, JORNAL, 0, CByte(IPS), 0, 1, "1", "1",
+                          UsuCodigo, EmpCodigo, "", 0, 4, cierre, MDI.ProgressBar1)))
+    End Sub
+
     Private Shared Function UltimoDia(ByVal mes As Date) As Date
         Return New Date(mes.Year, mes.Month, Date.DaysInMonth(mes.Year, mes.Month))
     End Function
@@ -171,6 +184,85 @@ Public Class PagosSueldoTests
         Assert.Contains(";2100000.00;03/05/2015;CTA;7302;", lineas(2))
         f.cmdcontrol.PerformClick()
         Assert.Equal(4000000D, P.TotalInforme("IMPORTE"))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ComplementoContinentalPagaLoQueElMesDebeMasAllaDeSuCierre()
+        Ingresar()
+        P.Banco(15001, "CONTI", "001-23-1500100-01")
+        Empleados(#6/1/2015#, "NROCUENTA", 15051, "002-23-7770051-01", 2000000D, 15052, "003-23-7770052-01", 2000000D)
+        Cerrar(#6/1/2015#)
+        Movimiento(15051, HORASEXTRASNORMALES, #6/20/2015#, 15051, 200000D, 15052, 300000D)
+        Complementar(#6/1/2015#)
+        Dim f As RangoPagoComplemento = Abrir(Of RangoPagoComplemento)(Grupo, "Proceso - Pago Complemento Mensual - Continental")
+        P.BancoErrado(f, #6/30/2015#, "ITAU", "El tipo de Banco elegido no corresponde a esta pantalla. Favor verificar, Continental")
+        Completar(f, #6/1/2015#, "CONTI", "001-23-1500100-01")
+        Dim ruta As String = P.Carpeta()
+        P.Responder(ruta)
+        f.cmdbanco.PerformClick()
+        Assert.Equal("Exportación finalizada", MDI.lblMensaje.Text)
+        Dim lineas() As String = P.LineasDe(IO.Path.Combine(ruta, "Aplipago.txt"))
+        Assert.Equal(3, lineas.Length)
+        Assert.Contains("000000000500000" & "03062015" & "00002", lineas(0))
+        Assert.StartsWith("00223" & "0007770051" & "001", lineas(1))
+        Assert.Contains("000000000200000", lineas(1))
+        Assert.StartsWith("00323" & "0007770052" & "001", lineas(2))
+        Assert.Contains("000000000300000", lineas(2))
+        f.cmdcontrol.PerformClick()
+        Assert.Equal(500000D, P.TotalInforme("IMPORTE"))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ComplementoItauDaElArchivoTransferYLaPlanillaConElMismoTotal()
+        Ingresar()
+        P.Banco(15005, "ITAU", "3001500")
+        Empleados(#7/1/2015#, "NROCUENTAITAU", 15061, "9261", 2000000D, 15062, "9262", 2000000D)
+        Cerrar(#7/1/2015#)
+        Movimiento(15061, HORASEXTRASNORMALES, #7/20/2015#, 15061, 250000D, 15062, 150000D)
+        Complementar(#7/1/2015#)
+        Dim f As RangoPagoComplementoItau = Abrir(Of RangoPagoComplementoItau)(Grupo, "Proceso - Pago Complemento ITAU")
+        P.BancoErrado(f, #7/31/2015#, "CONTI", "El tipo de Banco elegido no corresponde a esta pantalla. Favor verificar, ITAU")
+        Completar(f, #7/1/2015#, "ITAU", "3001500")
+        Dim ruta As String = P.Carpeta()
+        P.Responder(ruta)
+        f.cmdbanco.PerformClick()
+        Assert.Equal("Exportación finalizada", MDI.lblMensaje.Text)
+        Dim lineas() As String = P.LineasDe(IO.Path.Combine(ruta, "TRANSFER.txt"))
+        Assert.Equal(2, lineas.Length)
+        Assert.StartsWith("D01", lineas(0))
+        Assert.Contains("0000009261CPRUEBA, EMPLEADO 15061", lineas(0))
+        Assert.Contains("000000000250000", lineas(0))
+        Assert.Contains("0000009262CPRUEBA, EMPLEADO 15062", lineas(1))
+        Assert.Contains("000000000150000", lineas(1))
+        f.cmdcontrol.PerformClick()
+        Assert.Equal(400000D, P.TotalInforme("IMPORTE"))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ComplementoSudamerisDaElArchivoComplementoYElListadoConElMismoTotal()
+        Ingresar()
+        P.Banco(15007, "SUDA", "4001500")
+        Empleados(#8/1/2015#, "NROCUENTA", 15071, "7371", 2000000D, 15072, "7372", 2000000D)
+        Cerrar(#8/1/2015#)
+        Movimiento(15071, HORASEXTRASNORMALES, #8/20/2015#, 15071, 120000D, 15072, 180000D)
+        Complementar(#8/1/2015#)
+        Dim f As RangoPagoComplementoSudameris = Abrir(Of RangoPagoComplementoSudameris)(Grupo, "Proceso - Pago Complemento Mensual - Sudameris")
+        P.BancoErrado(f, #8/31/2015#, "CONTI", "El tipo de Banco elegido no corresponde a esta pantalla. Favor verificar, Sudameris")
+        Completar(f, #8/1/2015#, "SUDA", "4001500")
+        Dim ruta As String = P.Carpeta()
+        P.Responder(ruta)
+        f.cmdbanco.PerformClick()
+        Assert.Equal("Exportación finalizada", MDI.lblMensaje.Text)
+        Dim lineas() As String = P.LineasDe(IO.Path.Combine(ruta, "COMPLEMENTO20150801.txt"))
+        Assert.Equal(3, lineas.Length)
+        Assert.Contains(";300000.00;2;03/08/2015;20150801;", lineas(0))
+        Assert.Contains(";120000.00;03/08/2015;CTA;7371;", lineas(1))
+        Assert.Contains(";180000.00;03/08/2015;CTA;7372;", lineas(2))
+        f.cmdcontrol.PerformClick()
+        Assert.Equal(300000D, P.TotalInforme("IMPORTE"))
         f.Close()
     End Sub
 
