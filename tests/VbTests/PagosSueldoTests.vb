@@ -266,4 +266,45 @@ Public Class PagosSueldoTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub VacacionesContinentalDaElArchivoWebYElListadoConElMismoTotal()
+        Ingresar()
+        P.Banco(15001, "CONTI", "001-23-1500100-01")
+        P.Movimiento(15081, PAGOVACACIONES, #10/15/2015#, "NROCUENTA", 15081, "004-23-7770081-02", 1000000D, 15082, "004-23-7770082-02", 800000D)
+        Dim f As RangoPagoVacacionesContinental = Abrir(Of RangoPagoVacacionesContinental)(Grupo, "Acreditación Vacaciones por Bco Continental")
+        P.BancoErrado(f, #10/1/2015#, "NOHAY", "Codigo no existe...Verifique!!!")
+        Completar(f, #10/1/2015#, "CONTI", "001-23-1500100-01")
+        f.TextBox2.Text = "15081"
+        f.TextBox3.Text = "15082"
+        Dim ruta As String = P.Carpeta()
+        P.Responder(ruta)
+        f.cmdWeb.PerformClick()
+        Assert.Equal("Exportación finalizada", MDI.lblMensaje.Text)
+        Assert.Equal(New String() {"""15081"",""004777008102"",""PAGO VACACIONES"",""1000000.00"",""NO""", """15082"",""004777008202"",""PAGO VACACIONES"",""800000.00"",""NO"""},
+                     P.LineasDe(IO.Path.Combine(ruta, "Webpago.txt")))
+        f.cmdcontrol.PerformClick()
+        Assert.Equal(1800000D, P.TotalInforme("IMPORTE"))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub VacacionesIxbevoDaLaPlanillaDeLosPagosDeVacaciones()
+        Ingresar()
+        P.Banco(15006, "IXBEVO", "2001500")
+        P.Movimiento(15091, PAGOVACACIONES, #11/16/2015#, "NROCUENTA", 15091, "1391", 650000D, 15092, "1392", 350000D)
+        Dim f As RangoVacacionesIXBEVO = Abrir(Of RangoVacacionesIXBEVO)(Grupo, "Proceso - Pago Vacaciones - IXBEVO")
+        P.BancoErrado(f, #11/30/2015#, "NOHAY", "Codigo no existe...Verifique!!!")
+        Completar(f, #11/1/2015#, "IXBEVO", "2001500")
+        f.TextBox3.Text = "15091"
+        f.TextBox2.Text = "15092"
+        P.DiasHabiles(#11/1/2015#)
+        Dim ruta As String = IO.Path.Combine(P.Carpeta(), "vacaciones.xls")
+        P.Responder(ruta)
+        f.cmdbanco.PerformClick()
+        Dim filas() As String = P.Hoja(ruta)
+        Assert.Equal("NRO_CTA|IMPORTE|NOMBRE|NRO_DOC|CARGO", filas(0))
+        Assert.Equal(New String() {"1391|650000|PRUEBA, EMPLEADO 15091|15091|", "1392|350000|PRUEBA, EMPLEADO 15092|15092|"}, filas.Skip(1).ToArray())
+        f.Close()
+    End Sub
+
 End Class
