@@ -118,6 +118,7 @@ Public Class MDIPrincipal
         Pantalla("Pagos bancarios", "Proceso - Pago Salario - Sudameris", Function() New RangoPagoSalarioSudameris)
         Pantalla("Pagos bancarios", "Proceso - Pago Complemento Mensual - Continental", Function() New RangoPagoComplemento)
         Pantalla("Pagos bancarios", "Proceso - Pago Complemento ITAU", Function() New RangoPagoComplementoItau)
+        Pantalla("Pagos bancarios", "Proceso - Pago Complemento Mensual - Banco Familiar", Function() New RangoPagoComplementoBancoFamiliar)
         Pantalla("Pagos bancarios", "Proceso - Pago Complemento Mensual - Sudameris", Function() New RangoPagoComplementoSudameris)
         Pantalla("Pagos bancarios", "Acreditación Vacaciones por Bco Continental", Function() New RangoPagoVacacionesContinental)
         Pantalla("Pagos bancarios", "Proceso - Pago Vacaciones - IXBEVO", Function() New RangoVacacionesIXBEVO)

@@ -280,7 +280,7 @@ Partial Public Class RangoPagoComplementoBancoFamiliar
 
         Dim ruta As String = ""
         ' A cancelled dialog leaves ruta empty, and the export stops below.
-        If dlExportar.ShowDialog = Windows.Forms.DialogResult.OK Then
+        If dlExportar.ShowDialog = DialogResult.OK Then
             ruta = dlExportar.FileName
         End If
         If String.IsNullOrEmpty(ruta) Then

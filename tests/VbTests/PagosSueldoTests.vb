@@ -307,4 +307,27 @@ Public Class PagosSueldoTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub ComplementoBancoFamiliarDaLaPlanillaExcelYLaSolicitudConElMismoTotal()
+        Ingresar()
+        P.Banco(15002, "FAMI", "7001500")
+        Empleados(#9/1/2015#, "NROCUENTAFAMILIAR", 15101, "8201", 2000000D, 15102, "8202", 2000000D)
+        Cerrar(#9/1/2015#)
+        Movimiento(15101, HORASEXTRASNORMALES, #9/20/2015#, 15101, 400000D, 15102, 100000D)
+        Complementar(#9/1/2015#)
+        Dim f As RangoPagoComplementoBancoFamiliar = Abrir(Of RangoPagoComplementoBancoFamiliar)(Grupo, "Proceso - Pago Complemento Mensual - Banco Familiar")
+        P.BancoErrado(f, #9/30/2015#, "CONTI", "El tipo de Banco elegido no corresponde a esta pantalla. Favor verificar, Grupo Ventisca")
+        Completar(f, #9/1/2015#, "FAMI", "7001500")
+        Dim ruta As String = IO.Path.Combine(P.Carpeta(), "familiar.xls")
+        P.Responder(ruta)
+        f.cmdcontrol.PerformClick()
+        Dim filas() As String = P.Hoja(ruta)
+        Assert.Contains(filas, Function(l) l.StartsWith("CI|15101|PRUEBA, EMPLEADO 15101|400000"))
+        Assert.Contains(filas, Function(l) l.StartsWith("CI|15102|PRUEBA, EMPLEADO 15102|100000"))
+        Assert.Contains(filas, Function(l) l.Contains("la suma de Gs.  500000"))
+        f.cmdGenerar.PerformClick()
+        Assert.Equal(500000D, P.TotalInforme("TOTAL"))
+        f.Close()
+    End Sub
+
 End Class
