@@ -36,13 +36,16 @@ Public Class PagosSueldoTests
         Next
     End Sub
 
-    ''' <summary>The month closed as the payment of salaries closes it (TIPOCIERRE 3, P_CIERRE_MENSUAL).</summary>
-    Private Shared Sub Cerrar(ByVal mes As Date)
+    ''' <summary>
+    ''' The month closed by P_CIERRE_MENSUAL: as the payment of salaries closes it (TIPOCIERRE 3), or
+    ''' with tipo 1 as the closing of the period does.
+    ''' </summary>
+    Private Shared Sub Cerrar(ByVal mes As Date, Optional ByVal tipo As Integer = 3)
         Dim generacion As New MireVia.Generacion
         Assert.Equal("El Proceso de Generación ha terminado",
                      CStr(generacion.InsertarprocesocierreMensualOtro(mes.ToString("dd/MM/yyyy"), UltimoDia(mes).ToString("dd/MM/yyyy"), SUELDO, "30", "8", 8, AUSENCIAS,
                           HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, AGUINALDO, VACACIONES, MENSUAL, DESTAJO, JORNAL, 0, CByte(IPS), 0, 1, "1", "1",
-                          UsuCodigo, EmpCodigo, "", 0, 3, MDI.ProgressBar1)))
+                          UsuCodigo, EmpCodigo, "", 0, tipo, MDI.ProgressBar1)))
     End Sub
 
     ''' <summary>
@@ -327,6 +330,28 @@ Public Class PagosSueldoTests
         Assert.Contains(filas, Function(l) l.Contains("la suma de Gs.  500000"))
         f.cmdGenerar.PerformClick()
         Assert.Equal(500000D, P.TotalInforme("TOTAL"))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SalarioDeUnPeriodoYaCerradoDaElListadoPeroNoElArchivo()
+        Ingresar()
+        P.Banco(15001, "CONTI", "001-23-1500100-01")
+        Empleados(#12/1/2015#, "NROCUENTA", 15111, "002-23-7770111-01", 1700000D)
+        Cerrar(#12/1/2015#, 1)
+        Dim f As RangoPagoSalario = Abrir(Of RangoPagoSalario)(Grupo, "Proceso - Pago Salario - Continental")
+        Completar(f, #12/1/2015#, "CONTI", "001-23-1500100-01")
+        Dim aviso As String = ""
+        AlAbrirseDialogo(Sub(d)
+                             aviso = CStr(d.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(d))
+                             d.DialogResult = DialogResult.OK
+                         End Sub)
+        Dim ruta As String = P.Carpeta()
+        f.cmdbanco.PerformClick()
+        Assert.Contains("Pertenece a un Liquidacion cerrada", aviso)
+        Assert.False(IO.File.Exists(IO.Path.Combine(ruta, "Aplipago.txt")))
+        f.cmdcontrol.PerformClick()
+        Assert.Equal(1700000D, P.TotalInforme("IMPORTE"))
         f.Close()
     End Sub
 
