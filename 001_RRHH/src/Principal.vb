@@ -48,6 +48,10 @@ Public Module Principal
     Public Integrado As Integer
     ' The date format of the screens' Fecha controls; its third character is the date separator.
     Public FORMATOFECHA As String = "dd/MM/yyyy"
+    ' Concepts of the bank payment sheets and files (IXBEVO salary sheet, ITAU complement); no SUELDOCONFIG column sets them.
+    Public SERVICIOSPERSONALES, OTROSBENEFICIOS, RECARGONOCTURNO As Long
+    ' The name the user logged in with.
+    Public UsuDescripcion As String = ""
 
     Private Function CaracteresImprimibles() As String
         Dim s As New System.Text.StringBuilder
