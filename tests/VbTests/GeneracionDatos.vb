@@ -30,8 +30,8 @@ Public Module GeneracionDatos
     Public Sub Movimiento(ByVal tipo As Long, ByVal fecha As Date, ByVal empleado As Long, ByVal importe As Decimal)
         Ejecutar("INSERT INTO MOVISUELDO(CODMOVI, NUMMOVI, CODTIPOMOV, FECHAMOVI, CODMONEDA, COTIZACION1, COTIZACION2, TIPO, CODEMPRESA) " &
                  "SELECT ISNULL(MAX(CODMOVI), 0) + 1, ISNULL(MAX(CODMOVI), 0) + 1, @p0, @p1, 1, 1, 1, 1, 1 FROM MOVISUELDO", tipo, fecha)
-        Ejecutar("INSERT INTO MOVISUELDODETALLE(CODMOVIDETALLE, CODMOVI, CODEMPLEADO, IMPORTE, HORAS, DIAS, CODEMPRESA) " &
-                 "SELECT 1, MAX(CODMOVI), @p0, @p1, 0, 0, 1 FROM MOVISUELDO", empleado, importe)
+        Ejecutar("INSERT INTO MOVISUELDODETALLE(CODMOVIDETALLE, CODMOVI, CODEMPLEADO, IMPORTE, HORAS, DIAS, OBSERVACION, CODEMPRESA) " &
+                 "SELECT 1, MAX(CODMOVI), @p0, @p1, 0, 0, '', 1 FROM MOVISUELDO", empleado, importe)
     End Sub
 
 End Module

@@ -25,8 +25,8 @@ Public Class LiquidacionTests
             Dim codmovi As Integer = 16000 + i
             Ejecutar("INSERT INTO MOVISUELDO(CODMOVI, NUMMOVI, FECHAMOVI, CODTIPOMOV, COTIZACION1, COTIZACION2, CODMONEDA, CODEMPRESA, CODSUCURSAL, CODUSUARIO) " &
                      "VALUES (@p0, @p0, @p1, @p2, 1, 1, 1, 1, 16, 1)", codmovi, #10/15/2016#, movimientos(i, 0))
-            Ejecutar("INSERT INTO MOVISUELDODETALLE(CODMOVI, CODMOVIDETALLE, CODEMPLEADO, IMPORTE, HORAS, CODEMPRESA) VALUES (@p0, 1, 16001, @p1, 0, 1)", codmovi, movimientos(i, 1))
-            Ejecutar("INSERT INTO MOVISUELDODETALLE(CODMOVI, CODMOVIDETALLE, CODEMPLEADO, IMPORTE, HORAS, CODEMPRESA) VALUES (@p0, 2, 16002, @p1, 0, 1)", codmovi, movimientos(i, 2))
+            Ejecutar("INSERT INTO MOVISUELDODETALLE(CODMOVI, CODMOVIDETALLE, CODEMPLEADO, IMPORTE, HORAS, DIAS, OBSERVACION, CODEMPRESA) VALUES (@p0, 1, 16001, @p1, 0, 0, '', 1)", codmovi, movimientos(i, 1))
+            Ejecutar("INSERT INTO MOVISUELDODETALLE(CODMOVI, CODMOVIDETALLE, CODEMPLEADO, IMPORTE, HORAS, DIAS, OBSERVACION, CODEMPRESA) VALUES (@p0, 2, 16002, @p1, 0, 0, '', 1)", codmovi, movimientos(i, 2))
         Next
         Dim generacion As New MireVia.Generacion
         Assert.Equal("El Proceso de Generación ha terminado",

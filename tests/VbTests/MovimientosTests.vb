@@ -117,18 +117,19 @@ Public Class MovimientosTests
         f.TextBox3.Text = "18"
         Validar(f.TextBox3)
         Assert.Equal("SANCIONES", f.Label2.Text)
-        f.Fecha1.Text = Today.ToString("dd/MM/yyyy")
+        Dim fecha As Date = Today
+        f.Fecha1.Text = fecha.ToString("dd/MM/yyyy")
         f.TextBox2.Text = Libro("SANCIONES", New Object() {"10011", "DORA", 70000}, New Object() {"10012", "ELIAS", 45000})
         f.Btn_refrescar.PerformClick()
         Assert.Equal("2", f.Lbl_TotalMarcaciones.Text)
         Dim antes As Long = Principal.funcion.Maximo("CODMOVI", "MOVISUELDO")
-        ' Without a rate of the second currency nothing is imported.
-        Dim sinCotizacion As Boolean = Principal.funcion.Validar_Tabla("CODMONEDA", "COTIZACION", "CODMONEDA", "2", EmpCodigo) = 0
+        ' Without a rate of the second currency on or before the date nothing is imported.
+        Dim sinCotizacion As Boolean = CInt(Ejecutar("SELECT COUNT(*) FROM COTIZACION WHERE CODEMPRESA = 1 AND CODMONEDA = 2 AND FECHAMOVIMIENTO <= @p0", fecha)) = 0
         If sinCotizacion Then
             f.cmdProcesar.PerformClick()
             Assert.Equal("Verifique la moneda predeterminada", MDI.lblMensaje.Text)
             Assert.Equal(antes, Principal.funcion.Maximo("CODMOVI", "MOVISUELDO"))
-            Ejecutar("INSERT INTO COTIZACION(CODEMPRESA, CODMONEDA, FECHAMOVIMIENTO, FACTORVENTA, FACTORCOBRO) VALUES (1, 2, '01/01/2000', 7500, 7400)")
+            Ejecutar("INSERT INTO COTIZACION(CODEMPRESA, CODMONEDA, FECHAMOVIMIENTO, FACTORVENTA, FACTORCOBRO) VALUES (1, 2, @p0, 7500, 7400)", fecha)
             Dialogos.Clear()
         End If
         f.cmdProcesar.PerformClick()

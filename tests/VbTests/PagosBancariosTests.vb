@@ -37,7 +37,7 @@ Public Class PagosBancariosTests
             Dim codigoEmpleado As Long = CLng(empleados(i))
             Empleado(codigoEmpleado, "EMPLEADO " & codigoEmpleado, New Date(2020, 1, 1), 3000000D)
             Ejecutar("UPDATE EMPLEADO SET " & columnaCuenta & " = @p1 WHERE CODEMPLEADO = @p0", codigoEmpleado, empleados(i + 1))
-            Ejecutar("INSERT INTO MOVISUELDODETALLE(CODMOVIDETALLE, CODMOVI, CODEMPLEADO, IMPORTE, CODEMPRESA) VALUES (@p0, @p1, @p0, @p2, 1)",
+            Ejecutar("INSERT INTO MOVISUELDODETALLE(CODMOVIDETALLE, CODMOVI, CODEMPLEADO, IMPORTE, HORAS, DIAS, OBSERVACION, CODEMPRESA) VALUES (@p0, @p1, @p0, @p2, 0, 0, '', 1)",
                      codigoEmpleado, codigo, empleados(i + 2))
         Next
     End Sub
