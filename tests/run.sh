@@ -17,7 +17,8 @@ for i in $(seq 1 60); do (echo > /dev/tcp/127.0.0.1/$port) 2>/dev/null && break;
 runner=$(find ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48 -name xunit.console.exe | head -1)
 status=0
 for t in tests/VbTests/bin/Release/net48/VbTests.dll tests/CsTests/bin/Release/net48/CsTests.dll; do
-  xvfb-run -a -s "-screen 0 1024x768x24" mono "$runner" "$t" -noshadow -parallel none -xml "$work/$(basename "$t").xml" "$@" || status=1
+  mkdir -p "$work/home"   # Mono's file dialogs keep their last folder under HOME: each run starts clean
+  HOME="$work/home" xvfb-run -a -s "-screen 0 1024x768x24" mono "$runner" "$t" -noshadow -parallel none -xml "$work/$(basename "$t").xml" "$@" || status=1
 done
 python3 - "$work" <<'PY'
 import glob, sys, xml.etree.ElementTree as ET
