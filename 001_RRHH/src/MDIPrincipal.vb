@@ -123,6 +123,7 @@ Public Class MDIPrincipal
         Pantalla("Liquidación de sueldos", "Resumen - Liquidación de Salario - Cuenta Contable", Function() New RangoPlanillaSueldoCuentadetalladoresumido)
         Pantalla("Liquidación de sueldos", "Resumen - Liquidación de Salario - Cuenta Contable - Por Tipo de Salario", Function() New RangoPlanillaSueldoCuentaPorTipoSalario)
         Pantalla("Liquidación de sueldos", "Planilla de Cuota Social", Function() New RangoPlanillaCuotaSocial)
+        Pantalla("Liquidación de sueldos", "Planilla - Aguinaldo", Function() New RangoPlanillaAguinaldo1TXT)
         Pantalla("Liquidación de sueldos", "Planilla de Premios-Adelantos", Function() New PlanillaPremiosAdelantos)
         Pantalla("Liquidación de sueldos", "PLANILLA DE PREMIOS E INCENTIVOS", Function() New PlanillaPremiosIncentivos)
         Pantalla("Liquidación de sueldos", "Impresión de Recibos", Function() New RangoImpresion)

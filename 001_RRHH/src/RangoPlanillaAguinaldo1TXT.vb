@@ -223,6 +223,7 @@ Public Class RangoPlanillaAguinaldo1TXT
             incluyeEmpSalida = 3
         End If
 
+        reporte = New Reportes.InfPlanillaAguinaldoFify
         ' Each range end is passed as its code, a space, then its description, for display on the
         ' report. An empty box and an empty label still send a single space.
         reporte.SetDataSource(informe.InfPlanillaAguinaldoTXT(Fecha1.FechaCadena, Fecha2.FechaCadena, _

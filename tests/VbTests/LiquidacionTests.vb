@@ -46,7 +46,7 @@ Public Class LiquidacionTests
     End Function
 
     ''' <summary>Clicks the button and reads back the Detalle sheet of the report shown.</summary>
-    Private Function Informe(ByVal f As Form, ByVal boton As String) As DataTable
+    Friend Shared Function Informe(ByVal f As Form, ByVal boton As String) As DataTable
         Dim antes As Integer = Application.OpenForms.OfType(Of VerInformes).Count
         CType(Campo(f, boton), Button).PerformClick()
         Application.DoEvents()
@@ -104,7 +104,7 @@ Public Class LiquidacionTests
     End Function
 
     ''' <summary>A control of the screen by its field name (the designer's Friend WithEvents).</summary>
-    Private Shared Function Campo(ByVal f As Form, ByVal nombre As String) As Control
+    Friend Shared Function Campo(ByVal f As Form, ByVal nombre As String) As Control
         Return CType(f.GetType().GetProperty(nombre, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or
                      Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.IgnoreCase).GetValue(f), Control)
     End Function
