@@ -1,0 +1,53 @@
+''' <summary>
+''' The clock markings import of SentMovimiento.ImportarMovi, called as its code calls it: a text
+''' file of markings of two employees (10511 and 10512, Monday 4 January 2010) is bulk-loaded,
+''' turned into the day's hours by movement, and the revert removes both. The import screen
+''' (ImportarMovimientos) reaches none of this: the handler that runs the markings has no button
+''' and its Revertir button's handler is empty.
+''' </summary>
+Public Class MarcacionesTests
+    Inherits Prueba
+
+    Private Const DIA As String = "04/01/2010"
+
+    Private Shared Function Horas(ByVal codempleado As Long) As String
+        Dim dt As New DataTable
+        Using cn As SqlClient.SqlConnection = New BD.ABD().Abrir()
+            Using da As New SqlClient.SqlDataAdapter("SELECT CODMOVI, CANTIDADMINUTOS FROM HORAIMPORTACIONDIARIO WHERE CODEMPLEADO = " & codempleado & " ORDER BY CODMOVI", cn)
+                da.Fill(dt)
+            End Using
+        End Using
+        Return String.Join(";", dt.Rows.Cast(Of DataRow).Select(Function(r) CDec(r(0)).ToString("0") & "=" & CDec(r(1)).ToString("0")))
+    End Function
+
+    <Fact>
+    Public Sub UnArchivoDeMarcacionesDeDosEmpleadosDaSusHorasYLaReversionLasQuita()
+        Ingresar()
+        For Each codigo As Long In {10511, 10512}
+            Empleado(codigo, "RELOJ", #1/1/2009#, 3000000D)
+            Ejecutar("INSERT INTO HORARIO(CODHORARIO, CODEMPLEADO, CODEMPRESA, FECHADESDE, HORASLABORALES, ENTRADAAM, SALIDAAM, ENTRADAPM, SALIDAPM) " &
+                     "VALUES (@p0, @p0, 1, '01/01/2010', 8, '01/01/1900 07:00', '01/01/1900 11:00', '01/01/1900 12:00', '01/01/1900 16:00')", codigo)
+        Next
+        ' One line a marking: employee, date and time, not processed, remark, kind, user, date written, company.
+        Dim carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), "reloj_" & Guid.NewGuid.ToString("N")) & IO.Path.DirectorySeparatorChar
+        IO.Directory.CreateDirectory(carpeta)
+        IO.File.WriteAllText(carpeta & "marcaciones.txt", String.Join(vbLf, {
+            "10511" & vbTab & DIA & " 07:30" & vbTab & "0" & vbTab & vbTab & "0" & vbTab & "1" & vbTab & DIA & vbTab & "1",
+            "10511" & vbTab & DIA & " 16:00" & vbTab & "0" & vbTab & vbTab & "0" & vbTab & "1" & vbTab & DIA & vbTab & "1",
+            "10512" & vbTab & DIA & " 07:00" & vbTab & "0" & vbTab & vbTab & "0" & vbTab & "1" & vbTab & DIA & vbTab & "1",
+            "10512" & vbTab & DIA & " 17:00" & vbTab & "0" & vbTab & vbTab & "0" & vbTab & "1" & vbTab & DIA & vbTab & "1"}) & vbLf)
+
+        Dim importar As New SentMovimiento.ImportarMovi
+        Assert.Equal(4, importar.importarTxt("marcaciones.txt", carpeta))
+        Dim hallazgos As DataTable = importar.ImportarMarcaciones(IpMaquina, EmpCodigo, UsuCodigo, LLEGADASTARDIAS, HORASEXTRASNORMALES, AUSENCIAS)
+        Dim filas As Long() = importar.ImportarMarcacionesDiarias(hallazgos, DIA, DIA, SucCodigo, EmpCodigo, UsuCodigo)
+        Assert.Equal(2L, filas(0))
+        Assert.Equal(LLEGADASTARDIAS & "=30", Horas(10511))
+        Assert.Equal(HORASEXTRASNORMALES & "=60", Horas(10512))
+
+        Assert.True(importar.revertirMovimientosImportados(DIA, "", EmpCodigo, UsuCodigo, "") > 0)
+        Assert.Equal("", Horas(10511) & Horas(10512))
+        Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM MARCACIONTXT WHERE CODIGOEMPLEADO IN (10511, 10512)")))
+    End Sub
+
+End Class
