@@ -28,8 +28,8 @@ Public Class AguinaldoTxtTests
             Dim codmovi As Integer = 10500 + i
             Ejecutar("INSERT INTO MOVISUELDO(CODMOVI, NUMMOVI, FECHAMOVI, CODTIPOMOV, COTIZACION1, COTIZACION2, CODMONEDA, CODEMPRESA, CODSUCURSAL, CODUSUARIO) " &
                      "VALUES (@p0, @p0, @p1, @p2, 1, 1, 1, 1, 1, 1)", codmovi, #12/15/2010#, movimientos(i, 0))
-            Ejecutar("INSERT INTO MOVISUELDODETALLE(CODMOVI, CODMOVIDETALLE, CODEMPLEADO, IMPORTE, HORAS, CODEMPRESA) VALUES (@p0, 1, 10501, @p1, 0, 1)", codmovi, movimientos(i, 1))
-            Ejecutar("INSERT INTO MOVISUELDODETALLE(CODMOVI, CODMOVIDETALLE, CODEMPLEADO, IMPORTE, HORAS, CODEMPRESA) VALUES (@p0, 2, 10502, @p1, 0, 1)", codmovi, movimientos(i, 2))
+            Ejecutar("INSERT INTO MOVISUELDODETALLE(CODMOVI, CODMOVIDETALLE, CODEMPLEADO, IMPORTE, HORAS, DIAS, OBSERVACION, CODEMPRESA) VALUES (@p0, 1, 10501, @p1, 0, 0, '', 1)", codmovi, movimientos(i, 1))
+            Ejecutar("INSERT INTO MOVISUELDODETALLE(CODMOVI, CODMOVIDETALLE, CODEMPLEADO, IMPORTE, HORAS, DIAS, OBSERVACION, CODEMPRESA) VALUES (@p0, 2, 10502, @p1, 0, 0, '', 1)", codmovi, movimientos(i, 2))
         Next
 
         Dim dt As DataTable = LiquidacionTests.Informe(Pantalla("01/12/2010", "31/12/2010"), "cmdGenerar")
