@@ -99,11 +99,12 @@ namespace SentOTFennobex
                     sql = "";
                     sql = " INSERT INTO IMPORTARDATOSDETALLE(CODOPERACION,FECHA_MOV,COMPROBANTENRO,TIPO_MOV, " +
                     "     IMPORTEC,IMPORTED,LINEANUMERO) " +
-                    "     VALUES(" + codoperacion + ",'" + fecha_mov + "',@COMPROBANTENRO,@TIPO_MOV , " +
+                    "     VALUES(" + codoperacion + ",@FECHA_MOV,@COMPROBANTENRO,@TIPO_MOV , " +
                     "@IMPORTEC ,@IMPORTED," + (i + 1) + " )";
 
                     cmd.CommandText = sql;
                     cmd.Parameters.Clear();
+                    cmd.Parameters.AddWithValue("@FECHA_MOV", fecha_mov);
                     cmd.Parameters.AddWithValue("@COMPROBANTENRO", comprobantenro);
                     cmd.Parameters.AddWithValue("@TIPO_MOV", tipo_mov);
                     cmd.Parameters.AddWithValue("@IMPORTEC", importeC);
@@ -192,15 +193,12 @@ namespace SentOTFennobex
                     sql = "";
                     sql = " INSERT INTO IMPORTARDATOSDETALLE(CODOPERACION,FECHA_MOV,COMPROBANTENRO,TIPO_MOV, " +
                     "     IMPORTEC,IMPORTED,LINEANUMERO) " +
-                    "     VALUES(" + codigo + ",'" + fecha_mov + "',@COMPROBANTENRO,@TIPO_MOV , " +
+                    "     VALUES(" + codigo + ",@FECHA_MOV,@COMPROBANTENRO,@TIPO_MOV , " +
                     "@IMPORTEC ,@IMPORTED," + (i + 1) + " )";
-
-                    FileSystem.FileOpen(1, @"C:\LOCO.TXT", OpenMode.Output, OpenAccess.Write, OpenShare.Default, -1);
-                    FileSystem.WriteLine(1, sql);
-                    FileSystem.FileClose(1);
 
                     cmd.CommandText = sql;
                     cmd.Parameters.Clear();
+                    cmd.Parameters.AddWithValue("@FECHA_MOV", fecha_mov);
                     cmd.Parameters.AddWithValue("@COMPROBANTENRO", comprobantenro);
                     cmd.Parameters.AddWithValue("@TIPO_MOV", tipo_mov);
                     cmd.Parameters.AddWithValue("@IMPORTEC", importeC);
@@ -411,13 +409,28 @@ namespace SentOTFennobex
             return dtaux;
         }
 
+        /// <summary>
+        /// The imported lines of one company with their import's bank data; condicion is appended
+        /// to the WHERE as given (for example " AND ID.FECHA_MOV BETWEEN ...").
+        /// </summary>
         public DataTable DsRecorrerConsulta(string condicion, long codEmpresa)
         {
-   
+            if (dtConsulta == null) dtConsulta = new DataTable("CONSULTA");
+            dtConsulta.Rows.Clear();
+            ser.Abrir(ref sqlc);
+            sql = " SELECT I.CODOPERACION AS CODOPERACION, I.NUMOPERACION AS NUMOPERACION, RTRIM(B.NUMBANCO) AS NUMBANCO, " +
+                  " RTRIM(B.DESBANCO) AS DESBANCO, I.NUMCUENTA AS NUMEROCUENTA, CONVERT(VARCHAR(10),ID.FECHA_MOV,103) AS FECHA_MOV, " +
+                  " RTRIM(ID.TIPO_MOV) AS TIPO_MOV, ID.COMPROBANTENRO AS COMPROBANTE, ISNULL(ID.IMPORTEC,0) AS IMPORTEC, " +
+                  " ISNULL(ID.IMPORTED,0) AS IMPORTED, ID.LINEANUMERO AS LINEA " +
+                  " FROM IMPORTARDATOS I INNER JOIN BANCO B ON B.CODBANCO = I.CODBANCO " +
+                  " INNER JOIN IMPORTARDATOSDETALLE ID ON ID.CODOPERACION = I.CODOPERACION " +
+                  " WHERE I.CODEMPRESA = @CODEMPRESA " + condicion + " ORDER BY I.CODOPERACION, ID.LINEANUMERO ";
             try
             {
                 cmd.Connection = sqlc;
                 cmd.CommandText = sql;
+                cmd.Parameters.Clear();
+                cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa);
                 da = new System.Data.SqlClient.SqlDataAdapter(cmd);
                 da.Fill(dtConsulta);
             }
