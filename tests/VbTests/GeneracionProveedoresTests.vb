@@ -6,6 +6,21 @@
 ''' </summary>
 Public Class GeneracionProveedoresTests
     Inherits Prueba
+    Implements IDisposable
+
+    ''' <summary>
+    ''' The concepts of the purchases and the withholdings, numbered COMPRA and RETEN as the screen and
+    ''' its generator find them, exist only while these tests run: a concept numbered with letters
+    ''' makes ImportarMovi's hours import fail, since it compares NUMTIPOMOV with a number.
+    ''' </summary>
+    Public Sub New()
+        Ejecutar("INSERT INTO TIPOMOVIMIENTOSUELDO(CODTIPOMOV, NUMTIPOMOV, DESTIPOMOV, SUMARESTA, ENRECIBO, LIBROS, NINGUNO, CODEMPRESA) " &
+                 "VALUES (47, 'COMPRA', 'FACTURAS COMPRAS', 0, 1, 1, 1, 1), (48, 'RETEN', 'RETENCIONES', 0, 1, 1, 1, 1)")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ejecutar("DELETE FROM TIPOMOVIMIENTOSUELDO WHERE CODTIPOMOV IN (47, 48)")
+    End Sub
 
     Private Shared cargado As Boolean
 

@@ -3,6 +3,7 @@
 
 ''' <summary>SentSueldoConfig.SueldoConfiguracion: the payroll configuration (SUELDOCONFIG).</summary>
 Public Class SueldoConfiguracionTests
+    Inherits Prueba
 
     <Fact>
     Public Sub ConfiguracionSeGuardaSeLeeSeModificaYSeElimina()
@@ -42,6 +43,7 @@ End Class
 
 ''' <summary>VelneLin.Auditoria: the audit queries and purges beside the writes of the other parts.</summary>
 Public Class AuditoriaTests
+    Inherits Prueba
 
     Private Shared Function Hoy() As String
         Return Today.ToString("dd/MM/yyyy")
@@ -126,6 +128,7 @@ End Class
 
 ''' <summary>SentNotificaciónVacaciones.calvetra.NotificacionVacaciones: the vacation requests.</summary>
 Public Class SolicitudVacacionesTests
+    Inherits Prueba
 
     Private Shared Sub EmpleadoConNotificacion(ByVal codigo As Long)
         Ejecutar("INSERT INTO EMPLEADO(CODEMPLEADO, NUMEMPLEADO, NOMBRE, APELLIDO, CODEMPRESA) VALUES (@p0, @p1, 'MARTA', 'VERA', 18)", codigo, CStr(codigo))
@@ -175,6 +178,7 @@ End Class
 
 ''' <summary>SentMovimiento.ImportarMovi: the clock's text and the order imports, their reversal, prices and stock.</summary>
 Public Class ImportarMoviTests
+    Inherits Prueba
 
     Private Shared Sub Empleado18(ByVal codigo As Long)
         Ejecutar("INSERT INTO EMPLEADO(CODEMPLEADO, NUMEMPLEADO, NOMBRE, APELLIDO, CODEMPRESA, CODSUCURSAL) VALUES (@p0, @p1, 'OSCAR', 'RUIZ', 18, 1)", codigo, CStr(codigo))

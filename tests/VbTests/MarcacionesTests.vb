@@ -28,14 +28,15 @@ Public Class MarcacionesTests
             Ejecutar("INSERT INTO HORARIO(CODHORARIO, CODEMPLEADO, CODEMPRESA, FECHADESDE, HORASLABORALES, ENTRADAAM, SALIDAAM, ENTRADAPM, SALIDAPM) " &
                      "VALUES (@p0, @p0, 1, '01/01/2010', 8, '01/01/1900 07:00', '01/01/1900 11:00', '01/01/1900 12:00', '01/01/1900 16:00')", codigo)
         Next
-        ' One line a marking: employee, date and time, not processed, remark, kind, user, date written, company.
+        ' One line a marking: employee, date and time, not processed, remark, kind, user, date written, the
+        ' four columns of the hours import left empty, company.
         Dim carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), "reloj_" & Guid.NewGuid.ToString("N")) & IO.Path.DirectorySeparatorChar
         IO.Directory.CreateDirectory(carpeta)
         IO.File.WriteAllText(carpeta & "marcaciones.txt", String.Join(vbLf, {
-            "10511" & vbTab & DIA & " 07:30" & vbTab & "0" & vbTab & vbTab & "0" & vbTab & "1" & vbTab & DIA & vbTab & "1",
-            "10511" & vbTab & DIA & " 16:00" & vbTab & "0" & vbTab & vbTab & "0" & vbTab & "1" & vbTab & DIA & vbTab & "1",
-            "10512" & vbTab & DIA & " 07:00" & vbTab & "0" & vbTab & vbTab & "0" & vbTab & "1" & vbTab & DIA & vbTab & "1",
-            "10512" & vbTab & DIA & " 17:00" & vbTab & "0" & vbTab & vbTab & "0" & vbTab & "1" & vbTab & DIA & vbTab & "1"}) & vbLf)
+            "10511" & vbTab & DIA & " 07:30" & vbTab & "0" & vbTab & vbTab & "0" & vbTab & "1" & vbTab & DIA & vbTab & vbTab & vbTab & vbTab & vbTab & "1",
+            "10511" & vbTab & DIA & " 16:00" & vbTab & "0" & vbTab & vbTab & "0" & vbTab & "1" & vbTab & DIA & vbTab & vbTab & vbTab & vbTab & vbTab & "1",
+            "10512" & vbTab & DIA & " 07:00" & vbTab & "0" & vbTab & vbTab & "0" & vbTab & "1" & vbTab & DIA & vbTab & vbTab & vbTab & vbTab & vbTab & "1",
+            "10512" & vbTab & DIA & " 17:00" & vbTab & "0" & vbTab & vbTab & "0" & vbTab & "1" & vbTab & DIA & vbTab & vbTab & vbTab & vbTab & vbTab & "1"}) & vbLf)
 
         Dim importar As New SentMovimiento.ImportarMovi
         Assert.Equal(4, importar.importarTxt("marcaciones.txt", carpeta))

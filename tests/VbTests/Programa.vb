@@ -24,7 +24,11 @@ Public Module Programa
     ''' A dialog that no test answers (a MsgBox of an unexpected error, say) would hang the run: one
     ''' left open for five seconds is closed, so that its test fails instead.
     ''' </summary>
-    Private Sub Vigilar()
+    Private Vigilando As Boolean
+
+    Public Sub Vigilar()
+        If Vigilando Then Return
+        Vigilando = True
         Dim vistos As New Dictionary(Of Form, Date)
         Dim t As New Timer With {.Interval = 1000}
         AddHandler t.Tick, Sub()
@@ -32,7 +36,8 @@ Public Module Programa
                                    If Not vistos.ContainsKey(d) Then
                                        vistos(d) = Now
                                    ElseIf Now - vistos(d) > TimeSpan.FromSeconds(5) Then
-                                       Console.WriteLine("Dialog left unanswered, closed: " & d.Text)
+                                       Dim texto As Reflection.FieldInfo = d.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                       Console.WriteLine("Dialog left unanswered, closed: " & d.Text & " " & If(texto Is Nothing, "", CStr(texto.GetValue(d))))
                                        d.DialogResult = DialogResult.Cancel
                                    End If
                                Next
@@ -88,11 +93,12 @@ Public Module Programa
 End Module
 
 ''' <summary>
-''' The base of the screen tests: a dialog answer that an earlier test set up and never used must
+''' The base of the tests that drive the program: a dialog answer that an earlier test set up and never used must
 ''' not answer this test's dialogs.
 ''' </summary>
 Public MustInherit Class Prueba
     Protected Sub New()
         CancelarRespuestas()
+        Vigilar()
     End Sub
 End Class
