@@ -11,21 +11,6 @@ Public Class LegajosTests
         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {EventArgs.Empty})
     End Sub
 
-    ''' <summary>Answers the next modal dialog (a MsgBox or frmMensaje) with the given result.</summary>
-    Private Shared Sub Responder(ByVal resultado As DialogResult)
-        Dim t As Timer = NuevoReloj(100)
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                   If f.Modal Then
-                                       t.Stop()
-                                       f.DialogResult = resultado
-                                       Return
-                                   End If
-                               Next
-                           End Sub
-        t.Start()
-    End Sub
-
     ''' <summary>The rows of the report just opened, as its workbook export gives them (column name to text).</summary>
     Friend Shared Function Informe() As List(Of Dictionary(Of String, String))
         Dim ver As VerInformes = Application.OpenForms.OfType(Of VerInformes).Last()

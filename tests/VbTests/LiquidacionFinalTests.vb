@@ -80,7 +80,7 @@ Public Class LiquidacionFinalTests
         g.cmdBuscar.PerformClick()
         Assert.Equal("13501", g.TextBox1.Text)
         Assert.Equal(1000000D, CDec(g.TxtMoneda6.Text))
-        PrestamosTests.Responder(DialogResult.Yes)
+        Responder(DialogResult.Yes)
         g.cmdImprimir.PerformClick()
         Dim recibo As NPOI.SS.UserModel.ISheet = PrestamosTests.Informe().GetSheet("Detalle")
         Assert.Equal(4, recibo.LastRowNum)

@@ -16,21 +16,6 @@ Public Class PrestamosTests
         GetType(Control).GetMethod("OnValidated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, New Object() {EventArgs.Empty})
     End Sub
 
-    ''' <summary>Answers the next modal dialog (a MsgBox or frmMensaje) with the result given.</summary>
-    Friend Shared Sub Responder(ByVal resultado As DialogResult)
-        Dim t As Timer = NuevoReloj(200)
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                   If f.Modal Then
-                                       t.Stop()
-                                       f.DialogResult = resultado
-                                       Return
-                                   End If
-                               Next
-                           End Sub
-        t.Start()
-    End Sub
-
     ''' <summary>The data of the last report shown, as its export writes it: one sheet per table, named after it.</summary>
     Friend Shared Function Informe() As NPOI.SS.UserModel.IWorkbook
         Dim ver As VerInformes = Application.OpenForms.OfType(Of VerInformes).Last()
