@@ -520,6 +520,13 @@ Partial Public Class Generacion
                             End If
                         End If
 
+                        ' The query gives an employee's movement rows before his salary row: each takes
+                        ' the salary of its own employee, worked out as the salary row does.
+                        If dta.Rows(i).Item("TIPOSALARIO") = mensual Then
+                            importe2 = Math.Round(dta.Rows(i).Item("SALARIONETO"))
+                        Else
+                            importe2 = Math.Round(((importe * HORAS) - dta.Rows(i).Item("HORASNOCTURNAS")) * dta.Rows(i).Item("SALARIO"))
+                        End If
                         strsalario = importe2
                         strsalario = strsalario.Replace(".", "")
                         strsalario = strsalario.Replace(",", ".")

@@ -379,6 +379,8 @@ Partial Public Class Generacion
                         End If
                     End If
 
+                    ' An employee's movement rows come before his salary row: each takes its own employee's salary.
+                    importesalario = Math.Round(If(dt.Rows(i)("TIPOSALARIO") = mensual, dt.Rows(i)("SALARIONETO"), dt.Rows(i)("SALARIO")))
                     strsalario = importesalario
                     strsalario = strsalario.Replace(".", "")
                     strsalario = strsalario.Replace(",", ".")

@@ -288,7 +288,7 @@ Partial Public Class Informes
             ByVal descontar As Integer, ByVal codUsuario As Long, ByVal tipo As Integer, ByVal canDecimales As Integer, _
             ByVal condicion As String, ByVal barra As Object) As DataSet
         condicion = condicion & " AND E.CODLIQUIDACION IN (" & CLng(destajo) & ", " & CLng(jornal) & ")"
-        Return Totalizar(Cierres(fechaDesde, fechaHasta, 0, canDecimales, condicion, TiposCierre(3)), fechaDesde, fechaHasta, False)
+        Return Recibos(fechaDesde, fechaHasta, canDecimales, condicion, descontar, ips, sueldo)
     End Function
 
     ''' <summary>Pay slips of the other employees (monthly pay) of the monthly closings.</summary>
@@ -299,7 +299,23 @@ Partial Public Class Informes
             ByVal descontar As Integer, ByVal codUsuario As Long, ByVal tipo As Integer, ByVal canDecimales As Integer, _
             ByVal condicion As String, ByVal barra As Object) As DataSet
         condicion = condicion & " AND ISNULL(E.CODLIQUIDACION, 0) NOT IN (" & CLng(destajo) & ", " & CLng(jornal) & ")"
-        Return Totalizar(Cierres(fechaDesde, fechaHasta, 0, canDecimales, condicion, TiposCierre(3)), fechaDesde, fechaHasta, False)
+        Return Recibos(fechaDesde, fechaHasta, canDecimales, condicion, descontar, ips, sueldo)
+    End Function
+
+    ''' <summary>
+    ''' The pay slips of the monthly closings; with descontar = 1 the IPS discount is worked out as
+    ''' in the pre-settlement, in place of the closing's own IPS rows.
+    ''' </summary>
+    Private Function Recibos(ByVal desde As String, ByVal hasta As String, ByVal canDecimales As Integer, ByVal condicion As String, _
+                             ByVal descontar As Integer, ByVal ips As Long, ByVal sueldo As Long) As DataSet
+        Dim ds As DataSet = Cierres(desde, hasta, 0, canDecimales, condicion, TiposCierre(3))
+        If descontar = 1 AndAlso ips > 0 Then
+            For Each fila As DataRow In ds.Tables("Detalle").Select("CODTIPOMOV = " & ips)
+                ds.Tables("Detalle").Rows.Remove(fila)
+            Next
+            AgregarIps(ds, ips, sueldo, canDecimales)
+        End If
+        Return Totalizar(ds, desde, hasta, False)
     End Function
 
     ''' <summary>
@@ -513,7 +529,10 @@ Partial Public Class Informes
 
 #Region "Sheets of the movements"
 
-    ''' <summary>Commissionists' settlement sheet: the movements of the range of the commission concepts and their discounts.</summary>
+    ''' <summary>
+    ''' Commissionists' settlement sheet: the movements of the range of the concepts given, and of the
+    ''' company's commission advance (SUELDOCONFIG MOVI40).
+    ''' </summary>
     Public Function InfLiquidacionComision(ByVal fechaDesde As String, ByVal fechaHasta As String, _
             ByVal sucursalDesde As String, ByVal sucursalHasta As String, ByVal departamentoDesde As String, ByVal departamentoHasta As String, _
             ByVal divisionDesde As String, ByVal divisionHasta As String, ByVal empleadoDesde As String, ByVal empleadoHasta As String, _
@@ -529,8 +548,10 @@ Partial Public Class Informes
             ByVal iddep1 As Object, ByVal iddep2 As Object, ByVal idemp1 As Object, ByVal idemp2 As Object, ByVal titulo As Integer, _
             ByVal incluir As Integer, ByVal codMoneda As Long, ByVal cotizacion1 As Object, ByVal cotizacion2 As Object, _
             ByVal visualizar As Object, ByVal codUsuario As Long, ByVal codSucursal As Long, ByVal barra As Object) As DataSet
+        Dim anticipoComisionista As Long = Codigo(Detalle("SELECT MAX(MOVI40) FROM SUELDOCONFIG WHERE CODEMPRESA = @p0", codEmpresa).Tables(0).Rows(0)(0))
         Dim codigos As Long() = {comisionVenta, comisionAdministracion, horasExtras30, horasExtrasNormales, horasExtrasNocturnas, _
-            bonificacionFamiliar, vacaciones, aguinaldo, aguinaldoProporcional, ausencias, llegadasTardias, ips, anticipo, clientes, tigo, _
+            bonificacionFamiliar, vacaciones, aguinaldo, aguinaldoProporcional, ausencias, llegadasTardias, ips, anticipo, anticipoComisionista, _
+            indemnizacion, preaviso, vacacionesCausadas, vacacionesVencidas, clientes, tigo, _
             uniforme, alternativa, facu, prestamos, medico, mutual, muestrario, otros, contabilidad, negro50, negro100}
         Return Totalizar(Movimientos(fechaDesde, fechaHasta, codEmpresa, codUsuario, canDecimales, condicion, codigos), fechaDesde, fechaHasta, False, _
                          sucursalDesde, sucursalHasta, departamentoDesde, departamentoHasta, divisionDesde, divisionHasta, empleadoDesde, empleadoHasta)

@@ -37,6 +37,26 @@ Public Class GeneracionCierreTests
     End Sub
 
     <Fact>
+    Public Sub CadaFilaDelCierreLlevaElSalarioDeSuEmpleado()
+        PrepararEmpleados()
+        Movimiento(COMISION, #5/15/2025#, 11001, 700000D)
+        Movimiento(ANTICIPO, #5/20/2025#, 11002, 300000D)
+        Dim f As GeneracionProcesoCierre = Abrir(Of GeneracionProcesoCierre)("Generación", "Proceso Cierre")
+        f.Fecha1.Text = "01/05/2025"
+        f.Fecha2.Text = "31/05/2025"
+        f.TextBox3.Text = "11001"
+        f.TextBox4.Text = "11002"
+        Responder(DialogResult.Yes)
+        f.cmdprocesar.Focus()
+        f.cmdprocesar.PerformClick()
+        Assert.Equal("El Proceso de Generación ha terminado", MDI.lblMensaje.Text)
+        f.Close()
+        ' The movement rows come before their employee's salary row, and carry his salary.
+        Assert.Equal(3000000D, CDec(Ejecutar("SELECT SALARIO FROM PROCESOCIERRE WHERE CODEMPLEADO = 11001 AND CODTIPOMOV = @p0 AND FECHADESDE = '01/05/2025'", COMISION)))
+        Assert.Equal(4500000D, CDec(Ejecutar("SELECT SALARIO FROM PROCESOCIERRE WHERE CODEMPLEADO = 11002 AND CODTIPOMOV = @p0 AND FECHADESDE = '01/05/2025'", ANTICIPO)))
+    End Sub
+
+    <Fact>
     Public Sub SinFechaOSinEmpleadosDaSuMensaje()
         PrepararEmpleados()
         Dim f As GeneracionProcesoCierre = Abrir(Of GeneracionProcesoCierre)("Generación", "Proceso Cierre")

@@ -127,7 +127,6 @@ Public Class LiquidacionTests
     <InlineData("Informe de Liquidación", "cmdGenerar", 3730000)>
     <InlineData("Informe de Liquidación Sueldo-Tesoreria", "cmdGenerar", 3730000)>
     <InlineData("Resumen - Liquidación de Salario Control", "cmdMostrar", 3730000)>
-    <InlineData("Planilla Liquidación - Comision", "cmdGenerar", 450000)>
     <InlineData("Planilla de Comisiones", "cmdMostrar", 730000)>
     <InlineData("Planilla de Cuota Social", "cmdMostrar", 10000)>
     <InlineData("Planilla de Premios-Adelantos", "cmdMostrar", 1250000)>
@@ -163,11 +162,24 @@ Public Class LiquidacionTests
     End Sub
 
     <Fact>
-    Public Sub LaPreliquidacionConDescontarIpsDescuentaElNuevePorCientoDeLaBase()
+    Public Sub LaPlanillaDeComisionTraeLasComisionesYSusAnticiposDeCadaEmpleado()
+        Dim dt As DataTable = Generar("Planilla Liquidación - Comision", "cmdGenerar")
+        For Each empleado As Integer In {16001, 16002}
+            Assert.Single(dt.Select("CODEMPLEADO = " & empleado & " AND DESTIPOMOV = 'COMISIONES'"))
+            Assert.Single(dt.Select("CODEMPLEADO = " & empleado & " AND DESTIPOMOV = 'ANTICIPO COMISIONISTA'"))
+        Next
+        ' Vacations, year-end bonus and commissions less the advance and the commission advance.
+        Assert.Equal(400000D + 250000D + 300000D - 200000D - 60000D, CDec(De(dt, 16001)(0)("NETO")))
+    End Sub
+
+    <Theory>
+    <InlineData("cmdpreliquidacion")>
+    <InlineData("cmdGenerar")>
+    Public Sub ConDescontarIpsLaLiquidacionDescuentaElNuevePorCientoDeLaBase(ByVal boton As String)
         Dim f As Form = Pantalla("Liquidacion de Sueldos Mensuales")
         Rango(f, "Liquidacion de Sueldos Mensuales", "01/10/2016", "31/10/2016")
         CType(Campo(f, "CheckBox1"), CheckBox).Checked = True
-        Dim dt As DataTable = Informe(f, "cmdpreliquidacion")
+        Dim dt As DataTable = Informe(f, boton)
         ' Base: the salary 3.000.000, vacations 400.000 and the bonus 100.000 (the concepts tied to IPS).
         Assert.Equal(315000D, CDec(dt.Select("CODEMPLEADO = 16001 AND DESTIPOMOV = 'IPS'").Single()("IMPORTE")))
         Assert.Equal(3730000D - 315000D, CDec(De(dt, 16001)(0)("NETO")))
