@@ -31,10 +31,14 @@ Partial Public Class Generacion
     ''' <summary>
     ''' A number as the screens give it ("1.500.000", "5,5", "9"), read as the other generators
     ''' read their rates: the dots dropped and the comma taken as the decimal sign; 0 if none.
+    ''' The movement screens hand their rates already so turned ("1.0000", "7350.50"): a lone dot
+    ''' with no comma and not followed by three digits is that decimal point.
     ''' </summary>
     Private Function Numero(ByVal texto As Object) As Decimal
         Dim valor As Decimal
-        Dim limpio As String = CStr(If(texto, "")).Trim.Replace(".", "").Replace(",", ".")
+        Dim limpio As String = CStr(If(texto, "")).Trim
+        If System.Text.RegularExpressions.Regex.IsMatch(limpio, "^-?\d*\.(\d{1,2}|\d{4,})$") Then limpio = limpio.Replace(".", ",")
+        limpio = limpio.Replace(".", "").Replace(",", ".")
         If Decimal.TryParse(limpio, Globalization.NumberStyles.Number, Globalization.CultureInfo.InvariantCulture, valor) Then Return valor
         Return 0
     End Function
