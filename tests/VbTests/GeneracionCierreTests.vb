@@ -37,6 +37,34 @@ Public Class GeneracionCierreTests
     End Sub
 
     <Fact>
+    Public Sub ElNetoDelCierreEsElSalarioMenosLoGeneradoAFinDeMes()
+        PrepararEmpleados()
+        Ejecutar("INSERT INTO CONCEPTOSFIJOS(CODCONCEPTOFIJO, CODTIPOMOV, CODEMPLEADO, IMPORTE, TIPO, TIPOCONCEPTO, FECHADESDE, FECHAHASTA, CODEMPRESA) " &
+                 "VALUES (11021, @p0, 11001, 500000, 1, 1, '01/03/2023', '31/03/2023', 1)", ANTICIPO)
+        Dim g As GeneracionMovimientosFijosVital = Abrir(Of GeneracionMovimientosFijosVital)("Generación", "Generación - Movimientos")
+        g.Fecha1.Text = "01/03/2023"
+        g.Fecha2.Text = "31/03/2023"
+        g.TextBox3.Text = "11001"
+        g.TextBox4.Text = "11002"
+        g.cmdGenerar.Focus()
+        g.cmdGenerar.PerformClick()
+        g.Dispose()
+        Dim f As GeneracionProcesoCierre = Abrir(Of GeneracionProcesoCierre)("Generación", "Proceso Cierre")
+        f.Fecha1.Text = "01/03/2023"
+        f.Fecha2.Text = "31/03/2023"
+        f.TextBox3.Text = "11001"
+        f.TextBox4.Text = "11002"
+        Responder(DialogResult.Yes)
+        f.cmdprocesar.Focus()
+        f.cmdprocesar.PerformClick()
+        Assert.Equal("El Proceso de Generación ha terminado", MDI.lblMensaje.Text)
+        ' The salary less the advance and IPS (9 %), all at the day's rate of 1.
+        Assert.Equal(3000000D - 500000D - 270000D, CDec(Ejecutar("SELECT NETO FROM PROCESOCIERRE WHERE CODEMPLEADO = 11001 " &
+                                                                 "AND CODTIPOMOV = @p0 AND FECHADESDE = '01/03/2023'", SUELDO)))
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub SinFechaOSinEmpleadosDaSuMensaje()
         PrepararEmpleados()
         Dim f As GeneracionProcesoCierre = Abrir(Of GeneracionProcesoCierre)("Generación", "Proceso Cierre")
