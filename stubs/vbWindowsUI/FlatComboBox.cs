@@ -1,5 +1,6 @@
 // Stand-in for vbWindowsUI's FlatComboBox (no package to be had here): a combo box drawn flat.
 using System;
+using System.ComponentModel;
 using System.Data;
 using System.Windows.Forms;
 
@@ -24,6 +25,20 @@ namespace vbWindowsUI
         {
             base.OnValueMemberChanged(e);
             SeguirTabla();
+        }
+
+        // The screens select an item by a key of another type (Val(...), a Double, for a NUMERIC
+        // column); Windows' binding converts the key to the column's type before it looks, Mono's
+        // compares the objects as they come.
+        public new object SelectedValue
+        {
+            get { return base.SelectedValue; }
+            set
+            {
+                PropertyDescriptor p = DataManager == null || ValueMember == "" ? null : DataManager.GetItemProperties().Find(ValueMember, true);
+                if (p != null && value is IConvertible && value.GetType() != p.PropertyType) value = Convert.ChangeType(value, p.PropertyType);
+                base.SelectedValue = value;
+            }
         }
 
         private void SeguirTabla()

@@ -86,6 +86,58 @@ Public Class MaestrosTests
     End Sub
 
     <Fact>
+    Public Sub ZonaConservaSuCiudadAlRecorrerAlBuscarYAlModificar()
+        Ejecutar("INSERT INTO CIUDAD(CODCIUDAD, NUMCIUDAD, DESCIUDAD, CODDEPARTAMENTO, CODEMPRESA) VALUES (22, '22', 'LUQUE', 1, 1)")
+        Dim f As Zona = Abrir(Of Zona)("Maestros", "Zona")
+        f.cmdNuevo.PerformClick()
+        f.TextBox1.Text = "Z22"
+        f.TextBox2.Text = "ZONA LUQUE"
+        f.TextBox3.Tag = 1
+        f.FlatComboBox1.SelectedIndex = f.FlatComboBox1.FindStringExact("LUQUE")
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("LUQUE", f.FlatComboBox1.Text)
+        f.FlatComboBox1.SelectedIndex = -1
+        Buscar("ZONA LUQUE")
+        f.cmdBuscar.PerformClick()
+        Assert.Equal("LUQUE", f.FlatComboBox1.Text)
+        f.cmdModificar.PerformClick()
+        f.TextBox2.Text = "ZONA LUQUE NORTE"
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro Modificado", MDI.lblMensaje.Text)
+        Assert.Equal(22, CInt(Ejecutar("SELECT CODCIUDAD FROM ZONA WHERE NUMZONA = 'Z22'")))
+        f.Close()
+        Ejecutar("DELETE FROM ZONA WHERE NUMZONA = 'Z22'")
+        Ejecutar("DELETE FROM CIUDAD WHERE CODCIUDAD = 22")
+    End Sub
+
+    <Fact>
+    Public Sub SucursalEligeLaZonaGuardadaEnZonaYLaMuestraAlVolver()
+        Dim z As Zona = Abrir(Of Zona)("Maestros", "Zona")
+        z.cmdNuevo.PerformClick()
+        z.TextBox1.Text = "Z23"
+        z.TextBox2.Text = "ZONA ESTE"
+        z.TextBox3.Tag = 1
+        z.cmdGrabar.PerformClick()
+        z.Close()
+        Dim f As Sucursal = Abrir(Of Sucursal)("Maestros", "Sucursal")
+        f.cmdNuevo.PerformClick()
+        f.TextBox1.Text = "S23"
+        f.TextBox2.Text = "SUCURSAL ESTE"
+        f.FlatComboBox1.SelectedIndex = f.FlatComboBox1.FindString("ZONA ESTE / PARAGUAY")
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        Assert.Equal(Ejecutar("SELECT CODZONA FROM ZONA WHERE NUMZONA = 'Z23'"), Ejecutar("SELECT CODZONA FROM SUCURSAL WHERE NUMSUCURSAL = 'S23'"))
+        f.Close()
+        f = Abrir(Of Sucursal)("Maestros", "Sucursal")
+        Buscar("SUCURSAL ESTE")
+        f.cmdBuscar.PerformClick()
+        Assert.StartsWith("ZONA ESTE / ", f.FlatComboBox1.Text)
+        f.Close()
+        Ejecutar("DELETE FROM SUCURSAL WHERE NUMSUCURSAL = 'S23'")
+        Ejecutar("DELETE FROM ZONA WHERE NUMZONA = 'Z23'")
+    End Sub
+
+    <Fact>
     Public Sub CategoriaSalarialSeGuardaSeBuscaSeModificaSeInformaYSeElimina()
         Dim f As CategoriaSalario = Abrir(Of CategoriaSalario)("Maestros", "Categoria Salarial")
         f.cmdNuevo.PerformClick()
