@@ -166,7 +166,7 @@ Partial Public Class LiquidacionFinal
 
         Dim CodCierre As Long = funcion.Validar_Tabla("CODCIERRE", "PROCESOCIERRE P INNER JOIN SUCURSAL SS ON P.CODSUCURSAL = SS.CODSUCURSAL", "'" & Fecha5.Text.Replace("'", "''") & "' BETWEEN FECHADESDE AND FECHAHASTA AND TIPOCIERRE=7  AND P.CODEMPLEADO= " & Val(TextBox1.Tag) & "---", Fecha1.Text, EmpCodigo)
         foPago.canDecimales = canDecimales
-        foPago.NumMoneda = "GS"
+        foPago.NumMoneda = CStr(MONEDA1)
         foPago.CodPago = CodPago
 
 

@@ -426,14 +426,13 @@ namespace SentPrestamoEmpleado
 
                 for (i = 0; i <= dtCuotas.Rows.Count - 1; i++)
                 {
-                    cmd.CommandText = "INSERT INTO PRESTAMOEMPLEADODETALLE(CODPRESTAMO, LIN, NUMEROCUOTA, FECHAVCTO, IMPORTECUOTA, SALDOCUOTA, CODEMPRESA) " +
-                                      " VALUES (@CODPRESTAMO, @LIN, @LIN, CAST(@VENCIMIENTO AS DATETIME), @CUOTA, @CUOTA, @CODEMPRESA)";
+                    cmd.CommandText = "INSERT INTO PRESTAMOEMPLEADODETALLE(CODPRESTAMO, LIN, NUMEROCUOTA, FECHAVCTO, IMPORTECUOTA, SALDOCUOTA) " +
+                                      " VALUES (@CODPRESTAMO, @LIN, @LIN, CAST(@VENCIMIENTO AS DATETIME), @CUOTA, @CUOTA)";
                     cmd.Parameters.Clear();
                     cmd.Parameters.AddWithValue("@CODPRESTAMO", codigo);
                     cmd.Parameters.AddWithValue("@LIN", Convert.ToInt64(dtCuotas.Rows[i]["LIN"]));
                     cmd.Parameters.AddWithValue("@VENCIMIENTO", Convert.ToString(dtCuotas.Rows[i]["VENCIMIENTO"]));
                     cmd.Parameters.AddWithValue("@CUOTA", Convert.ToDecimal(dtCuotas.Rows[i]["CUOTA"]));
-                    cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa);
                     cmd.ExecuteNonQuery();
                 }
 

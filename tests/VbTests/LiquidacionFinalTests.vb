@@ -10,8 +10,6 @@ Public Class LiquidacionFinalTests
     ''' </summary>
     Private Shared Sub EmpleadoSalido(ByVal codigo As Long, ByVal nombre As String)
         Empleado(codigo, nombre, #2/1/2013#, 3000000)
-        Ejecutar("IF NOT EXISTS (SELECT 1 FROM TIPOSALARIO WHERE CODTIPOSALARIO = 1) " &
-                 "INSERT INTO TIPOSALARIO(CODTIPOSALARIO, NUMTIPOSALARIO, DESTIPOSALARIO, CODEMPRESA) VALUES (1, '1', 'MENSUAL', 1)")
         Ejecutar("IF NOT EXISTS (SELECT 1 FROM CARGO WHERE CODCARGO = 13500) " &
                  "INSERT INTO CARGO(CODCARGO, NUMCARGO, DESCARGO, CODEMPRESA) VALUES (13500, '13500', 'CAJERO', 1)")
         Ejecutar("IF NOT EXISTS (SELECT 1 FROM DEPARTAMENTOEMPRESA WHERE CODDEPARTAMENTO = 13500) " &
@@ -23,8 +21,8 @@ Public Class LiquidacionFinalTests
                  "CANTIDADCUOTAS, CAPITAL, CODSUCURSAL, COTIZACION1, COTIZACION2, INTERES, PERIODO, PORINTERES, PRIMERVENCIMIENTO, TOTALPRESTAMO) " &
                  "VALUES (@p0, @p0, 1, @p0, 1, '30/04/2013', 16, 3, 1500000, 1, 1, 1, 0, 1, 0, '30/05/2013', 1500000)", codigo)
         For Each cuota As Object() In {New Object() {1, "30/05/2013", 0}, New Object() {2, "30/06/2013", 500000}, New Object() {3, "30/07/2013", 500000}}
-            Ejecutar("INSERT INTO PRESTAMOEMPLEADODETALLE(CODPRESTAMO, NUMEROCUOTA, LIN, FECHAVCTO, IMPORTECUOTA, SALDOCUOTA, CODEMPRESA) " &
-                     "VALUES (@p0, @p1, @p1, @p2, 500000, @p3, 1)", codigo, cuota(0), cuota(1), cuota(2))
+            Ejecutar("INSERT INTO PRESTAMOEMPLEADODETALLE(CODPRESTAMO, NUMEROCUOTA, LIN, FECHAVCTO, IMPORTECUOTA, SALDOCUOTA) " &
+                     "VALUES (@p0, @p1, @p1, @p2, 500000, @p3)", codigo, cuota(0), cuota(1), cuota(2))
         Next
     End Sub
 
@@ -86,15 +84,13 @@ Public Class LiquidacionFinalTests
         Assert.Equal(4, recibo.LastRowNum)
         Assert.Equal("1000000", PrestamosTests.Celda(recibo, 1, "NETO"))
 
-        ' The payment: one line in cash for the net, in the currency the dialog takes as the settlement's ("GS").
-        Ejecutar("IF NOT EXISTS (SELECT 1 FROM MONEDA WHERE CODMONEDA = 13500) " &
-                 "INSERT INTO MONEDA(CODMONEDA, NUMMONEDA, DESMONEDA, DECIMALES, PRIORIDAD, CODEMPRESA) VALUES (13500, 'GS', 'GUARANIES', 0, 0, 1)")
+        ' The payment: one line in cash (EFE) for the net, in the main currency.
         AlAbrirseDialogo(Sub(d)
                              Dim p As LiquidacionFormaPago = d
                              p.Fecha2.Text = "20/06/2013"
-                             p.TextBox5.Text = "1"
+                             p.TextBox5.Text = "EFE"
                              PrestamosTests.Dejar(p.TextBox5)
-                             p.TextBox24.Text = "GS"
+                             p.TextBox24.Text = "1"
                              PrestamosTests.Dejar(p.TextBox24)
                              p.TxtMoneda36.Text = "1"
                              p.TxtMoneda34.Text = "1"

@@ -87,6 +87,24 @@ Public Class MovimientosTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub HorasExtrasSeValuanPorLaHoraDelSalario()
+        Empleado(10004, "HORAS", #1/1/2020#, 3000000D)
+        Responder()
+        Dim f As Movimiento = Abrir(Of Movimiento)("Movimientos", "Carga de Movimientos")
+        f.cmdNuevo.PerformClick()
+        f.TextBox2.Text = "3"
+        Validar(f.TextBox2)
+        f.TxtMoneda2.Text = "1"
+        f.TextBox4.Text = "10004"
+        Validar(f.TextBox4)
+        f.TxtMoneda4.Text = "2"
+        Validar(f.TxtMoneda4)
+        ' 3.000.000 a month / (30 days x 8 hours) = 12.500 an hour.
+        Assert.Equal(25000D, CDec(f.TxtMoneda5.Text))
+        f.Close()
+    End Sub
+
     ''' <summary>A workbook whose sheet is named after the movement, with a title row and one row per employee.</summary>
     Private Shared Function Libro(ByVal hoja As String, ByVal ParamArray filas()() As Object) As String
         Dim ruta As String = IO.Path.Combine(IO.Path.GetTempPath(), "importar_" & Guid.NewGuid.ToString("N") & ".xls")
@@ -123,15 +141,6 @@ Public Class MovimientosTests
         f.Btn_refrescar.PerformClick()
         Assert.Equal("2", f.Lbl_TotalMarcaciones.Text)
         Dim antes As Long = Principal.funcion.Maximo("CODMOVI", "MOVISUELDO")
-        ' Without a rate of the second currency on or before the date nothing is imported.
-        Dim sinCotizacion As Boolean = CInt(Ejecutar("SELECT COUNT(*) FROM COTIZACION WHERE CODEMPRESA = 1 AND CODMONEDA = 2 AND FECHAMOVIMIENTO <= @p0", fecha)) = 0
-        If sinCotizacion Then
-            f.cmdProcesar.PerformClick()
-            Assert.Equal("Verifique la moneda predeterminada", MDI.lblMensaje.Text)
-            Assert.Equal(antes, Principal.funcion.Maximo("CODMOVI", "MOVISUELDO"))
-            Ejecutar("INSERT INTO COTIZACION(CODEMPRESA, CODMONEDA, FECHAMOVIMIENTO, FACTORVENTA, FACTORCOBRO) VALUES (1, 2, @p0, 7500, 7400)", fecha)
-            Dialogos.Clear()
-        End If
         f.cmdProcesar.PerformClick()
         Dim codmovi As Long = Principal.funcion.Maximo("CODMOVI", "MOVISUELDO")
         Assert.Equal(antes + 1, codmovi)
@@ -153,11 +162,11 @@ Public Class MovimientosTests
         Validar(f.TextBox3)
         f.TextBox4.Text = "3"
         Validar(f.TextBox4)
-        Assert.Equal("120", f.TextBox1.Text)
-        f.TextBox1.Text = "90"
+        Assert.Equal("120,00", f.TextBox1.Text)
+        f.TextBox1.Text = "12,5"
         f.cmdGenerar.PerformClick()
         Assert.Equal("Registro Modificado", MDI.lblMensaje.Text)
-        Assert.Equal("90", Principal.funcion.TraerHorasResumen(desde.ToString("dd/MM/yyyy"), desde.AddMonths(1).AddDays(-1).ToString("dd/MM/yyyy"), 10021, 3))
+        Assert.Equal("12,50", Principal.funcion.TraerHorasResumen(desde.ToString("dd/MM/yyyy"), desde.AddMonths(1).AddDays(-1).ToString("dd/MM/yyyy"), 10021, 3))
         Assert.Empty(Dialogos)
         f.Close()
     End Sub

@@ -49,8 +49,8 @@ Public Class PrestamosTests
                  "VALUES (@p0, @p1, 1, @p0, 1, @p2, 16, @p3, @p4, 1, 1, 1, 0, 1, 0, @p5, @p4)",
                  codigo, empleado, fecha, cuotas.Length, cuotas.Sum(Function(c) c(0)), fecha.AddMonths(1))
         For i As Integer = 0 To cuotas.Length - 1
-            Ejecutar("INSERT INTO PRESTAMOEMPLEADODETALLE(CODPRESTAMO, NUMEROCUOTA, LIN, FECHAVCTO, IMPORTECUOTA, SALDOCUOTA, CODEMPRESA) " &
-                     "VALUES (@p0, @p1, @p1, @p2, @p3, @p4, 1)", codigo, i + 1, fecha.AddMonths(i + 1), cuotas(i)(0), cuotas(i)(1))
+            Ejecutar("INSERT INTO PRESTAMOEMPLEADODETALLE(CODPRESTAMO, NUMEROCUOTA, LIN, FECHAVCTO, IMPORTECUOTA, SALDOCUOTA) " &
+                     "VALUES (@p0, @p1, @p1, @p2, @p3, @p4)", codigo, i + 1, fecha.AddMonths(i + 1), cuotas(i)(0), cuotas(i)(1))
         Next
     End Sub
 
@@ -105,7 +105,7 @@ Public Class PrestamosTests
     <Fact>
     Public Sub CambioDeVencimientoCorreLaCuotaElegidaYLasSiguientesMesAMes()
         Empleado(13021, "VENCIMIENTOS", #1/2/2020#, 3000000)
-        PrestamoGuardado(13021, 13021, #1/15/2024#, {100000D, 100000D}, {100000D, 100000D}, {100000D, 100000D})
+        PrestamoGuardado(13021, 13021, #1/15/2024#, {100000D, 0D}, {100000D, 100000D}, {100000D, 100000D})
         Dim f As CambioVencimientoPrestamo = Abrir(Of CambioVencimientoPrestamo)(Grupo, "Cambio de Vencimiento")
         f.cmdProcesar.PerformClick()
         Assert.Equal("Ingrese un Empleado", MDI.lblMensaje.Text)
@@ -114,7 +114,12 @@ Public Class PrestamosTests
         f.TextBox1.Text = "13021"
         Dejar(f.TextBox1)
         f.TextBox2.Text = "2"
+        ' The new date must come after the due date of the instalment before (the paid first one).
+        f.Fecha3.Text = "15/02/2024"
+        Dejar(f.Fecha3)
+        Assert.Equal("La fecha de vencimiento debe ser mayor al vcto de la cuota anterior", MDI.lblMensaje.Text)
         f.Fecha3.Text = "31/05/2024"
+        Dejar(f.Fecha3)
         Tecla(f.Fecha3, ChrW(13))
         Responder(DialogResult.OK)
         f.cmdProcesar.PerformClick()
@@ -127,8 +132,6 @@ Public Class PrestamosTests
     <Fact>
     Public Sub PrestamoSeGuardaConSusCuotasYSuFormaDePagoYSeImprime()
         Empleado(13031, "PRESTATARIO", #1/2/2020#, 3000000)
-        Ejecutar("INSERT INTO TIPOPAGO(CODTIPOPAGO, NUMTIPOPAGO, DESTIPOPAGO, CODEMPRESA) VALUES (13031, 'EFE', 'EFECTIVO DE CAJA', 1)")
-        Ejecutar("INSERT INTO CAJA(NUMCAJA, NUMEROCAJA, CODSUCURSAL, CODEMPRESA) VALUES ('13031', 13031, 1, 1)")
         Dim f As Prestamo = Abrir(Of Prestamo)(Grupo, "Cuotas")
         f.cmdNuevo.PerformClick()
         f.cmdGrabar.PerformClick()
@@ -146,7 +149,7 @@ Public Class PrestamosTests
         f.TextBox51.Text = "EFE"
         Dejar(f.TextBox51)
         f.TxtMoneda14.Text = "1000000"
-        f.TextBox4.Text = "13031"
+        f.TextBox4.Text = "1"
         Tecla(f.TextBox4, ChrW(13))
         f.cmdGrabar.PerformClick()
         Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
