@@ -8,7 +8,7 @@ Public Class SueldoConfiguracionTests
     <Fact>
     Public Sub ConfiguracionSeGuardaSeLeeSeModificaYSeElimina()
         Dim config As New SentSueldoConfig.SueldoConfiguracion
-        ' Absences 2, salary 1, male 1, employee category 2, monthly pay 1, bank deposit 2; a "0"
+        ' Absences 2, salary 1, male 1, employee category 2, monthly pay 1, cheque 2; a "0"
         ' concept and an empty contract code are kept as NULL.
         Assert.True(config.Insertar("8", "30", "2", "0", "0", "0", "0", "0", "1", "0", "1", "0", "0", "2", "0", "0", "0", "0", "0", "0", "0", "1", "0", "0", "0", "0", "0",
                                     1, 18, "B-18", "", "", "0", "0", "0", "0", "0", "0", "0", "0", "2", "0"))
@@ -16,7 +16,7 @@ Public Class SueldoConfiguracionTests
 
         Dim fila As DataRow = config.DtRecorrerDescripcion(codigo).Rows(0)
         Assert.Equal(8D, CDec(fila("HORASLABORALES")))
-        Assert.Equal({"AUSENCIAS", "SUELDO", "MASCULINO", "EMPLEADO", "MENSUAL", "DEPOSITO EN CUENTA"},
+        Assert.Equal({"AUSENCIAS", "SUELDO", "MASCULINO", "EMPLEADO", "MENSUAL", "CHEQUE"},
                      {fila("DESTIPOMOVI1"), fila("DESTIPOMOVI7"), fila("DESTIPOMOVI9"), fila("DESTIPOMOVI12"), fila("DESTIPOMOVI20"), fila("DESTIPOMOVI39")})
         Assert.Equal(0D, CDec(fila("MOVI2")))
         Assert.Equal("", fila("DESTIPOMOVI2"))
