@@ -532,6 +532,11 @@ Public Class ConceptosFijos
         Dim dtDetalle As New DataTable
         dtDetalle = sentConceptosFijos.DsRecorrerConceptosFijos(Val(TextBox1.Tag))
         AgregarNuevosConcepto()
+        ' Mono's grid loses its rows when its table is refilled while bound (a single line then
+        ' cannot be picked) and fails when the focus leaves it unbound: it is detached while the
+        ' table is refilled, and takes no focus while it has no lines.
+        dgDetalle.Enabled = dtDetalle.Rows.Count <> 0
+        dgDetalle.DataSource = Nothing
         'limpiar 
         Me.dtDetalle.Rows.Clear()
         Try

@@ -542,6 +542,11 @@ Public Class HorasCompensadas
 
         AgregarNuevosHorarios()
 
+        ' Mono's grid loses its rows when its table is refilled while bound (a single line then
+        ' cannot be picked) and fails when the focus leaves it unbound: it is detached while the
+        ' table is refilled, and takes no focus while it has no lines.
+        dgHorario.Enabled = table.Rows.Count <> 0
+        dgHorario.DataSource = Nothing
         dtHorario.Rows.Clear()
 
         Try

@@ -585,6 +585,11 @@ Partial Class MovimientosFijos
         ' Clears the editors before the rows are pushed through them, so no half-typed values
         ' reach the grid table.
         AgregarNuevosMovimientosFijos()
+        ' Mono's grid loses its rows when its table is refilled while bound (a single line then
+        ' cannot be picked) and fails when the focus leaves it unbound: it is detached while the
+        ' table is refilled, and takes no focus while it has no lines.
+        Me.dgMovimientosFijos.Enabled = dt.Rows.Count <> 0
+        Me.dgMovimientosFijos.DataSource = Nothing
         Me.dtMovimientosFijos.Rows.Clear()
         Try
             Dim i As Integer

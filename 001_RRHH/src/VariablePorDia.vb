@@ -531,6 +531,11 @@ Public Class VariablePorDia
         tablahorarioVariable = sentHorario.DsRecorrerDiasInsertadasConNomenclatura(Val(TextBox1.Tag))
         AgregarNuevosHorarios()
 
+        ' Mono's grid loses its rows when its table is refilled while bound (a single line then
+        ' cannot be picked) and fails when the focus leaves it unbound: it is detached while the
+        ' table is refilled, and takes no focus while it has no lines.
+        dgHorario.Enabled = tablahorarioVariable.Rows.Count <> 0
+        dgHorario.DataSource = Nothing
         dtHorario.Rows.Clear()
 
         Try

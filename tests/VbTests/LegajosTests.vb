@@ -302,6 +302,50 @@ Public Class LegajosTests
         f.Close()
     End Sub
 
+    ''' <summary>
+    ''' A line clicked in the grid is loaded, deleted or changed; the last line left is picked too,
+    ''' and the empty grid takes no Tab.
+    ''' </summary>
+    <Fact>
+    Public Sub MovimientoFijoSeEligeEnLaGrillaSeBorraYSeCambia()
+        Empleado(99014, "MOVNINGUNO", #1/2/2024#, 3000000)
+        Empleado(99015, "MOVDOS", #1/2/2024#, 3000000)
+        For Each codigo As Long In {990151, 990152}
+            Ejecutar("INSERT INTO MOVIMIENTOSFIJOS(CODMOVIMIENTOFIJO, CODEMPLEADO, CODTIPOMOV, FECHAINICIO, FECHAVENCIMIENTO, IMPORTE, CODIVA, CODEMPRESA) " &
+                     "VALUES (@p0, 99015, 2, '01/03/2024', '31/12/2024', @p1, 1, 1)", codigo, (codigo Mod 10) * 10000 + 30000)
+        Next
+        Dim f As MovimientosFijos = Abrir(Of MovimientosFijos)("Legajos", "Movimientos Fijos por Empleado")
+        ' The employee with two lines, shown after the one with none.
+        f.cmdUltimo.PerformClick()
+        f.cmdAnterior.PerformClick()
+        f.cmdSiguiente.PerformClick()
+        Assert.Equal("99015", f.TextBox1.Text)
+        Dim celda As Drawing.Rectangle = f.dgMovimientosFijos.GetCellBounds(0, 0)
+        Dim elegir As Action = Sub() GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.dgMovimientosFijos,
+                                   {New MouseEventArgs(MouseButtons.Left, 1, celda.X + 20, celda.Y + celda.Height \ 2, 0)})
+        elegir()
+        Assert.Equal(40000D, CDec(f.TxtMoneda1.Text))
+        Responder(DialogResult.Yes)
+        Clic(f.Borrar2)
+        Assert.Equal("Registro Eliminado", MDI.lblMensaje.Text)
+        elegir()
+        Assert.Equal(50000D, CDec(f.TxtMoneda1.Text))
+        f.TxtMoneda1.Text = "55000"
+        Clic(f.Volcar2)
+        Assert.Equal("Registro Modificado", MDI.lblMensaje.Text)
+        Assert.Equal(55000D, CDec(Ejecutar("SELECT IMPORTE FROM MOVIMIENTOSFIJOS WHERE CODEMPLEADO = 99015")))
+        elegir()
+        Responder(DialogResult.Yes)
+        Clic(f.Borrar2)
+        Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM MOVIMIENTOSFIJOS WHERE CODEMPLEADO = 99015")))
+        ' Tab from the amount, then back to the movement: the focus must not stop in the empty grid.
+        f.TxtMoneda1.Focus()
+        f.SelectNextControl(f.TxtMoneda1, True, True, True, True)
+        Assert.NotSame(f.dgMovimientosFijos, f.ActiveControl)
+        f.TextBox3.Focus()
+        f.Close()
+    End Sub
+
     <Fact>
     Public Sub SalarioSeGuardaSeInformaYAdicionalVaAparte()
         Ejecutar("INSERT INTO IVA(CODIVA, NUMIVA, DESIVA, CODEMPRESA) VALUES (9002, 92, 'IVA NUEVE', 1)")
