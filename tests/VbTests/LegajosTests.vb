@@ -109,6 +109,8 @@ Public Class LegajosTests
         Clic(f.volcar2)
         Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
         Assert.Equal(1, CInt(Ejecutar("SELECT COUNT(*) FROM HORASCOMPENSADAS WHERE CODEMPLEADO = 9004 AND FECHA = '05/03/2024'")))
+        ' The hours come back as typed, as the screen shows them when the line is picked.
+        Assert.Equal("02:30", CStr(Ejecutar("SELECT CANTIDADHORA FROM HORASCOMPENSADAS WHERE CODEMPLEADO = 9004")))
         f.Close()
     End Sub
 
