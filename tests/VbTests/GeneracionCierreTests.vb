@@ -7,18 +7,24 @@ Public Class GeneracionCierreTests
                         "AND FECHADESDE = '01/03/2024' AND TIPOCIERRE = 1", empleado)
     End Function
 
-    <Fact>
-    Public Sub CierraElMesConElSalarioDeCadaEmpleadoYLoRevierte()
-        PrepararEmpleados()
+    ''' <summary>Opens Proceso Cierre from the menu and closes the period for the two employees.</summary>
+    Private Function Cerrar(ByVal desde As String, ByVal hasta As String) As GeneracionProcesoCierre
         Dim f As GeneracionProcesoCierre = Abrir(Of GeneracionProcesoCierre)("Generación", "Proceso Cierre")
-        f.Fecha1.Text = "01/03/2024"
-        f.Fecha2.Text = "31/03/2024"
+        f.Fecha1.Text = desde
+        f.Fecha2.Text = hasta
         f.TextBox3.Text = "11001"
         f.TextBox4.Text = "11002"
         Responder(DialogResult.Yes)
         f.cmdprocesar.Focus()
         f.cmdprocesar.PerformClick()
         Assert.Equal("El Proceso de Generación ha terminado", MDI.lblMensaje.Text)
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub CierraElMesConElSalarioDeCadaEmpleadoYLoRevierte()
+        PrepararEmpleados()
+        Dim f As GeneracionProcesoCierre = Cerrar("01/03/2024", "31/03/2024")
         ' A whole month pays the monthly salary: FNIMPORTESALARIO = IMPORTE / 30 * 30 days.
         Assert.Equal(3000000D, CDec(Cerrado(11001)))
         Assert.Equal(4500000D, CDec(Cerrado(11002)))
@@ -41,15 +47,7 @@ Public Class GeneracionCierreTests
         PrepararEmpleados()
         Movimiento(COMISION, #5/15/2025#, 11001, 700000D)
         Movimiento(ANTICIPO, #5/20/2025#, 11002, 300000D)
-        Dim f As GeneracionProcesoCierre = Abrir(Of GeneracionProcesoCierre)("Generación", "Proceso Cierre")
-        f.Fecha1.Text = "01/05/2025"
-        f.Fecha2.Text = "31/05/2025"
-        f.TextBox3.Text = "11001"
-        f.TextBox4.Text = "11002"
-        Responder(DialogResult.Yes)
-        f.cmdprocesar.Focus()
-        f.cmdprocesar.PerformClick()
-        Assert.Equal("El Proceso de Generación ha terminado", MDI.lblMensaje.Text)
+        Dim f As GeneracionProcesoCierre = Cerrar("01/05/2025", "31/05/2025")
         f.Close()
         ' The movement rows come before their employee's salary row, and carry his salary.
         Assert.Equal(3000000D, CDec(Ejecutar("SELECT SALARIO FROM PROCESOCIERRE WHERE CODEMPLEADO = 11001 AND CODTIPOMOV = @p0 AND FECHADESDE = '01/05/2025'", COMISION)))
@@ -61,6 +59,19 @@ Public Class GeneracionCierreTests
         PrepararEmpleados()
         Ejecutar("INSERT INTO CONCEPTOSFIJOS(CODCONCEPTOFIJO, CODTIPOMOV, CODEMPLEADO, IMPORTE, TIPO, TIPOCONCEPTO, FECHADESDE, FECHAHASTA, CODEMPRESA) " &
                  "VALUES (11021, @p0, 11001, 500000, 1, 1, '01/03/2023', '31/03/2023', 1)", ANTICIPO)
+        Ejecutar("INSERT INTO CONCEPTOSFIJOS(CODCONCEPTOFIJO, CODTIPOMOV, CODEMPLEADO, IMPORTE, TIPO, TIPOCONCEPTO, FECHADESDE, FECHAHASTA, CODEMPRESA) " &
+                 "VALUES (11022, @p0, 11002, 75000, 0, 1, '01/03/2023', '31/03/2023', 1)", MUTUAL)
+        Dim q As GeneracionMovimientosFijos2 = Abrir(Of GeneracionMovimientosFijos2)("Generación", "Generación Conceptos Fijos")
+        q.Fecha1.Text = "01/03/2023"
+        q.Fecha2.Text = "15/03/2023"
+        q.FlatComboBox3.SelectedItem = "Quincena"
+        q.TextBox3.Text = "11001"
+        q.TextBox4.Text = "11002"
+        q.TextBox1.Text = CStr(MUTUAL)
+        q.TextBox2.Text = CStr(MUTUAL)
+        q.cmdGenerar.Focus()
+        q.cmdGenerar.PerformClick()
+        q.Dispose()
         Dim g As GeneracionMovimientosFijosVital = Abrir(Of GeneracionMovimientosFijosVital)("Generación", "Generación - Movimientos")
         g.Fecha1.Text = "01/03/2023"
         g.Fecha2.Text = "31/03/2023"
@@ -69,18 +80,11 @@ Public Class GeneracionCierreTests
         g.cmdGenerar.Focus()
         g.cmdGenerar.PerformClick()
         g.Dispose()
-        Dim f As GeneracionProcesoCierre = Abrir(Of GeneracionProcesoCierre)("Generación", "Proceso Cierre")
-        f.Fecha1.Text = "01/03/2023"
-        f.Fecha2.Text = "31/03/2023"
-        f.TextBox3.Text = "11001"
-        f.TextBox4.Text = "11002"
-        Responder(DialogResult.Yes)
-        f.cmdprocesar.Focus()
-        f.cmdprocesar.PerformClick()
-        Assert.Equal("El Proceso de Generación ha terminado", MDI.lblMensaje.Text)
-        ' The salary less the advance and IPS (9 %), all at the day's rate of 1.
-        Assert.Equal(3000000D - 500000D - 270000D, CDec(Ejecutar("SELECT NETO FROM PROCESOCIERRE WHERE CODEMPLEADO = 11001 " &
-                                                                 "AND CODTIPOMOV = @p0 AND FECHADESDE = '01/03/2023'", SUELDO)))
+        Dim f As GeneracionProcesoCierre = Cerrar("01/03/2023", "31/03/2023")
+        ' The salary less the advance or the fortnight's dues, and IPS (9 %), all at the day's rate of 1.
+        Dim neto As String = "SELECT NETO FROM PROCESOCIERRE WHERE CODEMPLEADO = @p0 AND CODTIPOMOV = @p1 AND FECHADESDE = '01/03/2023'"
+        Assert.Equal(3000000D - 500000D - 270000D, CDec(Ejecutar(neto, 11001, SUELDO)))
+        Assert.Equal(4500000D - 75000D - 405000D, CDec(Ejecutar(neto, 11002, SUELDO)))
         f.Close()
     End Sub
 
