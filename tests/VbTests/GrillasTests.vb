@@ -1,0 +1,54 @@
+''' <summary>
+''' The screens' line grids under Mono, entered and left as Tab does: a grid with no lines threw when
+''' the focus left it, and the focus stayed in it.
+''' </summary>
+Public Class GrillasTests
+    Inherits Prueba
+
+    ''' <summary>Opens a screen from the menu without naming its class.</summary>
+    Private Function AbrirPantalla(ByVal grupo As String, ByVal titulo As String) As Form
+        Ingresar()
+        Dim antes As Form() = MDI.MdiChildren
+        Dim menu As ToolStripMenuItem = MDI.MenuPrincipal.Items.Cast(Of ToolStripMenuItem).First(Function(m) m.Text = grupo)
+        menu.DropDownItems.Cast(Of ToolStripMenuItem).First(Function(m) m.Text = titulo).PerformClick()
+        Application.DoEvents()
+        Return MDI.MdiChildren.Except(antes).Single()
+    End Function
+
+    ''' <summary>Enters the grid and presses Tab: no error, and the focus goes on.</summary>
+    Private Sub EntrarYSalir(ByVal f As Form, ByVal grilla As DataGrid)
+        grilla.Focus()
+        f.SelectNextControl(grilla, True, True, True, True)
+        Assert.False(grilla.ContainsFocus, grilla.Name & " kept the focus")
+    End Sub
+
+    <Theory>
+    <InlineData("Legajos", "Legajo", "dgLegajo", False)>
+    <InlineData("Legajos", "DivisiónEmpleado", "dgSalarios", False)>
+    <InlineData("Legajos", "SucursalEmpleado", "dgSalarios", False)>
+    <InlineData("Legajos", "Salarios", "dgSalarios", False)>
+    <InlineData("Legajos", "Horario de Entrada/Salida", "dgHorario", False)>
+    <InlineData("Legajos", "Dias Libres", "dgHorario", False)>
+    <InlineData("Legajos", "Documentos", "dgDocumento", False)>
+    <InlineData("Movimientos", "Carga de Movimientos", "dgDetalle", False)>
+    <InlineData("Movimientos", "Carga de Movimientos", "dgDetalle", True)>
+    <InlineData("Movimientos", "Obtener Marcación de Horario", "dgMarcacion", False)>
+    <InlineData("Movimientos", "CorreccionRewin", "dgDetalle", False)>
+    <InlineData("Movimientos", "CorreccionRewinDetalle", "dgDetalle", False)>
+    <InlineData("Vacaciones", "CARGA DE VACACIONES DE EMPLEADOS", "dgCargaVacaciones", False)>
+    <InlineData("Préstamos y liquidación final", "Cuotas", "dgDetalle", False)>
+    <InlineData("Préstamos y liquidación final", "Cuotas", "dgDetalle", True)>
+    <InlineData("Préstamos y liquidación final", "Cambio de Vencimiento", "dgDetalle", False)>
+    <InlineData("Préstamos y liquidación final", "Liquidación Final", "dgDetalle", False)>
+    Public Sub TabEntraYSaleDeLaGrillaVacia(ByVal grupo As String, ByVal titulo As String, ByVal grilla As String, ByVal nuevo As Boolean)
+        If CInt(Ejecutar("SELECT COUNT(*) FROM EMPLEADO WHERE CODEMPLEADO = 29001")) = 0 Then Empleado(29001, "GRILLAS", #3/1/2024#, 3000000)
+        Dim f As Form = AbrirPantalla(grupo, titulo)
+        Try
+            If nuevo Then CType(f.Controls.Find("cmdNuevo", True).Single(), Button).PerformClick()
+            EntrarYSalir(f, CType(f.Controls.Find(grilla, True).Single(), DataGrid))
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+End Class
