@@ -3,12 +3,12 @@ Public Class VacacionesTests
     Inherits Prueba
 
     ''' <summary>
-    ''' An employee of issue 12's codes, monthly paid (3.000.000), with a department, division and
-    ''' post, in since ingreso, and the six closed months before mes that the leave average reads.
+    ''' An employee of issue 12's codes, monthly paid (3.000.000, the seeded salary type MEN), with a
+    ''' department, division and post, in since ingreso, and the six closed months before mes that
+    ''' the leave average reads.
     ''' </summary>
     Private Sub EmpleadoConCierres(ByVal codigo As Long, ByVal ingreso As Date, ByVal mes As Date)
-        If CInt(Ejecutar("SELECT COUNT(*) FROM TIPOSALARIO WHERE CODTIPOSALARIO = 12000")) = 0 Then
-            Ejecutar("INSERT INTO TIPOSALARIO(CODTIPOSALARIO, NUMTIPOSALARIO, DESTIPOSALARIO, CODEMPRESA) VALUES (12000, 'MEN', 'MENSUAL', 1)")
+        If CInt(Ejecutar("SELECT COUNT(*) FROM DEPARTAMENTOEMPRESA WHERE CODDEPARTAMENTO = 12000")) = 0 Then
             Ejecutar("INSERT INTO DEPARTAMENTOEMPRESA(CODDEPARTAMENTO, NUMDEPARTAMENTO, DESDEPARTAMENTO, CODEMPRESA) VALUES (12000, '12000', 'VENTAS', 1)")
             Ejecutar("INSERT INTO DIVISIONEMPRESA(CODDIVISION, NUMDIVISION, DESDIVISION, CODEMPRESA) VALUES (12000, '12000', 'SALON', 1)")
             Ejecutar("INSERT INTO CARGO(CODCARGO, NUMCARGO, DESCARGO, CODEMPRESA) VALUES (12000, '12000', 'VENDEDOR', 1)")
@@ -16,11 +16,11 @@ Public Class VacacionesTests
             Ejecutar("INSERT INTO ESCALAVACACIONES(CODVACACION, DESDE, HASTA, CANTIDADDIAS, CODEMPRESA) VALUES (12002, 6, 10, 18, 1)")
         End If
         Empleado(codigo, "VACACIONES " & codigo, ingreso, 3000000D)
-        Ejecutar("UPDATE EMPLEADO SET CODTIPOSALARIO = 12000, CODDEPARTAMENTO = 12000, CODDIVISION = 12000, CODCARGO = 12000 WHERE CODEMPLEADO = @p0", codigo)
+        Ejecutar("UPDATE EMPLEADO SET CODDEPARTAMENTO = 12000, CODDIVISION = 12000, CODCARGO = 12000 WHERE CODEMPLEADO = @p0", codigo)
         For m As Integer = 1 To 6
             Dim desde As Date = mes.AddMonths(-m)
             Ejecutar("INSERT INTO PROCESOCIERRE(CODCIERRE, FECHADESDE, FECHAHASTA, CODEMPLEADO, CODEMPRESA, CODTIPOMOV, TIPOCIERRE, IMPORTEMOV, COTIZACION1, " &
-                     "CODSUCURSAL, SUMARESTA, CODLIQUIDACION, CODTIPOSALARIO) VALUES (@p0, @p1, @p2, @p3, 1, 1, 1, 3000000, 1, 1, 1, 1, 12000)",
+                     "CODSUCURSAL, SUMARESTA, CODLIQUIDACION, CODTIPOSALARIO) VALUES (@p0, @p1, @p2, @p3, 1, 1, 1, 3000000, 1, 1, 1, 1, 1)",
                      codigo * 10 + m, desde, desde.AddMonths(1).AddDays(-1), codigo)
         Next
     End Sub
@@ -123,6 +123,18 @@ Public Class VacacionesTests
         Assert.Equal(12D, filas.Sum(Function(r) CDec(r("TOTALDIA"))))
         Assert.All(filas, Sub(r) Assert.Equal("12001", r("NUMEMPLEADO")))
         f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub UnMensualDeMasDeDiezAniosCobraTreintaDiasAlSalarioSobreTreinta()
+        Dim inicio As Date = InicioVacaciones(7)
+        EmpleadoConCierres(12007, Today.AddYears(-11).AddDays(-20), New Date(inicio.Year, inicio.Month, 1))
+        CalcularVacaciones(12007, inicio).Close()
+        Dim guardadas As DataTable = New SentCargaVacaciones.CargaVacaciones().DsRecorrerCargaVacaciones(12007)
+        ' Six months of 3.000.000 over 180 (not over 156, the day-worker's rule) is 100.000, the salary over 30.
+        Assert.All(guardadas.Rows.Cast(Of DataRow)(), Sub(r) Assert.Equal(100000D, CDec(r("MONTOPROMEDIOSEIS"))))
+        Assert.Equal(30D, guardadas.Rows.Cast(Of DataRow)().Sum(Function(r) CDec(r("TOTALDIA"))))
+        Assert.Equal(3000000D, guardadas.Rows.Cast(Of DataRow)().Sum(Function(r) CDec(r("MONTOPORMES"))))
     End Sub
 
     <Fact>
