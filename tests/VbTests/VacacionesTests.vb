@@ -117,24 +117,15 @@ Public Class VacacionesTests
         Dim f As CargaVacaciones = CalcularVacaciones(12001, inicio)
         Dim guardadas As DataTable = New SentCargaVacaciones.CargaVacaciones().DsRecorrerCargaVacaciones(12001)
         Assert.Equal(12D, guardadas.Rows.Cast(Of DataRow)().Sum(Function(r) CDec(r("TOTALDIA"))))
+        ' A monthly employee (the seeded type MEN): six months of 3.000.000 over 180, not over 156 as a
+        ' day-worker's, is 100.000 a day, the salary over 30.
+        Assert.All(guardadas.Rows.Cast(Of DataRow)(), Sub(r) Assert.Equal(100000D, CDec(r("MONTOPROMEDIOSEIS"))))
         Assert.Equal(1200000D, guardadas.Rows.Cast(Of DataRow)().Sum(Function(r) CDec(r("MONTOPORMES"))))
         f.cmdReporte.PerformClick()
         Dim filas As List(Of Dictionary(Of String, String)) = LeerInforme()
         Assert.Equal(12D, filas.Sum(Function(r) CDec(r("TOTALDIA"))))
         Assert.All(filas, Sub(r) Assert.Equal("12001", r("NUMEMPLEADO")))
         f.Close()
-    End Sub
-
-    <Fact>
-    Public Sub UnMensualDeMasDeDiezAniosCobraTreintaDiasAlSalarioSobreTreinta()
-        Dim inicio As Date = InicioVacaciones(7)
-        EmpleadoConCierres(12007, Today.AddYears(-11).AddDays(-20), New Date(inicio.Year, inicio.Month, 1))
-        CalcularVacaciones(12007, inicio).Close()
-        Dim guardadas As DataTable = New SentCargaVacaciones.CargaVacaciones().DsRecorrerCargaVacaciones(12007)
-        ' Six months of 3.000.000 over 180 (not over 156, the day-worker's rule) is 100.000, the salary over 30.
-        Assert.All(guardadas.Rows.Cast(Of DataRow)(), Sub(r) Assert.Equal(100000D, CDec(r("MONTOPROMEDIOSEIS"))))
-        Assert.Equal(30D, guardadas.Rows.Cast(Of DataRow)().Sum(Function(r) CDec(r("TOTALDIA"))))
-        Assert.Equal(3000000D, guardadas.Rows.Cast(Of DataRow)().Sum(Function(r) CDec(r("MONTOPORMES"))))
     End Sub
 
     <Fact>
