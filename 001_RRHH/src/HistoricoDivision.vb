@@ -631,6 +631,12 @@ Public Class HistoricoDivision
         dt = SentHistoricoDivision.DsRecorrerHistoricoSucursal(Val(FlatCheckBox1.Checked), Val(TextBox1.Tag))
         AgregarNuevosSalarios()
         dtSalarios.Rows.Clear()
+        ' Mono's grid loses its rows when its table is refilled while bound (a single line then
+        ' cannot be picked) and fails when the focus leaves it unbound: it is emptied while still
+        ' bound (so it also drops the lines picked before), detached while the table is refilled,
+        ' and takes no focus while it has no lines.
+        dgSalarios.Enabled = dt.Rows.Count <> 0
+        dgSalarios.DataSource = Nothing
         Try
             For x As Integer = 0 To dt.Rows.Count - 1
                 ' Each row is routed through the edit controls so MakeDatasetSalarios can copy it,

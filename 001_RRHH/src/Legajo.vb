@@ -385,6 +385,12 @@ Public Class Legajo
         Dim i As Integer
         AgregarNuevoLegajo()
         dtLegajo.Rows.Clear()
+        ' Mono's grid loses its rows when its table is refilled while bound (a single line then
+        ' cannot be picked) and fails when the focus leaves it unbound: it is emptied while still
+        ' bound (so it also drops the lines picked before), detached while the table is refilled,
+        ' and takes no focus while it has no lines.
+        dgLegajo.Enabled = dt.Rows.Count <> 0
+        dgLegajo.DataSource = Nothing
         Try
             For i = 0 To dt.Rows.Count - 1
                 ' TextBox2 and dgLegajo.Tag carry each row's values into MakeDatasetLegajo.

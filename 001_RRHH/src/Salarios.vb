@@ -606,6 +606,12 @@ Public Class Salarios
         dtCategoria = sentSalarios.DsRecorrerSalarios(Val(FlatCheckBox2.Checked), Val(Me.TextBox1.Tag))
         Call AgregarNuevosSalarios()
         dtSalarios.Rows.Clear()
+        ' Mono's grid loses its rows when its table is refilled while bound (a single line then
+        ' cannot be picked) and fails when the focus leaves it unbound: it is emptied while still
+        ' bound (so it also drops the lines picked before), detached while the table is refilled,
+        ' and takes no focus while it has no lines.
+        dgSalarios.Enabled = dtCategoria.Rows.Count <> 0
+        dgSalarios.DataSource = Nothing
         'Agregar Salarios'
         Try
             Dim i As Integer
