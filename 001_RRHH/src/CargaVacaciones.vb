@@ -552,7 +552,13 @@ Public Class CargaVacaciones
         dt = SentCargaVacaciones.DsRecorrerCargaVacaciones(Val(TextBox1.Tag))
         AgregarNuevosSalarios()
         MakeStyleTabla()
+        ' Mono's grid loses its rows when its table is refilled while bound (a single line then
+        ' cannot be picked) and fails when the focus leaves it unbound: it is detached while the
+        ' table is refilled (once emptied, which also drops its selection of lines that may no
+        ' longer exist), and takes no focus while it has no lines.
+        dgCargaVacaciones.Enabled = dt.Rows.Count <> 0
         dtSalarios.Rows.Clear()
+        dgCargaVacaciones.DataSource = Nothing
         Try
 
             ' Each saved record passes through the edit controls and is copied into dtSalarios by
@@ -709,6 +715,10 @@ Public Class CargaVacaciones
 
         dgCargaVacaciones.ReadOnly = True
 
+        ' The focus leaves the grid before its style is replaced (and so before it is refilled):
+        ' Mono's grid takes it when its line is set, and the edit box it then shows over that line
+        ' would stay there with the old style (a click on the line then picks nothing).
+        Fecha3.Focus()
         dgCargaVacaciones.TableStyles.Clear()
         dgCargaVacaciones.TableStyles.Add(tabla)
 
@@ -1097,6 +1107,8 @@ Public Class CargaVacaciones
         dtSalarios.Rows(i - 1).Item("MONTOTOTALVACACION") = CDec(TxtMoneda4.Text)
 
         If dtSalarios.Rows.Count <> 0 Then
+            ' The calculated lines let the grid, left without focus while empty, take it again.
+            dgCargaVacaciones.Enabled = True
             dgCargaVacaciones.DataSource = dtSalarios
             Dim fila As Integer = dtSalarios.Rows.Count - 1
             Dim cell As DataGridCell = New DataGridCell(fila, 0)

@@ -578,8 +578,14 @@ Public Class Horario
         Dim tablaHora As New DataTable
         tablaHora = sentenciaHorario.DsRecorrerHorario(Val(TextBox1.Tag))
         AgregarNuevosHorarios()
+        ' Mono's grid loses its rows when its table is refilled while bound (a single line then
+        ' cannot be picked) and fails when the focus leaves it unbound: it is detached while the
+        ' table is refilled (once emptied, which also drops its selection of lines that may no
+        ' longer exist), and takes no focus while it has no lines.
+        dgHorario.Enabled = tablaHora.Rows.Count <> 0
         'Carga la tabla
         dtHorario.Rows.Clear()
+        dgHorario.DataSource = Nothing
         'Inserta en la tabla los horarios obtenidos
         Try
             Dim i As Integer

@@ -432,7 +432,13 @@ Public Class Horario1
         Dim dtHorarioTemp As New DataTable
         dtHorarioTemp = sentHorario.DsRecorrerDiasLibres(Val(TextBox1.Tag))
         AgregarNuevosHorarios()
+        ' Mono's grid loses its rows when its table is refilled while bound (a single line then
+        ' cannot be picked) and fails when the focus leaves it unbound: it is detached while the
+        ' table is refilled (once emptied, which also drops its selection of lines that may no
+        ' longer exist), and takes no focus while it has no lines.
+        dgHorario.Enabled = dtHorarioTemp.Rows.Count <> 0
         dtHorario.Rows.Clear()
+        dgHorario.DataSource = Nothing
         Try
             For index As Integer = 0 To dtHorarioTemp.Rows.Count - 1
                 Fecha1.Tag = dtHorarioTemp.Rows(index)("CODIGO")
@@ -604,6 +610,9 @@ Public Class Horario1
     Private Sub AgregarNuevosHorarios()
         Fecha1.Tag = 0
         Fecha1.ResetText()
+        ' The focus leaves the grid before it is refilled and after: Mono's grid takes it when its
+        ' line is set and covers that line with its edit box (a click there picks nothing).
+        Fecha1.Focus()
     End Sub
     ''' <summary>
     ''' linea is the grid row index set by dgHorario_MouseUp.

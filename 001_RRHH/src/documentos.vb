@@ -495,8 +495,15 @@ Public Class Documentos
     ''' new document afterwards.
     ''' </summary>
     Private Sub CargarDocumento()
+        ' Mono's grid loses its rows when another table is bound after this one was emptied
+        ' (entering it then fails) and fails when the focus enters or leaves it without lines: the
+        ' focus leaves it, it is detached once its table is emptied until the new one is bound,
+        ' and takes no focus while it has no lines.
+        TextBox2.Focus()
         dtDocumento.Rows.Clear()
+        dgDocumento.DataSource = Nothing
         dtDocumento = sentenciaDocumento.DsRecorrerDocumento(CLng(Val(TextBox1.Tag)))
+        dgDocumento.Enabled = dtDocumento.Rows.Count <> 0
         Try
             dgDocumento.DataSource = dtDocumento
         Catch ex As Exception
