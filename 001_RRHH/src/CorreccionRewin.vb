@@ -239,6 +239,8 @@ Public Class CorreccionRewin
         Fecha2_Validated(Nothing, Nothing)
         dtDetalle.Rows.Clear()
         dgDetalle.DataSource = Nothing
+        ' Mono's grid fails when the focus leaves it unbound: no focus while it has no lines.
+        dgDetalle.Enabled = False
         dgDetalle.TableStyles.Clear()
         Fecha1.Focus()
     End Sub
@@ -784,6 +786,8 @@ Public Class CorreccionRewin
                 dgDetalle.TableStyles.Clear()
                 dgDetalle.DataSource = Nothing
             End If
+            ' Mono's grid fails when the focus leaves it unbound: no focus while it has no lines.
+            dgDetalle.Enabled = dtDetalle.Rows.Count <> 0
 
         End Try
 

@@ -157,6 +157,8 @@ Partial Public Class CorreccionRewinDetalle
         Fecha1.Focus()
         dtDetalle.Rows.Clear()
         dgDetalle.DataSource = Nothing
+        ' Mono's grid fails when the focus leaves it unbound: no focus while it has no lines.
+        dgDetalle.Enabled = False
         dgDetalle.TableStyles.Clear()
     End Sub
     Private Sub Limpiar2()
@@ -591,6 +593,8 @@ Partial Public Class CorreccionRewinDetalle
                 dgDetalle.TableStyles.Clear()
                 dgDetalle.DataSource = Nothing
             End If
+            ' Mono's grid fails when the focus leaves it unbound: no focus while it has no lines.
+            dgDetalle.Enabled = dgDetalle.DataSource IsNot Nothing
         End Try
     End Sub
     Private Sub CargarLine()

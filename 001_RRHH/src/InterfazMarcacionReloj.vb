@@ -104,6 +104,8 @@ Public Class InterfazMarcacionReloj
         RadioButton1.Checked = True
         dtMarcacion.Rows.Clear()
         dgMarcacion.DataSource = Nothing
+        ' Mono's grid fails when the focus leaves it unbound: no focus while it has no lines.
+        dgMarcacion.Enabled = False
         dgMarcacion.TableStyles.Clear()
     End Sub
     Private Sub Texto()
@@ -147,6 +149,11 @@ Public Class InterfazMarcacionReloj
             Tipo = "O"
         End If
         DtColeccion = Migracion.Marcacion(Tipo)
+        ' Mono's grid loses its rows when its table is refilled while bound (a single line then
+        ' cannot be picked) and fails when the focus leaves it unbound: it is detached while the
+        ' table is refilled, and takes no focus while it has no lines.
+        dgMarcacion.Enabled = DtColeccion.Rows.Count <> 0
+        dgMarcacion.DataSource = Nothing
         ' Clearing first keeps dtMarcacion row indexes equal to DtColeccion indexes, which the
         ' Rows(Row) lookups below depend on.
         dtMarcacion.Rows.Clear()

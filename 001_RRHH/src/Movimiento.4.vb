@@ -199,6 +199,9 @@ Partial Class Movimiento
         CheckBox3.Checked = False
         dtDetalle.Rows.Clear()
         dgDetalle.DataSource = Nothing
+        ' Mono's grid fails when the focus leaves it unbound: it takes no focus while it has no
+        ' lines (the detail routines enable it again when they bind lines).
+        dgDetalle.Enabled = False
         dgDetalle.TableStyles.Clear()
         dtpanel.Rows.Clear()
         dgpanel.DataSource = Nothing

@@ -282,6 +282,8 @@ Partial Public Class Movimiento
                 dgDetalle.TableStyles.Clear()
                 dgDetalle.DataSource = Nothing
             End If
+            ' Mono's grid fails when the focus leaves it unbound: no focus while it has no lines.
+            dgDetalle.Enabled = dgDetalle.DataSource IsNot Nothing
             AgregarNuevoDetalle()
         End Try
         Total()
