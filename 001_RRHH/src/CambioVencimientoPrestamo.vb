@@ -176,6 +176,8 @@ Public Class CambioVencimientoPrestamo
         CheckBox1.Checked = False
         dtDetalle.Rows.Clear()
         dgDetalle.DataSource = Nothing
+        ' Mono's grid fails when the focus leaves it unbound: empty, it takes no focus.
+        dgDetalle.Enabled = False
         dgDetalle.TableStyles.Clear()
         TextBox3.Focus()
     End Sub
@@ -233,6 +235,7 @@ Public Class CambioVencimientoPrestamo
                 TextBox1.Text = ""
                 dtDetalle.Rows.Clear()
                 dgDetalle.DataSource = Nothing
+                dgDetalle.Enabled = False
                 dgDetalle.TableStyles.Clear()
                 TextBox1.Focus()
             Else
@@ -339,6 +342,7 @@ Public Class CambioVencimientoPrestamo
             Fecha3.Clear()
             dtDetalle.Rows.Clear()
             dgDetalle.DataSource = Nothing
+            dgDetalle.Enabled = False
             dgDetalle.TableStyles.Clear()
         Catch ex As System.Exception
         End Try
@@ -443,6 +447,11 @@ Public Class CambioVencimientoPrestamo
     Private Sub CargarDetalle()
         Dim dtDetalleLiq As New DataTable
         dtDetalleLiq = SentPrestamo.DsConsultarDetalle(CLng(Val(TextBox1.Tag)))
+        ' Mono's grid loses its rows when its table is refilled while bound and fails when the
+        ' focus leaves it unbound: it is detached while the table is refilled, and takes no focus
+        ' while it has no lines.
+        dgDetalle.Enabled = dtDetalleLiq.Rows.Count <> 0
+        dgDetalle.DataSource = Nothing
         dtDetalle.Rows.Clear()
         Try
             Dim x As Integer

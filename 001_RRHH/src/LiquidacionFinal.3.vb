@@ -214,6 +214,9 @@ Partial Public Class LiquidacionFinal
         dtDetalle.Rows.Clear()
         dtEliminar.Rows.Clear()
         dgDetalle.DataSource = Nothing
+        ' Mono's grid fails when the focus leaves it unbound: it takes no focus while it has no
+        ' lines (bound again with lines, it is enabled again).
+        dgDetalle.Enabled = False
         dgDetalle.TableStyles.Clear()
 
 

@@ -189,6 +189,7 @@ Partial Public Class LiquidacionFinal
                 dgDetalle.TableStyles.Clear()
                 dgDetalle.DataSource = Nothing
             End If
+            dgDetalle.Enabled = dgDetalle.DataSource IsNot Nothing
             AgregarNuevoDetalle()
         End Try
 

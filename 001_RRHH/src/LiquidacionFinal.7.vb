@@ -58,6 +58,7 @@ resto:
             dgDetalle.TableStyles.Clear()
             dgDetalle.DataSource = Nothing
         End If
+        dgDetalle.Enabled = dgDetalle.DataSource IsNot Nothing
         ' The total is computed before the input fields are cleared for the next line.
         Call Total()
         Call AgregarNuevoDetalle()
@@ -142,7 +143,10 @@ resto:
                 dtEliminar.Rows(cLineas - 1)("RESTA") = dtDetalle.Rows(li)("RESTA")
                 dtEliminar.Rows(cLineas - 1)("CODMOVI") = dtDetalle.Rows(li)("CODMOVI")
 
-                ' The row is removed only after its values are copied into dtEliminar.
+                ' The row is removed only after its values are copied into dtEliminar. Its pick is
+                ' undone first: Mono's grid keeps a selected row across the new binding, and with
+                ' one line fewer the next click on the grid failed (index out of range).
+                dgDetalle.UnSelect(li)
                 dtDetalle.Rows(li).Delete()
             Catch E As Exception
                 MsgBox(E.ToString)
@@ -173,6 +177,7 @@ salir:
             dgDetalle.TableStyles.Clear()
             dgDetalle.DataSource = Nothing
         End If
+        dgDetalle.Enabled = dgDetalle.DataSource IsNot Nothing
         Call AgregarNuevoDetalle()
         Call Total()
     End Sub

@@ -106,6 +106,7 @@ Partial Public Class LiquidacionFinal
                 Me.dgDetalle.DataSource = Nothing
 
             End If
+            Me.dgDetalle.Enabled = Me.dgDetalle.DataSource IsNot Nothing
         End If
 
         ' Runs even when Fecha4 is not a valid date, so the totals reflect whatever is in the

@@ -257,6 +257,9 @@ Partial Public Class Prestamo
         dtFormaPago.Rows.Clear()
         dgformas.TableStyles.Clear()
         dgformas.DataSource = Nothing
+        ' Mono's grids fail when the focus enters or leaves them unbound: empty, they take no focus.
+        dgDetalle.Enabled = False
+        dgformas.Enabled = False
         limpiarcuota()
         limpiarpago()
     End Sub
@@ -494,6 +497,11 @@ Partial Public Class Prestamo
     ''' <summary>The loan's instalments with their balance, amounts in the currency's format.</summary>
     Private Sub CargarDetalle()
         Dim cuotas As DataTable = SentPrestamo.DsRecorrerDetalle(Val(TextBox1.Tag)).Copy()
+        ' Mono's grid loses its rows when its table is refilled while bound (a single line then
+        ' cannot be picked) and fails when the focus leaves it unbound: it is detached while the
+        ' table is refilled, and takes no focus while it has no lines.
+        dgDetalle.Enabled = cuotas.Rows.Count <> 0
+        dgDetalle.DataSource = Nothing
         dtDetalle.Rows.Clear()
         For Each cuota As DataRow In cuotas.Rows
             Dim nueva As DataRow = dtDetalle.NewRow
@@ -552,6 +560,9 @@ Partial Public Class Prestamo
         Dim cuota As Decimal = Math.Round(total / cantidad, canDecimales, MidpointRounding.AwayFromZero)
         TxtMoneda6.TextoSQL(interes)
         TxtMoneda2.TextoSQL(total)
+        ' Detached while refilled, as in CargarDetalle; it gets one line at least.
+        dgDetalle.Enabled = True
+        dgDetalle.DataSource = Nothing
         dtDetalle.Rows.Clear()
         For numero As Integer = 1 To cantidad
             Dim importe As Decimal = If(numero = cantidad, total - cuota * (cantidad - 1), cuota)
@@ -713,6 +724,7 @@ Partial Public Class Prestamo
         MakeDatasetPago()
         MakeStyleFormaPago()
         dgformas.DataSource = dtFormaPago
+        dgformas.Enabled = True
         AgregarNuevoPago()
     End Sub
     ''' <summary>A payment line without a currency takes the loan's currency and rates.</summary>

@@ -67,6 +67,11 @@ Partial Public Class Prestamo
         'Verifica si tiene detalle
         rspago = SentPrestamo.DsRecorrerPago(Val(TextBox1.Tag))
 
+        ' Mono's grid loses its rows when its table is refilled while bound and fails when the
+        ' focus enters or leaves it unbound: it is detached while the table is refilled, and
+        ' takes no focus while it has no lines.
+        dgformas.Enabled = rspago.Rows.Count <> 0
+        dgformas.DataSource = Nothing
         dtFormaPago.Rows.Clear()
         Try
             'Si tiene hay registro de forma de pago 
@@ -482,6 +487,7 @@ Partial Public Class Prestamo
             objmsg.Dispose()
         End If
         'Seteo la parte de la grilla con componentes Data SEt
+        dgformas.Enabled = dtFormaPago.Rows.Count <> 0
         If dtFormaPago.Rows.Count <> 0 Then
             dgformas.DataSource = dtFormaPago
             'Seteo la parte de la grilla con componentes Data SEt
