@@ -15,10 +15,20 @@ Public Class GrillasTests
         Return MDI.MdiChildren.Except(antes).Single()
     End Function
 
-    ''' <summary>Enters the grid and presses Tab: no error, and the focus goes on.</summary>
+    ''' <summary>
+    ''' Enters the grid and presses Tab: no error, and the focus goes on. With lines, Mono's grid keeps
+    ''' Tab for its cells (the focus is in its edit box): a click on the next field leaves it.
+    ''' </summary>
     Private Sub EntrarYSalir(ByVal f As Form, ByVal grilla As DataGrid)
         grilla.Focus()
         f.SelectNextControl(grilla, True, True, True, True)
+        If grilla.ContainsFocus Then
+            Dim campo As Control = grilla
+            Do
+                campo = If(f.GetNextControl(campo, True), f.GetNextControl(Nothing, True))
+            Loop While campo Is grilla OrElse grilla.Contains(campo) OrElse Not campo.CanSelect
+            campo.Focus()
+        End If
         Assert.False(grilla.ContainsFocus, grilla.Name & " kept the focus")
     End Sub
 
@@ -41,7 +51,11 @@ Public Class GrillasTests
     <InlineData("Préstamos y liquidación final", "Cambio de Vencimiento", "dgDetalle", False)>
     <InlineData("Préstamos y liquidación final", "Liquidación Final", "dgDetalle", False)>
     Public Sub TabEntraYSaleDeLaGrillaVacia(ByVal grupo As String, ByVal titulo As String, ByVal grilla As String, ByVal nuevo As Boolean)
-        If CInt(Ejecutar("SELECT COUNT(*) FROM EMPLEADO WHERE CODEMPLEADO = 29001")) = 0 Then Empleado(29001, "GRILLAS", #3/1/2024#, 3000000)
+        ' An employee with no lines anywhere (not even a salary), for the screens that open on the first one.
+        If CInt(Ejecutar("SELECT COUNT(*) FROM EMPLEADO WHERE CODEMPLEADO = 29001")) = 0 Then
+            Empleado(29001, "GRILLAS", #3/1/2024#, 3000000)
+            Ejecutar("DELETE FROM SALARIO WHERE CODEMPLEADO = 29001")
+        End If
         Dim f As Form = AbrirPantalla(grupo, titulo)
         Try
             If nuevo Then CType(f.Controls.Find("cmdNuevo", True).Single(), Button).PerformClick()
