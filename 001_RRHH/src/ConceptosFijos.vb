@@ -534,11 +534,12 @@ Public Class ConceptosFijos
         AgregarNuevosConcepto()
         ' Mono's grid loses its rows when its table is refilled while bound (a single line then
         ' cannot be picked) and fails when the focus leaves it unbound: it is detached while the
-        ' table is refilled, and takes no focus while it has no lines.
+        ' table is refilled (once emptied, which also drops its selection of lines that may no
+        ' longer exist), and takes no focus while it has no lines.
         dgDetalle.Enabled = dtDetalle.Rows.Count <> 0
-        dgDetalle.DataSource = Nothing
         'limpiar 
         Me.dtDetalle.Rows.Clear()
+        dgDetalle.DataSource = Nothing
         Try
             For x = 0 To dtDetalle.Rows.Count - 1
                 ' Fecha2.Tag carries the record code of the line in the fields. 0 means a new

@@ -587,10 +587,11 @@ Partial Class MovimientosFijos
         AgregarNuevosMovimientosFijos()
         ' Mono's grid loses its rows when its table is refilled while bound (a single line then
         ' cannot be picked) and fails when the focus leaves it unbound: it is detached while the
-        ' table is refilled, and takes no focus while it has no lines.
+        ' table is refilled (once emptied, which also drops its selection of lines that may no
+        ' longer exist), and takes no focus while it has no lines.
         Me.dgMovimientosFijos.Enabled = dt.Rows.Count <> 0
-        Me.dgMovimientosFijos.DataSource = Nothing
         Me.dtMovimientosFijos.Rows.Clear()
+        Me.dgMovimientosFijos.DataSource = Nothing
         Try
             Dim i As Integer
             For i = 0 To dt.Rows.Count - 1

@@ -533,10 +533,11 @@ Public Class VariablePorDia
 
         ' Mono's grid loses its rows when its table is refilled while bound (a single line then
         ' cannot be picked) and fails when the focus leaves it unbound: it is detached while the
-        ' table is refilled, and takes no focus while it has no lines.
+        ' table is refilled (once emptied, which also drops its selection of lines that may no
+        ' longer exist), and takes no focus while it has no lines.
         dgHorario.Enabled = tablahorarioVariable.Rows.Count <> 0
-        dgHorario.DataSource = Nothing
         dtHorario.Rows.Clear()
+        dgHorario.DataSource = Nothing
 
         Try
 
@@ -739,6 +740,9 @@ Public Class VariablePorDia
         Fecha1.Tag = 0
         Fecha1.ResetText()
         TextBox27.Text = ""
+        ' The focus leaves the grid before it is refilled and after: Mono's grid takes it when its
+        ' line is set and covers that line with its edit box (a click there picks nothing).
+        Fecha1.Focus()
 
     End Sub
     ''' <summary>
