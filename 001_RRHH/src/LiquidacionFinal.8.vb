@@ -20,11 +20,11 @@ Partial Public Class LiquidacionFinal
         Dim hast As String
 
         hast = Fecha4.Text
-        ' Fecha4.Text must be at least 10 characters, because this runs before the IsDate check.
-        ' For example, "15/03/2024" gives "01/03/2024".
-        hast = "01/" + Fecha4.Text.Substring(3, 7)
         d.Rows.Clear()
         If IsDate(Fecha4.Text) Then
+            ' The first of the month of the date, e.g. "15/03/2024" gives "01/03/2024" (an empty
+            ' date, as when the employee box is left empty, has no month).
+            hast = "01/" + Fecha4.Text.Substring(3, 7)
             d = c.CargarMovimientos(EmpCodigo, Val(Me.TextBox1.Tag), hast, Fecha4.Text)
 
             If d.Rows.Count > 0 Then
