@@ -448,11 +448,12 @@ Public Class CambioVencimientoPrestamo
         Dim dtDetalleLiq As New DataTable
         dtDetalleLiq = SentPrestamo.DsConsultarDetalle(CLng(Val(TextBox1.Tag)))
         ' Mono's grid loses its rows when its table is refilled while bound and fails when the
-        ' focus leaves it unbound: it is detached while the table is refilled, and takes no focus
-        ' while it has no lines.
+        ' focus leaves it unbound: it is detached while the table is refilled (once emptied, which
+        ' also drops its selection of lines that may no longer exist), and takes no focus while it
+        ' has no lines.
         dgDetalle.Enabled = dtDetalleLiq.Rows.Count <> 0
-        dgDetalle.DataSource = Nothing
         dtDetalle.Rows.Clear()
+        dgDetalle.DataSource = Nothing
         Try
             Dim x As Integer
 

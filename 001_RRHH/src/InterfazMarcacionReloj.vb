@@ -151,12 +151,13 @@ Public Class InterfazMarcacionReloj
         DtColeccion = Migracion.Marcacion(Tipo)
         ' Mono's grid loses its rows when its table is refilled while bound (a single line then
         ' cannot be picked) and fails when the focus leaves it unbound: it is detached while the
-        ' table is refilled, and takes no focus while it has no lines.
+        ' table is refilled (once emptied, which also drops its selection of lines that may no
+        ' longer exist), and takes no focus while it has no lines.
         dgMarcacion.Enabled = DtColeccion.Rows.Count <> 0
-        dgMarcacion.DataSource = Nothing
         ' Clearing first keeps dtMarcacion row indexes equal to DtColeccion indexes, which the
         ' Rows(Row) lookups below depend on.
         dtMarcacion.Rows.Clear()
+        dgMarcacion.DataSource = Nothing
         Try
             For Row = 0 To DtColeccion.Rows.Count - 1
                 newRow1 = dtMarcacion.NewRow()

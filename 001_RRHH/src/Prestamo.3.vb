@@ -499,10 +499,11 @@ Partial Public Class Prestamo
         Dim cuotas As DataTable = SentPrestamo.DsRecorrerDetalle(Val(TextBox1.Tag)).Copy()
         ' Mono's grid loses its rows when its table is refilled while bound (a single line then
         ' cannot be picked) and fails when the focus leaves it unbound: it is detached while the
-        ' table is refilled, and takes no focus while it has no lines.
+        ' table is refilled (once emptied, which also drops its selection of lines that may no
+        ' longer exist), and takes no focus while it has no lines.
         dgDetalle.Enabled = cuotas.Rows.Count <> 0
-        dgDetalle.DataSource = Nothing
         dtDetalle.Rows.Clear()
+        dgDetalle.DataSource = Nothing
         For Each cuota As DataRow In cuotas.Rows
             Dim nueva As DataRow = dtDetalle.NewRow
             TxtMoneda8.TextoSQL(cuota("CUOTA"))
@@ -560,10 +561,10 @@ Partial Public Class Prestamo
         Dim cuota As Decimal = Math.Round(total / cantidad, canDecimales, MidpointRounding.AwayFromZero)
         TxtMoneda6.TextoSQL(interes)
         TxtMoneda2.TextoSQL(total)
-        ' Detached while refilled, as in CargarDetalle; it gets one line at least.
+        ' Detached once emptied while refilled, as in CargarDetalle; it gets one line at least.
         dgDetalle.Enabled = True
-        dgDetalle.DataSource = Nothing
         dtDetalle.Rows.Clear()
+        dgDetalle.DataSource = Nothing
         For numero As Integer = 1 To cantidad
             Dim importe As Decimal = If(numero = cantidad, total - cuota * (cantidad - 1), cuota)
             Dim nueva As DataRow = dtDetalle.NewRow
