@@ -116,7 +116,9 @@ Partial Public Class Prestamo
                 xy = dtFormaPago.Rows.Count - 1
                 Dim ActivarCelda As DataGridCell
                 ActivarCelda = New DataGridCell(xy, 0)
-                dgformas.CurrentCell = ActivarCelda
+                ' Mono's grid takes no current line before it has a window, which it gets only
+                ' when the payment panel is first shown (opening a loan with payments failed).
+                If dgformas.IsHandleCreated Then dgformas.CurrentCell = ActivarCelda
             Else
                 dgformas.TableStyles.Clear()
                 dgformas.DataSource = Nothing
