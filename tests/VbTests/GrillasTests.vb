@@ -5,16 +5,6 @@
 Public Class GrillasTests
     Inherits Prueba
 
-    ''' <summary>Opens a screen from the menu without naming its class.</summary>
-    Private Function AbrirPantalla(ByVal grupo As String, ByVal titulo As String) As Form
-        Ingresar()
-        Dim antes As Form() = MDI.MdiChildren
-        Dim menu As ToolStripMenuItem = MDI.MenuPrincipal.Items.Cast(Of ToolStripMenuItem).First(Function(m) m.Text = grupo)
-        menu.DropDownItems.Cast(Of ToolStripMenuItem).First(Function(m) m.Text = titulo).PerformClick()
-        Application.DoEvents()
-        Return MDI.MdiChildren.Except(antes).Single()
-    End Function
-
     ''' <summary>
     ''' Enters the grid and presses Tab: no error, and the focus goes on. With lines, Mono's grid keeps
     ''' Tab for its cells (the focus is in its edit box): a click on the next field leaves it.
@@ -56,7 +46,7 @@ Public Class GrillasTests
             Empleado(29001, "GRILLAS", #3/1/2024#, 3000000)
             Ejecutar("DELETE FROM SALARIO WHERE CODEMPLEADO = 29001")
         End If
-        Dim f As Form = AbrirPantalla(grupo, titulo)
+        Dim f As Form = Abrir(Of Form)(grupo, titulo)
         Try
             If nuevo Then CType(f.Controls.Find("cmdNuevo", True).Single(), Button).PerformClick()
             EntrarYSalir(f, CType(f.Controls.Find(grilla, True).Single(), DataGrid))
