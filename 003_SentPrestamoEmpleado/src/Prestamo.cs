@@ -26,8 +26,8 @@ namespace SentPrestamoEmpleado
         DataTable dtDescripcion;
         /// <summary>
         /// The same instance is filled and returned by DsRecorrerPago, DsRecorrerDetalle and
-        /// DsConsultarDetalle. A later call to any of them clears the rows of a table a caller may
-        /// still hold.
+        /// DsConsultarDetalle. A later call to any of them clears the rows and columns of a table a
+        /// caller may still hold.
         /// </summary>
         DataTable dtDetalle;
         DataTable dtFormaPAgo;
@@ -152,6 +152,7 @@ namespace SentPrestamoEmpleado
         public DataTable DsRecorrerPago(long codigo)
         {
             dtDetalle.Rows.Clear();
+            dtDetalle.Columns.Clear();
             ser.Abrir(ref sqlc);
             sql = "";
             // This first column has no alias, so its column name in the table is assigned by the
@@ -257,6 +258,7 @@ namespace SentPrestamoEmpleado
         public DataTable DsRecorrerDetalle(long codigo)
         {
             dtDetalle.Rows.Clear();
+            dtDetalle.Columns.Clear();
             ser.Abrir(ref sqlc);
             sql = "";
             sql = " SELECT PD.NUMEROCUOTA AS LIN, " +
@@ -274,6 +276,7 @@ namespace SentPrestamoEmpleado
             }
             catch (Exception ex)
             {
+                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, null);
                 
             }
             finally
@@ -345,6 +348,7 @@ namespace SentPrestamoEmpleado
         public DataTable DsConsultarDetalle(long codigo)
         {
             dtDetalle.Rows.Clear();
+            dtDetalle.Columns.Clear();
             ser.Abrir(ref sqlc);
             sql = "";
             sql = " SELECT PD.NUMEROCUOTA AS LIN, " +
@@ -364,6 +368,7 @@ namespace SentPrestamoEmpleado
             }
             catch (Exception ex)
             {
+                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, null);
 
             }
             finally
