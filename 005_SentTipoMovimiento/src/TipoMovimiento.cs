@@ -91,7 +91,7 @@ namespace SentTipoMovimiento
             }
             catch (Exception ex)
             {
-
+                Interaction.MsgBox(ex.ToString());
             }
             finally
             {
@@ -202,9 +202,10 @@ namespace SentTipoMovimiento
             }
             catch (Exception e1)
             {
-                // On failure the reader from an earlier call, or null, is returned, and the
-                // connection stays open.
+                // On failure null is returned and the connection is closed.
                 Interaction.MsgBox(e1.ToString());
+                dr = null;
+                ser.Cerrar(ref sqlc);
             }
             finally
             {
