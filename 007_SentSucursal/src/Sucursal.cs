@@ -158,8 +158,10 @@ using System.Management;
 				Exception error = ex;
 				ProjectData.ClearProjectError();
 			}
-			// This method has no finally, so the connection opened by Abrir is left open after the
-			// query.
+			finally
+			{
+				ser.Cerrar(ref sqlc);
+			}
 			return dtZona;
 		}
 
@@ -185,6 +187,10 @@ using System.Management;
 				Exception error = ex;
 				ProjectData.ClearProjectError();
 			}
+			finally
+			{
+				ser.Cerrar(ref sqlc);
+			}
 			return dt;
 		}
 
@@ -207,6 +213,10 @@ using System.Management;
 				ProjectData.SetProjectError(ex);
 				Exception error = ex;
 				ProjectData.ClearProjectError();
+			}
+			finally
+			{
+				ser.Cerrar(ref sqlc);
 			}
 			return dt;
 		}
@@ -241,6 +251,7 @@ using System.Management;
 				// The parameter list is cleared because cmd is shared; a leftover @NUMERO would go
 				// out with the next query that reuses cmd.
 				cmd.Parameters.Clear();
+				ser.Cerrar(ref sqlc);
 			}
 			return dtPatronal;
 		}
