@@ -116,9 +116,9 @@ namespace TalnoTec
 				
 				ds.Tables["Cabecera"].Rows.Add(row);
 			}
-			catch(Exception)
+			catch(Exception ex)
 			{
-
+				Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly);
 			}
 			finally
 			{
