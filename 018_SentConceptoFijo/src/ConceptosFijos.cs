@@ -144,6 +144,7 @@ namespace SentConceptoFijo
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
+                flag = true;
                 Exception exception = ex;
                 Interaction.MsgBox(exception.ToString());
                 ProjectData.ClearProjectError();
