@@ -82,6 +82,7 @@ namespace SentHorario
             {
                 ProjectData.SetProjectError(exception1);
                 Exception exception = exception1;
+                Interaction.MsgBox(exception.ToString(), MsgBoxStyle.OkOnly, null);
                 ProjectData.ClearProjectError();
             }
             finally
