@@ -333,6 +333,10 @@ namespace SentEmpleado
             catch (Exception ex)
             {
             }
+            finally
+            {
+                ser.Cerrar(ref sqlc);
+            }
 
             return dtEmpleado;
         }
@@ -367,6 +371,10 @@ namespace SentEmpleado
             }
             catch (Exception ex)
             {
+            }
+            finally
+            {
+                ser.Cerrar(ref sqlc);
             }
             return dtPatronal;
         }
