@@ -61,7 +61,7 @@ namespace SentHoraTotalMes
                 // insert. An empty table gives 1.
                 sql = "DECLARE @CODIGO AS NUMERIC(18) " +
                       "SET @CODIGO = (SELECT ISNULL(MAX(CODHORATOTALMES), 0) + 1 FROM HORATOTALMES) " +
-                      "INSERT INTO HORATOTALMES(CODHORATOTALMES, CODEMPLEADO, MES,ANHIO,TOTALHORAMES,TOTALDIAMES, CODDEPARTAMENTO, CODDIVISION,CODSUSCURSAL,CODUSUARIO,CODEMPRESA, FECGRA) VALUES(@CODIGO, " + codigo + ", @MES, @ANHIO ,  @TOTALHORAMES , @TOTALDIAMES , " + coddepartamento + ", " + CODDIVISION + ", @CODSUCURSAL, " + codUsuario + " , " + codEmpresa  + ", GETDATE()) ";
+                      "INSERT INTO HORATOTALMES(CODHORATOTALMES, CODEMPLEADO, MES,ANHIO,TOTALHORAMES,TOTALDIAMES, CODDEPARTAMENTO, CODDIVISION,CODSUSCURSAL,TOTALSALARIO,CODUSUARIO,CODEMPRESA, FECGRA) VALUES(@CODIGO, " + codigo + ", @MES, @ANHIO ,  @TOTALHORAMES , @TOTALDIAMES , " + coddepartamento + ", " + CODDIVISION + ", @CODSUCURSAL, @TOTALSALARIO, " + codUsuario + " , " + codEmpresa  + ", GETDATE()) ";
                 cmd.CommandText = sql;
 				// cmd is a field reused by every method and by the audit call, so old parameters
 				// must be cleared before new ones are added.
@@ -71,6 +71,7 @@ namespace SentHoraTotalMes
 				cmd.Parameters.AddWithValue("@TOTALHORAMES", ValorNumerico(TOTALHORAMES));
 				cmd.Parameters.AddWithValue("@TOTALDIAMES", ValorNumerico(TOTALdiaMES));
 				cmd.Parameters.AddWithValue("@CODSUCURSAL", ValorNumerico(CODSUCURSAL));
+				cmd.Parameters.AddWithValue("@TOTALSALARIO", ValorNumerico(totalsal));
 				cmd.ExecuteNonQuery();
 				// Parameters are cleared before the audit call because it runs on the same
 				// command.

@@ -48,5 +48,9 @@ public class HoraTotalMesTests : IDisposable
         Assert.True(horas.Insertar(18200, "01/05/2018", 0, 0, "1", 1, 18, "5", "2018", "170", "22", ""));
         Assert.True(horas.Eliminar(18200, 0, 0, 0, "1", 1, 18));
         Assert.Equal(0, horas.DsRecorrerTotalHoraMes(18200).Rows.Count);
+
+        // The month's salary total is saved with its hours.
+        Assert.True(horas.Insertar(18200, "01/06/2018", 0, 0, "1", 1, 18, "6", "2018", "168", "22", "1400000"));
+        Assert.Equal(1400000m, Datos.Ejecutar("SELECT TOTALSALARIO FROM HORATOTALMES WHERE CODEMPLEADO = 18200 AND MES = 6"));
     }
 }
