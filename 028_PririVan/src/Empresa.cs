@@ -196,7 +196,7 @@ namespace PririVan
                 // Aqui se guardará la imagen de la direccion de la union que se encontrará en la cadena imagen
                 if (!Direccionimagen.Equals(""))
                 {
-                    file = new FileStream(Direccionimagen, FileMode.Open);
+                    file = new FileStream(Direccionimagen, FileMode.Open, FileAccess.Read);
                     // The file length is cast to int, so the whole file is read into one array and
                     // must fit in a single int-sized buffer.
                     datos = new byte[(int)file.Length];
@@ -284,7 +284,7 @@ namespace PririVan
             try
             {
                 cmd = new SqlCommand(sql, cnn);
-                dr = cmd.ExecuteReader();
+                dr = cmd.ExecuteReader(CommandBehavior.CloseConnection);
                 return dr;
             }
             finally
