@@ -368,6 +368,7 @@ Public Class ImportarMovi
         Dim sql As String = "DELETE FROM MARCACIONTXT"
         cmd.CommandText = sql
         cmd.ExecuteNonQuery()
+        ser.Cerrar(sqlc)
     End Sub
     Public Function verificarMovimientosGenerados(FECHA1 As String, FECHA2 As String, condiciones As String, CODUSUARIO As Int64, EMPCODIGO As Int64) As DataTable
         Dim movimientos As New DataTable("movimientos")

@@ -203,6 +203,8 @@ Public Class Zona
             da.Fill(dtCargarCiudad)
         Catch ex As System.Exception
             MsgBox(ex.ToString)
+        Finally
+            ser.Cerrar(sqlc)
         End Try
         Return dtCargarCiudad
     End Function
@@ -221,6 +223,8 @@ Public Class Zona
             da.Fill(dtCargarCiudad)
         Catch ex As System.Exception
             MsgBox(ex.ToString)
+        Finally
+            ser.Cerrar(sqlc)
         End Try
         Return dtCargarCiudad
     End Function

@@ -102,6 +102,7 @@ Public Class Auditoria
         AgregarParametro(cmd, "@IP", ip)
         AgregarParametro(cmd, "@MAC", mac)
         cmd.ExecuteNonQuery()
+        ser.Cerrar(cnn)
 
     End Sub
     Public Sub InsertarMovimiento(ByVal movimiento As String, ByVal sucursal As String, ByVal comprobante As String, ByVal numero As String, ByVal moneda As String, ByVal cotizacion1 As String, ByVal cotizacion2 As String, ByVal fechaMovimiento As String, ByVal fechaProceso As String, ByVal observacion As String, ByVal importe As String, ByVal detalle As String, ByVal insertar As Byte, ByVal modificar As Byte, ByVal eliminar As Byte, ByVal ip As String, ByVal mac As String, ByVal codUsuario As Long, ByVal codEmpresa As Long, ByVal cmd As SqlClient.SqlCommand)
