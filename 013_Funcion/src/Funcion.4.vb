@@ -18,7 +18,7 @@ Partial Public Class Funcion
 
             cme.Connection = cnn
             cme.CommandText = sql
-            dr = cme.ExecuteReader
+            dr = cme.ExecuteReader(CommandBehavior.CloseConnection)
 
         Catch ex As Exception
             Throw New Exception(ex.ToString)
