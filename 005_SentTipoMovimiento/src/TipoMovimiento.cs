@@ -184,7 +184,7 @@ namespace SentTipoMovimiento
         }
         /// <summary>
         /// Unlike the other loaders, the connection is left open because the returned reader still
-        /// needs it; the caller must close the reader and the connection.
+        /// needs it; closing the reader closes the connection.
         /// </summary>
         public SqlDataReader DrCargarDetalle(long codigo)
         {
@@ -198,7 +198,7 @@ namespace SentTipoMovimiento
             {
                 cmd.Connection = sqlc;
                 cmd.CommandText = sql;
-                dr = cmd.ExecuteReader();
+                dr = cmd.ExecuteReader(CommandBehavior.CloseConnection);
             }
             catch (Exception e1)
             {
