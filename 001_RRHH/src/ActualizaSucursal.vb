@@ -327,7 +327,7 @@ Public Class ActualizaSucursal
         If e.Button = Windows.Forms.MouseButtons.Right Then
             Dim Str As String = InputBox("Ingrese el orden del reporte" & vbNewLine & _
                        "1 Orden Alfabético" & vbNewLine & "2 Orden Numerico")
-            If Str = CStr(2) Then
+            If Str = "2" Then
                 tipo = 1
             Else
                 tipo = 0

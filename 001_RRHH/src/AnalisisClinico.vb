@@ -626,7 +626,7 @@ Public Class AnalisisClinico
         Dim seleccion As String
         If e.Button = MouseButtons.Right Then
             seleccion = InputBox("Ingrese el orden del reporte" & vbCrLf & "1 Orden Alfabético" & vbCrLf & "2 Orden Numerico", "")
-            If seleccion = CStr(2) Then
+            If seleccion = "2" Then
                 tipo = 1
             Else
                 tipo = 0
@@ -732,7 +732,7 @@ Public Class AnalisisClinico
         ' one from Cancel, means all employees. The choice stays for the life of the form.
         If e.Button = MouseButtons.Right Then
             selecrep = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 De todos los Empleados" & vbCrLf & "2 Sólo de este Empleado", "")
-            If selecrep = CStr(2) Then
+            If selecrep = "2" Then
                 tipo = 1
             Else
                 tipo = 0

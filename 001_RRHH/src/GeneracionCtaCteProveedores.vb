@@ -166,8 +166,8 @@ Public Class GeneracionCtaCteProveedores
             TxtMoneda1.TxtMonedaDecimales = CANDECIMALESIMPORTE
             TxtMoneda2.TxtMonedaDecimales = CANDECIMALESIMPORTE
         Else
-            TxtMoneda1.TxtMonedaDecimales = CStr(0)
-            TxtMoneda2.TxtMonedaDecimales = CStr(0)
+            TxtMoneda1.TxtMonedaDecimales = 0
+            TxtMoneda2.TxtMonedaDecimales = 0
         End If
 
         ' Fecha1 and Fecha2 default to the first and last day of the current month. The strings

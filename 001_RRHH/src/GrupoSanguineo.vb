@@ -523,7 +523,7 @@ Public Class GrupoSanguineo
             orden = CStr(InputBox("Ingrese el orden del reporte" & vbCrLf & "1 Orden Alfabético" & vbCrLf & "2 Orden Numerico"))
             ' Answer "2" gives tipo 1. Any other answer, including an empty one from Cancel, gives
             ' tipo 0, which is also the value before any choice.
-            If orden = CStr(2) Then
+            If orden = "2" Then
                 tipo = 1
             Else
                 tipo = 0

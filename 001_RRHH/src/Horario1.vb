@@ -215,7 +215,7 @@ Public Class Horario1
             Dim me2 As String
             me2 = InputBox("Ingrese el tipo de reporte" & Chr(13) & Chr(10) & "1 De todos los Empleados" _
                                         & Chr(13) & Chr(10) & "2 Sólo de este Empleado")
-            If me2 = CStr(2) Then
+            If me2 = "2" Then
                 tipo = 1
             Else
                 tipo = 0

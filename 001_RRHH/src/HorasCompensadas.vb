@@ -287,7 +287,7 @@ Public Class HorasCompensadas
         If e.Button = MouseButtons.Right Then
             Dim opc As String
             opc = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 De todos los Empleados" & vbCrLf & "2 Sólo de este Empleado")
-            If opc = CStr(2) Then
+            If opc = "2" Then
                 tipo = 1
             Else 'Por defecto
                 tipo = 0

@@ -227,7 +227,7 @@ Public Class InformeLiquidacionSueldoTesoreria
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
 
         If InStr(Principal.StringCadena, Chr(KeyAscii)) = 0 Then
-            KeyAscii = CShort(0)
+            KeyAscii = 0
         Else
             If KeyAscii = 13 Then
                 TextBox9.Focus()
@@ -250,7 +250,7 @@ Public Class InformeLiquidacionSueldoTesoreria
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
 
         If InStr(Principal.StringCadena, Chr(KeyAscii)) = 0 Then
-            KeyAscii = CShort(0)
+            KeyAscii = 0
         Else
             If KeyAscii = 13 Then
                 TextBox1.Focus()
@@ -273,7 +273,7 @@ Public Class InformeLiquidacionSueldoTesoreria
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
 
         If InStr(Principal.StringCadena, Chr(KeyAscii)) = 0 Then
-            KeyAscii = CShort(0)
+            KeyAscii = 0
         Else
             If KeyAscii = 13 Then
                 TextBox2.Focus()
@@ -296,7 +296,7 @@ Public Class InformeLiquidacionSueldoTesoreria
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
 
         If InStr(Principal.StringCadena, Chr(KeyAscii)) = 0 Then
-            KeyAscii = CShort(0)
+            KeyAscii = 0
         Else
             If KeyAscii = 13 Then
                 TextBox5.Focus()
@@ -319,7 +319,7 @@ Public Class InformeLiquidacionSueldoTesoreria
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
 
         If InStr(Principal.StringCadena, Chr(KeyAscii)) = 0 Then
-            KeyAscii = CShort(0)
+            KeyAscii = 0
         Else
             If KeyAscii = 13 Then
                 TextBox6.Focus()
@@ -342,7 +342,7 @@ Public Class InformeLiquidacionSueldoTesoreria
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
 
         If InStr(Principal.StringCadena, Chr(KeyAscii)) = 0 Then
-            KeyAscii = CShort(0)
+            KeyAscii = 0
         Else
             If KeyAscii = 13 Then
                 TextBox3.Focus()
@@ -365,7 +365,7 @@ Public Class InformeLiquidacionSueldoTesoreria
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
 
         If InStr(Principal.StringCadena, Chr(KeyAscii)) = 0 Then
-            KeyAscii = CShort(0)
+            KeyAscii = 0
         Else
             If KeyAscii = 13 Then
                 TextBox4.Focus()
@@ -388,7 +388,7 @@ Public Class InformeLiquidacionSueldoTesoreria
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
 
         If InStr(Principal.StringCadena, Chr(KeyAscii)) = 0 Then
-            KeyAscii = CShort(0)
+            KeyAscii = 0
         Else
             If KeyAscii = 13 Then
                 cmdGenerar.Focus()

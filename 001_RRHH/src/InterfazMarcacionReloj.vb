@@ -175,7 +175,7 @@ Public Class InterfazMarcacionReloj
                     dtMarcacion.Rows(Row)("TIPO") = "Salida"
                 End If
                 ' ESTADO backs the "Procesar" checkbox, and every punch starts unticked.
-                dtMarcacion.Rows(Row)("ESTADO") = CBool("False")
+                dtMarcacion.Rows(Row)("ESTADO") = False
             Next
         Catch ex As Exception
             MsgBox(ex.ToString)

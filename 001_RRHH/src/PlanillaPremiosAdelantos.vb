@@ -853,7 +853,7 @@ Public Class PlanillaPremiosAdelantos
             Dim result As String
             result = InputBox("Ingrese el tipo de reporte" + Chr(13) + Chr(10) + "1 De todos los Empleados con IPS" + Chr(13) + Chr(10) + "2 De todos los Empleados")
 
-            If result = CStr(2) Then
+            If result = "2" Then
 
                 Me.tipo = 1
             Else

@@ -225,7 +225,7 @@ Public Class RangoImpresion
             Dim numReporte As String = InputBox("Ingrese el tipo de reporte" & vbNewLine & _
                                       "1 De todos los Empleados con IPS" & vbNewLine & _
                                       "2 De todos los Empleados")
-            If numReporte = CStr(2) Then
+            If numReporte = "2" Then
                 tipo = 1
             Else
                 tipo = 0

@@ -223,7 +223,7 @@ Public Class RangoImpresionAnticipo
                              "1 De todos los Empleados con IPS" & vbCrLf & _
                              "2 De todos los Empleados")
 
-            If clave = CStr(2) Then
+            If clave = "2" Then
                 tipo = 1
             Else
                 tipo = 0

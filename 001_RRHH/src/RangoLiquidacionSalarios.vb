@@ -215,7 +215,7 @@ Public Class RangoLiquidacionSalarios
         If e.Button = Windows.Forms.MouseButtons.Right Then
             Dim valor As String
             valor = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 De todos los Empleados con IPS" & vbCrLf & "2 De todos los Empleados")
-            If valor = CStr(2) Then
+            If valor = "2" Then
                 tipo = 1
             Else
                 tipo = 0

@@ -268,7 +268,7 @@ Public Class RangoLiquidacionSueldo
     Private Sub cmdGenerar_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdGenerar.MouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
             Dim i As String = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 De todos los Empleados con IPS" & vbCrLf & "2 De todos los Empleados")
-            If i = CStr(2) Then
+            If i = "2" Then
                 Me.tipo = 1
             Else : Me.tipo = 0
             End If
@@ -800,7 +800,7 @@ Public Class RangoLiquidacionSueldo
     Private Sub cmdpreliquidacion_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdpreliquidacion.MouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
             Dim i As String = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 De todos los Empleados con IPS" & vbCrLf & "2 De todos los Empleados")
-            If i = CStr(2) Then
+            If i = "2" Then
                 Me.tipo = 1
             Else : Me.tipo = 0
             End If

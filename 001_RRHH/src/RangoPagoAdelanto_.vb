@@ -546,7 +546,7 @@ Partial Public Class RangoPagoAdelanto_
         If e.Button = Windows.Forms.MouseButtons.Right Then
             Dim controlReporte As String
             controlReporte = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 Visualizar " & vbCrLf & "2 Exportar a Excell", "", "", -1, -1)
-            If controlReporte = CStr(2) Then
+            If controlReporte = "2" Then
                 Me.tipo = 1
             Else
                 Me.tipo = 0

@@ -643,7 +643,7 @@ Public Class RangoPagoSalarioITAU
             ' Right-clicking the button picks the report mode. Answering "2" sets tipo to 1; any
             ' other answer, including a cancelled box, sets 0.
             resp = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 Visualizar " & vbCrLf & "2 Exportar a Excell")
-            If resp = CStr(2) Then
+            If resp = "2" Then
                 tip = 1
             Else
                 tip = 0

@@ -515,7 +515,7 @@ Public Class RangoPagoSalarioIXBEVO
         Dim fileName As String = ""
         Dim dsDato As New System.Data.DataSet
         Dim fil As Integer = 0
-        cotizacion1 = funcion.Descripcion_Tabla("MAX(FACTORVENTA)", "COTIZACION", "CODMONEDA", CStr(1), EmpCodigo)
+        cotizacion1 = funcion.Descripcion_Tabla("MAX(FACTORVENTA)", "COTIZACION", "CODMONEDA", "1", EmpCodigo)
         codmoneda = 1
 
         ar = New System.Windows.Forms.FolderBrowserDialog()
@@ -553,7 +553,7 @@ Public Class RangoPagoSalarioIXBEVO
         Dim fileName As String = ""
         Dim dsDato As New System.Data.DataSet
         Dim fil As Integer = 0
-        cotizacion1 = funcion.Descripcion_Tabla("MAX(FACTORVENTA)", "COTIZACION", "CODMONEDA", CStr(1), EmpCodigo)
+        cotizacion1 = funcion.Descripcion_Tabla("MAX(FACTORVENTA)", "COTIZACION", "CODMONEDA", "1", EmpCodigo)
         codmoneda = 1
 
         ar = New System.Windows.Forms.FolderBrowserDialog()

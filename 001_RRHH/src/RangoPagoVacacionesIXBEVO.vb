@@ -854,7 +854,7 @@ Public Class RangoPagoVacacionesIXBEVO
     Private Sub cmdcontrol_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdcontrol.MouseDown
         If e.Button = MouseButtons.Right Then
             Dim dat As String = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 Visualizar " & vbCrLf & "2 Exportar a Excell")
-            If dat = CStr(2) Then
+            If dat = "2" Then
                 tipo = 1
             Else
                 tipo = 0

@@ -235,7 +235,7 @@ Public Class RangoReciboComision
                 Dim pregunta As String
                 pregunta = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 De todos los Empleados con IPS" & vbCrLf & "2 De todos los Empleados")
 
-                If pregunta = CStr(2) Then
+                If pregunta = "2" Then
                     tipo = 1
                 Else
                     tipo = 0

@@ -190,7 +190,7 @@ Public Class RangoReciboSobreComision
             tmp = InputBox("Ingrese el tipo de reporte" & vbCrLf & _
                             "1 De todos los Empleados con IPS" & vbCrLf & _
                             "2 De todos los Empleados")
-            If tmp = CStr(2) Then
+            If tmp = "2" Then
                 tipo = 1
             Else
                 tipo = 0

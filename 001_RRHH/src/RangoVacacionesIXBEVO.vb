@@ -551,7 +551,7 @@ Public Class RangoVacacionesIXBEVO
         ' This replaces the cotizacion1 that MonedaCotizacion stored above. codmoneda is set to 1
         ' only after that call has run with the earlier value, and cotizacion2 keeps the value
         ' from MonedaCotizacion.
-        cotizacion1 = funcion.Descripcion_Tabla("MAX(FACTORVENTA)", "COTIZACION", "CODMONEDA", CStr(1), EmpCodigo)
+        cotizacion1 = funcion.Descripcion_Tabla("MAX(FACTORVENTA)", "COTIZACION", "CODMONEDA", "1", EmpCodigo)
         codmoneda = 1
 
         dialogo = New FolderBrowserDialog()
@@ -589,7 +589,7 @@ Public Class RangoVacacionesIXBEVO
         nomArc = ""
         dsEx = New DataSet
         Dim i As Integer = 0
-        cotizacion1 = funcion.Descripcion_Tabla("MAX(FACTORVENTA)", "COTIZACION", "CODMONEDA", CStr(1), EmpCodigo)
+        cotizacion1 = funcion.Descripcion_Tabla("MAX(FACTORVENTA)", "COTIZACION", "CODMONEDA", "1", EmpCodigo)
         codmoneda = 1
 
         dialogo = New FolderBrowserDialog()

@@ -474,7 +474,7 @@ Public Class RegistroEmpleados
         If e.Button = MouseButtons.Right Then
             Select_ = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 Anual" & vbCrLf & "2 SemestraL")
 
-            If Select_ = CStr(2) Then
+            If Select_ = "2" Then
                 Tipo = 1
             Else
                 Tipo = 0

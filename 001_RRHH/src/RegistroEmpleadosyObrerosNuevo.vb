@@ -761,7 +761,7 @@ Public Class RegistroEmpleadosyObrerosNuevo
         If e.Button = Windows.Forms.MouseButtons.Right Then
             Dim TipoNom2 As String
             TipoNom2 = InputBox("Ingrese el tipo de reporte" + vbCrLf + "1 Anual" + vbCrLf + "2 Exportar a Excel")
-            If TipoNom2 = CStr(2) Then
+            If TipoNom2 = "2" Then
                 Tipo = 1  'EXCEL
             Else : Tipo = 0
             End If

@@ -720,7 +720,7 @@ Public Class RegistroEmpresaExcel
         If e.Button = Windows.Forms.MouseButtons.Right Then
             ' "2" sets Tipo to 1; anything else, including an empty answer, sets 0.
             TipoInforme = InputBox("Ingrese el tipo de reporte" + vbCrLf + "1 Anual" + vbCrLf + "2 Semestral")
-            If TipoInforme = CStr(2) Then
+            If TipoInforme = "2" Then
                 Me.Tipo = 1
             Else
                 Me.Tipo = 0

@@ -7,7 +7,7 @@ Partial Public Class RegistroSueldoJornalesExcel
             Dim tiporep As String = InputBox("Ingrese el tipo de reporte" + vbCrLf + "1 Anual" + vbCrLf + "2 Semestral")
             ' Only "2" (half-yearly) sets Tipo to 1; "1", other text, or a cancelled empty box
             ' gives 0.
-            If tiporep = CStr(2) Then
+            If tiporep = "2" Then
                 Tipo = 1
             Else
                 Tipo = 0

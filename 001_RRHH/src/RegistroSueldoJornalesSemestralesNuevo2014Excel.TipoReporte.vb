@@ -14,7 +14,7 @@ Partial Public Class RegistroSueldoJornalesSemestralesNuevo2014Excel
             Dim TextoTipo As String = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 Anual" & vbCrLf & "2 Semestral")
             ' Only the exact text "2" picks the half-yearly report (Tipo 1); any other answer sets
             ' the annual one (Tipo 0).
-            If TextoTipo = CStr(2) Then
+            If TextoTipo = "2" Then
                 Tipo = 1
             Else
                 Tipo = 0

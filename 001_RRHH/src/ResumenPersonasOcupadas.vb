@@ -444,7 +444,7 @@ Public Class ResumenPersonasOcupadas
             ' Only the answer "2" selects Tipo 1. Any other answer, including Cancel's empty
             ' string, resets Tipo to 0. The choice lasts until the next right-click.
             Dim opcion As String = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 Anual" & vbCrLf & "2 SemestraL")
-            If opcion = CStr(2) Then
+            If opcion = "2" Then
                 Tipo = 1
             Else
                 Tipo = 0

@@ -252,7 +252,7 @@ Public Class Salarios
         If e.Button = Windows.Forms.MouseButtons.Right Then
             Dim dato As String
             dato = InputBox("Ingrese el tipo de reporte" & Chr(13) & Chr(10) & "1 De todos los Empleados" & Chr(13) & Chr(10) & "2 Sólo de este Empleado")
-            If dato = CStr(2) Then
+            If dato = "2" Then
                 tipo = 1
             Else
                 tipo = 0

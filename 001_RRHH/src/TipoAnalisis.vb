@@ -501,7 +501,7 @@ Public Class TipoAnalisis
             ' An answer of "2" sets tipo to 1. Any other answer, including the empty one from
             ' Cancel, sets 0.
             Dim resp As String = InputBox("Ingrese el orden del reporte" & vbCrLf & "1 Orden Alfabético" & vbCrLf & "2 Orden Numerico")
-            If resp = CStr(2) Then
+            If resp = "2" Then
                 tipo = 1
             Else
                 tipo = 0

@@ -295,7 +295,7 @@ Public Class VariablePorDia
             ' Only the answer "2" sets tipo to 1, meaning this employee. Any other text, including
             ' the empty reply from Cancel, sets 0, meaning all employees.
             R = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 De todos los Empleados" & vbCrLf & "2 Sólo de este Empleado")
-            If R = CStr(2) Then
+            If R = "2" Then
                 tipo = 1
             Else
                 tipo = 0

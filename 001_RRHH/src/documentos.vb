@@ -267,7 +267,7 @@ Public Class Documentos
             Dim us As String = InputBox("Ingrese el tipo de reporte" + Chr(13) + Chr(10) + _
             "1 De todos los Empleados" + Chr(13) + Chr(10) + _
             "2 Sólo de este Empleado")
-            If us = CStr(2) Then
+            If us = "2" Then
                 tipo = 1
             Else
                 tipo = 0
