@@ -229,7 +229,7 @@ Public Class ActualizaSalario
         End If
 
         ' 4 asks for Yes/No buttons and 6 is the Yes result.
-        If MsgBox("¿Desea actualizar el tipo de salario?", 4) = 6 Then
+        If MsgBox("¿Desea actualizar el tipo de salario?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             ' An empty return means the save failed. The method then exits without clearing the
             ' fields, so they can be corrected. After success or cancel the buttons are enabled
             ' and the fields cleared.

@@ -275,7 +275,7 @@ Public Class GeneracionCtaCteProveedores2
         ' A result above 0 means a closure record exists whose FECHADESDE–FECHAHASTA range
         ' contains Fecha3.
         If funcion.Validar_Tabla("CODCIERRE", "PROCESOCIERRE", " '" & Me.Fecha3.FechaCadena & "' BETWEEN FECHADESDE AND FECHAHASTA AND TIPOCIERRE = 1 AND CODEMPRESA", EmpCodigo, EmpCodigo) > 0 Then
-            MsgBox("Verifique la Fecha Ingresada, Pertenece a un Liquidacion cerrada." & vbNewLine & " NO es posible Generar..", 64)
+            MsgBox("Verifique la Fecha Ingresada, Pertenece a un Liquidacion cerrada." & vbNewLine & " NO es posible Generar..", MsgBoxStyle.Information)
             Exit Sub
         End If
 

@@ -182,10 +182,10 @@ Public Class RangoReciboSobreComision
         End If
     End Sub
     Private Sub cmdGenerar_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdGenerar.MouseDown
-        ' Right-button press only: MouseButtons.Right has the value 2 ^ 21. Answering "2" sets
+        ' Right-button press only. Answering "2" sets
         ' tipo to 1; any other reply, including Cancel's empty string, sets 0. The value stays for
         ' later Generar clicks and is passed to the report as is.
-        If e.Button = 2 ^ 21 Then
+        If e.Button = MouseButtons.Right Then
             Dim tmp As String
             tmp = InputBox("Ingrese el tipo de reporte" & vbCrLf & _
                             "1 De todos los Empleados con IPS" & vbCrLf & _

@@ -524,9 +524,9 @@ Public Class Zona
         Mensaje(funcion.crear_validated_codigo(cmdGrabar, TextBox1, TextBox2, "CODZONA", "ZONA", "NUMZONA", EmpCodigo))
     End Sub
     Private Sub cmdReporte_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdReporte.MouseDown
-        ' 2097152 is the value of MouseButtons.Right. A right click asks for the report order, and
+        ' A right click asks for the report order, and
         ' the normal Click still runs the report.
-        If e.Button = 2097152 Then
+        If e.Button = MouseButtons.Right Then
             Dim respuesta As String
             respuesta = InputBox("Ingrese el orden del reporte" & vbNewLine & "1 Orden Alfabético" & vbNewLine & "2 Orden Numerico")
             ' Only the answer "2" selects order 1. Any other answer, including an empty one or a
