@@ -282,9 +282,9 @@ Public Class ActualizaSalario
         If e.Button = Windows.Forms.MouseButtons.Right Then
             ' Only "2" selects tipo 1. Any other answer, including Cancel, which returns an empty
             ' string, selects 0.
-            Dim kk As String = InputBox("Ingrese el orden del reporte" & vbCrLf & "1 Orden Alfabético" & vbCrLf & "2 Orden Numerico")
+            Dim respuesta As String = InputBox("Ingrese el orden del reporte" & vbCrLf & "1 Orden Alfabético" & vbCrLf & "2 Orden Numerico")
 
-            If kk = "2" Then
+            If respuesta = "2" Then
                 tipo = 1
             Else
                 tipo = 0

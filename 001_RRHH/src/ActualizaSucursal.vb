@@ -325,9 +325,9 @@ Public Class ActualizaSucursal
     Private Sub cmdReporte_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdReporte.MouseDown
 
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            Dim Str As String = InputBox("Ingrese el orden del reporte" & vbNewLine & _
+            Dim respuesta As String = InputBox("Ingrese el orden del reporte" & vbNewLine & _
                        "1 Orden Alfabético" & vbNewLine & "2 Orden Numerico")
-            If Str = "2" Then
+            If respuesta = "2" Then
                 tipo = 1
             Else
                 tipo = 0

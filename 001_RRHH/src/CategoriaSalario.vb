@@ -580,9 +580,9 @@ Public Class CategoriaSalario
     ''' </summary>
     Private Sub cmdReporte_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdReporte.MouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            Dim tmp As String
-            tmp = InputBox("Ingrese el orden del reporte" & vbCrLf & "1 Orden Alfabético" & vbCrLf & "2 Orden Numerico", "", "", -1, -1)
-            If tmp = "2" Then
+            Dim respuesta As String
+            respuesta = InputBox("Ingrese el orden del reporte" & vbCrLf & "1 Orden Alfabético" & vbCrLf & "2 Orden Numerico", "", "", -1, -1)
+            If respuesta = "2" Then
                 tipo = 1
             Else
                 tipo = 0

@@ -568,8 +568,8 @@ Public Class CategoriaSueldo
     ''' </summary>
     Private Sub cmdReporte_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdReporte.MouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            Dim mens As String = InputBox("Ingrese el orden del reporte" & Chr(13) & Chr(10) & "1 Orden Alfabético" & Chr(13) & Chr(10) & "2 Orden Numerico")
-            If mens = "2" Then
+            Dim respuesta As String = InputBox("Ingrese el orden del reporte" & Chr(13) & Chr(10) & "1 Orden Alfabético" & Chr(13) & Chr(10) & "2 Orden Numerico")
+            If respuesta = "2" Then
                 tipo = 1
             Else
                 tipo = 0

@@ -1005,8 +1005,8 @@ Public Class ConceptosFijos
     Private Sub cmdReporte_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdReporte.MouseDown
         If e.Button = MouseButtons.Right Then
             ' Any answer other than "2", including a cancelled box, selects mode 0.
-            Dim res As String = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 Todos los Predeterminados" & vbCrLf & "2 Todos los existentes")
-            If res = "2" Then
+            Dim respuesta As String = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 Todos los Predeterminados" & vbCrLf & "2 Todos los existentes")
+            If respuesta = "2" Then
                 tipo = 1
             Else
                 tipo = 0

@@ -235,9 +235,9 @@ Public Class HistoricoSucursal
     ''' </summary>
     Private Sub cmdReporte_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdReporte.MouseDown
         If e.Button = MouseButtons.Right Then
-            Dim Cual As String = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 De todos los Empleados" & _
+            Dim respuesta As String = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 De todos los Empleados" & _
             vbCrLf & "2 Sólo de este Empleado")
-            If Cual = "2" Then
+            If respuesta = "2" Then
                 tipo = 1
             Else
                 tipo = 0

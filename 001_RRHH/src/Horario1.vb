@@ -212,10 +212,10 @@ Public Class Horario1
     ''' </summary>
     Private Sub cmdReporte_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdReporte.MouseDown
         If e.Button = MouseButtons.Right Then
-            Dim me2 As String
-            me2 = InputBox("Ingrese el tipo de reporte" & Chr(13) & Chr(10) & "1 De todos los Empleados" _
+            Dim respuesta As String
+            respuesta = InputBox("Ingrese el tipo de reporte" & Chr(13) & Chr(10) & "1 De todos los Empleados" _
                                         & Chr(13) & Chr(10) & "2 Sólo de este Empleado")
-            If me2 = "2" Then
+            If respuesta = "2" Then
                 tipo = 1
             Else
                 tipo = 0

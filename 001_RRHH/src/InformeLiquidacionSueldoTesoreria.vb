@@ -187,12 +187,12 @@ Public Class InformeLiquidacionSueldoTesoreria
 
     Private Sub cmdGenerar_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdGenerar.MouseDown
         If e.Button = MouseButtons.Right Then
-            Dim a As String
-            a = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 De todos los Empleados con IPS" & vbCrLf & "2 De todos los Empleados" & vbCrLf & "3 De los Honorarios Administrativos")
-            If a = "2" Then
+            Dim respuesta As String
+            respuesta = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 De todos los Empleados con IPS" & vbCrLf & "2 De todos los Empleados" & vbCrLf & "3 De los Honorarios Administrativos")
+            If respuesta = "2" Then
                 tipo = 1
             Else
-                If a = "1" Then
+                If respuesta = "1" Then
                     tipo = 0
                 Else
                     tipo = 2

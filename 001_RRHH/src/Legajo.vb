@@ -207,14 +207,14 @@ Public Class Legajo
     End Sub
     Private Sub cmdReporte_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdReporte.MouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            Dim msg As String
-            msg = InputBox("Ingrese el tipo de reporte" & vbCrLf _
+            Dim respuesta As String
+            respuesta = InputBox("Ingrese el tipo de reporte" & vbCrLf _
                 & "1 De todos los Empleados" & vbCrLf _
                 & "2 Sólo de este Empleado")
             ' Only "2" selects the current employee (tipo 1). Any other answer, including Cancel,
             ' means all employees (tipo 0). The choice persists until the next right-click, and a
             ' left-click on the button uses whatever tipo holds.
-            If msg = "2" Then tipo = 1 Else tipo = 0
+            If respuesta = "2" Then tipo = 1 Else tipo = 0
         End If
     End Sub
     Private Sub Volcar2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Volcar2.Click

@@ -346,8 +346,8 @@ Public Class ProcesoSueldo
     ''' </summary>
     Private Sub cmdgenerar_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdgenerar.MouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            Dim x As String = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 De todos los Empleados con IPS" & vbCrLf & "2 De todos los Empleados")
-            If x = "2" Then
+            Dim respuesta As String = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 De todos los Empleados con IPS" & vbCrLf & "2 De todos los Empleados")
+            If respuesta = "2" Then
                 tipo = 1
             Else
                 tipo = 0

@@ -267,8 +267,8 @@ Public Class RangoLiquidacionSueldo
     ''' </summary>
     Private Sub cmdGenerar_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdGenerar.MouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            Dim i As String = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 De todos los Empleados con IPS" & vbCrLf & "2 De todos los Empleados")
-            If i = "2" Then
+            Dim respuesta As String = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 De todos los Empleados con IPS" & vbCrLf & "2 De todos los Empleados")
+            If respuesta = "2" Then
                 Me.tipo = 1
             Else : Me.tipo = 0
             End If
@@ -799,8 +799,8 @@ Public Class RangoLiquidacionSueldo
     ''' </summary>
     Private Sub cmdpreliquidacion_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdpreliquidacion.MouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            Dim i As String = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 De todos los Empleados con IPS" & vbCrLf & "2 De todos los Empleados")
-            If i = "2" Then
+            Dim respuesta As String = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 De todos los Empleados con IPS" & vbCrLf & "2 De todos los Empleados")
+            If respuesta = "2" Then
                 Me.tipo = 1
             Else : Me.tipo = 0
             End If

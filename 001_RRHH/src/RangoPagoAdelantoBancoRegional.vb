@@ -606,8 +606,8 @@ Public Class RangoPagoAdelantoBancoRegional
 
     Private Sub cmdcontrol_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdcontrol.MouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            Dim Co As String = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 Visualizar " & vbCrLf & "2 Exportar a Excell")
-            If Co = "2" Then
+            Dim respuesta As String = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 Visualizar " & vbCrLf & "2 Exportar a Excell")
+            If respuesta = "2" Then
                 tipo = 1
             Else
                 tipo = 0

@@ -709,11 +709,11 @@ Public Class RangoPagoAdelantoIXBEVO
     End Sub
 
     Private Sub cmdcontrol_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdcontrol.MouseDown
-        Dim str As String
+        Dim respuesta As String
         If e.Button = MouseButtons.Right Then
-            str = InputBox("Ingrese el tipo de reporte" & vbNewLine & "1 Visualizar " & vbNewLine & "2 Exportar a Excell", , )
+            respuesta = InputBox("Ingrese el tipo de reporte" & vbNewLine & "1 Visualizar " & vbNewLine & "2 Exportar a Excell", , )
 
-            If str = "2" Then
+            If respuesta = "2" Then
                 tipo = 1
             Else
                 tipo = 0

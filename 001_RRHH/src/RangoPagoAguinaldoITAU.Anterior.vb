@@ -595,10 +595,10 @@ Public Class RangoPagoAguinaldoITAU
     End Sub
 
     Private Sub cmdcontrol_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdcontrol.MouseDown
-        Dim tipooo As String
+        Dim respuesta As String
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            tipooo = InputBox("Ingrese el tipo de reporte" + vbCrLf + "1 Visualizar " + vbCrLf + "2 Exportar a Excell")
-            If tipooo = "2" Then
+            respuesta = InputBox("Ingrese el tipo de reporte" + vbCrLf + "1 Visualizar " + vbCrLf + "2 Exportar a Excell")
+            If respuesta = "2" Then
                 tipo = 1
             Else
                 tipo = 0

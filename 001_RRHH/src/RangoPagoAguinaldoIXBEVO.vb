@@ -731,11 +731,11 @@ Public Class RangoPagoAguinaldoIXBEVO
 
     End Sub
     Private Sub cmdcontrol_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdcontrol.MouseDown
-        Dim filtro As String
+        Dim respuesta As String
         If e.Button = Windows.Forms.MouseButtons.Right Then
 
-            filtro = InputBox("Ingrese el tipo de reporte" + vbCrLf + "1 Visualizar " + vbCrLf + "2 Exportar a Excell")
-            If filtro = "2" Then
+            respuesta = InputBox("Ingrese el tipo de reporte" + vbCrLf + "1 Visualizar " + vbCrLf + "2 Exportar a Excell")
+            If respuesta = "2" Then
                 tipo = 1
             Else
                 tipo = 0

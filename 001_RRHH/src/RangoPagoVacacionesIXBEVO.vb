@@ -853,8 +853,8 @@ Public Class RangoPagoVacacionesIXBEVO
     ''' </summary>
     Private Sub cmdcontrol_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdcontrol.MouseDown
         If e.Button = MouseButtons.Right Then
-            Dim dat As String = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 Visualizar " & vbCrLf & "2 Exportar a Excell")
-            If dat = "2" Then
+            Dim respuesta As String = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 Visualizar " & vbCrLf & "2 Exportar a Excell")
+            If respuesta = "2" Then
                 tipo = 1
             Else
                 tipo = 0

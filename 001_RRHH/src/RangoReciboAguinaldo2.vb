@@ -217,9 +217,9 @@ Public Class RangoReciboAguinaldo2
     ''' </summary>
     Private Sub cmdGenerar_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdGenerar.MouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            Dim var As String
-            var = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 De todos los Empleados con IPS" & vbCrLf & "2 De todos los Empleados", , , -1, -1)
-            If var = "2" Then
+            Dim respuesta As String
+            respuesta = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 De todos los Empleados con IPS" & vbCrLf & "2 De todos los Empleados", , , -1, -1)
+            If respuesta = "2" Then
                 tipo = 1
             Else
                 tipo = 0

@@ -186,11 +186,11 @@ Public Class RangoReciboSobreComision
         ' tipo to 1; any other reply, including Cancel's empty string, sets 0. The value stays for
         ' later Generar clicks and is passed to the report as is.
         If e.Button = MouseButtons.Right Then
-            Dim tmp As String
-            tmp = InputBox("Ingrese el tipo de reporte" & vbCrLf & _
+            Dim respuesta As String
+            respuesta = InputBox("Ingrese el tipo de reporte" & vbCrLf & _
                             "1 De todos los Empleados con IPS" & vbCrLf & _
                             "2 De todos los Empleados")
-            If tmp = "2" Then
+            If respuesta = "2" Then
                 tipo = 1
             Else
                 tipo = 0

@@ -226,9 +226,9 @@ Public Class RangoReciboSobreVacaciones
     ''' </summary>
     Private Sub cmdGenerar_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdGenerar.MouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            Dim i As String
-            i = InputBox("Ingrese el tipo de reporte" & Chr(13) & Chr(10) & "1 De todos los Empleados con IPS" & Chr(13) & Chr(10) & "2 De todos los Empleados")
-            If i = "2" Then
+            Dim respuesta As String
+            respuesta = InputBox("Ingrese el tipo de reporte" & Chr(13) & Chr(10) & "1 De todos los Empleados con IPS" & Chr(13) & Chr(10) & "2 De todos los Empleados")
+            If respuesta = "2" Then
                 tipo = 1
             Else
                 tipo = 0

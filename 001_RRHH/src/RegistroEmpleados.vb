@@ -470,11 +470,11 @@ Public Class RegistroEmpleados
     ''' other answer, including Cancel, makes it annual (Tipo = 0).
     ''' </summary>
     Private Sub cmdMostrar_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdMostrar.MouseDown
-        Dim Select_ As String
+        Dim respuesta As String
         If e.Button = MouseButtons.Right Then
-            Select_ = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 Anual" & vbCrLf & "2 SemestraL")
+            respuesta = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 Anual" & vbCrLf & "2 SemestraL")
 
-            If Select_ = "2" Then
+            If respuesta = "2" Then
                 Tipo = 1
             Else
                 Tipo = 0

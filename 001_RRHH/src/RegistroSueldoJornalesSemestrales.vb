@@ -627,9 +627,9 @@ Public Class RegistroSueldoJornalesSemestrales
             ' Right-click picks the register type. Only "2" selects half-yearly. Any other answer,
             ' including an empty one from Cancel, selects annual. The choice lasts until the form
             ' closes.
-            Dim Re As String = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 Anual" & vbCrLf & "2 Semestral ")
+            Dim respuesta As String = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 Anual" & vbCrLf & "2 Semestral ")
 
-            If Re = "2" Then
+            If respuesta = "2" Then
                 Tipo = 1
             Else
                 Tipo = 0

@@ -663,8 +663,8 @@ Public Class ResumenPersonasOcupadasExcel
         If e.Button = MouseButtons.Right Then
             ' Right-clicking asks for the report type. Only "2" sets tipo to 1. Any other answer,
             ' including a cancelled box that returns "", sets it to 0.
-            Dim Var As String = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 Anual" & vbCrLf & "2 SemestraL")
-            If Var = "2" Then
+            Dim respuesta As String = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 Anual" & vbCrLf & "2 SemestraL")
+            If respuesta = "2" Then
                 tipo = 1
             Else
                 tipo = 0

@@ -291,11 +291,11 @@ Public Class VariablePorDia
     End Sub
     Private Sub cmdReporte_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdReporte.MouseDown
         If e.Button = MouseButtons.Right Then
-            Dim R As String
+            Dim respuesta As String
             ' Only the answer "2" sets tipo to 1, meaning this employee. Any other text, including
             ' the empty reply from Cancel, sets 0, meaning all employees.
-            R = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 De todos los Empleados" & vbCrLf & "2 Sólo de este Empleado")
-            If R = "2" Then
+            respuesta = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 De todos los Empleados" & vbCrLf & "2 Sólo de este Empleado")
+            If respuesta = "2" Then
                 tipo = 1
             Else
                 tipo = 0

@@ -264,10 +264,10 @@ Public Class Documentos
     ''' </summary>
     Private Sub cmdReporte_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdReporte.MouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            Dim us As String = InputBox("Ingrese el tipo de reporte" + Chr(13) + Chr(10) + _
+            Dim respuesta As String = InputBox("Ingrese el tipo de reporte" + Chr(13) + Chr(10) + _
             "1 De todos los Empleados" + Chr(13) + Chr(10) + _
             "2 Sólo de este Empleado")
-            If us = "2" Then
+            If respuesta = "2" Then
                 tipo = 1
             Else
                 tipo = 0
