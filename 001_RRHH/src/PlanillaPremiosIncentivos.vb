@@ -717,7 +717,7 @@ Public Class PlanillaPremiosIncentivos
     Private Sub cmdGenerar_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdGenerar.MouseDown
         If e.Button = MouseButtons.Right Then
             Dim respuesta As String = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 Recibo, De todos los Empleados con IPS" & vbCrLf & "2 Recibo, De todos los Empleados")
-            If respuesta = CType(2, String) Then
+            If respuesta = "2" Then
                 Me.tipo = 1
             Else
                 Me.tipo = 0
