@@ -187,12 +187,12 @@ Public Class InformeLiquidacionSueldoTesoreria
 
     Private Sub cmdGenerar_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdGenerar.MouseDown
         If e.Button = MouseButtons.Right Then
-            Dim a As String
-            a = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 De todos los Empleados con IPS" & vbCrLf & "2 De todos los Empleados" & vbCrLf & "3 De los Honorarios Administrativos")
-            If a = "2" Then
+            Dim respuesta As String
+            respuesta = InputBox("Ingrese el tipo de reporte" & vbCrLf & "1 De todos los Empleados con IPS" & vbCrLf & "2 De todos los Empleados" & vbCrLf & "3 De los Honorarios Administrativos")
+            If respuesta = "2" Then
                 tipo = 1
             Else
-                If a = "1" Then
+                If respuesta = "1" Then
                     tipo = 0
                 Else
                     tipo = 2
@@ -227,7 +227,7 @@ Public Class InformeLiquidacionSueldoTesoreria
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
 
         If InStr(Principal.StringCadena, Chr(KeyAscii)) = 0 Then
-            KeyAscii = CShort(0)
+            KeyAscii = 0
         Else
             If KeyAscii = 13 Then
                 TextBox9.Focus()
@@ -250,7 +250,7 @@ Public Class InformeLiquidacionSueldoTesoreria
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
 
         If InStr(Principal.StringCadena, Chr(KeyAscii)) = 0 Then
-            KeyAscii = CShort(0)
+            KeyAscii = 0
         Else
             If KeyAscii = 13 Then
                 TextBox1.Focus()
@@ -273,7 +273,7 @@ Public Class InformeLiquidacionSueldoTesoreria
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
 
         If InStr(Principal.StringCadena, Chr(KeyAscii)) = 0 Then
-            KeyAscii = CShort(0)
+            KeyAscii = 0
         Else
             If KeyAscii = 13 Then
                 TextBox2.Focus()
@@ -296,7 +296,7 @@ Public Class InformeLiquidacionSueldoTesoreria
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
 
         If InStr(Principal.StringCadena, Chr(KeyAscii)) = 0 Then
-            KeyAscii = CShort(0)
+            KeyAscii = 0
         Else
             If KeyAscii = 13 Then
                 TextBox5.Focus()
@@ -319,7 +319,7 @@ Public Class InformeLiquidacionSueldoTesoreria
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
 
         If InStr(Principal.StringCadena, Chr(KeyAscii)) = 0 Then
-            KeyAscii = CShort(0)
+            KeyAscii = 0
         Else
             If KeyAscii = 13 Then
                 TextBox6.Focus()
@@ -342,7 +342,7 @@ Public Class InformeLiquidacionSueldoTesoreria
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
 
         If InStr(Principal.StringCadena, Chr(KeyAscii)) = 0 Then
-            KeyAscii = CShort(0)
+            KeyAscii = 0
         Else
             If KeyAscii = 13 Then
                 TextBox3.Focus()
@@ -365,7 +365,7 @@ Public Class InformeLiquidacionSueldoTesoreria
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
 
         If InStr(Principal.StringCadena, Chr(KeyAscii)) = 0 Then
-            KeyAscii = CShort(0)
+            KeyAscii = 0
         Else
             If KeyAscii = 13 Then
                 TextBox4.Focus()
@@ -388,7 +388,7 @@ Public Class InformeLiquidacionSueldoTesoreria
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
 
         If InStr(Principal.StringCadena, Chr(KeyAscii)) = 0 Then
-            KeyAscii = CShort(0)
+            KeyAscii = 0
         Else
             If KeyAscii = 13 Then
                 cmdGenerar.Focus()

@@ -182,15 +182,15 @@ Public Class RangoReciboSobreComision
         End If
     End Sub
     Private Sub cmdGenerar_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdGenerar.MouseDown
-        ' Right-button press only: MouseButtons.Right has the value 2 ^ 21. Answering "2" sets
+        ' Right-button press only. Answering "2" sets
         ' tipo to 1; any other reply, including Cancel's empty string, sets 0. The value stays for
         ' later Generar clicks and is passed to the report as is.
-        If e.Button = 2 ^ 21 Then
-            Dim tmp As String
-            tmp = InputBox("Ingrese el tipo de reporte" & vbCrLf & _
+        If e.Button = MouseButtons.Right Then
+            Dim respuesta As String
+            respuesta = InputBox("Ingrese el tipo de reporte" & vbCrLf & _
                             "1 De todos los Empleados con IPS" & vbCrLf & _
                             "2 De todos los Empleados")
-            If tmp = CStr(2) Then
+            If respuesta = "2" Then
                 tipo = 1
             Else
                 tipo = 0
