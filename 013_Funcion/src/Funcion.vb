@@ -236,9 +236,9 @@ Partial Public Class Funcion
                 dr.Read()
                 valor_a_buscar = CLng(dr.Item("maximo") + 1)
                 resultado = valor_a_buscar
-                Return CLng(resultado)
+                Return resultado
             Catch ex As Exception
-                Return CLng(valor_a_buscar)
+                Return valor_a_buscar
             Finally
                 dr.Close()
             End Try

@@ -169,7 +169,7 @@ Partial Public Class Generacion
 
                             ' Punches before 05:30 (horasalidat minus 30 minutes) leave
                             ' dHoraPosterior unchanged.
-                            If dt.Rows(i).Item("HORAMARCACION") < CDate(horasalidat).AddMinutes(-30) Then
+                            If dt.Rows(i).Item("HORAMARCACION") < horasalidat.AddMinutes(-30) Then
                                 If dt.Rows(i).Item("HORAMARCACION") >= entradaAM Then
                                     dHoraPosterior = dt.Rows(i).Item("HORAMARCACION")
                                 Else
@@ -250,7 +250,7 @@ Partial Public Class Generacion
                             If (dt.Rows(i).Item("HORAMARCACION") > salidaAM And dt.Rows(i).Item("HORAMARCACION") <= entradaPM) Or (dt.Rows(i).Item("HORAMARCACION") > entradaPM And dt.Rows(i).Item("HORAMARCACION") < salidapm) Then
                                 dT1Hora = dt.Rows(i).Item("HORAMARCACION")
                             End If
-                            If dt.Rows(i).Item("HORAMARCACION") < CDate(horasalidat).AddMinutes(-30) Then
+                            If dt.Rows(i).Item("HORAMARCACION") < horasalidat.AddMinutes(-30) Then
                                 If dt.Rows(i).Item("HORAMARCACION") >= entradaAM Then
                                     dHoraPosterior = dt.Rows(i).Item("HORAMARCACION")
                                 Else
@@ -324,7 +324,7 @@ Partial Public Class Generacion
                                     End If
                                 End If
 
-                                If dt.Rows(i).Item("HORAMARCACION") < CDate(horasalidat).AddMinutes(-30) Then
+                                If dt.Rows(i).Item("HORAMARCACION") < horasalidat.AddMinutes(-30) Then
                                     If dt.Rows(i).Item("HORAMARCACION") >= entradaAM Then
                                         If tipo = "I" Or tipo = "" Then
                                             dHoraPosterior = dt.Rows(i).Item("HORAMARCACION")
@@ -417,7 +417,7 @@ Partial Public Class Generacion
                                 End If
                             End If
 
-                            If dt.Rows(i).Item("HORAMARCACION") < CDate(horasalidat).AddMinutes(-30) Then
+                            If dt.Rows(i).Item("HORAMARCACION") < horasalidat.AddMinutes(-30) Then
                                 If dt.Rows(i).Item("HORAMARCACION") >= entradaAM Then
                                     dHoraPosterior = dt.Rows(i).Item("HORAMARCACION")
                                 Else

@@ -287,7 +287,7 @@ Partial Public Class Informes
             ByVal ctaCte As Long, ByVal sueldo As Long, ByVal codMoneda As Long, ByVal cotizacion1 As Object, ByVal cotizacion2 As Object, _
             ByVal descontar As Integer, ByVal codUsuario As Long, ByVal tipo As Integer, ByVal canDecimales As Integer, _
             ByVal condicion As String, ByVal barra As Object) As DataSet
-        condicion = condicion & " AND E.CODLIQUIDACION IN (" & CLng(destajo) & ", " & CLng(jornal) & ")"
+        condicion = condicion & " AND E.CODLIQUIDACION IN (" & destajo & ", " & jornal & ")"
         Return Recibos(fechaDesde, fechaHasta, canDecimales, condicion, descontar, ips, sueldo)
     End Function
 
@@ -298,7 +298,7 @@ Partial Public Class Informes
             ByVal ctaCte As Long, ByVal sueldo As Long, ByVal codMoneda As Long, ByVal cotizacion1 As Object, ByVal cotizacion2 As Object, _
             ByVal descontar As Integer, ByVal codUsuario As Long, ByVal tipo As Integer, ByVal canDecimales As Integer, _
             ByVal condicion As String, ByVal barra As Object) As DataSet
-        condicion = condicion & " AND ISNULL(E.CODLIQUIDACION, 0) NOT IN (" & CLng(destajo) & ", " & CLng(jornal) & ")"
+        condicion = condicion & " AND ISNULL(E.CODLIQUIDACION, 0) NOT IN (" & destajo & ", " & jornal & ")"
         Return Recibos(fechaDesde, fechaHasta, canDecimales, condicion, descontar, ips, sueldo)
     End Function
 
