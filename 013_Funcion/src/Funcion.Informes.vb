@@ -57,7 +57,6 @@ Partial Public Class Funcion
     End Function
 
     Public Function validacion_rango_informe_por_COD(ByRef textbox_rango_desde As TextBox, ByRef textbox_rango_hasta As TextBox) As String
-        Dim fun As New Funcion
         Dim ok As String = "0"
 
         If textbox_rango_desde.Text.Trim.Length <> 0 And textbox_rango_hasta.Text.Trim.Length <> 0 Then

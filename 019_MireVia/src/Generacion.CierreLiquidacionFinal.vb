@@ -328,7 +328,6 @@ Partial Public Class Generacion
             da = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dt)
 
-            Dim chancho As Decimal
             Dim hora2 As Decimal = HORAS
 
 
@@ -391,7 +390,6 @@ Partial Public Class Generacion
                         strCotizacion2 = strCotizacion2.Replace(".", "")
                         strCotizacion2 = strCotizacion2.Replace(",", ".")
                         SALARIOTEMPORAL = 0
-                        chancho = 0
                         SALARIOREAL = 0
                         importeVacaciones = 0
                         codigoips = funcion.Descripcion_Tabla("MOVI7", "SUELDOCONFIG", _

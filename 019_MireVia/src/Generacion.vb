@@ -240,7 +240,6 @@ Partial Public Class Generacion
                 Return 0
             End If
             dr.Read()
-            Dim importeSueldoDiarioss As Decimal = CType(dr("importe"), Decimal)
             Return dr("IMPORTE")
         Catch ex As Exception
             MsgBox(ex.ToString)
