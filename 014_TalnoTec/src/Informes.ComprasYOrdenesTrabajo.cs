@@ -99,7 +99,6 @@ namespace TalnoTec
             catch (Exception d)
             {
 
-                System.Exception e = d;
                 Interaction.MsgBox(d.ToString(), MsgBoxStyle.OkOnly, null);
             }
             finally
@@ -149,7 +148,6 @@ namespace TalnoTec
             }
             catch (Exception d)
             {
-                System.Exception e = d;
                 Interaction.MsgBox(d.ToString(), MsgBoxStyle.OkOnly, null);
             }
             finally
@@ -230,8 +228,7 @@ namespace TalnoTec
                 }
                 catch (Exception e)
                 {
-                    Exception d = e;
-                    Interaction.MsgBox(d.ToString(), MsgBoxStyle.OkOnly);
+                    Interaction.MsgBox(e.ToString(), MsgBoxStyle.OkOnly);
                 }
                 finally
                 {
@@ -240,8 +237,7 @@ namespace TalnoTec
             }
             catch (Exception e)
             {
-                Exception d = e;
-                Interaction.MsgBox(d.ToString(), MsgBoxStyle.OkOnly);
+                Interaction.MsgBox(e.ToString(), MsgBoxStyle.OkOnly);
             }
             finally
             {
@@ -299,7 +295,6 @@ namespace TalnoTec
             }
             catch (Exception d)
             {
-                Exception e = d;
                 Interaction.MsgBox(d.ToString(), MsgBoxStyle.OkOnly, null);
             }
             finally
@@ -407,9 +402,8 @@ namespace TalnoTec
                 row["Numero1"] = detalle;
                 ds.Tables["Cabecera"].Rows.Add(row);
             }
-            catch (Exception d)
+            catch (Exception e)
             {
-                Exception e = d;
                 Interaction.MsgBox(e.ToString(), MsgBoxStyle.OkOnly);
             }
             finally

@@ -78,8 +78,7 @@ namespace TalnoTec
             }
             catch (Exception e)
             {
-                System.Exception excep = e;
-                Microsoft.VisualBasic.Interaction.MsgBox(excep.ToString());
+                Microsoft.VisualBasic.Interaction.MsgBox(e.ToString());
             }
             finally
             {
@@ -174,8 +173,7 @@ namespace TalnoTec
             }
             catch (Exception e)
             {
-                System.Exception excep = e;
-                Microsoft.VisualBasic.Interaction.MsgBox(excep.ToString());
+                Microsoft.VisualBasic.Interaction.MsgBox(e.ToString());
             }
             finally
             {

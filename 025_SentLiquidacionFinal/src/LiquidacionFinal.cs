@@ -87,7 +87,6 @@ namespace SentLiquidacionFinal
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception err = ex;
                 ProjectData.ClearProjectError();
             }
             finally
@@ -116,8 +115,7 @@ namespace SentLiquidacionFinal
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception err = ex;
-                Interaction.MsgBox(err.ToString(), MsgBoxStyle.OkOnly, null);
+                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, null);
                 ProjectData.ClearProjectError();
             }
             finally
@@ -145,8 +143,7 @@ namespace SentLiquidacionFinal
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception err = ex;
-                Interaction.MsgBox(err.ToString(), MsgBoxStyle.OkOnly, null);
+                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, null);
                 ProjectData.ClearProjectError();
             }
             finally
@@ -190,8 +187,7 @@ namespace SentLiquidacionFinal
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception err = ex;
-                Interaction.MsgBox(err.ToString(), MsgBoxStyle.OkOnly, null);
+                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, null);
                 // Any failure returns zero after the message box, so a caller cannot tell an error
                 // from a real zero amount.
                 value = default(decimal);
@@ -236,8 +232,7 @@ namespace SentLiquidacionFinal
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception err = ex;
-                Interaction.MsgBox(err.ToString(), MsgBoxStyle.OkOnly, null);
+                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, null);
                 ProjectData.ClearProjectError();
             }
             finally
@@ -273,8 +268,7 @@ namespace SentLiquidacionFinal
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception err = ex;
-                Interaction.MsgBox(err.ToString(), MsgBoxStyle.OkOnly, null);
+                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, null);
                 // Zero doubles as "not found" and "failed"; callers must treat 0 as no movement.
                 value = 0L;
                 ProjectData.ClearProjectError();
