@@ -68,12 +68,12 @@ namespace TalnoTec
                 }
 
                 row = ds.Tables["Cabecera"].NewRow();
-                row["Numero1"] = (byte)(titulo);
-                row["Campo1"] = (String)(empDescripcion);
-                row["Campo2"] = (String)(desdeUsuario);
-                row["Campo3"] = (String)(hastaUsuario);
-                row["Campo4"] = (String)(desdeFecha);
-                row["Campo5"] = (String)(hastaFecha);
+                row["Numero1"] = titulo;
+                row["Campo1"] = empDescripcion;
+                row["Campo2"] = desdeUsuario;
+                row["Campo3"] = hastaUsuario;
+                row["Campo4"] = desdeFecha;
+                row["Campo5"] = hastaFecha;
                 ds.Tables["Cabecera"].Rows.Add(row);
             }
             catch (Exception e)
@@ -151,8 +151,8 @@ namespace TalnoTec
                     ds.Tables["Detalle"].Rows.Add(row);
                 }
                 row = ds.Tables["Cabecera"].NewRow();
-                row["Numero1"] = (byte)(titulo);
-                row["Campo1"] = (String)(empDescripcion);
+                row["Numero1"] = titulo;
+                row["Campo1"] = empDescripcion;
                 row["Campo2"] = sucursal_desde_origen;
                 row["Campo16"] = suc_descripcion_desde_origen;
                 row["Campo3"] = sucursal_hasta_origen;

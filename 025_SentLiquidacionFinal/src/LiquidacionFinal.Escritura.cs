@@ -134,19 +134,19 @@ namespace SentLiquidacionFinal
                 cmd.Parameters.AddWithValue("@CODEMPLEADO", codEmpleado);
                 cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa);
                 cmd.Parameters.AddWithValue("@CODMONEDA", codMoneda);
-                cmd.Parameters.AddWithValue("@FECHALIQUIDACION", (object)fechaLiquidacion ?? string.Empty);
-                cmd.Parameters.AddWithValue("@ANTIGUEDAD", (object)antiguedad ?? string.Empty);
+                cmd.Parameters.AddWithValue("@FECHALIQUIDACION", fechaLiquidacion ?? string.Empty);
+                cmd.Parameters.AddWithValue("@ANTIGUEDAD", antiguedad ?? string.Empty);
                 cmd.Parameters.AddWithValue("@COTIZACION1", Numero(cotizacion1));
                 cmd.Parameters.AddWithValue("@COTIZACION2", Numero(cotizacion2));
-                cmd.Parameters.AddWithValue("@FECHAINGRESO", (object)fechaIngreso ?? string.Empty);
-                cmd.Parameters.AddWithValue("@FECHASALIDA", (object)fechaSalida ?? string.Empty);
-                cmd.Parameters.AddWithValue("@FUNCION", (object)funcionEmpleado ?? string.Empty);
-                cmd.Parameters.AddWithValue("@MOTIVOSALIDA", (object)motivoSalida ?? string.Empty);
-                cmd.Parameters.AddWithValue("@OBS1", (object)obs1 ?? string.Empty);
-                cmd.Parameters.AddWithValue("@OBS2", (object)obs2 ?? string.Empty);
-                cmd.Parameters.AddWithValue("@PREPARO", (object)preparo ?? string.Empty);
+                cmd.Parameters.AddWithValue("@FECHAINGRESO", fechaIngreso ?? string.Empty);
+                cmd.Parameters.AddWithValue("@FECHASALIDA", fechaSalida ?? string.Empty);
+                cmd.Parameters.AddWithValue("@FUNCION", funcionEmpleado ?? string.Empty);
+                cmd.Parameters.AddWithValue("@MOTIVOSALIDA", motivoSalida ?? string.Empty);
+                cmd.Parameters.AddWithValue("@OBS1", obs1 ?? string.Empty);
+                cmd.Parameters.AddWithValue("@OBS2", obs2 ?? string.Empty);
+                cmd.Parameters.AddWithValue("@PREPARO", preparo ?? string.Empty);
                 cmd.Parameters.AddWithValue("@PROMEDIO", Numero(promedio));
-                cmd.Parameters.AddWithValue("@REVISO", (object)reviso ?? string.Empty);
+                cmd.Parameters.AddWithValue("@REVISO", reviso ?? string.Empty);
                 cmd.ExecuteNonQuery();
 
                 // The movements the settlement wrote before, of its lines and of those taken off.
@@ -207,7 +207,7 @@ namespace SentLiquidacionFinal
                         " VALUES(1, @CODIGO, @CODEMPLEADO, @IMPORTE, 0, @DIAS, CAST(NULLIF(@DESDE, '') AS DATETIME), " +
                         " CAST(NULLIF(@HASTA, '') AS DATETIME), @MARCA, 0, 1, @CODEMPRESA, GETDATE()) ";
                     cmd.Parameters.AddWithValue("@CODTIPOMOV", concepto);
-                    cmd.Parameters.AddWithValue("@FECHA", (object)fechaSalida ?? string.Empty);
+                    cmd.Parameters.AddWithValue("@FECHA", fechaSalida ?? string.Empty);
                     cmd.Parameters.AddWithValue("@CODMONEDA", codMoneda);
                     cmd.Parameters.AddWithValue("@COTIZACION1", Numero(cotizacion1) == 0 ? 1 : Numero(cotizacion1));
                     cmd.Parameters.AddWithValue("@COTIZACION2", Numero(cotizacion2) == 0 ? 1 : Numero(cotizacion2));

@@ -174,7 +174,7 @@ namespace SentLiquidacionFinal
                 // The date travels as a varchar parameter and is cast on the server, so its format
                 // must be one SQL Server's current language/dateformat settings accept; a null
                 // becomes an empty string.
-                cmd.Parameters.Add("@FECHA", SqlDbType.VarChar).Value = (object)fecha ?? string.Empty;
+                cmd.Parameters.Add("@FECHA", SqlDbType.VarChar).Value = fecha ?? string.Empty;
                 dr = cmd.ExecuteReader();
                 // If more than one salary row matches for types 0 or 1, the scalar subquery raises
                 // an error, which lands in the catch and returns zero.
@@ -224,8 +224,8 @@ namespace SentLiquidacionFinal
                 cmd.Connection = sqlc;
                 cmd.CommandText = sql;
                 cmd.Parameters.Clear();
-                cmd.Parameters.Add("@INICIO", SqlDbType.VarChar).Value = (object)Inicio ?? string.Empty;
-                cmd.Parameters.Add("@FIN", SqlDbType.VarChar).Value = (object)Fin ?? string.Empty;
+                cmd.Parameters.Add("@INICIO", SqlDbType.VarChar).Value = Inicio ?? string.Empty;
+                cmd.Parameters.Add("@FIN", SqlDbType.VarChar).Value = Fin ?? string.Empty;
                 da = new SqlDataAdapter(cmd);
                 da.Fill(dtFinal);
             }
@@ -256,8 +256,8 @@ namespace SentLiquidacionFinal
                 cmd.Connection = sqlc;
                 cmd.CommandText = sql;
                 cmd.Parameters.Clear();
-                cmd.Parameters.Add("@INICIO", SqlDbType.VarChar).Value = (object)Inicio ?? string.Empty;
-                cmd.Parameters.Add("@FIN", SqlDbType.VarChar).Value = (object)Fin ?? string.Empty;
+                cmd.Parameters.Add("@INICIO", SqlDbType.VarChar).Value = Inicio ?? string.Empty;
+                cmd.Parameters.Add("@FIN", SqlDbType.VarChar).Value = Fin ?? string.Empty;
                 dr = cmd.ExecuteReader();
                 if (dr.HasRows)
                 {
