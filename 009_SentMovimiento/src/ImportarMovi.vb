@@ -433,28 +433,28 @@ Public Class ImportarMovi
     End Function
     Public Function ImportarMarcaciones(ip As String, EmpCodigo As String, Codusuario As String, MoviRetardo As String, MoviHoraExtra As String, MoviAusencia As String) As System.Data.DataTable
         Dim tr As String = ""
-        Dim dt1 As New DataTable()
+        Dim fechas As New DataTable()
         sql = ""
         sql = "Select distinct  CAST(FECHA AS date) AS FECHA  from MARCACIONTXT MT WHERE PROCESADO = 0 " & vbCrLf
         ser.Abrir(sqlc)
         cmd.Connection = sqlc
         cmd.CommandText = sql
         dr = cmd.ExecuteReader
-        dt1.Load(dr)
+        fechas.Load(dr)
         dr.Close()
 
-        Dim dt2 As New DataTable()
+        Dim empleados As New DataTable()
         sql = ""
         sql = " Select distinct  CODIGOEMPLEADO AS EMPLEADO  from MARCACIONTXT MT WHERE PROCESADO = 0 " & vbCrLf
         ser.Abrir(sqlc)
         cmd.Connection = sqlc
         cmd.CommandText = sql
         dr = cmd.ExecuteReader
-        dt2.Load(dr)
+        empleados.Load(dr)
         dr.Close()
-        Dim dt3 As New DataTable
-        For Each row1 As DataRow In dt1.Rows
-            For Each row2 As DataRow In dt2.Rows
+        Dim marcaciones As New DataTable
+        For Each row1 As DataRow In fechas.Rows
+            For Each row2 As DataRow In empleados.Rows
                 Try
                     sql = ""
                     sql = "EXEC [dbo].[P_MARCACIONESRELOJ_HORARIO] " & EmpCodigo & ",'" & row1.Item("FECHA") & "', " & MoviRetardo & "," & MoviHoraExtra & ", " & MoviAusencia & " ,0,'" & row2.Item("EMPLEADO") & "','" & row2.Item("EMPLEADO") & "','';"
@@ -463,7 +463,7 @@ Public Class ImportarMovi
                     dr = cmd.ExecuteReader
                     Dim nueva As New DataTable
                     nueva.Load(dr)
-                    dt3.Merge(nueva)
+                    marcaciones.Merge(nueva)
 
                 Catch ex As Exception
                     MsgBox(ex.ToString)
@@ -473,7 +473,7 @@ Public Class ImportarMovi
         dr.Close()
         ser.Cerrar(sqlc)
 
-        Return dt3
+        Return marcaciones
     End Function
     Public Function ImportarMarcacionesManuales(Fecha As String, Codempleado As String, ip As String, Sucursal As String, EmpCodigo As String, Codusuario As String, MoviRetardo As String, MoviHoraExtra As String, MoviAusencia As String) As Boolean
         Dim filas As Integer = 0
@@ -491,16 +491,16 @@ Public Class ImportarMovi
             cmd.CommandText = sql
             dr = cmd.ExecuteReader
 
-            Dim ds As New DataTable
-            ds.Load(dr)
+            Dim marcaciones As New DataTable
+            marcaciones.Load(dr)
             sql = "DECLARE @CODIGO AS NUMERIC(18,0)" & vbCrLf & _
                   "SET @CODIGO = (SELECT ISNULL(MAX(CODHORADIARIO), 0) + 1 FROM HORAIMPORTACIONDIARIO)" & vbCrLf
-            For Each row As DataRow In ds.Rows
+            For Each row As DataRow In marcaciones.Rows
                 If row(0) = "1" Then
                     filas = filas + 1
                     sql += "INSERT INTO HORAIMPORTACIONDIARIO(CODHORADIARIO,CODEMPLEADO, NUMMOVIMIENTO, FECHADESDE,FECHAHASTA, FECHA,CODMOVI,CANTIDADMINUTOS,  " & vbCrLf & _
                               "HORASLABORALES,CODSUCURSAL,CODEMPRESA,CODUSUARIO,FECGRA, GENERADO) VALUES " & vbCrLf & _
-                              "(@CODIGO, " & row.Item("CODEMPLEADO") & ", " & ds.Rows.IndexOf(row) + 1 & ",'01/" & CDate(Fecha).Month & "/" & CDate(Fecha).Year & "',dbo.fnDiasenMes('" & Fecha & "'),"
+                              "(@CODIGO, " & row.Item("CODEMPLEADO") & ", " & marcaciones.Rows.IndexOf(row) + 1 & ",'01/" & CDate(Fecha).Month & "/" & CDate(Fecha).Year & "',dbo.fnDiasenMes('" & Fecha & "'),"
                     sql += vbCrLf & "'" & row.Item("FECHA") & "', " & row.Item("CODMOVIMIENTO") & "," & row.Item("MINUTOS") & "," & (Val(row.Item("MINUTOS")) / 60).ToString.Replace(",", ".") & "," & Sucursal & "," & EmpCodigo & "," & vbCrLf & Codusuario & ", GETDATE(), 0)" & vbCrLf
 
 
@@ -664,8 +664,8 @@ Public Class ImportarMovi
             For Each row As DataRow In DT.Rows
                 If row(0) = "1" Then
 
-                    Dim act As String = f.Descripcion_Tabla("ISNULL(AUTORIZADO, '0')", "HORAIMPORTACIONDIARIO", "CODEMPLEADO = " & row("CODEMPLEADO") & " And CAST(FECHA AS DATE) = '" & row("FECHA") & "' AND CODMOVI ", row("CODMOVIMIENTO"), EMPCODIGO)
-                    If act = "1" Then
+                    Dim autorizado As String = f.Descripcion_Tabla("ISNULL(AUTORIZADO, '0')", "HORAIMPORTACIONDIARIO", "CODEMPLEADO = " & row("CODEMPLEADO") & " And CAST(FECHA AS DATE) = '" & row("FECHA") & "' AND CODMOVI ", row("CODMOVIMIENTO"), EMPCODIGO)
+                    If autorizado = "1" Then
                         númeroREGS += 1
                     Else
                         Consulta += "DELETE FROM HORAIMPORTACIONDIARIO WHERE GENERADO = 1 AND CODEMPLEADO = " & row.Item("CODEMPLEADO") & " And CAST(FECHA As Date) = '" & row("FECHA") & "'" & vbCrLf
@@ -687,11 +687,11 @@ Public Class ImportarMovi
             dr.Close()
             auditoria.InsertarTabla("HORAIMPORTACIONDIARIO", Codigo, "Cantidad de registos procesados =" & número, 1, 0, 0, CODUSUARIO, EMPCODIGO, cmd)
             myTrans.Commit()
-            Dim long1() As Int64 = New Int64(1) {}
-            long1(0) = número
-            long1(1) = númeroREGS
+            Dim cantidades() As Int64 = New Int64(1) {}
+            cantidades(0) = número
+            cantidades(1) = númeroREGS
 
-            Return long1
+            Return cantidades
         Catch ex As Exception
             MsgBox(ex.ToString)
             myTrans.Rollback("InsertarHoraIportacionDiario")
@@ -899,8 +899,8 @@ Public Class ImportarMovi
         Return dtDetalles_Precios
     End Function
     Public Function CargarExistencia(codigo_de_busqueda As Int64, canDecimales As Integer, empcodigo As Int64, Optional opcion As Integer = 0) As DataTable
-        Dim dtDetalles_Precios As New DataTable("EXISTENCIA")
-        dtDetalles_Precios.Rows.Clear()
+        Dim dtExistencia As New DataTable("EXISTENCIA")
+        dtExistencia.Rows.Clear()
         ser.Abrir(sqlc)
 
         sql = ""
@@ -914,14 +914,14 @@ Public Class ImportarMovi
             cmd.Connection = sqlc
             cmd.CommandText = sql
             da = New SqlDataAdapter(cmd)
-            da.Fill(dtDetalles_Precios)
+            da.Fill(dtExistencia)
         Catch ex As Exception
             MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
 
-        Return dtDetalles_Precios
+        Return dtExistencia
     End Function
     Public Function revertir(fecha1 As String, fecha2 As String, codempresa As Int64, codusuario As Int64, condiciones As String) As Int64
         ser.Abrir(sqlc)
