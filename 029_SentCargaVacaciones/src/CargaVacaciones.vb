@@ -489,21 +489,19 @@ Public Class CargaVacaciones
         cmd.Transaction = myTrans
         ' All audit rows of this call share codAuditoria and differ only by LINEA (i + 1).
         Dim codAuditoria As String = funcion.ExecuteScalar(" SELECT ISNULL(MAX(CODAUDITORIA), 0) + 1 FROM AUDITORIACARGAVACACION")
-        Dim montoPrime As String
+        Dim montoTotal As String
 
         Try
-            Dim montoTotal As String
+            Dim totalDia As String
             Dim montoprom As String
             Dim montomes As String
             For i As Integer = 0 To DETALLE.Rows.Count - 1
 
                 sql = ""
 
-                ' montoTotal holds TOTALDIA here and goes to @totaldia; MONTOTOTALVACACION travels
-                ' through montoPrime.
-                montoTotal = CStr(DETALLE.Rows(i).Item("TOTALDIA"))
-                montoTotal = montoTotal.Replace(".", "")
-                montoTotal = montoTotal.Replace(",", ".")
+                totalDia = CStr(DETALLE.Rows(i).Item("TOTALDIA"))
+                totalDia = totalDia.Replace(".", "")
+                totalDia = totalDia.Replace(",", ".")
 
                 montoprom = CStr(DETALLE.Rows(i).Item("MONTOPROMEDIOULTIMO6"))
                 montoprom = montoprom.Replace(".", "")
@@ -512,17 +510,17 @@ Public Class CargaVacaciones
                 montomes = CStr(DETALLE.Rows(i).Item("MONTOPORMES"))
                 montomes = montomes.Replace(".", "")
                 montomes = montomes.Replace(",", ".")
-                montoPrime = CStr(DETALLE.Rows(i).Item("MONTOTOTALVACACION"))
-                montoPrime = montoPrime.Replace(".", "")
-                montoPrime = montoPrime.Replace(",", ".")
+                montoTotal = CStr(DETALLE.Rows(i).Item("MONTOTOTALVACACION"))
+                montoTotal = montoTotal.Replace(".", "")
+                montoTotal = montoTotal.Replace(",", ".")
                 cmd.Parameters.Clear()
                 cmd.Parameters.AddWithValue("@codigocarga", DETALLE.Rows(i).Item("CODIGOCARGA"))
                 cmd.Parameters.AddWithValue("@desde", DETALLE.Rows(i).Item("FECHAVIGENCIADESDE"))
                 cmd.Parameters.AddWithValue("@hasta", DETALLE.Rows(i).Item("FECHAVIGENCIAHASTA"))
-                cmd.Parameters.AddWithValue("@totaldia", montoTotal)
+                cmd.Parameters.AddWithValue("@totaldia", totalDia)
                 cmd.Parameters.AddWithValue("@montoprom", montoprom)
                 cmd.Parameters.AddWithValue("@montomes", montomes)
-                cmd.Parameters.AddWithValue("@montototal", montoPrime)
+                cmd.Parameters.AddWithValue("@montototal", montoTotal)
                 sql = "INSERT INTO  AUDITORIACARGAVACACION (CODAUDITORIA,CODCARGA,CODEMPLEADO,LINEA,CODEMPRESA,CODUSUARIO,FECHAVIGENCIADESDE," & vbCrLf & _
                 " FECHAVIGENCIAHASTA,TOTALDIA,MONTOPROMEDIOULTIMO6,	MONTOPORMES,MONTOTOTAL,	FECGRA, GENERACION,	INSERTAR, ELIMINAR) " & vbCrLf & _
                 " VALUES(" & codAuditoria & "  ,@codigocarga,  " & CODIGOEMPLEADO & "," & (i + 1) & " , " & codEmpresa & ", " & codUsuario & " , " & vbCrLf & _
