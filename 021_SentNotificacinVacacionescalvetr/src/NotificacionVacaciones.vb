@@ -38,8 +38,8 @@ Public Class NotificacionVacaciones
             direccion = sistema.AppPath(False)
             ' A path shorter than 3 characters makes Substring throw. The empty Finally does not
             ' catch it, so construction fails.
-            Dim a As String = direccion.Substring(direccion.Length - 3, 3)
-            If a = "bin" Then
+            Dim carpeta As String = direccion.Substring(direccion.Length - 3, 3)
+            If carpeta = "bin" Then
                 direccion = direccion.Substring(0, direccion.Length - 4)
             End If
             direccion = direccion & "\DsInforme.xsd"
@@ -193,8 +193,8 @@ Public Class NotificacionVacaciones
             Dim dias As Integer = diferencia.Days
             'Diferencia entre dos fechas
             Dim unDia As TimeSpan = TimeSpan.FromDays(1)
-            Dim fechaDesde As TimeSpan = (diferencia.Add(unDia))
-            Dim totaldias As Integer = fechaDesde.Days
+            Dim duracion As TimeSpan = (diferencia.Add(unDia))
+            Dim totaldias As Integer = duracion.Days
 
             ' Days are counted inclusively and then reduced by band: 7–13 days by 1, 14–20 by 2,
             ' 21–28 by 3, 29 or more by 4. For example, 01/03 to 10/03 is a difference of 9, which
@@ -497,23 +497,23 @@ Public Class NotificacionVacaciones
             AgregarParametro(cmd, "@CODIGO", codigo)
             dr = cmd.ExecuteReader
             While dr.Read
-                Dim dr2 As DataRow = ds.Tables("Detalle").NewRow
-                dr2("Campo1") = dr.Item("CODIGOEMPLEADO")
-                dr2("Campo2") = dr.Item("EMPLEADO")
-                dr2("Campo3") = dr.Item("DEPARTAMENTO")
-                dr2("Campo4") = dr.Item("SECCION")
-                dr2("Campo5") = dr.Item("CARGO")
-                dr2("Campo6") = dr.Item("FECHAINGRESOIPS")
-                dr2("Campo7") = dr.Item("DESDEFECHAUSO")
-                dr2("Campo8") = dr.Item("HASTAFECHAUSO")
-                dr2("Campo9") = dr.Item("FECHARETORNO")
-                dr2("Campo10") = periodo
+                Dim fila As DataRow = ds.Tables("Detalle").NewRow
+                fila("Campo1") = dr.Item("CODIGOEMPLEADO")
+                fila("Campo2") = dr.Item("EMPLEADO")
+                fila("Campo3") = dr.Item("DEPARTAMENTO")
+                fila("Campo4") = dr.Item("SECCION")
+                fila("Campo5") = dr.Item("CARGO")
+                fila("Campo6") = dr.Item("FECHAINGRESOIPS")
+                fila("Campo7") = dr.Item("DESDEFECHAUSO")
+                fila("Campo8") = dr.Item("HASTAFECHAUSO")
+                fila("Campo9") = dr.Item("FECHARETORNO")
+                fila("Campo10") = periodo
                 ' Campo11 and Campo12 both receive CANTIDADDIA.
-                dr2("Campo11") = dr.Item("CANTIDADDIA")
-                dr2("Campo12") = dr.Item("CANTIDADDIA")
+                fila("Campo11") = dr.Item("CANTIDADDIA")
+                fila("Campo12") = dr.Item("CANTIDADDIA")
 
 
-                ds.Tables("Detalle").Rows.Add(dr2)
+                ds.Tables("Detalle").Rows.Add(fila)
 
 
             End While
