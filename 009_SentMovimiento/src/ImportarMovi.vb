@@ -432,7 +432,6 @@ Public Class ImportarMovi
 
     End Function
     Public Function ImportarMarcaciones(ip As String, EmpCodigo As String, Codusuario As String, MoviRetardo As String, MoviHoraExtra As String, MoviAusencia As String) As System.Data.DataTable
-        Dim tr As String = ""
         Dim fechas As New DataTable()
         sql = ""
         sql = "Select distinct  CAST(FECHA AS date) AS FECHA  from MARCACIONTXT MT WHERE PROCESADO = 0 " & vbCrLf

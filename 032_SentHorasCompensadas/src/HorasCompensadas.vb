@@ -191,8 +191,6 @@ Public Class HorasCompensadas
             da = New SqlDataAdapter(cmd)
             da.Fill(dtCodigo)
         Catch ex As Exception
-            Dim m As New Exception
-            m = ex
 
         Finally
             ser.Cerrar(sqlc)
@@ -217,9 +215,7 @@ Public Class HorasCompensadas
 
 
         Catch ex As Exception
-            Dim m As New Exception
-            m = ex
-            MsgBox(m.ToString)
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
