@@ -478,11 +478,11 @@ namespace SentOTFennobex
             // The sheet name is given without the trailing '$'. It is added here, and the brackets
             // allow names that contain spaces.
             OleDbDataAdapter da = new OleDbDataAdapter("Select *  From [" + Hoja + "$]"  ,  cn);
-            DataTable cdg = new DataTable();
+            DataTable hoja = new DataTable();
             try
             {
 
-                da.Fill(cdg);
+                da.Fill(hoja);
             }
             catch (Exception ex)
             {
@@ -491,7 +491,7 @@ namespace SentOTFennobex
                     "\r\nDe lo Contrario comuniquese con el Administrador del Sistema.." , "Ingreso Producto por Planilla" , MessageBoxButtons.OK , MessageBoxIcon.Error);
             }
 
-            dt=cdg;
+            dt=hoja;
          
             return dt;
         }

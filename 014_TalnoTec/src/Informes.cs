@@ -35,8 +35,8 @@ namespace TalnoTec
             try
             {
                 direccion = sistema.AppPath(false);
-                String TMP = direccion.Substring(direccion.Length - 3, 3);
-                if (TMP == "bin") direccion = direccion.Substring(0, direccion.Length - 4);
+                String carpeta = direccion.Substring(direccion.Length - 3, 3);
+                if (carpeta == "bin") direccion = direccion.Substring(0, direccion.Length - 4);
                 direccion += @"\DsInforme.xsd";
             }
             finally
