@@ -87,7 +87,6 @@ namespace SentLiquidacionFinal
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception err = ex;
                 ProjectData.ClearProjectError();
             }
             finally
@@ -116,8 +115,7 @@ namespace SentLiquidacionFinal
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception err = ex;
-                Interaction.MsgBox(err.ToString(), MsgBoxStyle.OkOnly, null);
+                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, null);
                 ProjectData.ClearProjectError();
             }
             finally
@@ -145,8 +143,7 @@ namespace SentLiquidacionFinal
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception err = ex;
-                Interaction.MsgBox(err.ToString(), MsgBoxStyle.OkOnly, null);
+                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, null);
                 ProjectData.ClearProjectError();
             }
             finally
@@ -177,7 +174,7 @@ namespace SentLiquidacionFinal
                 // The date travels as a varchar parameter and is cast on the server, so its format
                 // must be one SQL Server's current language/dateformat settings accept; a null
                 // becomes an empty string.
-                cmd.Parameters.Add("@FECHA", SqlDbType.VarChar).Value = (object)fecha ?? string.Empty;
+                cmd.Parameters.Add("@FECHA", SqlDbType.VarChar).Value = fecha ?? string.Empty;
                 dr = cmd.ExecuteReader();
                 // If more than one salary row matches for types 0 or 1, the scalar subquery raises
                 // an error, which lands in the catch and returns zero.
@@ -190,8 +187,7 @@ namespace SentLiquidacionFinal
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception err = ex;
-                Interaction.MsgBox(err.ToString(), MsgBoxStyle.OkOnly, null);
+                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, null);
                 // Any failure returns zero after the message box, so a caller cannot tell an error
                 // from a real zero amount.
                 value = default(decimal);
@@ -228,16 +224,15 @@ namespace SentLiquidacionFinal
                 cmd.Connection = sqlc;
                 cmd.CommandText = sql;
                 cmd.Parameters.Clear();
-                cmd.Parameters.Add("@INICIO", SqlDbType.VarChar).Value = (object)Inicio ?? string.Empty;
-                cmd.Parameters.Add("@FIN", SqlDbType.VarChar).Value = (object)Fin ?? string.Empty;
+                cmd.Parameters.Add("@INICIO", SqlDbType.VarChar).Value = Inicio ?? string.Empty;
+                cmd.Parameters.Add("@FIN", SqlDbType.VarChar).Value = Fin ?? string.Empty;
                 da = new SqlDataAdapter(cmd);
                 da.Fill(dtFinal);
             }
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception err = ex;
-                Interaction.MsgBox(err.ToString(), MsgBoxStyle.OkOnly, null);
+                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, null);
                 ProjectData.ClearProjectError();
             }
             finally
@@ -261,8 +256,8 @@ namespace SentLiquidacionFinal
                 cmd.Connection = sqlc;
                 cmd.CommandText = sql;
                 cmd.Parameters.Clear();
-                cmd.Parameters.Add("@INICIO", SqlDbType.VarChar).Value = (object)Inicio ?? string.Empty;
-                cmd.Parameters.Add("@FIN", SqlDbType.VarChar).Value = (object)Fin ?? string.Empty;
+                cmd.Parameters.Add("@INICIO", SqlDbType.VarChar).Value = Inicio ?? string.Empty;
+                cmd.Parameters.Add("@FIN", SqlDbType.VarChar).Value = Fin ?? string.Empty;
                 dr = cmd.ExecuteReader();
                 if (dr.HasRows)
                 {
@@ -273,8 +268,7 @@ namespace SentLiquidacionFinal
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception err = ex;
-                Interaction.MsgBox(err.ToString(), MsgBoxStyle.OkOnly, null);
+                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, null);
                 // Zero doubles as "not found" and "failed"; callers must treat 0 as no movement.
                 value = 0L;
                 ProjectData.ClearProjectError();
