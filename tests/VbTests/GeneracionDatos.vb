@@ -1,5 +1,5 @@
 ''' <summary>
-''' Data of the payroll generation tests (issue 11): employees 11001 and 11002 of department and
+''' Data of the payroll generation tests: employees 11001 and 11002 of department and
 ''' division 11, in since 01/01/2020 with monthly salaries of 3.000.000 and 4.500.000, and the
 ''' answer to the next confirmation the screen asks for.
 ''' </summary>

@@ -3,7 +3,7 @@ Public Class VacacionesTests
     Inherits Prueba
 
     ''' <summary>
-    ''' An employee of issue 12's codes, monthly paid (3.000.000, the seeded salary type MEN), with a
+    ''' An employee of the vacation tests (codes 12001 on), monthly paid (3.000.000, the seeded salary type MEN), with a
     ''' department, division and post, in since ingreso, and the six closed months before mes that
     ''' the leave average reads.
     ''' </summary>
