@@ -20,7 +20,7 @@ Public Class PrestamosTests
     Friend Shared Function Informe() As NPOI.SS.UserModel.IWorkbook
         Dim ver As VerInformes = Application.OpenForms.OfType(Of VerInformes).Last()
         Dim doc As CrystalDecisions.CrystalReports.Engine.ReportDocument = ver.MyCrystalReportViewer1.ReportSource
-        Dim ruta As String = IO.Path.Combine(IO.Path.GetTempPath(), "i13_" & Guid.NewGuid.ToString("N") & ".xls")
+        Dim ruta As String = IO.Path.Combine(IO.Path.GetTempPath(), "prestamos_" & Guid.NewGuid.ToString("N") & ".xls")
         doc.ExportToDisk(CrystalDecisions.Shared.ExportFormatType.Excel, ruta)
         ver.Close()
         Using fs As New IO.FileStream(ruta, IO.FileMode.Open, IO.FileAccess.Read)
