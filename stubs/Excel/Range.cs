@@ -119,13 +119,13 @@ namespace Microsoft.Office.Interop.Excel
 
         public object HorizontalAlignment
         {
-            get { return (object)FirstFormat.HorizontalAlignment ?? 1; }
+            get { return FirstFormat.HorizontalAlignment ?? 1; }
             set { ApplyFormat(f => f.HorizontalAlignment = Convert.ToInt32(value)); }
         }
 
         public object VerticalAlignment
         {
-            get { return (object)FirstFormat.VerticalAlignment ?? -4107; }
+            get { return FirstFormat.VerticalAlignment ?? -4107; }
             set { ApplyFormat(f => f.VerticalAlignment = Convert.ToInt32(value)); }
         }
 
