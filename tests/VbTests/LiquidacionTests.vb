@@ -99,8 +99,7 @@ Public Class LiquidacionTests
         Preparar()
         Dim antes As Form() = MDI.MdiChildren
         Abrir(Of Form)(GRUPO, titulo)
-        Dim f As Form = MDI.MdiChildren.Except(antes).Single()
-        Return f
+        Return MDI.MdiChildren.Except(antes).Single()
     End Function
 
     ''' <summary>A control of the screen by its field name (the designer's Friend WithEvents).</summary>
