@@ -30,7 +30,7 @@ public sealed class TableInfo
     public Dictionary<string, List<string>> Uniques { get; set; } = new();
     public bool Temp;
     public ColumnInfo Col(string name) => Columns.FirstOrDefault(c => string.Equals(c.Name, name, StringComparison.OrdinalIgnoreCase));
-    public string SqlName => Temp ? Name : Name;
+    public string SqlName => Name;
 }
 
 public sealed class Module

@@ -716,7 +716,7 @@ public sealed class Translator
             case "FLOOR": case "CEILING":
                 {
                     var a = Num(A(0));
-                    var t = a.T.Kind is K.Decimal ? TType.Dec(a.T.Prec, 0) : a.T.Kind is K.Money ? a.T : a.T;
+                    var t = a.T.Kind is K.Decimal ? TType.Dec(a.T.Prec, 0) : a.T;
                     return new X($"t_{name.ToLowerInvariant()}({a.S})", t);
                 }
             case "ABS": { var a = Num(A(0)); return new X($"abs({a.S})", a.T); }
