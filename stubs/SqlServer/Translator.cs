@@ -1097,8 +1097,7 @@ public sealed class Translator
         foreach (var c in q.Cols) ti.Columns.Add(new ColumnInfo { Name = c.Name, Type = (c.Type.IsKnown ? c.Type : TType.NVarChar(4000)).ToString() });
         CreateSqliteTable(ti);
         var vals = ti.Columns.Select((c, i) => $"{Q("c" + i)}");
-        int n = Execute($"INSERT INTO {TableSql(ti)} SELECT {string.Join(", ", vals)} FROM ({q.Sql})");
-        return n;
+        return Execute($"INSERT INTO {TableSql(ti)} SELECT {string.Join(", ", vals)} FROM ({q.Sql})");
     }
 
     // ------------------------------------------------------------------ DDL

@@ -379,8 +379,7 @@ public static class Conv
         if (d == 0) return "0";
         double a = Math.Abs(d);
         if (a >= 1e-4 && a < 1e6) return Math.Round(d, Math.Max(0, 5 - (int)Math.Floor(Math.Log10(a)))).ToString("0.#####", Inv) is var r && r.Length > 0 ? r : "0";
-        var e = d.ToString("0.#####e+000", Inv);
-        return e;
+        return d.ToString("0.#####e+000", Inv);
     }
 
     static readonly string[] Mon = { "Jan", "Feb", "Mar", "Apr", "May", "Jun", "Jul", "Aug", "Sep", "Oct", "Nov", "Dec" };
