@@ -1096,7 +1096,7 @@ public sealed class Translator
         var ti = new TableInfo { Name = name, Temp = temp };
         foreach (var c in q.Cols) ti.Columns.Add(new ColumnInfo { Name = c.Name, Type = (c.Type.IsKnown ? c.Type : TType.NVarChar(4000)).ToString() });
         CreateSqliteTable(ti);
-        var vals = ti.Columns.Select((c, i) => $"{Q("c" + i)}");
+        var vals = ti.Columns.Select((c, i) => Q("c" + i));
         return Execute($"INSERT INTO {TableSql(ti)} SELECT {string.Join(", ", vals)} FROM ({q.Sql})");
     }
 
