@@ -716,7 +716,7 @@ public sealed class Translator
             case "FLOOR": case "CEILING":
                 {
                     var a = Num(A(0));
-                    var t = a.T.Kind is K.Decimal ? TType.Dec(a.T.Prec, 0) : a.T.Kind is K.Money ? a.T : a.T;
+                    var t = a.T.Kind is K.Decimal ? TType.Dec(a.T.Prec, 0) : a.T;
                     return new X($"t_{name.ToLowerInvariant()}({a.S})", t);
                 }
             case "ABS": { var a = Num(A(0)); return new X($"abs({a.S})", a.T); }
@@ -1096,9 +1096,8 @@ public sealed class Translator
         var ti = new TableInfo { Name = name, Temp = temp };
         foreach (var c in q.Cols) ti.Columns.Add(new ColumnInfo { Name = c.Name, Type = (c.Type.IsKnown ? c.Type : TType.NVarChar(4000)).ToString() });
         CreateSqliteTable(ti);
-        var vals = ti.Columns.Select((c, i) => $"{Q("c" + i)}");
-        int n = Execute($"INSERT INTO {TableSql(ti)} SELECT {string.Join(", ", vals)} FROM ({q.Sql})");
-        return n;
+        var vals = ti.Columns.Select((c, i) => Q("c" + i));
+        return Execute($"INSERT INTO {TableSql(ti)} SELECT {string.Join(", ", vals)} FROM ({q.Sql})");
     }
 
     // ------------------------------------------------------------------ DDL
