@@ -416,13 +416,13 @@ namespace SentPrestamoEmpleado
                 cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa);
                 cmd.Parameters.AddWithValue("@CODSUCURSAL", codSucursal);
                 cmd.Parameters.AddWithValue("@CODTIPOMOV", codTipoMov);
-                cmd.Parameters.AddWithValue("@FECHAPRESTAMO", (object)fechaPrestamo ?? string.Empty);
+                cmd.Parameters.AddWithValue("@FECHAPRESTAMO", fechaPrestamo ?? string.Empty);
                 cmd.Parameters.AddWithValue("@CODMONEDA", codMoneda);
                 cmd.Parameters.AddWithValue("@COTIZACION1", cotizacion1);
                 cmd.Parameters.AddWithValue("@COTIZACION2", cotizacion2);
                 cmd.Parameters.AddWithValue("@CAPITAL", capital);
                 cmd.Parameters.AddWithValue("@CANTIDADCUOTAS", cantidadCuotas);
-                cmd.Parameters.AddWithValue("@PRIMERVENCIMIENTO", (object)primerVencimiento ?? string.Empty);
+                cmd.Parameters.AddWithValue("@PRIMERVENCIMIENTO", primerVencimiento ?? string.Empty);
                 cmd.Parameters.AddWithValue("@PERIODO", periodo);
                 cmd.Parameters.AddWithValue("@PORINTERES", porInteres);
                 cmd.Parameters.AddWithValue("@INTERES", interes);
