@@ -27,8 +27,8 @@ namespace SentTipoMovimiento
         String sql;
         DataTable dtCodigo;
         DataTable dtDescripcion;
-        DataTable dt;
-        DataTable dt1;
+        DataTable dtTipo;
+        DataTable dtConcepto;
         SqlDataReader dr;
         SqlDataAdapter da;
 
@@ -38,13 +38,13 @@ namespace SentTipoMovimiento
         {
             funcion = new Funcion.Funcion();
             auditoria = new Auditoria();
-            dt = new DataTable();
-            dt1 = new DataTable();
+            dtTipo = new DataTable();
+            dtConcepto = new DataTable();
             ser = new ABD();
             dtCodigo = new DataTable("CODIGO");
             dtDescripcion = new DataTable("DESCRIPCION");
-            dt = new DataTable("TIPO");
-            dt1 = new DataTable("CONCEPTO");
+            dtTipo = new DataTable("TIPO");
+            dtConcepto = new DataTable("CONCEPTO");
             cmd = new SqlCommand();
             sqlc = new SqlConnection();
         }
@@ -134,7 +134,7 @@ namespace SentTipoMovimiento
         public DataTable DtCargarTipo(long codigo)
         {
 
-            dt.Rows.Clear();
+            dtTipo.Rows.Clear();
             ser.Abrir(ref sqlc);
             // The detail table links a type to other types, so the name and number shown come from
             // the linked detail type, not from the type passed in.
@@ -145,7 +145,7 @@ namespace SentTipoMovimiento
                 cmd.Connection = sqlc;
                 cmd.CommandText = sql;
                 da = new SqlDataAdapter(cmd);
-                da.Fill(dt);
+                da.Fill(dtTipo);
             }
             catch (Exception ex)
             {
@@ -155,11 +155,11 @@ namespace SentTipoMovimiento
             {
                 ser.Cerrar(ref sqlc);
             }
-            return dt;
+            return dtTipo;
         }
         public DataTable DtCargarConcepto(long codigoDetalle, long codigoCabecera)
         {
-            dt1.Rows.Clear();
+            dtConcepto.Rows.Clear();
             ser.Abrir(ref sqlc);
             // The description gets the operation in brackets, for example "Bonus (+)"; if
             // OPERACION is null the whole description is null.
@@ -170,7 +170,7 @@ namespace SentTipoMovimiento
                 cmd.Connection = sqlc;
                 cmd.CommandText = sql;
                 da = new SqlDataAdapter(cmd);
-                da.Fill(dt1);
+                da.Fill(dtConcepto);
             }
             catch (Exception e1)
             {
@@ -180,7 +180,7 @@ namespace SentTipoMovimiento
             {
                 ser.Cerrar(ref sqlc);
             }
-            return dt1;
+            return dtConcepto;
         }
         /// <summary>
         /// Unlike the other loaders, the connection is left open because the returned reader still
