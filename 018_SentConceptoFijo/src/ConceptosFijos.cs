@@ -115,7 +115,6 @@ namespace SentConceptoFijo
             this.myTrans = this.sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "VerificarSalarios");
             this.cmd.Connection = this.sqlc;
             this.cmd.Transaction = this.myTrans;
-            string.Concat(Conversions.ToString(0));
             try
             {
                 // Overlap test against the employee's salary periods: any period that contains,
