@@ -90,7 +90,6 @@ using System.Management;
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception error = ex;
 				ProjectData.ClearProjectError();
 			}
 			finally
@@ -118,10 +117,9 @@ using System.Management;
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception error = ex;
 				// Unlike the other queries, a failure here shows a message box and then returns
 				// the table, which may be empty.
-				Interaction.MsgBox(error.ToString());
+				Interaction.MsgBox(ex.ToString());
 				ProjectData.ClearProjectError();
 			}
 			finally
@@ -155,7 +153,6 @@ using System.Management;
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception error = ex;
 				ProjectData.ClearProjectError();
 			}
 			finally
@@ -184,7 +181,6 @@ using System.Management;
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception error = ex;
 				ProjectData.ClearProjectError();
 			}
 			finally
@@ -211,7 +207,6 @@ using System.Management;
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception error = ex;
 				ProjectData.ClearProjectError();
 			}
 			finally
@@ -242,8 +237,7 @@ using System.Management;
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception error = ex;
-				Interaction.MsgBox(error.ToString());
+				Interaction.MsgBox(ex.ToString());
 				ProjectData.ClearProjectError();
 			}
 			finally

@@ -95,8 +95,7 @@ namespace SentConceptoFijo
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception exception = ex;
-                Interaction.MsgBox(exception.ToString());
+                Interaction.MsgBox(ex.ToString());
                 ProjectData.ClearProjectError();
             }
             finally
@@ -144,8 +143,7 @@ namespace SentConceptoFijo
             {
                 ProjectData.SetProjectError(ex);
                 flag = true;
-                Exception exception = ex;
-                Interaction.MsgBox(exception.ToString());
+                Interaction.MsgBox(ex.ToString());
                 ProjectData.ClearProjectError();
             }
             finally
@@ -189,8 +187,7 @@ namespace SentConceptoFijo
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception exception = ex;
-                Interaction.MsgBox(exception.ToString());
+                Interaction.MsgBox(ex.ToString());
                 try
                 {
                     // Rollback uses the name given to BeginTransaction. Any failure during the

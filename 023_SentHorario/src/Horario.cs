@@ -78,11 +78,10 @@ namespace SentHorario
                 da = new SqlDataAdapter(cmd);
                 da.Fill(dtCodigo);
             }
-            catch (Exception exception1)
+            catch (Exception ex)
             {
-                ProjectData.SetProjectError(exception1);
-                Exception exception = exception1;
-                Interaction.MsgBox(exception.ToString(), MsgBoxStyle.OkOnly, null);
+                ProjectData.SetProjectError(ex);
+                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, null);
                 ProjectData.ClearProjectError();
             }
             finally
@@ -112,11 +111,10 @@ namespace SentHorario
                 da = new SqlDataAdapter(cmd);
                 da.Fill(dtHorario);
             }
-            catch (Exception exception1)
+            catch (Exception ex)
             {
-                ProjectData.SetProjectError(exception1);
-                Exception exception = exception1;
-                Interaction.MsgBox(exception.ToString(), MsgBoxStyle.OkOnly, null);
+                ProjectData.SetProjectError(ex);
+                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, null);
                 ProjectData.ClearProjectError();
             }
             finally
