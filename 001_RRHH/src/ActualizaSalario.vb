@@ -73,14 +73,23 @@ Public Class ActualizaSalario
                     End If
                 End If
                 If objeto.Attributes.GetNamedItem("key").Value = Name.ToString & "Color1" Then
-                    Me.TopLeftColor.Color = System.Drawing.Color.FromName(objeto.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(objeto.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If objeto.Attributes.GetNamedItem("key").Value = Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = System.Drawing.Color.FromName(objeto.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(objeto.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     ''' <summary>
     ''' Rewrites the same file on close. Only add entries that already exist are updated and missing
@@ -265,7 +274,7 @@ Public Class ActualizaSalario
     End Sub
     Private Sub infDivisionEmpresa()
 
-        If TextBox1.Text = "" Then mensaje("Debe ingresar")
+        If TextBox1.Text = "" Then mensaje("Debe ingresar") : Exit Sub
 
         ' The viewer is shown modelessly and maximised, so this form stays usable while the report
         ' is open. The dates are passed with Fecha2 before Fecha1, and TextBox4 before TextBox1.
@@ -302,7 +311,7 @@ Public Class ActualizaSalario
         ' Up and Down cycle focus TextBox1 → Fecha1 → TextBox4 → Fecha2 → back to TextBox1.
         ' Handled stops the default arrow handling.
         Select Case e.KeyCode
-            Case Keys.Up : TextBox1.Focus() : e.Handled = True
+            Case Keys.Up : Fecha2.Focus() : e.Handled = True
             Case Keys.Down : Fecha1.Focus() : e.Handled = True
         End Select
     End Sub
