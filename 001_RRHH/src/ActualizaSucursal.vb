@@ -180,6 +180,7 @@ Public Class ActualizaSucursal
         Me.TextBox1.Text = ""
         Me.Fecha1.Text = ""
         Me.TextBox4.Text = ""
+        Me.TextBox4.Tag = Nothing
         Me.Fecha2.Text = ""
         Me.Label4.Text = ""
         Me.Label5.Text = ""
@@ -308,7 +309,10 @@ Public Class ActualizaSucursal
     ''' Report parameters also put the end date before the start date.
     ''' </summary>
     Private Sub infDivisionEmpresa()
-        If Me.TextBox1.Text = "" Then mensaje("Debe ingresar", Nothing)
+        If Me.TextBox1.Text = "" Then
+            mensaje("Debe ingresar", Nothing)
+            Exit Sub
+        End If
         Ver = New VerInformes
         reporte = New Reportes.infControlNuevoSalario
         reporte.SetDataSource(informe.infCONTROLACTUALIZACIONSALARIO(Me.Fecha2.FechaCadena, Me.Fecha1.FechaCadena, Me.TextBox4.Text, Me.TextBox1.Text, EmpCodigo))
