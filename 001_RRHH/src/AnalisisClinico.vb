@@ -321,7 +321,7 @@ Public Class AnalisisClinico
                     cmdGrabar.Text = ""
                 Else
                     mensaje("El registro no se ha guardado")
-                    cmdGrabar.Text = ""
+                    cmdGrabar.Text = "&Grabar"
                     Exit Sub
                 End If
 
@@ -394,6 +394,7 @@ Public Class AnalisisClinico
 
                 End If
             End If
+            fMensaje.Dispose()
 
         End If
         Me.cmdNuevo.Focus()
@@ -491,6 +492,7 @@ Public Class AnalisisClinico
         dtDescripcion = sentAnalisiClinico.DsRecorrerBuscar(parametro)
         ' DESCRIPCION
 
+        TextBox3.DataBindings.Add(New Binding("Tag", dtDescripcion, "CODANALISISCLINICO"))
         TextBox3.DataBindings.Add(New Binding("Text", dtDescripcion, "CODANALISISCLINICO"))
         TextBox1.DataBindings.Add(New Binding("Text", dtDescripcion, "NUMEMPLEADO"))
         Label4.DataBindings.Add(New Binding("Text", dtDescripcion, "NOMBRE"))
@@ -619,7 +621,7 @@ Public Class AnalisisClinico
     End Sub
 
     Private Sub TextBox1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.Validated
-        mensaje(funciones.crear_validated_codigo(cmdGrabar, TextBox1, TextBox2, "CODTIPOANALISIS", "TIPOANALISIS", "NUMTIPOANALISIS", Principal.EmpCodigo))
+        mensaje(funciones.validacion_codigo_tabla_dependiente(cmdGrabar, TextBox1, Label4, "CODEMPLEADO", "EMPLEADO", "LTRIM(APELLIDO +' '+ NOMBRE)", "NUMEMPLEADO", Principal.EmpCodigo))
     End Sub
 
     Private Sub cmdReporte_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)

@@ -279,6 +279,31 @@ Public Class MaestrosTests
     End Sub
 
     <Fact>
+    Public Sub AnalisisClinicoEliminaElRegistroBuscadoYNoElRecorrido()
+        Empleado(8011, "ANA RECORRIDA", #3/1/2020#, 3000000)
+        Empleado(8012, "ANA BUSCADA", #3/1/2020#, 3000000)
+        Ejecutar("INSERT INTO TIPOANALISIS(CODTIPOANALISIS, NUMTIPOANALISIS, DESCRIPCION, CODEMPRESA) VALUES (8011, 'TA81', 'HEMOGRAMA', 1)")
+        Ejecutar("INSERT INTO ANALISISCLINICO(CODANALISISCLINICO, CODTIPOANALISIS, CODEMPLEADO, FECHAANALISIS, CODEMPRESA) VALUES (8011, 8011, 8011, '05/06/2031', 1)")
+        Ejecutar("INSERT INTO ANALISISCLINICO(CODANALISISCLINICO, CODTIPOANALISIS, CODEMPLEADO, FECHAANALISIS, CODEMPRESA) VALUES (8012, 8011, 8012, '05/06/2031', 1)")
+        Dim f As AnalisisClinico = Abrir(Of AnalisisClinico)("Maestros", "Analisis Clinico")
+        f.cmdPrimero.PerformClick()
+        For n As Integer = 0 To 500
+            If f.TextBox1.Text = "8011" Then Exit For
+            f.cmdSiguiente.PerformClick()
+        Next
+        Assert.Equal("8011", f.TextBox1.Text)
+        Buscar("ANA BUSCADA")
+        f.cmdBuscarCodigo.PerformClick()
+        Assert.Equal("8012", f.TextBox1.Text)
+        Confirmar()
+        f.cmdEliminar.PerformClick()
+        Assert.Equal("Registro Eliminado", MDI.lblMensaje.Text)
+        Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM ANALISISCLINICO WHERE CODEMPLEADO = 8012")))
+        Assert.Equal(1, CInt(Ejecutar("SELECT COUNT(*) FROM ANALISISCLINICO WHERE CODEMPLEADO = 8011")))
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub FeriadoSeGuardaNoSeRepiteSeModificaSeInformaYSeElimina()
         Dim f As Feriados = Abrir(Of Feriados)("Maestros", "Feriados")
         f.cmdNuevo.PerformClick()
