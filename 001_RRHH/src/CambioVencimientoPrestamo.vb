@@ -365,10 +365,10 @@ Public Class CambioVencimientoPrestamo
         If TextBox2.Text = "" Then Exit Sub
         SaldoCuotas = funcion.Descripcion_Tabla("'') AS NADA, ISNULL(P.CODPRESTAMO,0", "PRESTAMOEMPLEADO P INNER JOIN PRESTAMOEMPLEADODETALLE PP ON P.CODPRESTAMO = PP.CODPRESTAMO ", _
                                               " P.CODEMPLEADO = " & CStr(Val(TextBox3.Tag)) & " AND PP.SALDOCUOTA > 0 " & _
-                                              "AND PP.NUMEROCUOTA = " & CStr(Val(TextBox2.Text)) & " AND P.NUMPRESTAMO = " & CStr(Val(TextBox1.Tag)) & " AND P.CODEMPRESA = " & CStr(EmpCodigo) & " --------", "MARCOS", 1)
+                                              "AND PP.NUMEROCUOTA = " & CStr(Val(TextBox2.Text)) & " AND P.CODPRESTAMO = " & CStr(Val(TextBox1.Tag)) & " AND P.CODEMPRESA = " & CStr(EmpCodigo) & " --------", "MARCOS", 1)
         If funcion.Descripcion_Tabla("'') AS NADA, ISNULL(P.CODPRESTAMO,0", "PRESTAMOEMPLEADO P INNER JOIN PRESTAMOEMPLEADODETALLE PP ON P.CODPRESTAMO = PP.CODPRESTAMO ", _
                                               " P.CODEMPLEADO = " & CStr(Val(TextBox3.Tag)) & " AND PP.SALDOCUOTA > 0 " & _
-                                              "AND PP.NUMEROCUOTA = " & CStr(Val(TextBox2.Text)) & " AND P.NUMPRESTAMO = " & CStr(Val(TextBox1.Tag)) & " AND P.CODEMPRESA = " & CStr(EmpCodigo) & " --------", "MARCOS", 1) = "0" Then
+                                              "AND PP.NUMEROCUOTA = " & CStr(Val(TextBox2.Text)) & " AND P.CODPRESTAMO = " & CStr(Val(TextBox1.Tag)) & " AND P.CODEMPRESA = " & CStr(EmpCodigo) & " --------", "MARCOS", 1) = "0" Then
             ' Shown when the instalment does not exist for this loan or has no balance left.
             Mensaje("Verifique... el Nro de Cuota no existe o ya ha sido Cancelada..", Nothing)
             TextBox2.Focus()
@@ -381,6 +381,7 @@ Public Class CambioVencimientoPrestamo
     Private Sub Fecha3_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Fecha3.Validated
         If Fecha3.FechaCadena = "" Then Exit Sub
         CargarDetalle()
+        If dtDetalle.Rows.Count = 0 Then Exit Sub
         Dim FechaBaseComparar As String
         FechaBaseComparar = funcion.Descripcion_Tabla("MAX(CONVERT(VARCHAR(10),PP.FECHAVCTO, 103))", "PRESTAMOEMPLEADODETALLE PP, PRESTAMOEMPLEADO C", "PP.CODPRESTAMO = C.CODPRESTAMO AND PP.CODPRESTAMO = " & CStr(Val(TextBox1.Tag)) & " AND PP.NUMEROCUOTA", CStr(dtDetalle.Rows(0)("LIN") - 1), EmpCodigo)
         Dim Mensaje As String = "al vcto de la cuota anterior"
