@@ -277,7 +277,7 @@ Public Class CargaVacaciones
                 TextBox5.Text = antiguedadano
             End If
             If totaldias >= (1826) And totaldias <= 3650 Then
-                antiguedadano = 12
+                antiguedadano = 18
                 TextBox5.Text = antiguedadano
             End If
             If totaldias >= 3651 Then
@@ -1052,6 +1052,7 @@ Public Class CargaVacaciones
 
         ' If the anniversary is still ahead of the start date, seniority runs up to the start date
         ' less one day. Otherwise it runs up to the anniversary.
+        antiguedad = 0
         If fechaAniversario > fechageneracion Then
             antiguedad = DateDiff(DateInterval.Day, fechaingreso, fechageneracion)
             antiguedad = antiguedad - 1
@@ -1194,8 +1195,9 @@ Public Class CargaVacaciones
 
                         For i = 0 To dt.Rows.Count - 1
                             ' Records already generated in movement loading cannot be reversed.
-                            If dt.Rows(i).Item("MARCA") = "Generado en Carga de Movimiento" Then
+                            If CLng(dt.Rows(i).Item("CODIGOCARGA")) = CODIGOCARGA AndAlso dt.Rows(i).Item("MARCA") = "Generado en Carga de Movimiento" Then
                                 mensaje("Registro ya fue Generado en Carga de Movimientos ")
+                                frmMens.Dispose()
                                 Exit Sub
                             End If
                         Next
@@ -1224,7 +1226,7 @@ Public Class CargaVacaciones
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         CODIGOCARGAELIMINAR = InputBox("Ingrese el N° de Carga de Vacaciones a Eliminar")
         ' InputBox returns an empty string on Cancel, which lands in the else branch.
-        If CODIGOCARGAELIMINAR.Length > 0 Then
+        If CODIGOCARGAELIMINAR.Length > 0 AndAlso IsNumeric(CODIGOCARGAELIMINAR) Then
 
             Call EliminarSalarios(CODIGOCARGAELIMINAR)
         Else
