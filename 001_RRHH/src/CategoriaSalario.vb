@@ -92,16 +92,25 @@ Public Class CategoriaSalario
                         Me.WindowState = System.Windows.Forms.FormWindowState.Normal
                     End If
                 End If
-                ' Colours are stored by name and rebuilt with Color.FromName.
+                ' Colours are stored by name and rebuilt from the name, or from the ARGB hex name
+                ' of a custom colour.
                 If Nombre.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    TopLeftColor.Color = System.Drawing.Color.FromName(Nombre.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(Nombre.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If Nombre.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = System.Drawing.Color.FromName(Nombre.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(Nombre.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+    Private Function ColorDesdeNombre(ByVal valor As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(valor)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(valor, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     ''' <summary>
     ''' Writes the window state and colours back to ElriVo.xml. Only add entries that already exist
     ''' are updated, so if a key is missing, that setting is not saved.
@@ -372,6 +381,7 @@ Public Class CategoriaSalario
         CargarDatos = True
         If cmdGrabar.Text = "&Grabar Mod." Then
             cmdGrabar.Text = "&Grabar"
+            AsignarDataBindsBuscar(CLng(Val(TextBox1.Tag)))
         Else
             Limpiar()
             VerificarDatos()
@@ -393,6 +403,7 @@ Public Class CategoriaSalario
                     Call Mensaje("Registro no fue Eliminado")
                 End If
             End If
+            Pregunta.Dispose()
         End If
         cmdNuevo.Focus()
     End Sub
