@@ -24,7 +24,7 @@ Public Class CategoriaSueldo
 #Region "Color"
 
     ''' <summary>
-    ''' The names are kept so _Closing can write them to the settings file. Color.FromName reads
+    ''' The names are kept so _Closing can write them to the settings file. LeerColor reads
     ''' them back in Configuraciones.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
@@ -89,14 +89,27 @@ Public Class CategoriaSueldo
                     End If
                 End If
                 If elemento.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    TopLeftColor.Color = System.Drawing.Color.FromName(elemento.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = LeerColor(elemento.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If elemento.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    BottomRightColor.Color = System.Drawing.Color.FromName(elemento.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = LeerColor(elemento.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    ''' <summary>
+    ''' Known colours are stored by name; custom ones by their hexadecimal ARGB name.
+    ''' </summary>
+    Private Function LeerColor(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        If c.IsKnownColor Then Return c
+        Try
+            Return System.Drawing.Color.FromArgb(Convert.ToInt32(nombre, 16))
+        Catch
+            Return c
+        End Try
+    End Function
 
     ''' <summary>
     ''' Only keys already present in the file are updated; no new entries are added. The whole file
