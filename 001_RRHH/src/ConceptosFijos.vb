@@ -89,7 +89,11 @@ Public Class ConceptosFijos
         For Each settings In documento("configuration")("Usuario")
             If settings.Name = "add" Then
                 If settings.Attributes.GetNamedItem("key").Value = Me.Name.ToString Then
-                    Me.WindowState = FormWindowState.Maximized
+                    If settings.Attributes.GetNamedItem("value").Value = "1" Then
+                        Me.WindowState = FormWindowState.Maximized
+                    Else
+                        Me.WindowState = FormWindowState.Normal
+                    End If
                 End If
                 If settings.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
                     TopLeftColor.Color = Color.FromName(settings.Attributes.GetNamedItem("value").Value.ToString)
@@ -403,7 +407,7 @@ Public Class ConceptosFijos
 
         End If
         If KeyAscii = 42 Then
-            Mensaje(Fecha2.Mensaje, WinPopup1)
+            Mensaje(Fecha3.Mensaje, WinPopup1)
         End If
     End Sub
     Private Sub TxtMoneda3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtMoneda3.KeyPress
@@ -876,7 +880,7 @@ Public Class ConceptosFijos
         If frmMsg.DialogResult = DialogResult.Yes Then
             Try
                 ' The mode argument is 1 here and 0 in Eliminar, which deletes the whole detail.
-                If sentConceptosFijos.Eliminar(Val(TextBox1.Tag), Val(Fecha2.Tag), Fecha2.FechaCadena, Fecha2.FechaCadena, TxtMoneda3.TxtMonedaBase, 1, UsuCodigo, EmpCodigo) = True Then
+                If sentConceptosFijos.Eliminar(Val(TextBox1.Tag), Val(Fecha2.Tag), Fecha2.FechaCadena, Fecha3.FechaCadena, TxtMoneda3.TxtMonedaBase, 1, UsuCodigo, EmpCodigo) = True Then
                     Me.AgregarNuevosConcepto()
                     Me.CargarDetalle()
                     Mensaje("Registro Eliminado")
@@ -913,6 +917,7 @@ Public Class ConceptosFijos
                     Mensaje("Registro no fue Eliminado")
                 End If
             End If
+            frmMsg.Dispose()
         End If
         ' The fields are cleared even when the user cancels.
         Me.AgregarNuevosConcepto()
