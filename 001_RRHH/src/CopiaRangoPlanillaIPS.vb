@@ -605,6 +605,7 @@ Public Class CopiaRangoPlanillaIPS
                 Mensaje("La Fecha desde debe ser del mismo mes y del mismo año que la Fecha hasta")
                 Fecha2.ResetText()
                 Fecha2.Focus()
+                Return False
             End If
         End If
 
