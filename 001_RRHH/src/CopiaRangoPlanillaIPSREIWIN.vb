@@ -671,11 +671,12 @@ Public Class CopiaRangoPlanillaIPSREIWIN
                                             " inner join SUCURSAL ss on p.CODSUCURSAL=ss.CODSUCURSAL " & _
                                             " where P.FECHADESDE >= CAST('" & EscaparComillas(Fecha1.Text) & "' AS DATETIME) " & _
                                             " and P.FECHAHASTA <= CAST('" & EscaparComillas(Fecha2.Text) & "' AS DATETIME) " & _
-                                            " and ss.NUMSUCURSAL>='" & EscaparComillas(TextBox10.Text) & "' and ss.NUMSUCURSAL<='" & EscaparComillas(TextBox9.Text) & "' group by p.CODSUCURSAL")
+                                            " and ('" & EscaparComillas(TextBox10.Text) & "'='' or ss.NUMSUCURSAL>='" & EscaparComillas(TextBox10.Text) & "') and ('" & EscaparComillas(TextBox9.Text) & "'='' or ss.NUMSUCURSAL<='" & EscaparComillas(TextBox9.Text) & "') group by p.CODSUCURSAL")
 
 
         ' A positive branch code means a closing process exists for a branch in the range inside
         ' these dates. That fact is kept in sucursalexiste, which is passed to the simple report.
+        sucursalexiste = 0
         If codsucursal > 0 Then
             sucursalexiste = 1
             If TextBox10.Text.Length <> 0 And TextBox9.Text.Length <> 0 Then
@@ -707,14 +708,16 @@ Public Class CopiaRangoPlanillaIPSREIWIN
         End If
 
         coddepartamento = funcion.ExecuteScalar(" select isnull(p.coddepartamento,0) from PROCESOCIERRE p " & _
-                                            " inner join DEPARTAMENTOEMPRESA D on p.CODSUCURSAL=D.CODDEPARTAMENTO " & _
+                                            " inner join DEPARTAMENTOEMPRESA D on p.CODDEPARTAMENTO=D.CODDEPARTAMENTO " & _
                                             " where P.FECHADESDE >= CAST('" & EscaparComillas(Fecha1.Text) & "' AS DATETIME) " & _
                                             " and P.FECHAHASTA <= CAST('" & EscaparComillas(Fecha2.Text) & "' AS DATETIME) " & _
-                                            " and D.NUMDEPARTAMENTO>='" & EscaparComillas(TextBox10.Text) & "' and D.NUMDEPARTAMENTO<='" & EscaparComillas(TextBox9.Text) & "' group by p.CODDEPARTAMENTO")
+                                            " and ('" & EscaparComillas(TextBox1.Text) & "'='' or D.NUMDEPARTAMENTO>='" & EscaparComillas(TextBox1.Text) & "') and ('" & EscaparComillas(TextBox2.Text) & "'='' or D.NUMDEPARTAMENTO<='" & EscaparComillas(TextBox2.Text) & "') group by p.CODDEPARTAMENTO")
 
         ' The same fragment rules apply to the department range, held in TextBox1 (from) and
         ' TextBox2 (to).
+        departamentoexiste = 0
         If coddepartamento > 0 Then
+            departamentoexiste = 1
             If TextBox1.Text.Length <> 0 And TextBox2.Text.Length <> 0 Then
                 condicion = condicion & "AND D.NUMDEPARTAMENTO >= '" & EscaparComillas(TextBox1.Text) & "' AND D.NUMDEPARTAMENTO <= '" & EscaparComillas(TextBox2.Text) & "' "
             End If
