@@ -346,7 +346,7 @@ Public Class CorreccionRewin
             TextBox3.Focus()
         End If
         If KeyAscii = 42 Then
-            Principal.mensaje(Fecha1.Mensaje)
+            Principal.mensaje(Fecha2.Mensaje)
         End If
     End Sub
     Private Sub Flatcombobox3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
@@ -410,6 +410,8 @@ Public Class CorreccionRewin
             TextBox1.Focus()
         End If
         If KeyAscii = 42 Then
+            Buscar_Tabla("TIPOMOVIMIENTOSUELDO", "DESTIPOMOV", "CODTIPOMOV", "NUMTIPOMOV", "Buscar Tipo de Movimiento",
+            "", "", "", "", "", "", "", "", "", "", "", "")
             If Campo_clave_tablas <> 0 Then
                 TextBox4.Tag = Campo_clave_tablas
                 TextBox4.Text = Campo_numero_tablas
