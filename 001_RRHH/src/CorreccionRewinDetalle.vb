@@ -282,6 +282,7 @@ Partial Public Class CorreccionRewinDetalle
         ElseIf keyAscii = 13 Then
             Fecha3.Focus()
         ElseIf keyAscii = 42 Then
+            MdBuscador.Buscar_Tabla("TIPOMOVIMIENTOSUELDO", "DESTIPOMOV", "CODTIPOMOV", "NUMTIPOMOV", "Buscar Movimiento", "", "", "", "", "", "", "", "", "", "", "", "")
             If MdBuscador.Campo_clave_tablas <> 0 Then
                 TextBox4.Tag = MdBuscador.Campo_clave_tablas
                 TextBox4.Text = MdBuscador.Campo_numero_tablas
@@ -567,6 +568,7 @@ Partial Public Class CorreccionRewinDetalle
     Public Sub CargarDetalle()
         Dim dtDetallado As DataTable
         dtDetallado = sentCorreccionReiwin.TraerMovimientosEmpeladoReiwinDetallado(TextBox3.Text, Fecha1.Text, Fecha2.Text)
+        dtDetalle.Rows.Clear()
         limpiarDetalle()
         Try
             For i As Integer = 0 To dtDetallado.Rows.Count - 1
