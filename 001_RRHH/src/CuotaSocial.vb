@@ -245,6 +245,10 @@ Public Class CuotaSocial
       ' since the last load. ArmarCondicion must run before both the duplicate query and
       ' CUOTASOCIAL, because both read condicion.
       MonedaCotizacion()
+      If TxtMoneda1.Text = "" Then
+        Mensaje("No existe una cotización cargada para la fecha " + Me.Fecha1.Text + "", Nothing)
+        Exit Sub
+      End If
       ArmarCondicion()
       ' The ISNULL(..., 0) in the column text makes a null tipo come back as 0 before the Decimal
       ' conversion.
@@ -771,14 +775,14 @@ Public Class CuotaSocial
     End If
 
     If TextBox3.Text.Length <> 0 And TextBox4.Text.Length <> 0 Then
-      condicion = condicion & "AND E.CODEMPLEADO >= '" & TextBox3.Text.Replace("'", "''") & "' AND E.CODEMPLEADO <= '" & _
+      condicion = condicion & "AND E.NUMEMPLEADO >= '" & TextBox3.Text.Replace("'", "''") & "' AND E.NUMEMPLEADO <= '" & _
                           Me.TextBox4.Text.Replace("'", "''") & "' "
     End If
     If TextBox3.Text.Length <> 0 And TextBox4.Text.Length = 0 Then
-      condicion = condicion & "AND E.CODEMPLEADO >= '" & TextBox3.Text.Replace("'", "''") & "'"
+      condicion = condicion & "AND E.NUMEMPLEADO >= '" & TextBox3.Text.Replace("'", "''") & "'"
     End If
     If TextBox3.Text.Length = 0 And TextBox4.Text.Length <> 0 Then
-      condicion = condicion & "AND E.CODEMPLEADO <= '" & TextBox4.Text.Replace("'", "''") & "' "
+      condicion = condicion & "AND E.NUMEMPLEADO <= '" & TextBox4.Text.Replace("'", "''") & "' "
     End If
 
     ' For the IPS movement type, only employees with FECHAINGRESOIPS set are included.
@@ -819,9 +823,8 @@ Public Class CuotaSocial
   Private Sub MonedaCotizacion()
     'variable para almacenar datatable
     Dim dt As New DataTable
-    ' Rates are read for Fecha1. When no row exists, only a message is shown and the boxes are not
-    ' updated. cmdGenerar_Click then carries on with whatever TxtMoneda1 and TxtMoneda2 hold.
-    ' Exceptions are swallowed.
+    ' Rates are read for Fecha1. When no row exists, a message is shown and the boxes are cleared.
+    ' cmdGenerar_Click then stops while TxtMoneda1 is empty. Exceptions also clear the boxes.
     Try
       dt = funcion.Moneda_Cotizacion(EmpCodigo, Me.TextBox8.Tag, Me.Fecha1.FechaCadena).Tables("Table")
       'Valida si existe registros
@@ -831,9 +834,13 @@ Public Class CuotaSocial
         TxtMoneda2.TextoSQL(CType(dt.Rows(0).Item("COTIZACION2VENTA"), Decimal))
       Else
         'Muestra Mensaje
+        TxtMoneda1.Text = ""
+        TxtMoneda2.Text = ""
         Mensaje("No existe una cotización cargada para la fecha " + Me.Fecha1.Text + "", Nothing)
       End If
     Catch ex As Exception
+      TxtMoneda1.Text = ""
+      TxtMoneda2.Text = ""
     Finally
       ' dt is created before the Try, so it is never Nothing here.
       dt.Dispose()
