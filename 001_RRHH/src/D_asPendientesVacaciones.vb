@@ -154,7 +154,7 @@ Public Class DíasPendientesVacaciones
             TextBox1.Focus()
         End If
         If Codigo = 42 Then
-            Mensaje(Fecha1.Mensaje, Nothing)
+            Mensaje(Fecha2.Mensaje, Nothing)
         End If
     End Sub
 
