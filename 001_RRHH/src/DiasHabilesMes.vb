@@ -96,13 +96,13 @@ Public Class DiasHabilesMes
                 End If
                 'La llave almacenada en la etiqueta "add" coincide con el nombre del formulario más la cadena "Color1"
                 If objXmlNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    ' Color1 and Color2 are only filled in ColorChanged and hold Color.Name, the
-                    ' same form Configuraciones reads back.
-                    objXmlNode.Attributes.GetNamedItem("value").Value = Color1
+                    ' The current colours are written as Color.Name, the same form Configuraciones
+                    ' reads back.
+                    objXmlNode.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 'La llave almacenada en la etiqueta "add" coincide con el nombre del formulario más la cadena "Color2"
                 If objXmlNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    objXmlNode.Attributes.GetNamedItem("value").Value = Color2
+                    objXmlNode.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
@@ -290,7 +290,7 @@ Public Class DiasHabilesMes
         Me.NumericUpDown2.Enabled = False
         DeshabilitarBotones()
         cmdGrabar.Text = "&Grabar Mod."
-        NumericUpDown2.Focus()
+        NumericUpDown3.Focus()
     End Sub
 
     Private Sub Grabar()
@@ -386,6 +386,7 @@ Public Class DiasHabilesMes
                     Principal.Mensaje("Registro no fue Eliminado")
                 End If
             End If
+            msg.Dispose()
         End If
         cmdNuevo.Focus()
     End Sub
