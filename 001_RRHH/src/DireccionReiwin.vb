@@ -76,7 +76,7 @@ Public Class DireccionReiwin
         End If
     End Sub
 
-    Private Sub ImagenEncabezado_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ImagenEncabezado.MouseUp
+    Private Sub ImagenEncabezado_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ImagenEncabezado.MouseUp, Label2.MouseUp, Linea2.MouseUp, Linea3.MouseUp
         bandera = False
     End Sub
 
@@ -240,7 +240,7 @@ Public Class DireccionReiwin
                 oTemp.ForeColor = Color.FromArgb((Fshadow1.ColorRed(Principal.CONCOLOR2)), (Fshadow1.ColorGreen(Principal.CONCOLOR2)), (Fshadow1.ColorBlue(Principal.CONCOLOR2)))
             End If
             If oTemp.GetType.Name = "CheckBox" Then
-                oTemp.Font = New System.Drawing.Font("Microsoft Sans Serif", tamano1, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+                oTemp.Font = New System.Drawing.Font("Microsoft Sans Serif", tamano4, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
                 oTemp.ForeColor = Color.FromArgb((Fshadow1.ColorRed(Principal.CONCOLOR4)), (Fshadow1.ColorGreen(Principal.CONCOLOR4)), (Fshadow1.ColorBlue(Principal.CONCOLOR4)))
             End If
             If oTemp.GetType.Name = "Button" Then
@@ -335,14 +335,23 @@ Public Class DireccionReiwin
                     End If
                 End If
                 If item.Attributes.GetNamedItem("key").Value = "MadreColor1" Then
-                    TopLeftColor.Color = System.Drawing.Color.FromName(item.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = LeerColor(item.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If item.Attributes.GetNamedItem("key").Value = "MadreColor2" Then
-                    BottomRightColor.Color = System.Drawing.Color.FromName(item.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = LeerColor(item.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function LeerColor(ByVal nombre As String) As Color
+        Dim c As Color = System.Drawing.Color.FromName(nombre)
+        Dim v As Integer
+        If Not c.IsKnownColor AndAlso nombre.Length = 8 AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, v) Then
+            c = System.Drawing.Color.FromArgb(v)
+        End If
+        Return c
+    End Function
 
     Private Sub cmdCambiar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim objReader As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
