@@ -734,8 +734,8 @@ Public Class GeneracionAguinaldoComision
 
     Private Sub MonedaPredeterminada()
         Dim tab As New DataTable
-        ' Errors are swallowed, so a failed lookup leaves the previous currency, decimals and
-        ' rates on screen.
+        ' Errors are shown to the user; a failed lookup still leaves the previous currency,
+        ' decimals and rates on screen.
         Try
             With tab
                 tab = funcion.Predeterminado("CODMONEDA", "NUMMONEDA", "DESMONEDA", "MONEDA", EmpCodigo, "PRIORIDAD").Tables("Table")
@@ -751,7 +751,8 @@ Public Class GeneracionAguinaldoComision
                     Mensaje("No existe una moneda predeterminada", )
                 End If
             End With
-        Catch
+        Catch ex As Exception
+            Mensaje(ex.Message, )
         Finally
 
         End Try
@@ -759,7 +760,7 @@ Public Class GeneracionAguinaldoComision
 
     Private Sub MonedaCotizacion()
         Dim tabla As New DataTable
-        ' Any exception is swallowed here too. The rate boxes then keep whatever they held before.
+        ' Any exception is shown to the user. The rate boxes then keep whatever they held before.
         Try
             With tabla
                 ' The rate is looked up for Fecha1, the end of the period considered, not for the
@@ -773,6 +774,7 @@ Public Class GeneracionAguinaldoComision
                 End If
             End With
         Catch ex As Exception
+            Mensaje(ex.Message, )
         Finally
             tabla.Dispose()
         End Try
