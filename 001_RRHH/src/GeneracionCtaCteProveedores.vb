@@ -744,7 +744,7 @@ Public Class GeneracionCtaCteProveedores
         Try
             ' The first returned row is taken as the default currency. Its code must be in
             ' TextBox8.Tag before DecimalMoneda and MonedaCotizacion run, because both read it
-            ' from there. Any exception here is swallowed without a message.
+            ' from there. Any exception here is shown through Principal.Mensaje.
             tabla = Principal.funcion.Predeterminado("CODMONEDA", "NUMMONEDA", "DESMONEDA", "MONEDA", EmpCodigo, "PRIORIDAD").Tables("Table")
             If tabla.Rows.Count <> Nothing Then
                 TextBox8.Tag = tabla.Rows(0).Item("CODMONEDA")
@@ -755,7 +755,8 @@ Public Class GeneracionCtaCteProveedores
             Else
                 Principal.Mensaje("No existe una moneda predeterminada")
             End If
-        Catch
+        Catch ex As Exception
+            Principal.Mensaje(ex.Message)
         Finally
         End Try
     End Sub
@@ -774,6 +775,7 @@ Public Class GeneracionCtaCteProveedores
                 Principal.Mensaje("No existe una cotización cargada para la fecha " & Fecha3.Text)
             End If
         Catch ex As Exception
+            Principal.Mensaje(ex.Message)
         Finally
             tablas.Dispose()
         End Try
