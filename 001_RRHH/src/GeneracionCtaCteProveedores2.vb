@@ -316,7 +316,7 @@ Public Class GeneracionCtaCteProveedores2
 
                 If CheckBox1.Checked = True And CheckBox2.Checked = True Then
 
-                    Mensaje(sentGenerar.MovimientoProveedorRetenciones(CLng(Val(codTipoMov)), Me.Fecha3.FechaCadena, Me.Fecha1.FechaCadena, Me.Fecha2.FechaCadena, UsuCodigo, EmpCodigo, CLng(Val(TextBox8.Tag)), Me.TxtMoneda1.TxtMonedaBase, Me.TxtMoneda2.TxtMonedaBase, condicion & " /*AND SS.TIPO = 0*/ ", Me.canDecimales, 2, MDI.ProgressBar1))
+                    Mensaje(sentGenerar.MovimientoProveedorRetenciones(CLng(Val(codTipoMov)), Me.Fecha3.FechaCadena, Me.Fecha1.FechaCadena, Me.Fecha2.FechaCadena, UsuCodigo, EmpCodigo, CLng(Val(TextBox8.Tag)), Me.TxtMoneda1.TxtMonedaBase, Me.TxtMoneda2.TxtMonedaBase, condicion & " AND SS.TIPO = 0 ", Me.canDecimales, 2, MDI.ProgressBar1))
                     Mensaje(sentGenerar.MovimientoProveedorRetenciones(CLng(Val(codTipoMov)), Me.Fecha3.FechaCadena, Me.Fecha1.FechaCadena, Me.Fecha2.FechaCadena, UsuCodigo, EmpCodigo, CLng(Val(TextBox8.Tag)), Me.TxtMoneda1.TxtMonedaBase, Me.TxtMoneda2.TxtMonedaBase, condicion & " AND SS.TIPO = 1 ", Me.canDecimales, 2, MDI.ProgressBar1))
 
                 ElseIf CheckBox1.Checked = True Then
@@ -590,12 +590,12 @@ Public Class GeneracionCtaCteProveedores2
         If KeyAscii = 13 Then cmdGenerar.Focus()
         If KeyAscii = 42 Then
 
-            Buscar_Tabla("EMPLEADO", "APELLIDO", "CODEMPLEADO", "NUMEMPLEADO", "Buscar Empleado", "", "", "", "NOMBRE", "Nombre", "DOCUMENTOIDENTIDAD", "DNI", "NUMEROIPS", "Número IPS", "", "", "")
+            Buscar_Tabla("PROVEEDOR", "RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)", "CODPROVEEDOR", "NUMPROVEEDOR", "Buscar Proveedor", "", "", "", "", "", "", "", "", "", "", "", "")
 
             If Not Campo_clave_tablas = 0 Then
                 TextBox4.Tag = Campo_clave_tablas
                 TextBox4.Text = Campo_numero_tablas
-                Label8.Text = funcion.Descripcion_Tabla("RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)", "EMPLEADO", "CODEMPLEADO", CStr(Val(Campo_clave_tablas)), EmpCodigo)
+                Label8.Text = funcion.Descripcion_Tabla("RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)", "PROVEEDOR", "CODPROVEEDOR", CStr(Val(Campo_clave_tablas)), EmpCodigo)
 
             End If
 
@@ -1069,8 +1069,8 @@ Public Class GeneracionCtaCteProveedores2
 
             End If
 
-        Catch
-
+        Catch ex As Exception
+            Mensaje(ex.Message)
         Finally
 
         End Try
@@ -1088,8 +1088,8 @@ Public Class GeneracionCtaCteProveedores2
             If tblCotizacion.Rows.Count <> 0 Then
 
                 ' TxtMonedaBase of these boxes is what the generation receives. The reports
-                ' convert TxtMoneda1.Text with CDec, which throws when no rate was loaded and the
-                ' box is empty.
+                ' convert TxtMoneda1.Text with CDec, so they stop with a message when no rate was
+                ' loaded and the box is empty.
                 TxtMoneda1.TextoSQL(CStr(CDec(tblCotizacion.Rows(0).Item("COTIZACION1VENTA"))))
                 TxtMoneda2.TextoSQL(CStr(CDec(tblCotizacion.Rows(0).Item("COTIZACION2VENTA"))))
             Else
@@ -1097,7 +1097,7 @@ Public Class GeneracionCtaCteProveedores2
             End If
 
         Catch ex As Exception
-
+            Mensaje(ex.Message)
         Finally
             ' Runs on both the success and failure paths. The table is a local used only for this
             ' lookup.
@@ -1146,6 +1146,10 @@ Public Class GeneracionCtaCteProveedores2
 
         ' Each click builds a new report and opens a new maximized viewer. Earlier viewers stay
         ' open.
+        If TxtMoneda1.Text = "" Then
+            Mensaje("No existe una cotización cargada para la fecha " & Me.Fecha3.Text)
+            Exit Sub
+        End If
         Ver = New VerInformes
         reporte = New Reportes.infComprasIVA
 
