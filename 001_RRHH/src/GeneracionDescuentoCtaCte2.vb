@@ -456,7 +456,8 @@ Public Class GeneracionDescuentoCtaCte2
             Else
                 Mensaje("No existe una moneda predeterminada")
             End If
-        Catch
+        Catch ex As Exception
+            Mensaje(ex.Message)
         Finally
         End Try
 
@@ -475,6 +476,7 @@ Public Class GeneracionDescuentoCtaCte2
                 Mensaje(textoMensaje)
             End If
         Catch ex As Exception
+            Mensaje(ex.Message)
         Finally
             dtMoneda.Dispose()
         End Try
@@ -544,7 +546,7 @@ Public Class GeneracionDescuentoCtaCte2
             " and e.FECHASALIDA is null " & condicion3 & " ),0)")
         If CDbl(movimientoPeriodoEmpleados) > 0 Then
             Dim message = New frmMensaje()
-            message.lblMensaje.Text = "Ya existe un movimiento generado en el período " & Fecha1.FechaCadena.Substring(3, 7) & vbNewLine &
+            message.lblMensaje.Text = "Ya existe un movimiento generado en el período " & Fecha3.FechaCadena.Substring(3, 7) & vbNewLine &
                 "¿Desea generar este movimiento de todos modos?"
             message.ShowDialog()
             If message.DialogResult <> DialogResult.Yes Then
