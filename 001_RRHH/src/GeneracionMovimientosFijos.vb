@@ -219,6 +219,7 @@ Public Class GeneracionMovimientosFijos
         Dim condicion As String = ""
 
         MonedaCotizacion()
+        If cotizacion1 Is Nothing OrElse cotizacion2 Is Nothing Then Exit Sub
 
         cotizacion1 = cotizacion1.Replace(".", "")
         cotizacion1 = cotizacion1.Replace(",", ".")
@@ -284,7 +285,7 @@ Public Class GeneracionMovimientosFijos
                                                    " inner join EMPLEADO e on md.CODEMPLEADO=e.CODEMPLEADO  " & Chr(13) & _
                                                    " inner join DEPARTAMENTOEMPRESA d on e.CODDEPARTAMENTO=d.CODDEPARTAMENTO " & Chr(13) & _
                                                    " inner join DIVISIONEMPRESA DI on e.CODDIVISION=DI.CODDIVISION  " & Chr(13) & _
-                                                   " where FECHAMOVI between '" & Me.Fecha1.Text & "'  AND '" & Me.Fecha2.Text & "' and t.CODTIPOMOV= " & IPS & " AND TODOS= " & (BONIFICACIONFAMILIAR) & " " & condicion & "),0)")
+                                                   " where FECHAMOVI between '" & Me.Fecha1.Text & "'  AND '" & Me.Fecha2.Text & "' and t.CODTIPOMOV= " & IPS & " AND TODOS= " & proceso & " " & condicion & "),0)")
 
 
                 If ipsGenerado > 0 Then
@@ -363,7 +364,7 @@ Public Class GeneracionMovimientosFijos
         KS = Asc(e.KeyChar)
         If KS = Keys.Enter Then Me.FlatComboBox3.Focus()
         If KS = 42 Then
-            Mensaje(Fecha1.Mensaje, Nothing)
+            Mensaje(Fecha2.Mensaje, Nothing)
         End If
 
     End Sub
@@ -577,14 +578,16 @@ Public Class GeneracionMovimientosFijos
 
             End If
 
-        Catch
-
+        Catch Ex As Exception
+            Mensaje(Ex.Message, Nothing)
         Finally
         End Try
 
     End Sub
     Private Sub MonedaCotizacion()
         Dim rsEmpresas As New DataTable
+        cotizacion1 = Nothing
+        cotizacion2 = Nothing
 
         Try
 
@@ -602,7 +605,7 @@ Public Class GeneracionMovimientosFijos
             End If
 
         Catch Ex As Exception
-
+            Mensaje(Ex.Message, Nothing)
 
         Finally
             rsEmpresas.Dispose()
