@@ -207,6 +207,7 @@ Public Class GeneracionMovimientosFijos1
       ' The rates are turned into text with a dot as the thousands separator and a comma for
       ' decimals; for example "6.850,50" becomes "6850.50". If no rate row is found, the values
       ' from the previous load are used instead.
+      If cotizacion1 Is Nothing OrElse cotizacion2 Is Nothing Then Exit Sub
       cotizacion1 = cotizacion1.Replace(".", "")
       cotizacion1 = cotizacion1.Replace(",", ".")
       cotizacion2 = cotizacion2.Replace(".", "")
@@ -453,6 +454,9 @@ Public Class GeneracionMovimientosFijos1
 
          End If
       Catch ex As Exception
+         cotizacion1 = Nothing
+         cotizacion2 = Nothing
+         mensaje(ex.Message)
       Finally
          DatosCotizacion.Dispose()
       End Try
