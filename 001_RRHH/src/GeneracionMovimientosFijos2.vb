@@ -222,6 +222,7 @@ Public Class GeneracionMovimientosFijos2
         ' Reloads cotizacion1 and cotizacion2 for Fecha1's date before they are normalised. If no
         ' rate row exists they keep whatever they held before.
         MonedaCotizacion()
+        If cotizacion1 Is Nothing OrElse cotizacion2 Is Nothing Then Exit Sub
         ' Rates arrive as culture-formatted text. Drop the "." thousands separators first, then
         ' turn the "," decimal mark into ".", so "1.234,56" becomes "1234.56". Reversing the two
         ' Replace calls would strip the decimal point as well.
@@ -304,7 +305,7 @@ Public Class GeneracionMovimientosFijos2
         Dim Key As Short = Asc(e.KeyChar)
         If Key = 13 Then FlatComboBox3.Focus()
         If Key = 42 Then
-            Mensaje(Fecha1.Mensaje)
+            Mensaje(Fecha2.Mensaje)
         End If
     End Sub
     Private Sub Flatcombobox3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles FlatComboBox3.KeyPress
@@ -456,7 +457,7 @@ Public Class GeneracionMovimientosFijos2
     Private Sub MonedaPredeterminada()
         Try
             Dim dt As New DataTable
-            ' Takes the first row returned. Any exception is swallowed and codmoneda keeps its
+            ' Takes the first row returned. Any exception is shown and codmoneda keeps its
             ' previous value, which is 0 before the first success.
             dt = funcion.Predeterminado("CODMONEDA", "NUMMONEDA", "DESMONEDA", "MONEDA", EmpCodigo, "PRIORIDAD").Tables("Table")
             If dt.Rows.Count <> 0 Then
@@ -466,7 +467,8 @@ Public Class GeneracionMovimientosFijos2
             Else
                 Mensaje("No existe una moneda predeterminada")
             End If
-        Catch
+        Catch ex As Exception
+            Mensaje(ex.Message)
 
 
         Finally
@@ -488,7 +490,9 @@ Public Class GeneracionMovimientosFijos2
                 Mensaje(Msgcotizacion)
             End If
         Catch ex As Exception
-
+            cotizacion1 = Nothing
+            cotizacion2 = Nothing
+            Mensaje(ex.Message)
         Finally
             dt.Dispose()
         End Try
