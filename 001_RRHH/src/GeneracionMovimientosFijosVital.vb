@@ -126,12 +126,12 @@ Public Class GeneracionMovimientosFijosVital
                         nodo.Attributes.GetNamedItem("value").Value = "0"
                     End If
                 End If
-                If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
+                If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" AndAlso Color1 <> "" Then
                     ' Color1 and Color2 are set only in ColorChanged, so they hold colour names
                     ' only after a picker's colour has changed.
                     nodo.Attributes.GetNamedItem("value").Value = Color1
                 End If
-                If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
+                If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" AndAlso Color2 <> "" Then
                     nodo.Attributes.GetNamedItem("value").Value = Color2
                 End If
 
@@ -212,6 +212,7 @@ Public Class GeneracionMovimientosFijosVital
 
         '---- PASAMOS EL TEXTO A MONTOS -----
         MonedaCotizacion()
+        If cotizacion1 Is Nothing OrElse cotizacion2 Is Nothing Then Exit Sub
         ' MonedaCotizacion reloads both rates first. These replaces turn a grouped comma-decimal
         ' text such as "7.350,50" into "7350.50" before it reaches the generation calls, and the
         ' typed loan rate below gets the same treatment.
@@ -607,10 +608,9 @@ Public Class GeneracionMovimientosFijosVital
 
         End If
 
-        ' "15" plus Substring(2, 8) of a "dd/MM/yyyy" text gives the 15th of the same month. And
-        ' evaluates both sides, so this CDate also runs for month-end, and Fecha2.Text must be in
-        ' that 10-character form either way.
-        If FlatComboBox3.SelectedItem = "Quincena" And Fecha2.FechaDate > CDate("15" & Fecha2.Text.Substring(2, 8)) Then
+        ' The 15th of Fecha2's month and year is built from its date value. AndAlso skips the
+        ' comparison for month-end.
+        If FlatComboBox3.SelectedItem = "Quincena" AndAlso Fecha2.FechaDate > New Date(Fecha2.FechaDate.Year, Fecha2.FechaDate.Month, 15) Then
             ' Style 36 is Yes/No with a question icon. A result of 7 means No, which stops the run
             ' and returns focus to the period.
             If (MsgBox("Selecciono el periodo Quincena, la Fecha hasta es mayor al 15 del Mes " & vbCrLf & _
