@@ -67,6 +67,8 @@ Public Class GeneracionProcesoCierre
     End Sub
 
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+        color1 = Me.TopLeftColor.Color.Name.ToString
+        color2 = Me.BottomRightColor.Color.Name.ToString
         Dim _asm As System.Reflection.Assembly
         Dim _AsmPath As String
         Dim _DirInfo As IO.FileInfo
@@ -160,6 +162,7 @@ Public Class GeneracionProcesoCierre
                 Mensaje("No existe una moneda predeterminada")
             End If
         Catch
+            Throw
         End Try
     End Sub
     Private Sub DecimalMoneda()
@@ -180,7 +183,7 @@ Public Class GeneracionProcesoCierre
                 Mensaje("No existe una cotización cargada para la fecha " & Me.Fecha1.Text)
             End If
         Catch ex As Exception
-
+            Throw
         Finally
             dt.Dispose()
         End Try
@@ -189,9 +192,18 @@ Public Class GeneracionProcesoCierre
     Private Sub cmdprocesar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdprocesar.Click
         Dim dias As String
         Dim FecFin As Date
-        FecFin = CType(Me.Fecha2.FechaCadena, Date)
+        If Not Date.TryParse(Me.Fecha2.FechaCadena, FecFin) Then
+            Mensaje("Debe Ingresar la Fecha Fin en el que se efectuará el cierre ")
+            Me.Fecha2.Focus()
+            Exit Sub
+        End If
 
-        Call MonedaPredeterminada()
+        Try
+            Call MonedaPredeterminada()
+        Catch ex As Exception
+            Mensaje(ex.Message)
+            Exit Sub
+        End Try
         Call ArmarCondicion()
         'revisamos si los rangos de fechas no coinciden con cierres existentes
         If sentgenerar.validarfechaingresada(Me.Fecha1.FechaCadena, Me.Fecha2.FechaCadena, Principal.EmpCodigo, condiciones) = True Then
@@ -436,7 +448,7 @@ Public Class GeneracionProcesoCierre
                 Fecha1.Focus()
                 e.Handled = True
             Case Keys.Down
-                Fecha2.Focus()
+                Me.TextBox1.Focus()
                 e.Handled = True
         End Select
     End Sub

@@ -107,4 +107,14 @@ Public Class GeneracionCierreTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub SinFechaFinProcesarLaPide()
+        Dim f As GeneracionProcesoCierre = Abrir(Of GeneracionProcesoCierre)("Generación", "Proceso Cierre")
+        f.Fecha1.Text = "01/03/2024"
+        f.cmdprocesar.Focus()
+        f.cmdprocesar.PerformClick()
+        Assert.Equal("Debe Ingresar la Fecha Fin en el que se efectuará el cierre ", MDI.lblMensaje.Text)
+        f.Close()
+    End Sub
+
 End Class
