@@ -246,7 +246,12 @@ Public Class GenerarVacaciones
         ' The rates are read again here for the current Fecha1. The filter text is rebuilt before
         ' the duplicate query and the generation call, which both use it. If ArmarCondicion moved
         ' after the query, an old or empty filter would be used.
-        MonedaCotizacion()
+        Try
+            MonedaCotizacion()
+        Catch ex As Exception
+            Principal.Mensaje(ex.Message)
+            Exit Sub
+        End Try
         ArmarCondicion()
         Dim resultado As Object
         Dim mensaje As String
@@ -265,7 +270,7 @@ Public Class GenerarVacaciones
                 " inner join EMPLEADO e on md.CODEMPLEADO=e.CODEMPLEADO " & vbCrLf &
             " inner join DEPARTAMENTOEMPRESA d on e.CODDEPARTAMENTO=d.CODDEPARTAMENTO" &
                 " inner join DIVISIONEMPRESA DI on e.CODDIVISION=DI.CODDIVISION " & vbCrLf &
-            " where FECHAMOVI between CAST('" & Replace(Me.Fecha1.Text, "'", "''") & "' AS DATETIME) and CAST('" & Replace(Me.Fecha3.Text, "'", "''") & "' AS DATETIME)" &
+            " where FECHAMOVI between CAST('" & Replace(Me.Fecha1.FechaCadena, "'", "''") & "' AS DATETIME) and CAST('" & Replace(Me.Fecha3.FechaCadena, "'", "''") & "' AS DATETIME)" &
                 " and t.NUMTIPOMOV= '" & Replace(Me.TextBox7.Text.Trim, "'", "''") & "' " & vbCrLf &
             " " & condicion & " ")
 
@@ -870,7 +875,7 @@ Public Class GenerarVacaciones
                 Principal.Mensaje("No existe una cotización cargada para la fecha " & Fecha1.Text & "")
             End If
         Catch ex As Exception
-
+            Throw
         Finally
             dt.Dispose()
         End Try
