@@ -519,7 +519,7 @@ Public Class GenerarVacacionesAnticipadas
 
             If KeyAscii = 42 Then
                 '--------- Textbox de Tabla y campo de BD, CodigoTabla y CodigoBD,numerocodigo,&Descripcion
-                Call Buscar_Tabla("EMPLEADO", "APELLIDO", "CODEMPLEADO", "NUMEMPLEADO", "Buscar Empleado", "", "", "", "NOMBRE", "Nombre", "DOCUMENTOIDENTIDAD", "DNI", "NUMEROIPS", "Número IPS", "", "", "")
+                Call Buscar_Tabla("EMPLEADO", "APELLIDO", "CODEMPLEADO", "CODEMPLEADO", "Buscar Empleado", "", "", "", "NOMBRE", "Nombre", "DOCUMENTOIDENTIDAD", "DNI", "NUMEROIPS", "Número IPS", "", "", "")
 
                 If Campo_clave_tablas <> 0 Then
                     TextBox4.Tag = Campo_clave_tablas
@@ -934,14 +934,11 @@ Public Class GenerarVacacionesAnticipadas
         If InStr(StringCadena, Chr(KeyAscii)) = 0 Then
             KeyAscii = 0
         Else
-            If KeyAscii = 13 Then
-
-                If (KeyAscii >= Asc("a") And KeyAscii < Asc("z")) Or (KeyAscii >= Asc("A") And KeyAscii < Asc("Z")) Then
-                    MsgBox("Nada de letras")
-                    KeyAscii = 8
-                    TextBox9.Focus()
-                    Exit Sub
-                End If
+            If (KeyAscii >= Asc("a") And KeyAscii <= Asc("z")) Or (KeyAscii >= Asc("A") And KeyAscii <= Asc("Z")) Then
+                MsgBox("Nada de letras")
+                KeyAscii = 0
+                TextBox9.Focus()
+            ElseIf KeyAscii = 13 Then
 
                 cmdGenerar.Focus()
 
