@@ -14,7 +14,7 @@ Public Class GrupoSanguineo
         ' Redraw window with new background colors.
         Refresh()
         ' Color.Name returns a name such as "Ivory" only for named colours; any other colour gives
-        ' a hex string that Color.FromName in Configuraciones cannot turn back into it.
+        ' a hex string, which Configuraciones reads back through ColorDesdeNombre.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
 
@@ -43,6 +43,15 @@ Public Class GrupoSanguineo
         ' newly exposed strip would be drawn, leaving seams.
         Refresh()
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
+        Dim c As Color = Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     Private Sub Configuraciones()
 
@@ -81,10 +90,10 @@ Public Class GrupoSanguineo
                     End If
                 End If
                 If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    Me.TopLeftColor.Color = Color.FromName(node.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(node.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = Color.FromName(node.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(node.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
@@ -308,7 +317,7 @@ Public Class GrupoSanguineo
         If Me.cmdGrabar.Text = "&Grabar" Then
             If sentGrupo.Insertar(TextBox1.Text, TextBox2.Text, UsuCodigo, EmpCodigo) = False Then
                 mensaje("El registro no se ha guardado")
-                cmdGrabar.Text = ""
+                cmdGrabar.Text = "&Grabar"
                 Exit Sub
             Else
                 mensaje("Registro guardado correctamente")
@@ -353,6 +362,7 @@ Public Class GrupoSanguineo
         CargarDatos = True
         If Me.cmdGrabar.Text = "&Grabar Mod." Then
             Me.cmdGrabar.Text = "&Grabar"
+            AsignarDataBindsBuscar(CLng(Val(TextBox1.Tag)))
         Else
             Limpiar()
             VerificarDatos()
