@@ -292,6 +292,7 @@ Public Class Horario
                     Mensaje(res) 'Mensaje indicando si se elimino o no el registro
                 End If
             End If
+            formupdate.Dispose()
         End If
         AgregarNuevosHorarios()
     End Sub
@@ -499,7 +500,7 @@ Public Class Horario
                 DateTimePicker4.Focus()
                 e.Handled = True
             Case Keys.Down
-                Fecha2.Focus()
+                Fecha1.Focus()
                 e.Handled = True
         End Select
     End Sub
@@ -526,7 +527,7 @@ Public Class Horario
     Private Sub Txtmoneda1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TxtMoneda1.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
-                Fecha1.Focus()
+                Fecha2.Focus()
                 e.Handled = True
             Case Keys.Down
                 DateTimePicker1.Focus()
