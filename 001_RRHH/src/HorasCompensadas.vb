@@ -329,6 +329,7 @@ Public Class HorasCompensadas
                     mensaje("Registro no fue Eliminado")
                 End If
             End If
+            msg.Dispose()
         End If
         AgregarNuevosHorarios()
     End Sub
@@ -880,6 +881,7 @@ Public Class HorasCompensadas
             Fecha1.Text = CDate(seleccion)
             MonthCalendar1.Visible = False
             f1 = 0
+            MOSTRARCALENDAR = False
             volcar2.Focus()
         End If
     End Sub
