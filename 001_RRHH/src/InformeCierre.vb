@@ -132,11 +132,11 @@ Public Class InformeCierre
                     End If
                 End If
                 If miNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString() & "Color1" Then
-                    miNodo.Attributes.GetNamedItem("value").Value = Color1
+                    miNodo.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
 
                 End If
                 If miNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString() & "Color2" Then
-                    miNodo.Attributes.GetNamedItem("value").Value = Color2
+                    miNodo.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
 
                 End If
             End If
@@ -838,6 +838,7 @@ Public Class InformeCierre
     ''' is the whole current year.
     ''' </summary>
     Private Sub FlatCheckBox4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FlatCheckBox4.CheckedChanged
+        If Not FlatCheckBox4.Checked Then Exit Sub
         Fecha1.Text = "01/01/" & Now.Year.ToString
         Fecha2.Text = "31/12/" & Now.Year.ToString
 
@@ -849,6 +850,7 @@ Public Class InformeCierre
     ''' Sets the current month from day 1 to its last day, e.g. month 4 ends on day 30.
     ''' </summary>
     Private Sub FlatCheckBox3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FlatCheckBox3.CheckedChanged
+        If Not FlatCheckBox3.Checked Then Exit Sub
         FlatCheckBox4.Checked = False
 
         Fecha1.Text = CDate("01" & "/" & Now.Month.ToString & "/" & Now.Year.ToString).ToShortDateString
