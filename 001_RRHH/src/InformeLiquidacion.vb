@@ -81,15 +81,23 @@ Partial Class InformeLiquidacion
                     End If
                 End If
                 If nodes.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    ' A name that is not a known colour gives a colour whose ARGB value is 0.
-                    TopLeftColor.Color = Color.FromName(nodes.Attributes.GetNamedItem("value").Value.ToString)
+                    ' A name that is not a known colour is read as its ARGB value in hexadecimal.
+                    TopLeftColor.Color = ColorDesdeNombre(nodes.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If nodes.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = Color.FromName(nodes.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(nodes.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
+        Dim c As Color = Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Globalization.CultureInfo.InvariantCulture, argb) Then
+            c = Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     ''' <summary>
     ''' Updates only entries that already exist and never adds new ones. It then saves the whole
     ''' document back beside the assembly, so that folder must be writable.
@@ -222,10 +230,10 @@ Partial Class InformeLiquidacion
                              & "1 De todos los Empleados con IPS" & vbCrLf _
                              & "2 De todos los Empleados" & vbCrLf _
                              & "3 De los Honorarios Administrativos")
-            ' The typed text is compared with numbers: "1" gives tipo 0, "2" gives tipo 1, and any
-            ' other numeric entry gives tipo 2. Without a right click, tipo keeps its Integer
-            ' default of 0.
-            Select Case mString
+            ' The typed text is read as a number: "1" gives tipo 0, "2" gives tipo 1, and any
+            ' other answer, including blank or Cancel, gives tipo 2. Without a right click, tipo
+            ' keeps its Integer default of 0.
+            Select Case Val(mString)
                 Case 2
                     tipo = 1
                 Case 1
@@ -448,7 +456,7 @@ Partial Class InformeLiquidacion
         End If
         If tecla = 42 Then
             Buscar_Tabla("EMPLEADO", "APELLIDO", _
-                         "CODEMPLEADO", "NUMEMPLEADO", _
+                         "CODEMPLEADO", "CAST(CODEMPLEADO AS CHAR(10))", _
                          "Buscar Empleado", , , , "NOMBRE", "Nombre", _
                          "DOCUMENTOIDENTIDAD", "DNI", _
                          "NUMEROIPS", "Número IPS")
