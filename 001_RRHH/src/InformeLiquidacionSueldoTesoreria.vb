@@ -371,7 +371,7 @@ Public Class InformeLiquidacionSueldoTesoreria
                 TextBox4.Focus()
             End If
             If KeyAscii = 42 Then
-                MdBuscador.Buscar_Tabla("EMPLEADO", "APELLIDO", "CODEMPLEADO", "CAST(CODEMPLEADO AS CHAR(10))", "Buscar Empleado", "", "", "", "NOMBRE", "Nombre", "DOCUMENTOIDENTIDAD", "DNI", "NUMEROIPS", "Número IPS", "", "", "")
+                MdBuscador.Buscar_Tabla("EMPLEADO", "APELLIDO", "CODEMPLEADO", "NUMEMPLEADO", "Buscar Empleado", "", "", "", "NOMBRE", "Nombre", "DOCUMENTOIDENTIDAD", "DNI", "NUMEROIPS", "Número IPS", "", "", "")
                 If MdBuscador.Campo_clave_tablas <> 0 Then
                     Me.TextBox3.Tag = MdBuscador.Campo_clave_tablas
                     Me.TextBox3.Text = MdBuscador.Campo_numero_tablas
