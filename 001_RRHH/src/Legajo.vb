@@ -36,7 +36,7 @@ Public Class Legajo
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
         ' Colour names are kept so _Closing can store them and Configuraciones can rebuild them
-        ' with Color.FromName.
+        ' with ColorDesdeNombre.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub
@@ -83,15 +83,22 @@ Public Class Legajo
                     Else Me.WindowState = FormWindowState.Normal
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    Me.TopLeftColor.Color = Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
 
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
+        Dim c As Color = Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Globalization.CultureInfo.InvariantCulture, argb) Then c = Color.FromArgb(argb)
+        Return c
+    End Function
 
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
@@ -235,6 +242,7 @@ Public Class Legajo
                 ' editor is reset below either way.
                 If sentLegajo.Eliminar(Val(TextBox1.Tag), Val(TextBox2.Tag), TextBox2.Text, UsuCodigo, EmpCodigo) Then Mensaje("Registros Eliminados") : CargarLegajo() Else Mensaje("Registro no fue Eliminado")
             End If
+            msg.Dispose()
 
         End If
         AgregarNuevoLegajo()
