@@ -522,12 +522,15 @@ Partial Public Class LiquidacionFinal
             HabilitarBotones()
             Me.cmdNuevo.Focus()
             CargarDatos = True
-            ' Cancelling an edit keeps the loaded record and only resets the detail-line state.
+            ' Cancelling an edit keeps the loaded record (the one in TextBox6.Tag, even when it was
+            ' found with Buscar), discards pending line removals and reloads its stored lines.
             ' Cancelling a new record clears the form and reloads the list.
             If Me.cmdGrabar.Text = "&Grabar Mod." Then
                 cmdGrabar.Text = "&Grabar"
                 linea = 0
                 estadoDetalle = 0
+                dtEliminar.Rows.Clear()
+                AsignarDataBindsBuscar()
                 Try
                     dgDetalle.UnSelect(dgDetalle.CurrentRowIndex)
                 Catch ex As Exception
