@@ -32,7 +32,8 @@ Partial Public Class LiquidacionFinal
             Else
                 Mensaje("No existe una moneda predeterminada", WinPopup1)
             End If
-        Catch
+        Catch ex As Exception
+            Mensaje(ex.Message, WinPopup1)
         Finally
         End Try
 
@@ -43,8 +44,8 @@ Partial Public Class LiquidacionFinal
             ' The rate is looked up for the currency in TextBox3.Tag on the date in Fecha1.
             dtCotizacion = funcion.Moneda_Cotizacion(EmpCodigo, TextBox3.Tag, Fecha1.FechaCadena).Tables("Table")
             If dtCotizacion.Rows.Count <> 0 Then
-                ' A null rate fails in CDec and ends in the Catch, so the rate fields keep their
-                ' previous values.
+                ' A null rate fails in CDec and ends in the Catch, which shows the error; the rate
+                ' fields keep their previous values.
                 TxtMoneda1.TextoSQL(CDec(dtCotizacion.Rows(0).Item("COTIZACION1VENTA")))
                 TxtMoneda2.TextoSQL(CDec(dtCotizacion.Rows(0).Item("COTIZACION2VENTA")))
 
@@ -53,6 +54,7 @@ Partial Public Class LiquidacionFinal
                 Mensaje(Mensaje1, WinPopup1)
             End If
         Catch ex As Exception
+            Mensaje(ex.Message, WinPopup1)
         Finally
             dtCotizacion.Dispose()
         End Try
@@ -266,7 +268,7 @@ Partial Public Class LiquidacionFinal
             Fecha5.Focus()
         End If
         If tecla = 42 Then
-            Mensaje(Fecha5.Mensaje, WinPopup1)
+            Mensaje(Fecha4.Mensaje, WinPopup1)
         End If
         If tecla = 0 Then e.Handled = True
     End Sub
@@ -411,7 +413,7 @@ Partial Public Class LiquidacionFinal
             TxtMoneda3.Focus()
         End If
         If tecla = 42 Then
-            Mensaje(Fecha2.Mensaje, WinPopup1)
+            Mensaje(Fecha3.Mensaje, WinPopup1)
         End If
     End Sub
 
