@@ -309,7 +309,7 @@ salir:
         Respuesta = InputBox("Ingrese el tipo de Acción" & vbCrLf & "1 Visualizar Conceptos Fijos - Prestamos" & vbCrLf & "2 Generación de Movimientos")
         ' The answers are swapped: "2" sets Tipo 1, which generates movements, and "1" sets Tipo
         ' 2, which shows the report. No other answer sets a Tipo.
-        Select Case Respuesta
+        Select Case Val(Respuesta)
             Case 2
                 Tipo = 1
             Case 1
