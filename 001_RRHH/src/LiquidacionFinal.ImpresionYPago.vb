@@ -27,7 +27,7 @@ Partial Public Class LiquidacionFinal
             hast = "01/" + Fecha4.Text.Substring(3, 7)
             d = c.CargarMovimientos(EmpCodigo, Val(Me.TextBox1.Tag), hast, Fecha4.Text)
 
-            If d.Rows.Count > 0 Then
+            If dtDetalle.Rows.Count > 0 Then
 
                 Dim m As Integer
                 Dim m2 As Integer
