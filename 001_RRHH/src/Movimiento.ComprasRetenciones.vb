@@ -438,6 +438,7 @@ Partial Public Class Movimiento
 
                     Mensaje("No se puede Eliminar esta Factura, tiene Movimiento de Retención en RRHH", WinPopup1)
                     dg.UnSelect(hti.Row)
+                    LineaCompra = vLinea
                     Exit Sub
 
                 End If
