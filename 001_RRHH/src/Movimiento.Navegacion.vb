@@ -94,7 +94,7 @@ Partial Public Class Movimiento
             ElseIf TextBox2.Tag = ANTICIPO Or TextBox2.Tag = PRESTAMOS Then
                 ' Advance and loan movements are looked up by the displayed movement number, not
                 ' by the internal code.
-                If funcion.Validar_Tabla("GENERADO", "PRESTAMOAFECTADO", "NUMMOVI = " & TextBox1.Text & " AND GENERADO", "2 ", CStr(EmpCodigo)) > 0 Then
+                If funcion.Validar_Tabla("GENERADO", "PRESTAMOAFECTADO", "NUMMOVI = " & Val(TextBox1.Text) & " AND GENERADO", "2 ", CStr(EmpCodigo)) > 0 Then
                     MsgBox("Este movimiento ya Genero Descuentos. NO es posible eliminarlo..", MsgBoxStyle.Information, "No es posible eliminar este Moviminento")
                     Exit Sub
                 Else
@@ -205,6 +205,7 @@ Partial Public Class Movimiento
                 Mensaje("No existe una cotización cargada para la fecha " & Fecha1.Text, WinPopup1)
             End If
         Catch ex As Exception
+            Mensaje("No existe una cotización cargada para la fecha " & Fecha1.Text, WinPopup1)
         Finally
             DtMonedaContizacion.Dispose()
         End Try
