@@ -125,6 +125,7 @@ Partial Public Class Movimiento
                     importe = importe * decCotizRef / decCotizMonMov
                 Catch ex As Exception
                     importe = 0
+                    Mensaje("No se pudo convertir el importe a la moneda del movimiento. Verifique la cotización: " & ex.Message, WinPopup1)
                 Finally
                     dt.Dispose()
                 End Try
