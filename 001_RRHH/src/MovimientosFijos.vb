@@ -295,6 +295,7 @@ Partial Class MovimientosFijos
                     Mensaje("Registro no fue Eliminado")
                 End If
             End If
+            confirmacion.Dispose()
         End If
         ' This runs even when the user cancels or no employee is set, so the editors always end up
         ' empty.
