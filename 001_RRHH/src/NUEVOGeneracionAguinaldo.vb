@@ -107,20 +107,29 @@ Public Class NUEVOGeneracionAguinaldo
                         Me.WindowState = FormWindowState.Normal
                     End If
                 End If
-                ' Colours are stored by name and rebuilt with Color.FromName, so they round-trip
-                ' through Color.Name.
+                ' Colours are stored by Color.Name; a name that is not a known colour is read back
+                ' as its hex ARGB value.
                 If miNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    TopLeftColor.Color = Color.FromName(miNodo.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(miNodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
 
                 If miNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = Color.FromName(miNodo.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(miNodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
 
         Next
 
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
+        Dim c As Color = Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then
+            c = Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     ''' <summary>
     ''' Writes the current window state and colours back into the same file. Only keys that already
@@ -718,6 +727,9 @@ Public Class NUEVOGeneracionAguinaldo
 
     Private Sub Fecha1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Fecha1.Validated
         Mensaje(Fecha1.Mensaje, Nothing)
+        If Fecha1.FechaCadena <> "" And Fecha2.FechaCadena <> "" Then
+            MonedaPredeterminada()
+        End If
     End Sub
     ''' <summary>
     ''' Changing the movement date reloads the default currency, its decimals and its rates.
@@ -872,6 +884,7 @@ Public Class NUEVOGeneracionAguinaldo
         Try
 
             ' The rate is the one valid for Fecha1, the cutoff date, not for the movement date.
+            If Fecha1.FechaCadena = "" Then Exit Sub
             dtCotizacion = funcion.Moneda_Cotizacion(EmpCodigo, CLng(TextBox8.Tag), Fecha1.FechaCadena).Tables("Table")
 
             If dtCotizacion.Rows.Count <> 0 Then
@@ -886,7 +899,7 @@ Public Class NUEVOGeneracionAguinaldo
             End If
 
         Catch expt As Exception
-
+            Mensaje(expt.Message, Nothing)
         Finally
             dtCotizacion.Dispose()
         End Try
@@ -906,10 +919,15 @@ Public Class NUEVOGeneracionAguinaldo
     ''' <summary>
     ''' Each installment is tied to one month of Fecha2: 1st to September, 2nd to October, 3rd to
     ''' November, 4th to December. January is rejected with a message. Any other month leaves
-    ''' silently without generating. These month checks run before Validaciones, so Fecha2 must
-    ''' already hold a date.
+    ''' silently without generating. These month checks run before Validaciones; an empty Fecha2
+    ''' goes straight to Validaciones instead.
     ''' </summary>
     Private Sub cmdgenerar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdgenerar.Click
+
+        If Fecha2.FechaCadena = "" Then
+            Validaciones()
+            Exit Sub
+        End If
 
         If RadioButton3.Checked = True Then
 

@@ -26,6 +26,15 @@ Public Class GeneracionAguinaldoTests
     End Sub
 
     <Fact>
+    Public Sub GenerarSinFechaDelMovimientoLaPide()
+        Dim f As NUEVOGeneracionAguinaldo = Abrir(Of NUEVOGeneracionAguinaldo)("Generación", "Generación de Aguinaldo")
+        f.Fecha1.Text = "31/12/2024"
+        f.cmdgenerar.PerformClick()
+        Assert.Equal("Ingrese la Fecha del Movimiento", MDI.lblMensaje.Text)
+        f.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub AguinaldoPorComisionEsLaDuodecimaParteDeLasComisiones()
         PrepararEmpleados()
         Movimiento(COMISION, #3/15/2024#, 11001, 2400000D)
