@@ -147,6 +147,10 @@ Public Class NotificacionVacaciones
         ' Convertir la fecha de inicio a DateTime
         Dim fechaIngresoIPS As DateTime = funcion.ExecuteScalar("SELECT ISNULL(FECHAINGRESOIPS,'') AS FECHAINGRESOIPS " & _
                             " FROM EMPLEADO WHERE CODEMPLEADO = " & Val(TextBox2.Tag) & " ")
+        If cmdGrabar.Text = "&Grabar" AndAlso fechaIngresoIPS.Year <= 1900 Then
+            MsgBox("El empleado no tiene fecha de ingreso IPS registrada")
+            Return
+        End If
         Dim fechaIngreso As DateTime = funcion.ExecuteScalar("SELECT ISNULL(FECHAINGRESO,'') AS FECHAINGRESO " & _
                             " FROM EMPLEADO WHERE CODEMPLEADO = " & Val(TextBox2.Tag) & " ")
 
@@ -161,10 +165,18 @@ Public Class NotificacionVacaciones
         Dim añosDesdeIngreso As Integer = fechaActual.Year - fechaIngresoIPS.Year
         Dim Vacaciones As Integer
 
-        ' These use Visual Basic's implicit conversion in the current culture, so an empty or
-        ' unreadable date raises an error before any check runs.
+        ' These use Visual Basic's implicit conversion in the current culture, so each date is
+        ' checked with IsDate first.
+        If Not IsDate(Fecha2.Text) OrElse Not IsDate(Fecha3.Text) Then
+            MsgBox("Ingrese fechas de uso válidas")
+            Return
+        End If
         Dim DesdeFechaUso As Date = Fecha2.Text
         Dim HastaFechaUso As Date = Fecha3.Text
+        If HastaFechaUso < DesdeFechaUso Then
+            MsgBox("La fecha hasta no puede ser anterior a la fecha desde")
+            Return
+        End If
 
         Dim diasFecha As TimeSpan = HastaFechaUso.Subtract(DesdeFechaUso)
         Dim CantidadDias As Integer = diasFecha.Days
@@ -479,6 +491,13 @@ Public Class NotificacionVacaciones
         ' The period spans the previous year and the notice year. For example, a notice dated
         ' 15/03/2024 gives "2023/2024".
         TextBox3.Text = añoAnterior.ToString() + "/" + añoSeleccionado.ToString()
+    End Sub
+
+    Private Sub Fecha1_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Fecha1.Validated
+        Dim fechaUsuario As DateTime
+        DateTime.TryParse(Fecha1.Text, fechaUsuario)
+        Dim añoSeleccionado As Integer = fechaUsuario.Year
+        TextBox3.Text = (añoSeleccionado - 1).ToString() + "/" + añoSeleccionado.ToString()
     End Sub
 
     Private Sub TextBox2_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox2.KeyDown

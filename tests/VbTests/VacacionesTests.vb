@@ -208,6 +208,24 @@ Public Class VacacionesTests
     End Sub
 
     <Fact>
+    Public Sub NotificacionConHastaAnteriorAlDesdeNoSeGraba()
+        Dim inicio As Date = InicioVacaciones(7)
+        EmpleadoConCierres(12007, Today.AddYears(-3), New Date(inicio.Year, inicio.Month, 1))
+        Dim n As NotificacionVacaciones = Abrir(Of NotificacionVacaciones)("Vacaciones", "Notificacion de Vacaciones")
+        n.TextBox2.Tag = 12007
+        n.TextBox2.Text = "12007"
+        n.Fecha1.Text = Today.ToString("dd/MM/yyyy")
+        n.TextBox3.Text = (inicio.Year - 1) & "/" & inicio.Year
+        n.Fecha2.Text = inicio.AddDays(13).ToString("dd/MM/yyyy")
+        n.Fecha3.Text = inicio.ToString("dd/MM/yyyy")
+        n.Fecha4.Text = inicio.AddDays(14).ToString("dd/MM/yyyy")
+        Dim textos As List(Of String) = ConDialogos(Sub() n.cmdGrabar.PerformClick())
+        Assert.Contains(textos, Function(t) t.Contains("no puede ser anterior"))
+        Assert.Equal(0, CInt(Principal.funcion.ExecuteScalar("SELECT COUNT(*) FROM NOTIFICACIONVACACIONESDETALLE WHERE CODEMPLEADO = 12007")))
+        n.Close()
+    End Sub
+
+    <Fact>
     Public Sub DiasPendientesSiguenLaEscalaDeVacaciones()
         EmpleadoConCierres(12005, Today.AddYears(-7).AddDays(-10), New Date(Today.Year + 5, 1, 1))
         Dim f As DíasPendientesVacaciones = Abrir(Of DíasPendientesVacaciones)("Vacaciones", "DíasPendientesVacaciones")
