@@ -321,7 +321,7 @@ Public Class PAGOSALARIOITAUPRUEBA
             Fecha3.Focus()
         End If
         If KeyAscii = 42 Then
-            Mensaje(Fecha1.Mensaje)
+            Mensaje(Fecha4.Mensaje)
         End If
     End Sub
 
@@ -331,7 +331,7 @@ Public Class PAGOSALARIOITAUPRUEBA
             cmdbanco.Focus()
         End If
         If KeyAscii = 42 Then
-            Mensaje(Fecha2.Mensaje)
+            Mensaje(Fecha3.Mensaje)
         End If
     End Sub
 
@@ -476,6 +476,7 @@ Public Class PAGOSALARIOITAUPRUEBA
                                 Mensaje("La Fecha desde debe ser del mismo mes y del mismo año que la Fecha hasta")
                                 Fecha2.ResetText()
                                 Fecha2.Focus()
+                                Return False
                             End If
                         End If
                         If Fecha2.FechaDate < Fecha1.FechaDate Then
@@ -593,9 +594,9 @@ Public Class PAGOSALARIOITAUPRUEBA
                     & dtBanco.Rows(i).Item("INRREF") & dtBanco.Rows(i).Item("IFECCA") & dtBanco.Rows(i).Item("IHORCA") & dtBanco.Rows(i).Item("IUSUCA") & vbCrLf)
                 Next
 
-                ' This runs exactly once, for the final row. Like every other line it ends in
-                ' CRLF, so the file ends with a line break.
-                For i = dtBanco.Rows.Count - 1 To dtBanco.Rows.Count - 1
+                ' This runs once, for the final row, and not at all when there are no rows. Like
+                ' every other line it ends in CRLF, so the file ends with a line break.
+                For i = Math.Max(dtBanco.Rows.Count - 1, 0) To dtBanco.Rows.Count - 1
                     archivo.AppendText(dtBanco.Rows(i).Item("ITIREG") & dtBanco.Rows(i).Item("ITITRA") & dtBanco.Rows(i).Item("ICDSRV") & dtBanco.Rows(i).Item("ICTDEB") & dtBanco.Rows(i).Item("IBCOCR") & dtBanco.Rows(i).Item("ICTCRE") _
                                        & dtBanco.Rows(i).Item("ITCRDB") & dtBanco.Rows(i).Item("IORDEN") & dtBanco.Rows(i).Item("IMONED") & dtBanco.Rows(i).Item("IMTOTR") & dtBanco.Rows(i).Item("IMTOT2") & dtBanco.Rows(i).Item("INRODO") _
                                        & dtBanco.Rows(i).Item("ITIFAC") & dtBanco.Rows(i).Item("INRFAC") & dtBanco.Rows(i).Item("INRCUO") & dtBanco.Rows(i).Item("IFCHCR") & dtBanco.Rows(i).Item("IFCHC2") & dtBanco.Rows(i).Item("ICEPTO") _
@@ -684,7 +685,7 @@ Public Class PAGOSALARIOITAUPRUEBA
                 cotizacion1 = CStr(CDec(dt_Tabla.Rows(0).Item("COTIZACION1VENTA")))
                 cotizacion2 = CStr(CDec(dt_Tabla.Rows(0).Item("COTIZACION2VENTA")))
             Else
-                Mensaje("No existe una cotización cargada para la fecha " + Fecha1.Text + "")
+                Mensaje("No existe una cotización cargada para la fecha " + Fecha2.Text + "")
             End If
         Catch ex As System.Exception
         Finally
