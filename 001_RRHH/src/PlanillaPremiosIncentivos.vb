@@ -639,7 +639,7 @@ Public Class PlanillaPremiosIncentivos
     Private Sub ArmarCondicion()
         condicion = ""
         If Me.TextBox10.Text.Length <> 0 Then
-            condicion = condicion + "AND  E.CODEMPRESA>= '" + Comillas(Me.TextBox10.Text) + "'"
+            condicion = condicion + "AND  E.CODEMPRESA= '" + Comillas(Me.TextBox10.Text) + "'"
         End If
         If Me.TextBox1.Text.Length <> 0 And Me.TextBox2.Text.Length <> 0 Then
             Me.condicion = condicion & "AND D.NUMDEPARTAMENTO >= '" & Comillas(Me.TextBox1.Text) & "' AND D.NUMDEPARTAMENTO <= '" & Comillas(Me.TextBox2.Text) & "' "
