@@ -29,9 +29,9 @@ Partial Public Class Prestamo
     ''' </summary>
     Public Sub detallecuotas()
         Dim Numero As Integer
-        If TxtMoneda13.Text.Length = 0 Then
+        If TxtMoneda15.Text.Length = 0 Then
             Mensaje("Ingrese el Importe de la cuota")
-            TxtMoneda13.Focus()
+            TxtMoneda15.Focus()
             Exit Sub
         End If
 
