@@ -277,7 +277,7 @@ Partial Public Class Prestamo
                 End If
                 KeyAscii = 0
             End If
-            If TextBox51.Text = "EFE" Then
+            If KeyAscii = 13 AndAlso TextBox51.Text = "EFE" Then
                 TextBox4.Tag = funcion.Validar_Tabla("NUMCAJA", "CAJA", "NUMEROCAJA", TextBox4.Text, EmpCodigo)
 
                 If TextBox4.Tag = "0" Then
