@@ -27,7 +27,7 @@ Public Class ProcesoSueldo
     Dim control As Integer
 
     ''' <summary>
-    ''' Color1 and Color2 are set only here. They hold the colour names that _Closing writes back.
+    ''' Color1 and Color2 are set only here. They hold the current colour names of the pickers.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, _
                             ByVal e As System.EventArgs) _
@@ -138,10 +138,10 @@ Public Class ProcesoSueldo
                     End If
                 End If
                 If xmlnodo.Attributes.GetNamedItem("key").Value = (Me.Name.ToString & "Color1") Then
-                    xmlnodo.Attributes.GetNamedItem("value").Value = Color1
+                    xmlnodo.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
                 If xmlnodo.Attributes.GetNamedItem("key").Value = (Me.Name.ToString & "Color2") Then
-                    xmlnodo.Attributes.GetNamedItem("value").Value = Color2
+                    xmlnodo.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
 
             End If
@@ -311,6 +311,9 @@ Public Class ProcesoSueldo
     Private Sub cmdgenerar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdgenerar.Click
         Dim controlproceso As Integer
         Dim Sql As String
+        If Fecha2.Text.Replace("/", "").Trim <> "" OrElse Fecha3.FechaCadena = "" Then
+            If Not Validaciones() Then Exit Sub
+        End If
         ' Checked means employees with an exit date are included, as the checkbox text says.
         If FlatCheckBox2.Checked = True Then
             controlproceso = 1
@@ -319,7 +322,7 @@ Public Class ProcesoSueldo
         End If
 
         ' Counts employees of the entered category who already have an open salary (no
-        ' FECHAVIGENCIAHASTA) starting exactly on the Vigencia Desde date, for company 1. Single
+        ' FECHAVIGENCIAHASTA) starting exactly on the Vigencia Desde date, for the current company. Single
         ' quotes in the typed text are doubled so they stay inside the SQL literals.
         Dim mensaje1 As String = funcion.ExecuteScalar("SELECT COUNT(E.CODEMPLEADO) " _
                                                  & "FROM SALARIO S WITH (NOLOCK) " _
@@ -328,7 +331,7 @@ Public Class ProcesoSueldo
                                                  & " WHERE " _
                                                  & " S.FECHAVIGENCIADESDE=CAST('" & Fecha3.Text.Replace("'", "''") & "' AS DATETIME) " _
                                                  & " AND CS.NUMCATEGORIA='" & TextBox7.Text.Replace("'", "''") & "' AND S.FECHAVIGENCIAHASTA IS NULL " _
-                                                 & " AND S.CODEMPRESA = 1 ")
+                                                 & " AND S.CODEMPRESA = " & EmpCodigo & " ")
 
         ' A nonzero count stops generation. Otherwise GENERACIONSUELDO runs and reports progress
         ' on the MDI parent's progress bar.

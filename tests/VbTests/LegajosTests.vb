@@ -198,6 +198,23 @@ Public Class LegajosTests
     End Sub
 
     <Fact>
+    Public Sub ProcesoSueldoNoGeneraConFechasDeMesesDistintos()
+        Ejecutar("INSERT INTO CATEGORIASALARIO(CODCATEGORIASALARIO, NUMCATEGORIA, DESCATEGORIA, IMPORTE, CODEMPRESA) VALUES (9019, 'C19', 'CATEGORIA DIECINUEVE', 2000000, 1)")
+        Empleado(9019, "MESES", #1/2/2024#, 2000000)
+        Ejecutar("UPDATE EMPLEADO SET CODCATEGORIASALARIO = 9019 WHERE CODEMPLEADO = 9019")
+        Dim f As ProcesoSueldo = Abrir(Of ProcesoSueldo)("Legajos", "Proceso Sueldo")
+        f.TextBox7.Text = "C19"
+        f.Label15.Text = "CATEGORIA DIECINUEVE"
+        f.Fecha3.Text = "01/05/2024"
+        f.Fecha2.Text = "30/06/2024"
+        f.TxtMoneda1.Text = "2200000"
+        f.cmdgenerar.PerformClick()
+        Assert.Equal("La Fecha desde debe ser del mismo mes y del mismo año que la Fecha hasta", MDI.lblMensaje.Text)
+        Assert.Equal(1, CInt(Ejecutar("SELECT COUNT(*) FROM SALARIO WHERE CODEMPLEADO = 9019")))
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub LegajoGuardaNotasSeInformanYSeBorranTodas()
         Empleado(9010, "LEGAJO", #1/2/2024#, 3000000)
         Dim f As Legajo = Abrir(Of Legajo)("Legajos", "Legajo")
