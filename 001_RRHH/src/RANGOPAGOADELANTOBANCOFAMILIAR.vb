@@ -603,7 +603,8 @@ Public Class RangoPagoAdelantoBancoFamiliar
             Else
                 Mensaje("No existe una moneda predeterminada")
             End If
-        Catch
+        Catch ex As Exception
+            Mensaje(ex.Message)
         Finally
         End Try
     End Sub
@@ -618,6 +619,7 @@ Public Class RangoPagoAdelantoBancoFamiliar
                 Mensaje("No existe una cotización cargada para la fecha " & Fecha1.Text)
             End If
         Catch ex As Exception
+            Mensaje(ex.Message)
         Finally
             dtCotizacion.Dispose()
         End Try
@@ -773,7 +775,7 @@ Public Class RangoPagoAdelantoBancoFamiliar
             objHoja.Range("A11", "A11").MergeCells = True
             objHoja.Range("A11", "A11").HorizontalAlignment = -4108
 
-            objHoja.Cells(12, 1) = Fecha3.FechaCadena
+            objHoja.Cells(12, 1) = TextBox2.Text
             objHoja.Cells(12, 1).Font.Size = 10
             objHoja.Cells(12, 1).Font.Name = "Arial"
             objHoja.Range("A12", "A12").MergeCells = True
@@ -811,13 +813,13 @@ Public Class RangoPagoAdelantoBancoFamiliar
             objHoja.Cells(12, 5).Font.Size = 10
             objHoja.Cells(12, 5).Font.Name = "ARIAL"
 
-            objHoja.Cells(11, 5) = "Moneda"
-            objHoja.Cells(11, 5).Font.Size = 10
-            objHoja.Cells(11, 5).Font.Name = "ARIAL ROUNDED MT BOLD"
+            objHoja.Cells(11, 6) = "Moneda"
+            objHoja.Cells(11, 6).Font.Size = 10
+            objHoja.Cells(11, 6).Font.Name = "ARIAL ROUNDED MT BOLD"
 
-            objHoja.Cells(12, 5) = "PYG"
-            objHoja.Cells(12, 5).Font.Size = 10
-            objHoja.Cells(12, 5).Font.Name = "ARIAL"
+            objHoja.Cells(12, 6) = "PYG"
+            objHoja.Cells(12, 6).Font.Size = 10
+            objHoja.Cells(12, 6).Font.Name = "ARIAL"
 
             objHoja.Cells(12, 1).ColumnWidth = 15
             objHoja.Cells(12, 2).ColumnWidth = 22
