@@ -192,12 +192,11 @@ Public Class RangoEmpleadoCumple
         Label13.Text = ""
         Label21.Text = ""
         Label22.Text = ""
-        ' The string is built day/month/year and parsed with the current culture. It gives the
-        ' first of the month only under a day-first short date format. Example: month 4 gives
-        ' "01/4/<year>".
-        Fecha1.Text = CDate("01/" & Now.Month.ToString & "/" & Now.Year.ToString).ToShortDateString
+        ' The date is built from its year, month and day parts and written through FechaDate, which
+        ' shows it day first as the box reads it, so it is the first of the month under any culture.
+        Fecha1.FechaDate = New Date(Now.Year, Now.Month, 1)
         ' DaysInMonth supplies the last day, for example 30 for month 4 or 28/29 for month 2.
-        Fecha2.Text = CDate(DateTime.DaysInMonth(Now.Year, Now.Month) & "/" & Now.Month.ToString & "/" & Now.Year.ToString).ToShortDateString
+        Fecha2.FechaDate = New Date(Now.Year, Now.Month, DateTime.DaysInMonth(Now.Year, Now.Month))
     End Sub
 
     Private Sub Texto()
