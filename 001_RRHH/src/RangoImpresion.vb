@@ -536,12 +536,13 @@ Public Class RangoImpresion
             Return False
         Else
             If Not Fecha1.FechaCadena = "" Then
-                ' The two dates must share month and year. This branch resets Fecha2 but does not
-                ' return.
+                ' The two dates must share month and year. This branch resets Fecha2 and returns
+                ' False.
                 If Not Fecha1.FechaDate.Month = Fecha2.FechaDate.Month Or Not Fecha1.FechaDate.Year = Fecha2.FechaDate.Year Then
                     Mensaje("La Fecha desde debe ser del mismo mes y del mismo año que la Fecha hasta", Nothing)
                     Fecha2.ResetText()
                     Fecha2.Focus()
+                    Return False
                 End If
             End If
             If Fecha2.FechaDate < Fecha1.FechaDate Then
