@@ -91,14 +91,27 @@ Public Class RangoImpresionAnticipo
 				' Colour keys are the form name plus a suffix. For this form that is
 				' "RangoImpresionAnticipoColor1" and "RangoImpresionAnticipoColor2".
 				If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-					TopLeftColor.Color = System.Drawing.Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString)
+					TopLeftColor.Color = LeerColor(nodo.Attributes.GetNamedItem("value").Value.ToString)
 				End If
 				If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-					BottomRightColor.Color = System.Drawing.Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString)
+					BottomRightColor.Color = LeerColor(nodo.Attributes.GetNamedItem("value").Value.ToString)
 				End If
 			End If
 		Next
 	End Sub
+
+	''' <summary>
+	''' Known colours come back by name. A custom colour is stored as its hex ARGB Name, so it is
+	''' read back from that hex value.
+	''' </summary>
+	Private Function LeerColor(ByVal valor As String) As System.Drawing.Color
+		Dim c As System.Drawing.Color = System.Drawing.Color.FromName(valor)
+		Dim argb As Integer
+		If Not c.IsKnownColor AndAlso Integer.TryParse(valor, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then
+			c = System.Drawing.Color.FromArgb(argb)
+		End If
+		Return c
+	End Function
 
 	''' <summary>
 	''' Runs on every close, including Escape. Only keys already in the file are updated; missing
