@@ -559,6 +559,7 @@ Public Class RangoLiquidacionSalarios
                 Call Mensaje("La Fecha desde debe ser del mismo mes y del mismo año que la Fecha hasta")
                 Fecha2.ResetText()
                 Fecha2.Focus()
+                Return False
             End If
         End If
 
@@ -703,6 +704,7 @@ Public Class RangoLiquidacionSalarios
         Dim documento As New CrystalDecisions.CrystalReports.Engine.ReportDocument
         documento.Load(rutaRPT)
         directorio = directorio & "\" & "DsBalance.xsd"
+        DecimalMoneda()
         If Me.RadioButton1.Checked = True Then
             documento.SetDataSource(informe.infLiquidacionMensual(Me.Fecha1.FechaCadena, Me.Fecha2.FechaCadena, CStr(DIASLABORALES), CStr(HORASLABORALES), AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, AGUINALDO, VACACIONES, CByte(tipo), IPS, Me.canDecimales, condicion))
         Else
@@ -711,6 +713,8 @@ Public Class RangoLiquidacionSalarios
         End If
         ' Prints one uncollated copy. Start and end page 0 print all pages.
         documento.PrintToPrinter(1, False, 0, 0)
+        documento.Close()
+        documento.Dispose()
 
     End Sub
 End Class

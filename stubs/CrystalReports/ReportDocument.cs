@@ -43,6 +43,12 @@ namespace CrystalDecisions.CrystalReports.Engine
             dataSource = dataTable;
         }
 
+        /// <summary>Closes the report: it lets go of the data it was given.</summary>
+        public void Close()
+        {
+            dataSource = null;
+        }
+
         /// <summary>The tables of the data source, in order.</summary>
         internal IList<DataTable> GetTables()
         {
