@@ -51,6 +51,7 @@ Public Class RangoLiquidacionSueldo
     ''' 0 or 1, passed to the reports; it is set to 1 when "Descontar IPS" is checked at run time.
     ''' </summary>
     Dim descontar As Integer = 0
+    Dim errorCotizacion As Boolean = False
 #End Region
 #Region "DEGRADE"
 
@@ -684,6 +685,9 @@ Public Class RangoLiquidacionSueldo
         Ver = New VerInformes
         reporte = New Reportes.infLiquidacionSueldo
         Me.DecimalMoneda()
+        Me.MonedaCotizacion()
+        If errorCotizacion Then Exit Sub
+        descontar = 0
         If CheckBox1.Checked Then
             descontar = 1
         End If
@@ -700,6 +704,9 @@ Public Class RangoLiquidacionSueldo
         Ver = New VerInformes
         reporte = New Reportes.infLiquidacionSueldo
         Me.DecimalMoneda()
+        Me.MonedaCotizacion()
+        If errorCotizacion Then Exit Sub
+        descontar = 0
         If CheckBox1.Checked Then
             descontar = 1
         End If
@@ -738,6 +745,7 @@ Public Class RangoLiquidacionSueldo
     Private Sub MonedaCotizacion()
         Dim registro As New DataTable
         Try
+            errorCotizacion = False
             ' The rate is looked up for the end date, Fecha2. If no row is found, cotizacion1 and
             ' cotizacion2 keep their earlier values.
             registro = funcion.Moneda_Cotizacion(EmpCodigo, Me.codmoneda, Fecha2.FechaCadena).Tables("Table")
@@ -749,6 +757,8 @@ Public Class RangoLiquidacionSueldo
                 Mensaje("No existe una cotización cargada para la fecha " & Fecha1.Text)
             End If
         Catch ex As Exception
+            errorCotizacion = True
+            Mensaje("No se pudo obtener la cotización: " & ex.Message)
         Finally
             registro.Dispose()
         End Try
@@ -771,6 +781,9 @@ Public Class RangoLiquidacionSueldo
         Ver = New VerInformes
         reporte = New Reportes.InfPreliquidacionOJitos
         DecimalMoneda()
+        MonedaCotizacion()
+        If errorCotizacion Then Exit Sub
+        descontar = 0
         If CheckBox1.Checked Then
             descontar = 1
         End If
