@@ -83,14 +83,22 @@ Public Class RangoMonedaCotizacion
                     End If
                 End If
                 If usuario.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    TopLeftColor.Color = Color.FromName(usuario.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(usuario.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If usuario.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = Color.FromName(usuario.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(usuario.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
+        Dim c As Color = Color.FromName(nombre)
+        If c.IsKnownColor Then Return c
+        Dim argb As Integer
+        If Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, Nothing, argb) Then Return Color.FromArgb(argb)
+        Return c
+    End Function
 
     ''' <summary>
     ''' Rewrites ElriVo.xml next to the assembly on every close. Values are updated only for keys
@@ -114,10 +122,10 @@ Public Class RangoMonedaCotizacion
                     End If
                 End If
                 If usuario.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    usuario.Attributes.GetNamedItem("value").Value = Color1
+                    usuario.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
                 If usuario.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    usuario.Attributes.GetNamedItem("value").Value = Color2
+                    usuario.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
