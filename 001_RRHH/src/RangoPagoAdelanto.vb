@@ -316,7 +316,7 @@ Salto:
         End If
 
         If Keyascii = 42 Then
-            Call Mensaje(Fecha1.Mensaje, Nothing)
+            Call Mensaje(Fecha4.Mensaje, Nothing)
         End If
     End Sub
 
@@ -640,7 +640,11 @@ Salto:
                 folder.Dispose()
 
                 archivo.Clear()
-                Call MonedaPredeterminada()
+                Try
+                    Call MonedaPredeterminada()
+                Catch
+                    Return
+                End Try
 
                 dtBanco = informe.InfPagoAdelantoTorvelix(Me.Fecha1.FechaCadena, Me.Fecha1.FechaCadena, Me.Fecha3.FechaCadena, Me.Fecha4.FechaCadena, Me.TextBox2.Text, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, _
                                                         aguinaldo, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, _
@@ -648,6 +652,7 @@ Salto:
                                                         canDecimales, UsuCodigo, codmoneda, cotizacion1, cotizacion2, liquidacion)
 
 
+                If Me.dtBanco.Rows.Count > 0 Then
                 For i = Me.dtBanco.Rows.Count - 1 To Me.dtBanco.Rows.Count - 1
                     archivo.AppendText(dtBanco.Rows(i)("SUCURSALDEBE") & dtBanco.Rows(i)("MONCUENTADEBE") & dtBanco.Rows(i)("NROCUENTADEBE") & _
                                        dtBanco.Rows(i)("SUBCUENTADEBE") & dtBanco.Rows(i)("RUC") & dtBanco.Rows(i)("MONTO") & dtBanco.Rows(i)("FECHA") & _
@@ -656,6 +661,7 @@ Salto:
 
 
                 Next
+                End If
 
                 For i = 0 To Me.dtBanco.Rows.Count - 2
                     archivo.AppendText(dtBanco.Rows(i)("SUCURSALCRED") & dtBanco.Rows(i)("MONCUENTACRED") & dtBanco.Rows(i)("NROCUENTACRED") & _
@@ -777,7 +783,9 @@ Salto:
             Else
                 Call Mensaje("No existe una moneda predeterminada", Nothing)
             End If
-        Catch
+        Catch ex As Exception
+            Call Mensaje(ex.Message, Nothing)
+            Throw
         Finally
         End Try
     End Sub
@@ -793,6 +801,7 @@ Salto:
                 Call Mensaje("No existe una cotización cargada para la fecha " & Me.Fecha1.Text, Nothing)
             End If
         Catch ex As Exception
+            Throw
         Finally
             dtCotizacion.Dispose()
         End Try
@@ -835,7 +844,11 @@ Salto:
                 folder.Dispose()
 
                 archivo.Clear()
-                Call MonedaPredeterminada()
+                Try
+                    Call MonedaPredeterminada()
+                Catch
+                    Return
+                End Try
 
                 dtBanco = informe.InfPagoAdelantoTorvelixWeb(Me.Fecha1.FechaCadena, Me.Fecha1.FechaCadena, Me.Fecha3.FechaCadena, Me.Fecha4.FechaCadena, Me.TextBox2.Text, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, _
                                                         aguinaldo, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, _
