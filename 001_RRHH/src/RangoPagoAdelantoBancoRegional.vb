@@ -448,7 +448,6 @@ Public Class RangoPagoAdelantoBancoRegional
             End If
 
             Call InformeExcel()
-            mensaje("Exportación finalizada", Nothing)
         Else
             mensaje("Seleccione una carpeta para exportar el Archivo", Nothing)
         End If
@@ -470,11 +469,16 @@ Public Class RangoPagoAdelantoBancoRegional
         Dim dsEx As New DataSet
 
         ''CARGO  LA MONEDA Y COTIZACION DEL DOCUMENTO
-        Call MonedaPredeterminada()
+        Try
+            Call MonedaPredeterminada()
+        Catch
+            Exit Sub
+        End Try
 
 
         dsEx = informe.InfControlPagoAnticipoSueldo(Fecha1.FechaCadena, Fecha3.FechaCadena, TextBox2.Text, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, SUELDO, TextBox1.Text, TextBox10.Text, importe, canDecimales, UsuCodigo, codmoneda, cotizacion1, cotizacion2, TextBox1.Tag, TextBox2.Tag)
         Call CreaObjetoExcel(dsEx, fileName)
+        mensaje("Exportación finalizada", Nothing)
 
     End Sub
 
@@ -584,7 +588,7 @@ Public Class RangoPagoAdelantoBancoRegional
                 '-- Pedir nombre de archivo
                 Dim archivo As String = InputBox("Ingrese Nombre del Archivo", "Exportar a Excel", "")
                 If archivo = "" Then
-                    archivo = System.DateTime.Today() & Now.Month & System.DateTime.Today()
+                    archivo = System.DateTime.Now.ToString("yyyyMMddHHmmss")
                 End If
 
                 '-- Exportar informe a Excel y setear nombre de archivo
@@ -598,7 +602,6 @@ Public Class RangoPagoAdelantoBancoRegional
 
                 '-- Abrir archivo
                 proceso.Start()
-                proceso.WaitForExit()
                 proceso.Close()
             End If
         End With
@@ -631,7 +634,9 @@ Public Class RangoPagoAdelantoBancoRegional
             Else
                 mensaje("No existe una moneda predeterminada", Nothing)
             End If
-        Catch
+        Catch ex As Exception
+            mensaje("No se pudo obtener la moneda o la cotización para la fecha " & Fecha1.Text & ": " & ex.Message, Nothing)
+            Throw
         End Try
 
     End Sub
@@ -648,6 +653,7 @@ Public Class RangoPagoAdelantoBancoRegional
                 mensaje("No existe una cotización cargada para la fecha " & Fecha1.Text & "", Nothing)
             End If
         Catch ex As Exception
+            Throw
         Finally
             dt.Dispose()
         End Try
