@@ -271,7 +271,7 @@ Public Class RangoPagoAdelantoContinental
         If KeyAscii = 13 Then
             Fecha3.Focus()
         ElseIf KeyAscii = 42 Then
-            mensaje(Fecha1.Mensaje)
+            mensaje(Fecha4.Mensaje)
         End If
     End Sub
 #End Region
@@ -580,6 +580,7 @@ Public Class RangoPagoAdelantoContinental
             End If
 
         Catch
+            Throw
         Finally
 
         End Try
@@ -739,7 +740,7 @@ Public Class RangoPagoAdelantoContinental
         If KeyAscii = 13 Then
             TextBox2.Focus()
         ElseIf KeyAscii = 42 Then
-            mensaje(Fecha1.Mensaje)
+            mensaje(Fecha2.Mensaje)
         End If
     End Sub
 
@@ -749,7 +750,7 @@ Public Class RangoPagoAdelantoContinental
         If KeyAscii = 13 Then
             cmdcontrol.Focus()
         ElseIf KeyAscii = 42 Then
-            mensaje(Fecha1.Mensaje)
+            mensaje(Fecha3.Mensaje)
         End If
     End Sub
 
