@@ -594,7 +594,7 @@ Public Class RangoPagoAdelantoITAU
                                        dtBanco.Rows(i).Item("ICEPTO") & dtBanco.Rows(i).Item("INRREF") & dtBanco.Rows(i).Item("IFECCA") & dtBanco.Rows(i).Item("IHORCA") & dtBanco.Rows(i).Item("IUSUCA") & vbCrLf)
                 Next
 
-                For i = dtBanco.Rows.Count - 1 To dtBanco.Rows.Count - 1
+                For i = Math.Max(dtBanco.Rows.Count - 1, 0) To dtBanco.Rows.Count - 1
 
                     archivo.AppendText(dtBanco.Rows(i).Item("ITIREG") & dtBanco.Rows(i).Item("ITITRA") & dtBanco.Rows(i).Item("ICDSRV") & dtBanco.Rows(i).Item("ICTDEB") & dtBanco.Rows(i).Item("IBCOCR") & _
                                        dtBanco.Rows(i).Item("ICTCRE") & dtBanco.Rows(i).Item("ITCRDB") & dtBanco.Rows(i).Item("IORDEN") & dtBanco.Rows(i).Item("IMONED") & dtBanco.Rows(i).Item("IMTOTR") & dtBanco.Rows(i).Item("IMTOT2") & _
@@ -702,6 +702,7 @@ Public Class RangoPagoAdelantoITAU
         If (result = DialogResult.OK) Then
 
             Dim direcc As String = folderBrowser.SelectedPath
+            If Not direcc.EndsWith("\") Then direcc = direcc + "\"
             Dim ArchNombre As String = InputBox("Ingrese Nombre del Archivo", "Exportar a Excel")
 
             If ArchNombre = "" Then
