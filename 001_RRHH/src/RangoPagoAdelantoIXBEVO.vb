@@ -261,7 +261,7 @@ Public Class RangoPagoAdelantoIXBEVO
             Fecha3.Focus()
         End If
         If key = 42 Then
-            Call mensaje(Fecha1.Mensaje, Nothing)
+            Call mensaje(Fecha4.Mensaje, Nothing)
         End If
     End Sub
 
@@ -694,7 +694,7 @@ Public Class RangoPagoAdelantoIXBEVO
                 carpeta = fd.SelectedPath
                 archivo = InputBox("Ingrese Nombre del Archivo", "Exportar a Excel", "")
                 If archivo = "" Then
-                    archivo = System.DateTime.Today & Now.Month & System.DateTime.Today
+                    archivo = System.DateTime.Now.ToString("yyyyMMddHHmmss")
                 End If
                 reporte.ExportToDisk(CrystalDecisions.[Shared].ExportFormatType.Excel, IO.Path.Combine(carpeta, archivo & ".xls"))
                 Dim pCarpeta As Process = New Process
@@ -702,7 +702,6 @@ Public Class RangoPagoAdelantoIXBEVO
                 pCarpeta.StartInfo.WorkingDirectory = directorio(0) & ":"
                 pCarpeta.StartInfo.FileName = IO.Path.Combine(carpeta, archivo & ".xls")
                 pCarpeta.Start()
-                pCarpeta.WaitForExit()
                 pCarpeta.Close()
             End If
         End If
@@ -751,6 +750,7 @@ Public Class RangoPagoAdelantoIXBEVO
                 Call mensaje("No existe una cotización cargada para la fecha " & Fecha1.Text & "", Nothing)
             End If
         Catch ex
+            Call mensaje(ex.Message, Nothing)
         Finally
             dt.Dispose()
         End Try
