@@ -603,13 +603,17 @@ Public Class RangoPagoAdelantoSUDAMERIS
 
                 archivo.Clear()
 
-                MonedaPredeterminada()
+                Try
+                    MonedaPredeterminada()
+                Catch
+                    Exit Sub
+                End Try
 
                 dtBanco = informe.InfPagoAdelantoTorvelixSudameris(Fecha1.FechaCadena, Fecha1.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, TextBox2.Text, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, TextBox1.Text, TextBox10.Text, TextBox1.Tag, TextBox2.Tag, canDecimales, UsuCodigo, codmoneda, cotizacion1, cotizacion2, verificacion, DateTimePicker1.Value.ToLongTimeString, TextBox9.Text, Label15.Text, CODEMPRESABANCO, CODCONTRATOEMPRESA, CODEMPRESABANCOOTROS)
 
                 Dim num As String = ""
 
-                For i = dtBanco.Rows.Count - 1 To dtBanco.Rows.Count - 1
+                For i = Math.Max(dtBanco.Rows.Count - 1, 0) To dtBanco.Rows.Count - 1
                     archivo.AppendText(dtBanco.Rows(i)("MARCARH") & ";" & dtBanco.Rows(i)("CODIGOCONTRATO") & ";" & dtBanco.Rows(i)("EMAIL") & ";" & dtBanco.Rows(i)("MONEDA") & ";" & dtBanco.Rows(i)("IMPORTE") _
                                        & ".00" & ";" & dtBanco.Rows(i)("CANTIDADDOC") & ";" & dtBanco.Rows(i)("FECHAPAGO") & ";" & dtBanco.Rows(i)("REFERENCIA") & ";" & dtBanco.Rows(i)("TIPOCOBRO") &
                                        ";" & dtBanco.Rows(i)("DEBITOCREDITO") & ";" & dtBanco.Rows(i)("CUENTADEBITO") & ";" & dtBanco.Rows(i)("SUCURSALDEBITO") & ";" & dtBanco.Rows(i)("MODULODEBITO") & ";" & dtBanco.Rows(i)("MONEDADEBITO") &
@@ -723,7 +727,9 @@ Public Class RangoPagoAdelantoSUDAMERIS
             Else
                 Mensaje("No existe una moneda predeterminada")
             End If
-        Catch
+        Catch ex As Exception
+            Mensaje("No se pudo obtener la moneda o la cotización para la fecha " & Me.Fecha1.Text & ": " & ex.Message)
+            Throw
         Finally
         End Try
     End Sub
@@ -743,6 +749,7 @@ Public Class RangoPagoAdelantoSUDAMERIS
                 Mensaje("No existe una cotización cargada para la fecha " & Me.Fecha1.Text)
             End If
         Catch ex As Exception
+            Throw
         Finally
             dtcotizacionConta.Dispose()
         End Try
@@ -789,7 +796,11 @@ Public Class RangoPagoAdelantoSUDAMERIS
 
                 archivo.Clear()
 
-                MonedaPredeterminada()
+                Try
+                    MonedaPredeterminada()
+                Catch
+                    Exit Sub
+                End Try
 
                 dtBanco = informe.InfPagoAdelantoTorvelixWeb(Fecha1.FechaCadena, Fecha1.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, TextBox2.Text, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, TextBox1.Text, TextBox10.Text, TextBox1.Tag, TextBox2.Tag, canDecimales, UsuCodigo, codmoneda, cotizacion1, cotizacion2, verificacion)
 
