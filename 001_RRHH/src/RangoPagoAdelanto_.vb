@@ -445,7 +445,7 @@ Partial Public Class RangoPagoAdelanto_
                 archivo.Clear()
                 MonedaPredeterminada()
                 Me.dtBanco = informe.InfPagoAdelanto(Me.Fecha1.FechaCadena, Me.Fecha1.FechaCadena, Me.Fecha3.FechaCadena, Me.Fecha4.FechaCadena, Me.TextBox2.Text, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, Me.TextBox1.Text, Me.TextBox10.Text, CLng(Me.TextBox1.Tag), CLng(Me.TextBox2.Tag), Me.canDecimales, UsuCodigo, Me.codmoneda, Me.cotizacion1, Me.cotizacion2)
-                For Me.i = Me.dtBanco.Rows.Count - 1 To Me.dtBanco.Rows.Count - 1
+                For Me.i = Math.Max(Me.dtBanco.Rows.Count - 1, 0) To Me.dtBanco.Rows.Count - 1
                     Me.archivo.AppendText(Me.dtBanco.Rows(i).Item("SUCURSALDEBE") & Me.dtBanco.Rows(i).Item("MONCUENTADEBE") & Me.dtBanco.Rows(i).Item("NROCUENTADEBE") & Me.dtBanco.Rows(i).Item("SUBCUENTADEBE") & Me.dtBanco.Rows(i).Item("RUC") & Me.dtBanco.Rows(i).Item("MONTO") & Me.dtBanco.Rows(i).Item("FECHA") & Me.dtBanco.Rows(i).Item("CANTREGISTROS") & Me.dtBanco.Rows(i).Item("ESPACIO") & Me.dtBanco.Rows(i).Item("TIPOCUENTADEBE") & Me.dtBanco.Rows(i).Item("INDICADOR") & Me.dtBanco.Rows(i).Item("CONCEPTO") & Me.dtBanco.Rows(i).Item("CEROS") & vbCrLf)
                 Next
                 For Me.i = 0 To (Me.dtBanco.Rows.Count - 2)
@@ -469,6 +469,7 @@ Partial Public Class RangoPagoAdelanto_
         Ver = New VerInformes
         reporte = New Reportes.InfControlPagoSueldo
         Me.DecimalMoneda()
+        Me.MonedaPredeterminada()
         controlHabiles = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = MONTH('" & Me.Fecha1.FechaCadena & "') AND ANUAL", dia.Year, EmpCodigo)
         If controlHabiles = "" Or controlHabiles = "0" Then
             mensaje("Debe ingresar la cantidad de días habiles para este periodo de fecha")
@@ -515,6 +516,7 @@ Partial Public Class RangoPagoAdelanto_
         If controlHabiles = "" Or controlHabiles = "0" Then
             mensaje("Debe ingresar la cantidad de días habiles para este periodo de fecha")
         Else
+            Me.MonedaPredeterminada()
             reporte = New Reportes.InfControlPagoSueldo
             reporte.SetDataSource(informe.InfControlPagoAnticipoSueldo(Me.Fecha1.FechaCadena, Me.Fecha3.FechaCadena, Me.TextBox2.Text, Me.Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, SUELDO, Me.TextBox1.Text, Me.TextBox10.Text, CDec(controlHabiles), Me.canDecimales, UsuCodigo, Me.codmoneda, Me.cotizacion1, Me.cotizacion2, CLng(Me.TextBox1.Tag), CLng(Me.TextBox2.Tag)))
             Dim fbdExcell As New FolderBrowserDialog
@@ -527,7 +529,7 @@ Partial Public Class RangoPagoAdelanto_
                 End If
                 Dim NombreArchivo As String = InputBox("Ingrese Nombre del Archivo", "Exportar a Excel")
                 If NombreArchivo = "" Then
-                    NombreArchivo = Date.Today & Now.Month & Date.Today
+                    NombreArchivo = Date.Today.ToString("ddMMyyyy") & Now.Month & Date.Today.ToString("ddMMyyyy")
                 End If
                 reporte.ExportToDisk(CrystalDecisions.[Shared].ExportFormatType.Excel, rutaExcell & NombreArchivo & ".xls")
                 Dim objetoProceso As New Process
@@ -565,7 +567,8 @@ Partial Public Class RangoPagoAdelanto_
             Else
                 mensaje("No existe una moneda predeterminada")
             End If
-        Catch
+        Catch ex As Exception
+            mensaje(ex.Message)
         Finally
         End Try
     End Sub
@@ -581,6 +584,7 @@ Partial Public Class RangoPagoAdelanto_
                 mensaje("No existe una cotización cargada para la fecha " & Me.Fecha1.Text & "")
             End If
         Catch ex As Exception
+            mensaje(ex.Message)
         Finally
             dt.Dispose()
         End Try
