@@ -15,6 +15,7 @@ Public Class RangoPagoAguinaldo
     Dim codmoneda As Long
     Dim cotizacion1 As String
     Dim cotizacion2 As String
+    Dim monedaError As Boolean
 
     'Atributos para establecer colores de formulario
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
@@ -561,13 +562,14 @@ Public Class RangoPagoAguinaldo
                 ' cotizacion2, which are passed in below. When no default currency or quote is
                 ' found, those fields keep whatever values they had before.
                 Call MonedaPredeterminada()
+                If monedaError Then Exit Sub
                 ' Fecha1 is passed as both the first and the second date. TextBox1.Tag holds the
                 ' CODBANCO set during validation or lookup.
                 dtBanco = informe.InfPagoAguinaldoTorvelix(Fecha1.FechaCadena, Fecha1.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, TextBox1.Text, TextBox10.Text, CLng(TextBox1.Tag), canDecimales, UsuCodigo, codmoneda, cotizacion1, cotizacion2, com)
                 ' Only the last row is read here, and it becomes the first line of the file. The
                 ' detail loop below stops one row short of it, so the last row must stay the
                 ' summary row in the bank's layout.
-                For i = dtBanco.Rows.Count - 1 To dtBanco.Rows.Count - 1
+                For i = Math.Max(dtBanco.Rows.Count - 1, 0) To dtBanco.Rows.Count - 1
                     ' The concatenation order is the column layout of the bank's text file.
                     ' Reordering, adding or dropping a field shifts every later column.
                     archivo.AppendText(dtBanco.Rows(i).Item("SUCURSALDEBE") & dtBanco.Rows(i).Item("MONCUENTADEBE") & dtBanco.Rows(i).Item("NROCUENTADEBE") & dtBanco.Rows(i).Item("SUBCUENTADEBE") & dtBanco.Rows(i).Item("RUC") & dtBanco.Rows(i).Item("MONTO") & dtBanco.Rows(i).Item("FECHA") & dtBanco.Rows(i).Item("CANTREGISTROS") & dtBanco.Rows(i).Item("ESPACIO") & dtBanco.Rows(i).Item("TIPOCUENTADEBE") & dtBanco.Rows(i).Item("INDICADOR") & dtBanco.Rows(i).Item("CONCEPTO") & dtBanco.Rows(i).Item("CEROS") & vbCrLf)
@@ -590,6 +592,7 @@ Public Class RangoPagoAguinaldo
                 Call Principal.Mensaje("Exportación finalizada")
             Else
                 ' On cancel, nothing is queried and no file is written.
+                folderDlg.Dispose()
                 Call Principal.Mensaje("Seleccione una carpeta para exportar el Archivo")
             End If
         End If
@@ -642,6 +645,7 @@ Public Class RangoPagoAguinaldo
     Private Sub MonedaPredeterminada()
 
         Dim dt As DataTable
+        monedaError = False
         Try
             dt = New DataTable
             ' Only the first row returned is used as the default currency.
@@ -654,7 +658,9 @@ Public Class RangoPagoAguinaldo
                 Call Principal.Mensaje("No existe una moneda predeterminada")
             End If
 
-        Catch
+        Catch ex As Exception
+            monedaError = True
+            Call Principal.Mensaje("No se pudo obtener la moneda o la cotización: " & ex.Message)
         Finally
 
         End Try
@@ -679,7 +685,7 @@ Public Class RangoPagoAguinaldo
             End If
 
         Catch ex As Exception
-
+            Throw
         Finally
             ' The table is disposed whether or not the lookup found a quote.
             dt.Dispose()
@@ -702,6 +708,7 @@ Public Class RangoPagoAguinaldo
                 folderDlg.Dispose()
                 archivo.Clear()
                 Call MonedaPredeterminada()
+                If monedaError Then Exit Sub
                 dtBanco = informe.InfPagoAguinaldoTorvelixWeb(Fecha1.FechaCadena, Fecha1.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, TextBox1.Text, TextBox10.Text, CLng(TextBox1.Tag), canDecimales, UsuCodigo, codmoneda, cotizacion1, cotizacion2, com)
                 ' Unlike the bank text export, this loop writes every row, including the last one.
                 For i = 0 To dtBanco.Rows.Count - 1
@@ -720,6 +727,7 @@ Public Class RangoPagoAguinaldo
                 End If
                 Call Principal.Mensaje("Exportación finalizada")
             Else
+                folderDlg.Dispose()
                 Call Principal.Mensaje("Seleccione una carpeta para exportar el Archivo")
             End If
         End If
