@@ -420,14 +420,14 @@ Public Class RangoPagoAguinaldoCOPIA
                 hoja.Cells(contC, 5).font.bold = True
                 hoja.Cells(contC, 5).font.Size = 10
                 hoja.Cells(contC, 5).font.name = "ARIAL"
-                hoja.Range("E" & contC, "E" & contC).NumberFormat = "#.##0"
+                hoja.Range("E" & contC, "E" & contC).NumberFormat = "#,##0"
 
                 hoja.Cells(9, 2) = dsEx.Tables("detalle").DefaultView.Item(contF).Item("Numero3")
                 hoja.Cells(9, 2).ColumnWidth = 10
                 hoja.Cells(9, 2).font.bold = True
                 hoja.Cells(9, 2).font.Size = 10
                 hoja.Cells(9, 2).font.name = "ARIAL"
-                hoja.Range("B9", "B9").NumberFormat = "#.##0"
+                hoja.Range("B9", "B9").NumberFormat = "#,##0"
 
                 hoja.Cells(9, 3) = "  (Son Guaranies " & dsEx.Tables("detalle").DefaultView.Item(contF).Item("Campo3") & ")"
                 hoja.Cells(9, 3).font.bold = True
@@ -439,7 +439,7 @@ Public Class RangoPagoAguinaldoCOPIA
                 hoja.Cells(contC, 5) = dsEx.Tables("detalle").DefaultView.Item(contF).Item("Numero3")
                 hoja.Cells(contC, 5).font.Size = 10
                 hoja.Cells(contC, 5).font.name = "ARIAL"
-                hoja.Range("E" & contC, "E" & contC).NumberFormat = "#.##0"
+                hoja.Range("E" & contC, "E" & contC).NumberFormat = "#,##0"
             End If
 
 
@@ -848,11 +848,11 @@ Public Class RangoPagoAguinaldoCOPIA
                 ' canDecimales and the two rates passed below.
                 MonedaPredeterminada()
                 dtBanco = informe.InfPagoAguinaldoTorvelix(Fecha1.FechaCadena, Fecha1.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, TextBox1.Text, TextBox10.Text, TextBox1.Tag, canDecimales, UsuCodigo, codmoneda, cotizacion1, cotizacion2, fila)
-                ' The loop runs exactly once, over the last row of dtBanco, which supplies the
+                ' The loop runs once when there are rows, over the last row of dtBanco, which supplies the
                 ' debit line written first in the file. The next loop writes every other row as a
                 ' credit line. With 5 rows, row 4 becomes the first line and rows 0 to 3 follow
                 ' it.
-                For i = dtBanco.Rows.Count - 1 To dtBanco.Rows.Count - 1
+                For i = Math.Max(dtBanco.Rows.Count - 1, 0) To dtBanco.Rows.Count - 1
                     ' Fields are joined with no separator, so each column's width and padding must
                     ' already come from the query. Changing one column here shifts every later
                     ' position in the line.
@@ -924,7 +924,7 @@ Public Class RangoPagoAguinaldoCOPIA
 
     ''' <summary>
     ''' Takes the first row returned as the default currency, then loads its decimals and rates in
-    ''' that order, because both later steps read codmoneda. Any exception is swallowed. When no row
+    ''' that order, because both later steps read codmoneda. Any exception is passed on to the caller. When no row
     ''' is found, codmoneda keeps its earlier value, which is 0 on first use.
     ''' </summary>
     Private Sub MonedaPredeterminada()
@@ -940,7 +940,7 @@ Public Class RangoPagoAguinaldoCOPIA
                 Mensaje("No existe una moneda predeterminada")
             End If
         Catch
-
+            Throw
         Finally
 
         End Try
@@ -950,7 +950,7 @@ Public Class RangoPagoAguinaldoCOPIA
     ''' <summary>
     ''' Reads the selling rates for codmoneda on the movement date in Fecha1 and stores them as
     ''' strings. With no row for that date, cotizacion1 and cotizacion2 keep whatever they held
-    ''' before, which is Nothing on first use. Exceptions are swallowed.
+    ''' before, which is Nothing on first use. Exceptions are passed on to the caller.
     ''' </summary>
     Private Sub MonedaCotizacion()
 
@@ -964,6 +964,7 @@ Public Class RangoPagoAguinaldoCOPIA
                 Mensaje("No existe una cotización cargada para la fecha " & Fecha1.Text)
             End If
         Catch ex As Exception
+            Throw
         Finally
             dtcotizacion.Dispose()
         End Try
