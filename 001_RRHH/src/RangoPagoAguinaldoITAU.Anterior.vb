@@ -456,6 +456,10 @@ Public Class RangoPagoAguinaldoITAU
                                   LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, _
                                   IPS, ANTICIPO, TextBox1.Text, TextBox10.Text, TextBox1.Tag, TextBox2.Tag, _
                                   canDecimales, Principal.UsuCodigo, codmoneda, cotizacion1, cotizacion2)
+                If dtBanco Is Nothing OrElse dtBanco.Rows.Count = 0 Then
+                    Principal.mensaje("No existen datos para exportar")
+                    Exit Sub
+                End If
                 For i = 0 To dtBanco.Rows.Count - 2
 
                     archivo.AppendText(dtBanco.Rows(i)("ITIREG") & dtBanco.Rows(i)("ITITRA") & dtBanco.Rows(i)("ICDSRV") & dtBanco.Rows(i)("ICTDEB") & _
@@ -480,6 +484,7 @@ Public Class RangoPagoAguinaldoITAU
                 End If
                 Principal.mensaje("Exportación finalizada")
             Else
+                Fol.Dispose()
                 Principal.mensaje("Seleccione una carpeta para exportar el Archivo")
             End If
         End If
@@ -580,7 +585,7 @@ Public Class RangoPagoAguinaldoITAU
             If Not vruta.EndsWith("\") Then vruta = vruta & "\"
             Dim vNom As String
             vNom = InputBox("Ingrese Nombre del Archivo", "Exportar a Excel", "")
-            If vNom = "" Then vNom = Date.Today() & Now.Month & Date.Today
+            If vNom = "" Then vNom = Now.ToString("ddMMyyyyHHmmss")
             Reporte.ExportToDisk(CrystalDecisions.[Shared].ExportFormatType.Excel, vruta & vNom & ".xls")
 
             Dim proceso As New Process()
@@ -588,7 +593,6 @@ Public Class RangoPagoAguinaldoITAU
             proceso.StartInfo.WorkingDirectory = tempo(0) & ":"
             proceso.StartInfo.FileName = vruta & vNom & ".xls"
             proceso.Start()
-            proceso.WaitForExit()
             proceso.Close()
 
         End If
@@ -619,6 +623,7 @@ Public Class RangoPagoAguinaldoITAU
                 Principal.mensaje("No existe una moneda predeterminada")
             End If
         Catch
+            Throw
         Finally
         End Try
 
@@ -635,7 +640,7 @@ Public Class RangoPagoAguinaldoITAU
             End If
 
         Catch ex As Exception
-
+            Throw
         Finally
             dt.Dispose()
         End Try
