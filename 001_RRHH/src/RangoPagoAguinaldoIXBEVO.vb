@@ -487,6 +487,7 @@ Public Class RangoPagoAguinaldoIXBEVO
         Dim fechacarga As Date
 
         fechacarga = Fecha1.FechaCadena
+        codmoneda = 1
         MonedaCotizacion()
 
         Direccion = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = MONTH('" & Fecha1.FechaCadena & "') AND ANUAL", fechacarga.Year, EmpCodigo)
@@ -542,6 +543,11 @@ Public Class RangoPagoAguinaldoIXBEVO
         fil = 1
         col = 0
 
+        xlWorkSheet.Cells(1, 1) = "NRO_CTA"
+        xlWorkSheet.Cells(1, 2) = "IMPORTE"
+        xlWorkSheet.Cells(1, 3) = "NOMBRE"
+        xlWorkSheet.Cells(1, 4) = "NRO_DOC"
+        xlWorkSheet.Cells(1, 5) = "CARGO"
         For cont = 0 To dsEx.Tables("Detalle").DefaultView.Count - 1
             fil = fil + 1
             xlWorkSheet.Cells(1, 1) = "NRO_CTA"
@@ -714,8 +720,8 @@ Public Class RangoPagoAguinaldoIXBEVO
             archivo = InputBox("Ingrese Nombre del Archivo", "Exportar a Excel", "")
             If archivo = "" Then
                 Dim cad1 As String
-                cad1 = Date.Today
-                archivo = cad1 & Now.Month & Date.Today
+                cad1 = Date.Today.ToString("ddMMyyyy")
+                archivo = cad1 & Now.Month & Date.Today.ToString("ddMMyyyy")
             End If
             reporte.ExportToDisk(CrystalDecisions.Shared.ExportFormatType.Excel, System.IO.Path.Combine(path, archivo + ".xls"))
             misproceso = New Process()
@@ -724,7 +730,6 @@ Public Class RangoPagoAguinaldoIXBEVO
             misproceso.StartInfo.WorkingDirectory = Cad(0) & ":"
             misproceso.StartInfo.FileName = System.IO.Path.Combine(path, archivo + ".xls")
             misproceso.Start()
-            misproceso.WaitForExit()
             misproceso.Close()
         End If
 
@@ -783,6 +788,7 @@ Public Class RangoPagoAguinaldoIXBEVO
 
 
         Catch ex
+            mensaje(ex.Message)
         Finally
             datosMoneda.Dispose()
 
