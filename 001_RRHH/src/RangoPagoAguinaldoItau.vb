@@ -381,7 +381,7 @@ Public Class RangoPagoAguinaldoItau
     Private Sub Texbox1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox1.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
-                TextBox1.Focus()
+                TextBox2.Focus()
                 e.Handled = True
             Case Keys.Down
                 TextBox10.Focus()
@@ -576,9 +576,13 @@ Public Class RangoPagoAguinaldoItau
                 archivo.Clear()
                 ' This must run before the query, because it sets codmoneda, canDecimales,
                 ' cotizacion1 and cotizacion2, which are passed to it. If there is no default
-                ' currency, or the lookup throws, those fields keep their earlier values and the
-                ' export still goes ahead.
-                MonedaPredeterminada()
+                ' currency, those fields keep their earlier values and the export still goes
+                ' ahead. If the lookup throws, the export stops.
+                Try
+                    MonedaPredeterminada()
+                Catch ex As Exception
+                    Exit Sub
+                End Try
 
                 ' TextBox1.Tag must already hold the bank key set by TextBox1_Validated or by the
                 ' lookup. The time is passed as DateTimePicker1's long time string in the current
@@ -604,8 +608,9 @@ Public Class RangoPagoAguinaldoItau
                                        dtBanco.Rows(i)("INRREF") & dtBanco.Rows(i)("IFECCA") & dtBanco.Rows(i)("IHORCA") & _
                                        dtBanco.Rows(i)("IUSUCA") & vbNewLine)
                 Next
-                ' j and finals are both the last row index, so this loop runs exactly once.
-                Dim j As Integer = dtBanco.Rows.Count - 1
+                ' j and finals are both the last row index, so this loop runs exactly once when
+                ' there is at least one row, and not at all when there are none.
+                Dim j As Integer = Math.Max(dtBanco.Rows.Count - 1, 0)
                 Dim finals As Integer = dtBanco.Rows.Count() - 1
                 For i = j To finals Step 1
                     archivo.AppendText(dtBanco.Rows(i)("ITIREG") & dtBanco.Rows(i)("ITITRA") & dtBanco.Rows(i)("ICDSRV") & _
@@ -689,7 +694,8 @@ Public Class RangoPagoAguinaldoItau
                 Mensaje("No existe una moneda predeterminada")
             End If
         Catch ex As Exception
-
+            Mensaje(ex.Message)
+            Throw
         Finally
 
         End Try
@@ -714,7 +720,7 @@ Public Class RangoPagoAguinaldoItau
             End If
 
         Catch ex As Exception
-
+            Throw
         Finally
             dtcotizacion.Dispose()
         End Try
@@ -733,7 +739,11 @@ Public Class RangoPagoAguinaldoItau
                 CarpetaElegida = Selector.SelectedPath()
                 Selector.Dispose()
                 archivo.Clear()
-                MonedaPredeterminada()
+                Try
+                    MonedaPredeterminada()
+                Catch ex As Exception
+                    Exit Sub
+                End Try
 
                 dtBanco = informe.InfPagoAguinaldoTorvelixWeb(Fecha1.FechaCadena, Fecha1.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, _
                                                       AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, _
