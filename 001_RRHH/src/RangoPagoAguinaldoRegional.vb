@@ -425,7 +425,12 @@ Public Class RangoPagoAguinaldoRegional
         End If
 
         myds = New DataSet
-        MonedaPredeterminada()
+        Try
+            MonedaPredeterminada()
+        Catch ex As Exception
+            mensaje(ex.Message, popup)
+            Exit Sub
+        End Try
         myds = informe.InfControlPagoAguinaldoRegional(Fecha1.FechaCadena, Fecha3.FechaCadena, TextBox2.Text, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, SUELDO, TextBox1.Text, TextBox10.Text, 0, canDecimales, TextBox2.Tag, TextBox1.Tag, UsuCodigo, codmoneda, cotizacion1, cotizacion2)
         CreaObjetoExcel(myds, fname)
     End Sub
@@ -532,7 +537,7 @@ Public Class RangoPagoAguinaldoRegional
         If fd.ShowDialog = Windows.Forms.DialogResult.OK Then
             strPath = fd.SelectedPath
             nomFile = InputBox("Ingrese Nombre del Archivo", "Exportar a Excel")
-            If nomFile = "" Then nomFile = CStr(Date.Today) & Now.Month & CStr(Date.Today)
+            If nomFile = "" Then nomFile = Date.Today.ToString("ddMMyyyy") & Now.Month & Date.Today.ToString("ddMMyyyy")
             Dim archivoXls As String = IO.Path.Combine(strPath, nomFile & ".xls")
             infAguinaldo.ExportToDisk(CrystalDecisions.Shared.ExportFormatType.Excel, archivoXls)
 
@@ -540,7 +545,6 @@ Public Class RangoPagoAguinaldoRegional
             p.StartInfo.WorkingDirectory = strPath.Split(":")(0) & ":"
             p.StartInfo.FileName = archivoXls
             p.Start()
-            p.WaitForExit()
             p.Close()
         End If
     End Sub
@@ -570,7 +574,8 @@ Public Class RangoPagoAguinaldoRegional
             Else
                 mensaje("No existe una moneda predeterminada", popup)
             End If
-        Catch
+        Catch ex As Exception
+            Throw
         Finally
         End Try
 
@@ -587,6 +592,7 @@ Public Class RangoPagoAguinaldoRegional
                 mensaje("No existe una cotización cargada para la fecha " & Fecha1.Text & "", popup)
             End If
         Catch ex As Exception
+            Throw
         Finally
             dtMoneda.Dispose()
         End Try
