@@ -23,6 +23,7 @@ Public Class RangoPagoAguinaldoSudameris
 
     Dim i As Integer
     Dim codmoneda As Long
+    Dim errorMoneda As Boolean
     ''' <summary>
     ''' This keeps the colour names for _Closing to save, and repaints the gradient.
     ''' </summary>
@@ -567,7 +568,12 @@ Public Class RangoPagoAguinaldoSudameris
                 archivo.Clear()
                 'Me limpia los datos que encuentra
                 Call MonedaPredeterminada()
+                If errorMoneda Then Exit Sub
                 dtBanco = informe.InfPagoAguinaldoTorvelixSudameris(Fecha1.FechaCadena, Fecha1.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, TextBox1.Text, TextBox10.Text, TextBox1.Tag, canDecimales, UsuCodigo, codmoneda, cotizacion1, cotizacion2, salareyo, DateTimePicker1.Value.ToLongTimeString, TextBox2.Text, Label4.Text, TextBox2.Tag, CODEMPRESABANCO, CODCONTRATOEMPRESA, CODEMPRESABANCOOTROS)
+                If dtBanco.Rows.Count = 0 Then
+                    Mensaje("No existen datos para las fechas y el banco seleccionados", Nothing)
+                    Exit Sub
+                End If
                 Dim _documento As String = ""
                 For i = dtBanco.Rows.Count - 1 To dtBanco.Rows.Count - 1
                     ' The last row of dtBanco is the company header (debit side) and must be
@@ -640,10 +646,11 @@ Public Class RangoPagoAguinaldoSudameris
 
     ''' <summary>
     ''' This loads the highest-priority currency, then its decimals and rates. If no row is found,
-    ''' or if an exception is swallowed by the empty Catch, codmoneda and the rates keep the values
-    ''' from the previous run.
+    ''' codmoneda and the rates keep the values from the previous run. An exception is shown and
+    ''' sets errorMoneda.
     ''' </summary>
     Private Sub MonedaPredeterminada()
+        errorMoneda = False
         Try
             Dim dtmoneda As New DataTable
             dtmoneda = funcion.Predeterminado("CODMONEDA", "NUMMONEDA", "DESMONEDA", "MONEDA", EmpCodigo, "PRIORIDAD").Tables("Table")
@@ -654,8 +661,9 @@ Public Class RangoPagoAguinaldoSudameris
             Else
                 Mensaje("No existe una moneda predeterminada", Nothing)
             End If
-        Catch
-
+        Catch ex As Exception
+            errorMoneda = True
+            Mensaje("Error al cargar la moneda predeterminada: " & ex.Message, Nothing)
         Finally
         End Try
     End Sub
@@ -678,7 +686,8 @@ Public Class RangoPagoAguinaldoSudameris
                 Mensaje("No existe una cotización cargada para la fecha " + Me.Fecha1.Text, Nothing)
             End If
         Catch ex As Exception
-
+            errorMoneda = True
+            Mensaje("Error al cargar la cotización: " & ex.Message, Nothing)
         Finally
             dt.Dispose()
         End Try
@@ -702,6 +711,7 @@ Public Class RangoPagoAguinaldoSudameris
                 archivo.Clear()
                 'Me limpia los datos que encuentra
                 Call MonedaPredeterminada()
+                If errorMoneda Then Exit Sub
                 dtBanco = informe.InfPagoAguinaldoTorvelixWeb(Fecha1.FechaCadena, Fecha1.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, TextBox1.Text, TextBox10.Text, TextBox1.Tag, canDecimales, UsuCodigo, codmoneda, cotizacion1, cotizacion2, salareyo)
 
                 For i = 0 To dtBanco.Rows.Count - 1
