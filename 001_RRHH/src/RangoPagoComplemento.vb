@@ -361,7 +361,7 @@ Public Class RangoPagoComplemento
             Fecha3.Focus()
         End If
         If KeyAscii = 42 Then
-            Mensaje(Fecha1.Mensaje)
+            Mensaje(Fecha4.Mensaje)
         End If
     End Sub
 
@@ -371,7 +371,7 @@ Public Class RangoPagoComplemento
             TextBox3.Focus()
         End If
         If KeyAscii = 42 Then
-            Mensaje(Fecha2.Mensaje)
+            Mensaje(Fecha3.Mensaje)
         End If
     End Sub
 
@@ -666,6 +666,7 @@ Public Class RangoPagoComplemento
                 Mensaje("La Fecha desde debe ser del mismo mes y del mismo año que la Fecha hasta")
                 Fecha2.ResetText()
                 Fecha2.Focus()
+                Return False
             End If
         End If
 
@@ -747,9 +748,14 @@ Public Class RangoPagoComplemento
                 archivo.Clear()
 
                 ' This must run before the data call, because it sets codmoneda, canDecimales,
-                ' cotizacion1 and cotizacion2, which are passed in. If it fails, those fields keep
-                ' their earlier values.
-                MonedaPredeterminada()
+                ' cotizacion1 and cotizacion2, which are passed in. If it fails, no file is
+                ' written.
+                Try
+                    MonedaPredeterminada()
+                Catch ex As Exception
+                    Mensaje(ex.Message)
+                    Exit Sub
+                End Try
                 dtBanco = informe.InfPagoSalario(Fecha1.FechaCadena, Fecha2.FechaCadena, Me.Fecha3.FechaCadena, Me.Fecha4.FechaCadena, _
                 AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, _
                 VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, _
@@ -906,7 +912,7 @@ Public Class RangoPagoComplemento
         Try
             Dim dt As New DataTable
             ' The first row returned is taken as the default currency. Any exception in this
-            ' method is ignored.
+            ' method is passed on to the caller.
             dt = funcion.Predeterminado("CODMONEDA", "NUMMONEDA", "DESMONEDA", "MONEDA", EmpCodigo, "PRIORIDAD").Tables("Table")
             If dt.Rows.Count <> 0 Then
                 Me.codmoneda = dt.Rows(0).Item("CODMONEDA")
@@ -917,6 +923,7 @@ Public Class RangoPagoComplemento
             End If
 
         Catch
+            Throw
         Finally
         End Try
     End Sub
@@ -944,6 +951,7 @@ Public Class RangoPagoComplemento
                 Mensaje("No existe una cotización cargada para la fecha " + Me.Fecha1.Text)
             End If
         Catch ex
+            Throw
         Finally
             ' dt is disposed even when the lookup fails. In that case cotizacion1 and cotizacion2
             ' keep their earlier values.
@@ -975,7 +983,12 @@ Public Class RangoPagoComplemento
                 FOLDERBROWSER.Dispose()
                 archivo.Clear()
 
-                MonedaPredeterminada()
+                Try
+                    MonedaPredeterminada()
+                Catch ex As Exception
+                    Mensaje(ex.Message)
+                    Exit Sub
+                End Try
                 dtBanco = informe.InfPagoSalarioWeb(Fecha1.FechaCadena, Fecha2.FechaCadena, Me.Fecha3.FechaCadena, Me.Fecha4.FechaCadena, _
                 AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, _
                 VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, _
