@@ -209,7 +209,7 @@ Partial Public Class RangoPagoComplementoBancoFamiliar
             Fecha3.Focus()
         End If
         If tecla = 42 Then
-            Mensaje(Fecha1.Mensaje)
+            Mensaje(Fecha4.Mensaje)
         End If
     End Sub
 
@@ -219,7 +219,7 @@ Partial Public Class RangoPagoComplementoBancoFamiliar
             TextBox3.Focus()
         End If
         If tecla = 42 Then
-            Mensaje(Fecha2.Mensaje)
+            Mensaje(Fecha3.Mensaje)
         End If
     End Sub
 
@@ -272,7 +272,7 @@ Partial Public Class RangoPagoComplementoBancoFamiliar
     Private Sub Fecha1_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Fecha1.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
-                Fecha3.Focus()
+                TextBox8.Focus()
                 e.Handled = True
             Case Keys.Down
                 Fecha2.Focus()
