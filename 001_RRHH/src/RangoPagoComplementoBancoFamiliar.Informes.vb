@@ -40,8 +40,8 @@ Partial Public Class RangoPagoComplementoBancoFamiliar
 
                     ' The last row of dtBanco supplies the debit-side header fields, including
                     ' CANTREGISTROS, and is written first as a single header line. The bounds make
-                    ' this loop run exactly once.
-                    For i = dtBanco.Rows.Count - 1 To dtBanco.Rows.Count - 1
+                    ' this loop run exactly once, or not at all when there are no rows.
+                    For i = Math.Max(dtBanco.Rows.Count - 1, 0) To dtBanco.Rows.Count - 1
                         ' Fields are joined with no separators, so every position in the line
                         ' depends on the width and padding each column already has in the query
                         ' result. Changing one column's width shifts every field after it.
@@ -157,7 +157,7 @@ Partial Public Class RangoPagoComplementoBancoFamiliar
             Dim nombre As String
             nombre = InputBox("Ingrese Nombre del Archivo", "Exportar a Excel")
             If nombre = "" Then
-                nombre = Date.Today & DateAndTime.Now.Month & Date.Today
+                nombre = (Date.Today & DateAndTime.Now.Month & Date.Today).Replace("/", "")
             End If
             crystalReport.ExportToDisk(ExportFormatType.Excel, ruta & nombre & ".xls")
 
@@ -169,12 +169,15 @@ Partial Public Class RangoPagoComplementoBancoFamiliar
             d = ruta.Split(":")
             p.StartInfo.WorkingDirectory = d(0) & ":"
             p.StartInfo.FileName = ruta & nombre & ".xls"
-            ' The .xls file is opened through its shell association. WaitForExit keeps this form
-            ' blocked until that program closes.
-            p.Start()
-            p.WaitForExit()
+            ' The .xls file is opened through its shell association. When a new process is
+            ' started, WaitForExit keeps this form blocked until that program closes.
+            If p.Start() Then
+                p.WaitForExit()
+            End If
             p.Close()
         End If
+        crystalReport.Close()
+        crystalReport.Dispose()
     End Sub
 
     Private Sub MonedaPredeterminada()
@@ -190,7 +193,7 @@ Partial Public Class RangoPagoComplementoBancoFamiliar
                 Mensaje("No existe una moneda predeterminada")
             End If
         Catch ex As Exception
-
+            Throw
         Finally
 
         End Try
@@ -219,7 +222,7 @@ Partial Public Class RangoPagoComplementoBancoFamiliar
             End If
 
         Catch ex As Exception
-
+            Throw
         Finally
             dt.Dispose()
         End Try
