@@ -121,7 +121,7 @@ Partial Public Class RangoPagoComplementoBancoFamiliar
             objSheet.Range("A13", "A13").MergeCells = True
             objSheet.Range("A13", "A13").HorizontalAlignment = _
                                 Microsoft.Office.Interop.Excel.XlHAlign.xlHAlignCenter
-            objSheet.Range("A13:A13").BorderAround(8, Microsoft.Office.Interop.Excel.XlBorderWeight.xlThin)
+            objSheet.Range("A13:A13").BorderAround(Microsoft.Office.Interop.Excel.XlLineStyle.xlContinuous, Microsoft.Office.Interop.Excel.XlBorderWeight.xlThin)
 
             objSheet.Cells(13, 2) = "Nro. Documento"
             objSheet.Cells(13, 2).Font.Bold = True 'Propiedades de la Fuente
@@ -130,7 +130,7 @@ Partial Public Class RangoPagoComplementoBancoFamiliar
             objSheet.Range("B13", "B13").MergeCells = True
             objSheet.Range("B13", "B13").HorizontalAlignment = _
                                 Microsoft.Office.Interop.Excel.XlHAlign.xlHAlignCenter
-            objSheet.Range("B13:B13").BorderAround(8, Microsoft.Office.Interop.Excel.XlBorderWeight.xlThin)
+            objSheet.Range("B13:B13").BorderAround(Microsoft.Office.Interop.Excel.XlLineStyle.xlContinuous, Microsoft.Office.Interop.Excel.XlBorderWeight.xlThin)
 
             objSheet.Cells(13, 3) = "Nombre"
             objSheet.Cells(13, 3).Font.Bold = True 'Propiedades de la Fuente
@@ -139,7 +139,7 @@ Partial Public Class RangoPagoComplementoBancoFamiliar
 
             objSheet.Range("C13", "C13").HorizontalAlignment = _
                                 Microsoft.Office.Interop.Excel.XlHAlign.xlHAlignCenter
-            objSheet.Range("C13:C13").BorderAround(8, Microsoft.Office.Interop.Excel.XlBorderWeight.xlThin)
+            objSheet.Range("C13:C13").BorderAround(Microsoft.Office.Interop.Excel.XlLineStyle.xlContinuous, Microsoft.Office.Interop.Excel.XlBorderWeight.xlThin)
 
             objSheet.Cells(13, 4) = "Monto"
             objSheet.Cells(13, 4).Font.Bold = True 'Propiedades de la Fuente
@@ -148,7 +148,7 @@ Partial Public Class RangoPagoComplementoBancoFamiliar
 
             objSheet.Range("D13", "D13").HorizontalAlignment = _
                                 Microsoft.Office.Interop.Excel.XlHAlign.xlHAlignCenter
-            objSheet.Range("D13:D13").BorderAround(8, Microsoft.Office.Interop.Excel.XlBorderWeight.xlThin)
+            objSheet.Range("D13:D13").BorderAround(Microsoft.Office.Interop.Excel.XlLineStyle.xlContinuous, Microsoft.Office.Interop.Excel.XlBorderWeight.xlThin)
 
 
             objSheet.Cells(13, 5) = "Notas"
@@ -158,7 +158,7 @@ Partial Public Class RangoPagoComplementoBancoFamiliar
 
             objSheet.Range("E13", "E13").HorizontalAlignment = _
                                 Microsoft.Office.Interop.Excel.XlHAlign.xlHAlignCenter
-            objSheet.Range("E13:E13").BorderAround(8, Microsoft.Office.Interop.Excel.XlBorderWeight.xlThin)
+            objSheet.Range("E13:E13").BorderAround(Microsoft.Office.Interop.Excel.XlLineStyle.xlContinuous, Microsoft.Office.Interop.Excel.XlBorderWeight.xlThin)
 
             ' Every row gets the fixed document type "CI", including the last row in sorted order.
             objSheet.Cells(j, 1) = "CI"

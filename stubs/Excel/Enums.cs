@@ -23,6 +23,12 @@ namespace Microsoft.Office.Interop.Excel
         xlThin = 2
     }
 
+    /// <summary>Line style of a border drawn by Range.BorderAround.</summary>
+    public enum XlLineStyle
+    {
+        xlContinuous = 1
+    }
+
     /// <summary>Edge of a range; the program passes it as BorderAround's first argument.</summary>
     public enum XlBordersIndex
     {
