@@ -90,21 +90,21 @@ Partial Public Class RangoPagoComplementoBancoFamiliar
             Hoja.Cells(13, 1).Font.Name = "ARIAL"
             Hoja.Range("A13", "B13").MergeCells = True
             Hoja.Range("A13", "B13").HorizontalAlignment = Excel.XlHAlign.xlHAlignCenter
-            Hoja.Range("A13:B13").BorderAround(Excel.XlBordersIndex.xlEdgeTop, Excel.XlBorderWeight.xlThin)
+            Hoja.Range("A13:B13").BorderAround(Excel.XlLineStyle.xlContinuous, Excel.XlBorderWeight.xlThin)
 
             Hoja.Cells(13, 3) = "NOMBRE"
             Hoja.Cells(13, 3).Font.Bold = True
             Hoja.Cells(13, 3).Font.Size = 10
             Hoja.Cells(13, 3).Font.Name = "ARIAL"
             Hoja.Range("C13", "C13").HorizontalAlignment = Excel.XlHAlign.xlHAlignCenter
-            Hoja.Range("C13:C13").BorderAround(Excel.XlBordersIndex.xlEdgeTop, Excel.XlBorderWeight.xlThin)
+            Hoja.Range("C13:C13").BorderAround(Excel.XlLineStyle.xlContinuous, Excel.XlBorderWeight.xlThin)
 
             Hoja.Cells(13, 4) = "NROCUENTA"
             Hoja.Cells(13, 4).Font.Bold = True
             Hoja.Cells(13, 4).Font.Size = 10
             Hoja.Cells(13, 4).Font.Name = "ARIAL"
             Hoja.Range("D13", "D13").HorizontalAlignment = Excel.XlHAlign.xlHAlignCenter
-            Hoja.Range("D13:D13").BorderAround(Excel.XlBordersIndex.xlEdgeTop, Excel.XlBorderWeight.xlThin)
+            Hoja.Range("D13:D13").BorderAround(Excel.XlLineStyle.xlContinuous, Excel.XlBorderWeight.xlThin)
 
 
             Hoja.Cells(13, 5) = "GUARANIES"
@@ -112,7 +112,7 @@ Partial Public Class RangoPagoComplementoBancoFamiliar
             Hoja.Cells(13, 5).Font.Size = 10
             Hoja.Cells(13, 5).Font.Name = "ARIAL"
             Hoja.Range("E13", "E13").HorizontalAlignment = Excel.XlHAlign.xlHAlignCenter
-            Hoja.Range("E13:E13").BorderAround(Excel.XlBordersIndex.xlEdgeTop, Excel.XlBorderWeight.xlThin)
+            Hoja.Range("E13:E13").BorderAround(Excel.XlLineStyle.xlContinuous, Excel.XlBorderWeight.xlThin)
 
             ' i is a Long, so it is narrowed with CInt for the row indexer. Column A is the ID,
             ' merged with B to match the CI title above.
@@ -140,14 +140,14 @@ Partial Public Class RangoPagoComplementoBancoFamiliar
                 Hoja.Cells(fila, 5).Font.Bold = True
                 Hoja.Cells(fila, 5).Font.Size = 10
                 Hoja.Cells(fila, 5).Font.Name = "ARIAL"
-                Hoja.Range("E" & fila, "E" & fila).NumberFormat = "#.##0"
+                Hoja.Range("E" & fila, "E" & fila).NumberFormat = "#,##0"
 
                 Hoja.Cells(9, 2) = dsEx.Tables("detalle").DefaultView.Item(CInt(i)).Item("Numero3")
                 Hoja.Cells(9, 2).ColumnWidth = 10
                 Hoja.Cells(9, 2).Font.Bold = True
                 Hoja.Cells(9, 2).Font.Size = 10
                 Hoja.Cells(9, 2).Font.Name = "ARIAL"
-                Hoja.Range("B9", "B9").NumberFormat = "#.##0"
+                Hoja.Range("B9", "B9").NumberFormat = "#,##0"
 
                 Hoja.Cells(9, 3) = "  (Son Guaranies " & dsEx.Tables("detalle").DefaultView.Item(CInt(i)).Item("Campo3") & ")"
                 Hoja.Cells(9, 3).Font.Bold = True
@@ -158,7 +158,7 @@ Partial Public Class RangoPagoComplementoBancoFamiliar
                 Hoja.Cells(fila, 5) = dsEx.Tables("detalle").DefaultView.Item(CInt(i)).Item("Numero3")
                 Hoja.Cells(fila, 5).Font.Size = 10
                 Hoja.Cells(fila, 5).Font.Name = "ARIAL"
-                Hoja.Range("E" & fila, "E" & fila).NumberFormat = "#.##0"
+                Hoja.Range("E" & fila, "E" & fila).NumberFormat = "#,##0"
 
             End If
 
