@@ -98,14 +98,14 @@ Partial Public Class RangoPagoComplementoBancoFamiliar
             ' The CI heading spans A:B to match the detail rows, which merge A:B as well.
             hoja.Range("A13", "B13").MergeCells = True
             hoja.Range("A13", "B13").HorizontalAlignment = -4108
-            hoja.Range("A13:B13").BorderAround(XlBordersIndex.xlEdgeTop, XlBorderWeight.xlThin, XlColorIndex.xlColorIndexAutomatic, 1)
+            hoja.Range("A13:B13").BorderAround(XlLineStyle.xlContinuous, XlBorderWeight.xlThin, XlColorIndex.xlColorIndexAutomatic, 1)
 
             hoja.Cells(13, 3) = "NOMBRE"
             hoja.Cells(13, 3).Font.Bold = True
             hoja.Cells(13, 3).Font.Size = 10
             hoja.Cells(13, 3).Font.Name = "ARIAL"
             hoja.Range("C13", "C13").HorizontalAlignment = -4108
-            hoja.Range("C13:C13").BorderAround(XlBordersIndex.xlEdgeTop, XlBorderWeight.xlThin, XlColorIndex.xlColorIndexAutomatic, 1)
+            hoja.Range("C13:C13").BorderAround(XlLineStyle.xlContinuous, XlBorderWeight.xlThin, XlColorIndex.xlColorIndexAutomatic, 1)
 
 
             hoja.Cells(13, 4) = "NROCUENTA"
@@ -113,14 +113,14 @@ Partial Public Class RangoPagoComplementoBancoFamiliar
             hoja.Cells(13, 4).Font.Size = 10
             hoja.Cells(13, 4).Font.Name = "ARIAL"
             hoja.Range("D13", "D13").HorizontalAlignment = -4108
-            hoja.Range("D13:D13").BorderAround(XlBordersIndex.xlEdgeTop, XlBorderWeight.xlThin, XlColorIndex.xlColorIndexAutomatic, 1)
+            hoja.Range("D13:D13").BorderAround(XlLineStyle.xlContinuous, XlBorderWeight.xlThin, XlColorIndex.xlColorIndexAutomatic, 1)
 
             hoja.Cells(13, 5) = "GUARANIES"
             hoja.Cells(13, 5).Font.Bold = True
             hoja.Cells(13, 5).Font.Size = 10
             hoja.Cells(13, 5).Font.Name = "ARIAL"
             hoja.Range("E13", "E13").HorizontalAlignment = -4108
-            hoja.Range("E13:E13").BorderAround(XlBordersIndex.xlEdgeTop, XlBorderWeight.xlThin, XlColorIndex.xlColorIndexAutomatic, 1)
+            hoja.Range("E13:E13").BorderAround(XlLineStyle.xlContinuous, XlBorderWeight.xlThin, XlColorIndex.xlColorIndexAutomatic, 1)
 
             'PARA EL DETALLE
 
@@ -153,7 +153,7 @@ Partial Public Class RangoPagoComplementoBancoFamiliar
                 hoja.Cells(nLinea, 5).Font.Bold = True
                 hoja.Cells(nLinea, 5).Font.Size = 10
                 hoja.Cells(nLinea, 5).Font.Name = "ARIAL"
-                hoja.Range("E" & nLinea, "E" & nLinea).NumberFormat = "#.##0"
+                hoja.Range("E" & nLinea, "E" & nLinea).NumberFormat = "#,##0"
 
 
                 hoja.Cells(9, 2) = dsEx.Tables("detalle").DefaultView.Item(nCont).Item("Numero3")
@@ -161,7 +161,7 @@ Partial Public Class RangoPagoComplementoBancoFamiliar
                 hoja.Cells(9, 2).Font.Bold = True
                 hoja.Cells(9, 2).Font.Size = 10
                 hoja.Cells(9, 2).Font.Name = "ARIAL"
-                hoja.Range("B9", "B9").NumberFormat = "#.##0"
+                hoja.Range("B9", "B9").NumberFormat = "#,##0"
 
 
                 hoja.Cells(9, 3) = "  (Son Guaranies " & dsEx.Tables("detalle").DefaultView.Item(nCont).Item("Campo3") & ")"
@@ -175,7 +175,7 @@ Partial Public Class RangoPagoComplementoBancoFamiliar
 
                 hoja.Cells(nLinea, 5).Font.Size = 10
                 hoja.Cells(nLinea, 5).Font.Name = "ARIAL"
-                hoja.Range("E" & nLinea, "E" & nLinea).NumberFormat = "#.##0"
+                hoja.Range("E" & nLinea, "E" & nLinea).NumberFormat = "#,##0"
 
             End If
 
