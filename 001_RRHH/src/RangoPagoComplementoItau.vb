@@ -453,7 +453,7 @@ Public Class RangoPagoComplementoItau
         End If
 
         If c = 42 Then
-            Mensaje(Fecha1.Mensaje)
+            Mensaje(Fecha4.Mensaje)
         End If
 
     End Sub
@@ -468,7 +468,7 @@ Public Class RangoPagoComplementoItau
         End If
 
         If c = 42 Then
-            Mensaje(Fecha2.Mensaje)
+            Mensaje(Fecha3.Mensaje)
         End If
 
     End Sub
@@ -966,7 +966,7 @@ Public Class RangoPagoComplementoItau
     End Sub
     ''' <summary>
     ''' Loads the default currency and then its decimals and exchange rates. Any exception is
-    ''' swallowed, which leaves codmoneda and the rates as they were.
+    ''' passed on to the caller, so the export does not go on with codmoneda and the rates as they were.
     ''' </summary>
     Private Sub MonedaPredeterminada()
         Try
@@ -980,6 +980,7 @@ Public Class RangoPagoComplementoItau
                 Mensaje("No existe una moneda predeterminada")
             End If
         Catch
+            Throw
         End Try
 
     End Sub
@@ -1017,7 +1018,7 @@ Public Class RangoPagoComplementoItau
             End If
 
         Catch ex As Exception
-
+            Throw
         Finally
             dt.Dispose()
         End Try
