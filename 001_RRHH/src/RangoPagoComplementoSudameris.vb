@@ -421,7 +421,7 @@ Public Class RangoPagoComplementoSudameris
         End If
 
         If Keyascii = 42 Then
-            Mensaje(Fecha1.Mensaje)
+            Mensaje(Fecha4.Mensaje)
 
 
         End If
@@ -436,7 +436,7 @@ Public Class RangoPagoComplementoSudameris
         End If
 
         If Keyascii = 42 Then
-            Mensaje(Fecha2.Mensaje)
+            Mensaje(Fecha3.Mensaje)
 
 
         End If
@@ -751,6 +751,7 @@ Public Class RangoPagoComplementoSudameris
                 Mensaje(MensajeProceso)
                 Fecha2.ResetText()
                 Fecha2.Focus()
+                Return False
             End If
         End If
         If Fecha2.FechaDate < Fecha1.FechaDate Then
