@@ -365,7 +365,7 @@ Public Class RangoPagoSalario
         End If
 
         If caracter = 42 Then
-            Mensaje(Fecha1.Mensaje)
+            Mensaje(Fecha4.Mensaje)
         End If
     End Sub
     Private Sub Fecha3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Fecha3.KeyPress
@@ -717,7 +717,12 @@ Public Class RangoPagoSalario
                     ruta = saveFileDialog1.SelectedPath
                     saveFileDialog1.Dispose()
                     archivo.Clear()
-                    Call MonedaPredeterminada()
+                    Try
+                        Call MonedaPredeterminada()
+                    Catch ex As Exception
+                        Mensaje(ex.Message)
+                        Exit Sub
+                    End Try
                     dtBanco = informe.InfPagoSalario(Fecha1.FechaCadena, Fecha2.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, _
                                                             AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, _
                                                             VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, _
@@ -859,7 +864,7 @@ Public Class RangoPagoSalario
             archivoRuta = InputBox("Ingrese Nombre del Archivo", "Exportar a Excel")
 
             If archivoRuta = "" Then
-                archivoRuta = Date.Today & Now.Month & Date.Today
+                archivoRuta = Date.Today.ToString("ddMMyyyy") & Now.Month & Date.Today.ToString("ddMMyyyy")
             End If
 
             informeRecibo.ExportToDisk(CrystalDecisions.[Shared].ExportFormatType.Excel, ruta + archivoRuta + ".xls")
@@ -874,7 +879,6 @@ Public Class RangoPagoSalario
             Proceso.StartInfo.FileName = ruta + archivoRuta + ".xls"
 
             Proceso.Start()
-            Proceso.WaitForExit()
             Proceso.Close()
         End If
     End Sub
@@ -895,7 +899,8 @@ Public Class RangoPagoSalario
             Else
                 Mensaje("No existe una moneda predeterminada")
             End If
-        Catch
+        Catch ex As Exception
+            Throw
         Finally
         End Try
     End Sub
@@ -920,7 +925,7 @@ Public Class RangoPagoSalario
                 Mensaje("No existe una cotización cargada para la fecha " + Fecha1.Text)
             End If
         Catch ex As Exception
-
+            Throw
         Finally
             dt.Dispose()
         End Try
@@ -952,7 +957,12 @@ Public Class RangoPagoSalario
                     ruta = saveFileDialog1.SelectedPath
                     saveFileDialog1.Dispose()
                     archivo.Clear()
-                    Call MonedaPredeterminada()
+                    Try
+                        Call MonedaPredeterminada()
+                    Catch ex As Exception
+                        Mensaje(ex.Message)
+                        Exit Sub
+                    End Try
 
                     dtBanco = informe.InfPagoSalarioWeb(Fecha1.FechaCadena, Fecha2.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, _
                                                                     AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, _
