@@ -232,7 +232,12 @@ Public Class RangoPagoSalarioITAU
     End Sub
     Private Sub cmdcontrol_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdcontrol.Click
         If Validaciones() Then
-            Call MonedaPredeterminada()
+            Try
+                Call MonedaPredeterminada()
+            Catch ex As Exception
+                Mensaje(ex.Message)
+                Exit Sub
+            End Try
             Me.Refresh()
             ' Only tipo 0 shows the report; tipo 1 does nothing here.
             If tipo = 0 Then
@@ -332,7 +337,7 @@ Public Class RangoPagoSalarioITAU
             Fecha3.Focus()
         End If
         If teclapres = 42 Then
-            Mensaje(Fecha1.Mensaje)
+            Mensaje(Fecha4.Mensaje)
         End If
     End Sub
     Private Sub Fecha3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Fecha3.KeyPress
@@ -341,7 +346,7 @@ Public Class RangoPagoSalarioITAU
             cmdbanco.Focus()
         End If
         If teclapres = 42 Then
-            Mensaje(Fecha2.Mensaje)
+            Mensaje(Fecha3.Mensaje)
         End If
     End Sub
     Private Sub Fecha1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Fecha1.KeyDown
@@ -472,6 +477,7 @@ Public Class RangoPagoSalarioITAU
                                 Mensaje("La Fecha desde debe ser del mismo mes y del mismo año que la Fecha hasta")
                                 Me.Fecha2.ResetText()
                                 Fecha2.Focus()
+                                Return False
                             End If
                         End If
                         If Fecha2.FechaDate < Fecha1.FechaDate Then
@@ -558,8 +564,17 @@ Public Class RangoPagoSalarioITAU
                 ' archivo is a form field that is kept between exports, so it is emptied first;
                 ' otherwise a second export would repeat the earlier lines.
                 archivo.Clear()
-                MonedaPredeterminada()
+                Try
+                    MonedaPredeterminada()
+                Catch ex As Exception
+                    Mensaje(ex.Message)
+                    Exit Sub
+                End Try
                 dtBanco = informe.InfPagoSalarioItau22(Fecha1.FechaCadena, Fecha2.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, TextBox1.Text, TextBox10.Text, TextBox1.Tag, CDec(cantidadDias), canDecimales, codmoneda, cotizacion1, cotizacion2, UsuCodigo, condicion, 1, DateTimePicker1.Value.ToLongTimeString, Me.TextBox2.Text, Me.TextBox5.Text, Label7.Text, Label11.Text, Me.TextBox2.Tag, Me.TextBox5.Tag, CODEMPRESABANCO, CODCONTRATOEMPRESA, CODEMPRESABANCOOTROS, TIPOPAGASTO)
+                If dtBanco.Rows.Count = 0 Then
+                    Mensaje("No existen datos para exportar")
+                    Exit Sub
+                End If
                 ' Each row becomes one line of the file. The 22 columns are joined with no
                 ' separator, so any field widths or padding the bank's layout needs must already
                 ' be in the column values.
@@ -656,8 +671,8 @@ Public Class RangoPagoSalarioITAU
 #Region "CLASS"
     ''' <summary>
     ''' Takes the first row returned as the default currency, then loads its decimals and exchange
-    ''' rates. Any exception is swallowed, so codmoneda, cotizacion1 and cotizacion2 keep whatever
-    ''' an earlier call left in them.
+    ''' rates. Any exception is passed on to the caller, so no file is written with codmoneda,
+    ''' cotizacion1 and cotizacion2 as an earlier call left them.
     ''' </summary>
     Private Sub MonedaPredeterminada()
         Dim dt As New DataTable
@@ -671,6 +686,7 @@ Public Class RangoPagoSalarioITAU
                 Mensaje("No existe una moneda predeterminada")
             End If
         Catch
+            Throw
         Finally
         End Try
     End Sub
@@ -697,9 +713,9 @@ Public Class RangoPagoSalarioITAU
                 Mensaje("No existe una cotización cargada para la fecha " & Fecha1.Text & "")
             End If
         Catch ex As Exception
+            Throw
         Finally
-            ' This runs whether or not the lookup succeeded; an exception leaves both rates
-            ' unchanged.
+            ' This runs whether or not the lookup succeeded.
             dt.Dispose()
         End Try
     End Sub
