@@ -16,6 +16,7 @@ Public Class RangoPagoSalarioIXBEVO
     Dim codmoneda As Long
     Dim cotizacion1, cotizacion2 As String
     Dim SentGenerar As New MireVia.Generacion
+    Dim errorMoneda As Boolean
 
     Public Sub New()
         MyBase.New()
@@ -170,6 +171,7 @@ Public Class RangoPagoSalarioIXBEVO
         ban = Validaciones()
         If ban Then
             Call MonedaPredeterminada()
+            If errorMoneda Then Exit Sub
             Call VerificacionIPS()
             Me.Refresh()
             If tipo = 0 Then
@@ -286,7 +288,7 @@ Public Class RangoPagoSalarioIXBEVO
             Fecha3.Focus()
         End If
         If KeyAscii = 42 Then
-            mensaje = Fecha1.Mensaje
+            mensaje = Fecha4.Mensaje
             Principal.mensaje(mensaje)
         End If
     End Sub
@@ -298,7 +300,7 @@ Public Class RangoPagoSalarioIXBEVO
             cmdbanco.Focus()
         End If
         If KeyAscii = 42 Then
-            mensaje = Fecha2.Mensaje
+            mensaje = Fecha3.Mensaje
             Principal.mensaje(mensaje)
         End If
     End Sub
@@ -419,6 +421,7 @@ Public Class RangoPagoSalarioIXBEVO
                 Call Principal.mensaje(mensaje)
                 Fecha2.ResetText()
                 Fecha2.Focus()
+                Return False
             End If
         End If
 
@@ -504,6 +507,7 @@ Public Class RangoPagoSalarioIXBEVO
         Dim fechaAux As Date = CDate(Fecha2.FechaCadena)
         Dim ar As System.Windows.Forms.FolderBrowserDialog
         Call MonedaCotizacion()
+        If errorMoneda Then Exit Sub
         Dim canDias As String
         canDias = ""
         canDias = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = MONTH('" & Fecha2.FechaCadena & "') AND ANUAL", fechaAux.Year, EmpCodigo)
@@ -542,6 +546,7 @@ Public Class RangoPagoSalarioIXBEVO
         Dim fechaAux As Date = CDate(Fecha2.FechaCadena)
         Dim ar As System.Windows.Forms.FolderBrowserDialog
         Call MonedaCotizacion()
+        If errorMoneda Then Exit Sub
         Dim canDias As String
         canDias = ""
         canDias = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = MONTH('" & Fecha2.FechaCadena & "') AND ANUAL", fechaAux.Year, EmpCodigo)
@@ -734,7 +739,7 @@ Public Class RangoPagoSalarioIXBEVO
             If Not rutaCompleta.EndsWith("\") Then rutaCompleta = rutaCompleta & "\"
             resp = InputBox("Ingrese Nombre del Archivo", "Exportar a Excel")
             If resp = "" Then
-                nomArchivo = Now.Today & Now.Month & Now.Today
+                nomArchivo = Now.Today.ToString("ddMMyyyy") & Now.Month & Now.Today.ToString("ddMMyyyy")
             Else
                 nomArchivo = resp
             End If
@@ -765,6 +770,7 @@ Public Class RangoPagoSalarioIXBEVO
 
     Private Sub MonedaPredeterminada()
         Try
+            errorMoneda = False
             Dim dtt As New DataTable
             dtt = funcion.Predeterminado("CODMONEDA", "NUMMONEDA", "DESMONEDA", "MONEDA", EmpCodigo, "PRIORIDAD").Tables("Table")
             If dtt.Rows.Count <> 0 Then
@@ -775,7 +781,9 @@ Public Class RangoPagoSalarioIXBEVO
                 Dim mensaje As String = "No existe una moneda predeterminada"
                 Call Principal.mensaje(mensaje)
             End If
-        Catch
+        Catch ex As Exception
+            errorMoneda = True
+            Call Principal.mensaje(ex.Message)
         Finally
 
         End Try
@@ -790,6 +798,7 @@ Public Class RangoPagoSalarioIXBEVO
     Private Sub MonedaCotizacion()
         Dim dtt As New DataTable
         Try
+            errorMoneda = False
             dtt = funcion.Moneda_Cotizacion(EmpCodigo, codmoneda, Fecha2.FechaCadena).Tables("Table")
             If dtt.Rows.Count <> 0 Then
                 cotizacion1 = CDec(dtt.Rows(0).Item("COTIZACION1VENTA"))
@@ -799,6 +808,8 @@ Public Class RangoPagoSalarioIXBEVO
                 Call Principal.mensaje(mensaje)
             End If
         Catch ex As Exception
+            errorMoneda = True
+            Call Principal.mensaje(ex.Message)
         Finally
             dtt.Dispose()
         End Try
