@@ -183,7 +183,12 @@ Public Class RangoPagoSalarioRegional
         If Validaciones() = True Then
             ' Currency, decimals and exchange rate are loaded here because InformeExcel passes
             ' them straight to the query.
-            MonedaPredeterminada()
+            Try
+                MonedaPredeterminada()
+            Catch ex As Exception
+                mensaje(ex.Message)
+                Exit Sub
+            End Try
             Me.Refresh()
             InformeExcel()
         End If
@@ -331,7 +336,7 @@ Public Class RangoPagoSalarioRegional
         tecla = Asc(e.KeyChar)
         If tecla = 13 Then Fecha3.Focus()
         If tecla = 42 Then
-            mensaje(Fecha1.Mensaje)
+            mensaje(Fecha4.Mensaje)
         End If
     End Sub
     Private Sub Fecha3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Fecha3.KeyPress
@@ -339,7 +344,7 @@ Public Class RangoPagoSalarioRegional
         tecla = Asc(e.KeyChar)
         If tecla = 13 Then cmdGenerar.Focus()
         If tecla = 42 Then
-            mensaje(Fecha2.Mensaje)
+            mensaje(Fecha3.Mensaje)
         End If
     End Sub
     ''' <summary>
@@ -478,6 +483,7 @@ Public Class RangoPagoSalarioRegional
                 mensaje("La Fecha desde debe ser del mismo mes y del mismo año que la Fecha hasta")
                 Fecha2.ResetText()
                 Fecha2.Focus()
+                Return False
             End If
         End If
 
@@ -533,7 +539,12 @@ Public Class RangoPagoSalarioRegional
                 archivo.Clear()
                 ' This must run before the query, because it sets codmoneda, canDecimales,
                 ' cotizacion1 and cotizacion2, which are passed as arguments.
-                MonedaPredeterminada()
+                Try
+                    MonedaPredeterminada()
+                Catch ex As Exception
+                    mensaje(ex.Message)
+                    Exit Sub
+                End Try
                 dtBanco = informe.InfPagoSalario(Me.Fecha1.FechaCadena, Me.Fecha2.FechaCadena, Me.Fecha3.FechaCadena, Me.Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, Me.TextBox1.Text, Me.TextBox10.Text, Me.TextBox1.Tag, cant, canDecimales, codmoneda, cotizacion1, cotizacion2, UsuCodigo)
 
                 'Recorremos el dataTable obteniendo el resultado que tendra la primera linea
@@ -644,14 +655,14 @@ Public Class RangoPagoSalarioRegional
                     Nombre = Date.Today & Now.Month & Date.Today
                 End If
 
-                reporte2.ExportToDisk(ExportFormatType.Excel, rutaDestino & Nombre & ".xls")
+                reporte2.ExportToDisk(ExportFormatType.Excel, Path.Combine(rutaDestino, Nombre & ".xls"))
 
                 Dim processz As New Process
                 Dim ruta() As String = rutaDestino.Split(":")
                 ' The working directory is the drive of the chosen folder, taken from the text
                 ' before ':'.
                 processz.StartInfo.WorkingDirectory = ruta(0) & ":"
-                processz.StartInfo.FileName = rutaDestino & Nombre & ".xls"
+                processz.StartInfo.FileName = Path.Combine(rutaDestino, Nombre & ".xls")
                 processz.Start()
                 ' The form waits here until the program that opened the exported file exits.
                 processz.WaitForExit()
@@ -691,7 +702,8 @@ Public Class RangoPagoSalarioRegional
                 mensaje("No existe una moneda predeterminada")
             End If
 
-        Catch
+        Catch ex As Exception
+            Throw
         Finally
         End Try
 
@@ -720,6 +732,7 @@ Public Class RangoPagoSalarioRegional
                 mensaje("No existe una cotización cargada para la fecha " & Me.Fecha1.Text & "")
             End If
         Catch ex As Exception
+            Throw
         Finally
             dtLocal.Dispose()
         End Try
