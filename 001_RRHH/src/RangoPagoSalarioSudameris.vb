@@ -352,7 +352,7 @@ Public Class RangoPagoSalarioSudameris
             Fecha3.Focus()
         End If
         If tecla = 42 Then
-            Principal.Mensaje(Fecha1.Mensaje(), Nothing)
+            Principal.Mensaje(Fecha4.Mensaje(), Nothing)
         End If
     End Sub
 
@@ -363,7 +363,7 @@ Public Class RangoPagoSalarioSudameris
             DateTimePicker1.Focus()
         End If
         If tecla = 42 Then
-            Principal.Mensaje(Fecha2.Mensaje(), Nothing)
+            Principal.Mensaje(Fecha3.Mensaje(), Nothing)
         End If
     End Sub
 
@@ -642,6 +642,7 @@ Public Class RangoPagoSalarioSudameris
                 Principal.Mensaje("La Fecha desde debe ser del mismo mes y del mismo año que la Fecha hasta", Nothing)
                 Fecha2.ResetText()
                 Fecha2.Focus()
+                Return False
             End If
         End If
         ' An equal Desde and Hasta passes; only Hasta earlier than Desde is rejected.
@@ -730,7 +731,12 @@ Public Class RangoPagoSalarioSudameris
                 ' This fills codmoneda, canDecimales, cotizacion1 and cotizacion2, which the query
                 ' below receives. With no default currency or rate it only shows a message, the
                 ' fields keep their earlier values, and the export goes on.
-                MonedaPredeterminada()
+                Try
+                    MonedaPredeterminada()
+                Catch ex As Exception
+                    Principal.Mensaje(ex.Message, Nothing)
+                    Exit Sub
+                End Try
                 dtBanco = informe.InfPagoSalarioSUDAMERIS(Fecha1.FechaCadena, Fecha2.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, _
      VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, CStr(HORASLABORALES), HORASLABORALES, CStr(DIASLABORALES), INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, TextBox1.Text, TextBox10.Text, TextBox1.Tag, importe, canDecimales, codmoneda, cotizacion1, cotizacion2, UsuCodigo, condicion, 1, DateTimePicker1.Value.ToLongTimeString(), TextBox2.Text, TextBox5.Text, Label7.Text, Label11.Text, TextBox2.Tag, TextBox5.Tag, CODEMPRESABANCO, CODCONTRATOEMPRESA, CODEMPRESABANCOOTROS)
 
@@ -895,8 +901,8 @@ Public Class RangoPagoSalarioSudameris
         End If
     End Sub
     ''' <summary>
-    ''' Takes the first row returned as the default currency. Any error is swallowed and leaves
-    ''' codmoneda and the rates as they were.
+    ''' Takes the first row returned as the default currency. Any error is passed on to the
+    ''' caller.
     ''' </summary>
     Private Sub MonedaPredeterminada()
         Dim dt As New DataTable
@@ -913,7 +919,7 @@ Public Class RangoPagoSalarioSudameris
                 Principal.Mensaje("No existe una moneda predeterminada", Nothing)
             End If
         Catch
-
+            Throw
         Finally
         End Try
 
@@ -933,7 +939,7 @@ Public Class RangoPagoSalarioSudameris
 
     ''' <summary>
     ''' Loads the sale rates of codmoneda for Fecha2. The message quotes Fecha1 although the lookup
-    ''' uses Fecha2. Errors are swallowed and dt is always disposed.
+    ''' uses Fecha2. Errors are passed on and dt is always disposed.
     ''' </summary>
     Private Sub MonedaCotizacion()
         Dim dt As New DataTable
@@ -951,7 +957,7 @@ Public Class RangoPagoSalarioSudameris
                 Principal.Mensaje("No existe una cotización cargada para la fecha " & Fecha1.Text, Nothing)
             End If
         Catch ex As Exception
-
+            Throw
         Finally
             dt.Dispose()
         End Try
@@ -983,7 +989,12 @@ Public Class RangoPagoSalarioSudameris
                 fid.Dispose()
 
                 archivo.Clear()
-                MonedaPredeterminada()
+                Try
+                    MonedaPredeterminada()
+                Catch ex As Exception
+                    Principal.Mensaje(ex.Message, Nothing)
+                    Exit Sub
+                End Try
                 dtBanco = informe.InfPagoSalarioWeb(Fecha1.FechaCadena, Fecha2.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, _
     VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, CStr(HORASLABORALES), HORASLABORALES, CStr(DIASLABORALES), INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, TextBox1.Text, TextBox10.Text, TextBox1.Tag, importe, canDecimales, codmoneda, cotizacion1, cotizacion2, UsuCodigo, condicion, 1)
                 ' Web payment line layout:
