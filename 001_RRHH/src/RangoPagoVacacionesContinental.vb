@@ -19,6 +19,7 @@ Public Class RangoPagoVacacionesContinental
     ''' </summary>
     Dim i As Integer
     Dim codmoneda As Long
+    Dim monedaError As Boolean
     Dim cotizacion1 As String
     Dim cotizacion2 As String
     Dim row As DataRow
@@ -509,8 +510,8 @@ Public Class RangoPagoVacacionesContinental
             Call mensaje("La fecha de Acreditación debe ser mayor o igual a la Fecha de Proceso", Nothing)
             Fecha3.Focus()
             Return False
-        ElseIf TextBox2.Text > TextBox3.Text Then
-            Call mensaje("La fecha desde no puedo ser mayor al hasta", Nothing)
+        ElseIf TextBox2.Text <> "" AndAlso TextBox3.Text <> "" AndAlso TextBox2.Text > TextBox3.Text Then
+            Call mensaje("El empleado desde no puede ser mayor al hasta", Nothing)
             TextBox2.Focus()
             Return False
         Else
@@ -579,6 +580,7 @@ Public Class RangoPagoVacacionesContinental
                 archivo.Clear()
 
                 Call MonedaPredeterminada()
+                If monedaError Then Exit Sub
 
                 dtBanco = informe.InfPagoAdelantoContinental(Fecha1.FechaCadena, Fecha1.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, TextBox2.Text, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, CStr(HORASLABORALES), HORASLABORALES, CStr(DIASLABORALES), INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, TextBox1.Text, TextBox10.Text, CLng(TextBox1.Tag), CLng(TextBox2.Tag), canDecimales, UsuCodigo, codmoneda, cotizacion1, cotizacion2, condicion)
 
@@ -630,9 +632,10 @@ Public Class RangoPagoVacacionesContinental
 
     ''' <summary>
     ''' Takes the first row ordered by PRIORIDAD as the default currency. Any exception is
-    ''' swallowed, leaving the fields as they were.
+    ''' reported and sets monedaError, so the export does not go on.
     ''' </summary>
     Private Sub MonedaPredeterminada()
+        monedaError = False
         Try
             Dim dt As New DataTable
             dt = funcion.Predeterminado("CODMONEDA", "NUMMONEDA", "DESMONEDA", "MONEDA", EmpCodigo, "PRIORIDAD").Tables("Table")
@@ -643,7 +646,9 @@ Public Class RangoPagoVacacionesContinental
             Else
                 Call mensaje("No existe una moneda predeterminada", Nothing)
             End If
-        Catch
+        Catch ex As Exception
+            monedaError = True
+            Call mensaje("No se pudo obtener la moneda predeterminada o su cotización: " & ex.Message, Nothing)
         Finally
 
         End Try
@@ -665,6 +670,7 @@ Public Class RangoPagoVacacionesContinental
                 Call mensaje("No existe una cotización cargada para la fecha " & Fecha1.Text & "", Nothing)
             End If
         Catch ex As Exception
+            Throw
         Finally
             dt.Dispose()
         End Try
@@ -703,6 +709,7 @@ Public Class RangoPagoVacacionesContinental
                 ' receives. It must run first. With no default currency or no rate, the fields
                 ' keep whatever they held before.
                 Call MonedaPredeterminada()
+                If monedaError Then Exit Sub
 
                 dtBanco = informe.InfPagoVacacionesContinental(Fecha1.FechaCadena, Fecha2.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, TextBox2.Text, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, CStr(HORASLABORALES), HORASLABORALES, CStr(DIASLABORALES), INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, TextBox1.Text, TextBox10.Text, CStr(TextBox1.Tag), CLng(TextBox2.Tag), canDecimales, UsuCodigo, codmoneda, cotizacion1, cotizacion2, PAGOVACACIONES, condicion)
 
