@@ -34,6 +34,7 @@ Public Class RangoPagoVacacionesIXBEVO
     Dim cotizacion2 As String
 
     Dim SentGenerar As New MireVia.Generacion
+    Dim datosMonedaOk As Boolean
 
 #Region " Windows Form Designer generated code "
 
@@ -182,7 +183,7 @@ Public Class RangoPagoVacacionesIXBEVO
             TextBox4.ReadOnly = False
         Else
             TextBox4.ReadOnly = True
-            TextBox4.Tag = AGUINALDO
+            TextBox4.Tag = PAGOVACACIONES
             TextBox4.Text = funcion.Descripcion_Tabla("NUMTIPOMOV", "TIPOMOVIMIENTOSUELDO", "CODTIPOMOV", CStr(PAGOVACACIONES), EmpCodigo)
             Label11.Text = funcion.Descripcion_Tabla("DESTIPOMOV", "TIPOMOVIMIENTOSUELDO", "CODTIPOMOV", CStr(PAGOVACACIONES), EmpCodigo)
         End If
@@ -238,6 +239,7 @@ Public Class RangoPagoVacacionesIXBEVO
     Private Sub cmdcontrol_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdcontrol.Click
         If Validaciones() = True Then
             Call MonedaPredeterminada()
+            If Not datosMonedaOk Then Exit Sub
             Call VerificacionIPS()
             Me.Refresh()
             If tipo = 0 Then Call infControlPagoSueldo() Else Call ExportarExcelDetalle()
@@ -603,7 +605,9 @@ Public Class RangoPagoVacacionesIXBEVO
     ''' keeps the value MonedaCotizacion loaded.
     ''' </summary>
     Private Sub InformeExcel()
+        datosMonedaOk = True
         Call MonedaCotizacion()
+        If Not datosMonedaOk Then Exit Sub
         Dim dlg As FolderBrowserDialog
         Dim dir As String
         Dim ds As DataSet
@@ -863,11 +867,12 @@ Public Class RangoPagoVacacionesIXBEVO
     End Sub
 
     ''' <summary>
-    ''' The first row returned is taken as the default currency. Any error is swallowed, and
-    ''' codmoneda keeps its previous value.
+    ''' The first row returned is taken as the default currency. Any error is reported and marks
+    ''' the currency data as not loaded.
     ''' </summary>
     Private Sub MonedaPredeterminada()
         Try
+            datosMonedaOk = True
             Dim tablaMon As New DataTable
             tablaMon = funcion.Predeterminado("CODMONEDA", "NUMMONEDA", "DESMONEDA", "MONEDA", EmpCodigo, "PRIORIDAD").Tables("Table")
 
@@ -878,7 +883,9 @@ Public Class RangoPagoVacacionesIXBEVO
             Else
                 Call mensaje("No existe una moneda predeterminada", Nothing)
             End If
-        Catch
+        Catch ex As Exception
+            datosMonedaOk = False
+            Call mensaje(ex.Message, Nothing)
         Finally
         End Try
     End Sub
@@ -899,7 +906,7 @@ Public Class RangoPagoVacacionesIXBEVO
 
     ''' <summary>
     ''' Rates are taken for the date in Fecha2 and stored as text in the current culture's number
-    ''' format. Any exception is swallowed, and the previous rates stay in place.
+    ''' format. Any exception is reported and marks the currency data as not loaded.
     ''' </summary>
     Private Sub MonedaCotizacion()
         Dim tablaCot As New DataTable
@@ -912,7 +919,8 @@ Public Class RangoPagoVacacionesIXBEVO
                 Call mensaje("No existe una cotización cargada para la fecha " & Me.Fecha1.Text & "", Nothing)
             End If
         Catch ex As Exception
-
+            datosMonedaOk = False
+            Call mensaje(ex.Message, Nothing)
         Finally
             tablaCot.Dispose()
         End Try
