@@ -39,6 +39,32 @@ Public Class AguinaldoTxtTests
     End Sub
 
     <Fact>
+    Public Sub ElEmpleadoElegidoEnLaBusquedaTraeSuAguinaldo()
+        Ingresar()
+        ' The employee's number (521) is not its code (10521); the search returns both.
+        Empleado(10521, "ZULEMA", #1/1/2009#, 3000000D)
+        Ejecutar("UPDATE EMPLEADO SET NUMEMPLEADO = '521' WHERE CODEMPLEADO = 10521")
+        Ejecutar("INSERT INTO MOVISUELDO(CODMOVI, NUMMOVI, FECHAMOVI, CODTIPOMOV, COTIZACION1, COTIZACION2, CODMONEDA, CODEMPRESA, CODSUCURSAL, CODUSUARIO) " &
+                 "VALUES (10521, 10521, @p0, @p1, 1, 1, 1, 1, 1, 1)", #12/15/2010#, AGUINALDO)
+        Ejecutar("INSERT INTO MOVISUELDODETALLE(CODMOVI, CODMOVIDETALLE, CODEMPLEADO, IMPORTE, HORAS, DIAS, OBSERVACION, CODEMPRESA) VALUES (10521, 1, 10521, 450000, 0, 0, '', 1)")
+
+        Dim f As RangoPlanillaAguinaldo1TXT = Abrir(Of RangoPlanillaAguinaldo1TXT)(GRUPO, TITULO)
+        f.Fecha1.Text = "01/12/2010"
+        f.Fecha2.Text = "31/12/2010"
+        For Each caja As TextBox In New TextBox() {f.TextBox3, f.TextBox4}
+            AlAbrirseDialogo(Sub(d)
+                                 Dim b As BuscadoresGrilla = d
+                                 b.txtBuscar.Text = "ZULEMA"
+                                 b.cmdAceptar.PerformClick()
+                             End Sub)
+            PrestamosTests.Tecla(caja, "*"c)
+            PrestamosTests.Dejar(caja)
+        Next
+        Dim dt As DataTable = LiquidacionTests.Informe(f, "cmdGenerar")
+        Assert.Equal(450000D, CDec(dt.Select("CODEMPLEADO = 10521")(0)("NETO")))
+    End Sub
+
+    <Fact>
     Public Sub UnRangoQueEmpiezaDespuesDeSuFinDaSuMensajeYNingunInforme()
         Dim f As RangoPlanillaAguinaldo1TXT = Pantalla("31/12/2010", "01/12/2010")
         Dim antes As Integer = Application.OpenForms.OfType(Of VerInformes).Count
