@@ -484,7 +484,7 @@ Public Class RangoPlanillaSueldoCuentaPorTipoSalario
     Private Sub Fecha1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Fecha1.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
-                TextBox4.Focus()
+                TextBox10.Focus()
                 e.Handled = True
             Case Keys.Down
                 Fecha2.Focus()
@@ -669,6 +669,8 @@ Public Class RangoPlanillaSueldoCuentaPorTipoSalario
                 Mensaje("La Fecha desde debe ser del mismo mes y del mismo año que la Fecha hasta", Nothing)
                 Fecha2.ResetText()
                 Fecha2.Focus()
+                Validaciones = False
+                Exit Function
             End If
         End If
         ' Equal dates pass, so a single-day range is allowed.
