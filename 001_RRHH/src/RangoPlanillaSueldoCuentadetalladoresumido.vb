@@ -520,7 +520,7 @@ Public Class RangoPlanillaSueldoCuentadetalladoresumido
             ' Up and Down move through the fields in the same order as Enter. Down from TextBox10
             ' wraps back to Fecha1.
             Case Keys.Up
-                TextBox4.Focus()
+                TextBox10.Focus()
                 e.Handled = True
             Case Keys.Down
                 Fecha2.Focus()
@@ -703,6 +703,7 @@ Public Class RangoPlanillaSueldoCuentadetalladoresumido
                         Mensaje("La Fecha desde debe ser del mismo mes y del mismo año que la Fecha hasta", Nothing)
                         Fecha2.ResetText()
                         Fecha2.Focus()
+                        Return False
                     End If
                 End If
 
