@@ -488,7 +488,7 @@ Public Class RangoPlanillaSueldoDetalle
             ' Up and Down move through the same order as Enter. TextBox10 Down wraps back to
             ' Fecha1.
             Case Keys.Up
-                TextBox4.Focus()
+                TextBox10.Focus()
                 e.Handled = True
             Case Keys.Down
                 Fecha2.Focus()
