@@ -559,7 +559,7 @@ Public Class RangoPrestamos
                 Fecha1.Focus()
                 e.Handled = True
             Case Is = Keys.Down
-                TextBox9.Focus()
+                TextBox7.Focus()
                 e.Handled = True
         End Select
     End Sub
