@@ -27,7 +27,7 @@ Public Class RangoReciboAguinaldo2
     End Sub
 
     ''' <summary>
-    ''' Colour names are stored so Configuraciones can rebuild the colours with Color.FromName.
+    ''' Colour names are stored so Configuraciones can rebuild the colours from them.
     ''' Refresh repaints the gradient with the new colour at once.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
@@ -85,14 +85,27 @@ Public Class RangoReciboAguinaldo2
                     End If
                 End If
                 If nod.Attributes.GetNamedItem("key").Value = Name.ToString + "Color1" Then
-                    TopLeftColor.Color = System.Drawing.Color.FromName(nod.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(nod.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If nod.Attributes.GetNamedItem("key").Value = Name.ToString + "Color2" Then
-                    BottomRightColor.Color = System.Drawing.Color.FromName(nod.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(nod.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+    ''' <summary>
+    ''' Known colour names are rebuilt with Color.FromName; other names are read as hex ARGB values.
+    ''' </summary>
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        If Not c.IsKnownColor Then
+            Dim argb As Integer
+            If Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+                c = System.Drawing.Color.FromArgb(argb)
+            End If
+        End If
+        Return c
+    End Function
     ''' <summary>
     ''' Only keys already present under configuration/Usuario are updated. Missing keys are never
     ''' added, so they are not persisted. The whole file is rewritten on every close.
