@@ -96,18 +96,27 @@ Public Class RangoReciboComision
                     End If
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    ' A name that is not a known colour yields a colour whose ARGB components are
-                    ' all zero.
-                    TopLeftColor.Color = Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    ' A name that is not a known colour is read as the hexadecimal ARGB value that
+                    ' Color.Name gives for custom colours.
+                    TopLeftColor.Color = ColorDesdeNombre(nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
 
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    BottomRightColor.Color = Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
 
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
+        Dim c As Color = Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     ''' <summary>
     ''' Only entries already in the file are updated; missing keys are not added. "1" marks a
@@ -428,7 +437,7 @@ Public Class RangoReciboComision
                 Fecha1.Focus()
                 e.Handled = True
             Case Keys.Down
-                TextBox5.Focus()
+                TextBox1.Focus()
                 e.Handled = True
         End Select
     End Sub
@@ -577,9 +586,8 @@ Public Class RangoReciboComision
 
         'empleado
         If TextBox3.Text.Length <> 0 And TextBox4.Text.Length <> 0 Then
-            ' Employee codes are compared here as text, while ArmarCondicion compares them as
-            ' numbers through Val.
-            If TextBox4.Text < TextBox3.Text Then
+            ' Employee codes are compared here as numbers through Val, as ArmarCondicion does.
+            If Val(TextBox4.Text) < Val(TextBox3.Text) Then
                 Mensaje("El Hasta no puede ser menor al desde. Favor Verifique....", Nothing)
                 TextBox4.Focus()
                 Return False
