@@ -91,15 +91,29 @@ Public Class RangoReciboPremios
                 End If
 
                 If elemento.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    TopLeftColor.Color = Color.FromName(elemento.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorGuardado(elemento.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If elemento.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = Color.FromName(elemento.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorGuardado(elemento.Attributes.GetNamedItem("value").Value.ToString)
                 End If
 
             End If
         Next
     End Sub
+    ''' <summary>
+    ''' Passes the stored name to Color.FromName. A name that is not a known colour is read as the
+    ''' hexadecimal ARGB value that Color.Name gives for custom colours.
+    ''' </summary>
+    Private Function ColorGuardado(ByVal nombre As String) As Color
+        Dim c As Color = Color.FromName(nombre)
+        If Not c.IsKnownColor Then
+            Dim argb As Integer
+            If Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then
+                c = Color.FromArgb(argb)
+            End If
+        End If
+        Return c
+    End Function
     ''' <summary>
     ''' Writes window state and colours back into ElriVo.xml. Only add entries that already exist
     ''' are updated. A missing key is not created, so that setting is not kept.
@@ -420,7 +434,7 @@ Public Class RangoReciboPremios
                 Fecha1.Focus()
                 e.Handled = True
             Case Keys.Down
-                TextBox5.Focus()
+                TextBox1.Focus()
                 e.Handled = True
         End Select
     End Sub
