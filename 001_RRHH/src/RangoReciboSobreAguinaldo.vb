@@ -130,6 +130,8 @@ Partial Public Class RangoReciboSobreAguinaldo
         TextBox2.Text = ""
         TextBox3.Text = ""
         TextBox4.Text = ""
+        TextBox3.Tag = Nothing
+        TextBox4.Tag = Nothing
         TextBox5.Text = ""
         TextBox6.Text = ""
         Label2.Text = ""
@@ -403,7 +405,7 @@ Partial Public Class RangoReciboSobreAguinaldo
                 Fecha1.Focus()
                 e.Handled = True
             Case System.Windows.Forms.Keys.Down
-                TextBox5.Focus()
+                TextBox1.Focus()
                 e.Handled = True
         End Select
     End Sub
