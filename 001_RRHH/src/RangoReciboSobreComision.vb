@@ -333,7 +333,7 @@ Public Class RangoReciboSobreComision
                 'consultar
                 If CDbl(Campo_clave_tablas) <> 0 Then
                     TextBox3.Tag = Campo_clave_tablas
-                    TextBox3.Text = Campo_numero_tablas
+                    TextBox3.Text = Campo_clave_tablas
                     ' The label shows trimmed surname and name read back by key, not the lookup's
                     ' description.
                     Label6.Text = funcion.Descripcion_Tabla("RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)", "EMPLEADO", "CODEMPLEADO", Val(Campo_clave_tablas), EmpCodigo)
@@ -359,7 +359,7 @@ Public Class RangoReciboSobreComision
                 'consultar
                 If CDbl(Campo_clave_tablas) <> 0 Then
                     TextBox4.Tag = Campo_clave_tablas
-                    TextBox4.Text = Campo_numero_tablas
+                    TextBox4.Text = Campo_clave_tablas
                     Label8.Text = funcion.Descripcion_Tabla("RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)", "EMPLEADO", "CODEMPLEADO", Val(Campo_clave_tablas), EmpCodigo)
                 End If
                 key = 0
@@ -389,7 +389,7 @@ Public Class RangoReciboSobreComision
                 Fecha1.Focus()
                 e.Handled = True
             Case Keys.Down
-                TextBox5.Focus()
+                TextBox1.Focus()
                 e.Handled = True
         End Select
     End Sub
