@@ -418,7 +418,7 @@ Public Class RangoReciboSobreVacaciones
                 Fecha1.Focus()
                 e.Handled = True
             Case Keys.Down
-                TextBox5.Focus()
+                TextBox1.Focus()
                 e.Handled = True
         End Select
     End Sub
@@ -556,7 +556,7 @@ Public Class RangoReciboSobreVacaciones
         End If
         ' Tag is an Object, so this comparison is late-bound. An empty Tag compares as 0, which
         ' skips the employee check.
-        If TextBox3.Tag > 0 And TextBox4.Tag > 0 Then
+        If TextBox3.Text.Length <> 0 And TextBox4.Text.Length <> 0 AndAlso TextBox3.Tag > 0 And TextBox4.Tag > 0 Then
             If TextBox3.Tag > TextBox4.Tag Then
                 Call Mensaje("El Hasta no puede ser menor al Desde. Favor verifique.", Nothing)
                 TextBox4.Focus()
