@@ -154,6 +154,8 @@ Public Class RangoReciboVacaciones
         TextBox2.Text = ""
         TextBox3.Text = ""
         TextBox4.Text = ""
+        TextBox3.Tag = Nothing
+        TextBox4.Tag = Nothing
         TextBox5.Text = ""
         TextBox6.Text = ""
         TextBox7.Text = ""
@@ -360,7 +362,7 @@ Public Class RangoReciboVacaciones
                 "", "", "", "NOMBRE", "Nombre", "DOCUMENTOIDENTIDAD", "DNI", "NUMEROIPS", "Número IPS", "", "", "")
                 If CDbl(Campo_clave_tablas) <> 0 Then
                     TextBox3.Tag = Campo_clave_tablas
-                    TextBox3.Text = Campo_numero_tablas
+                    TextBox3.Text = Trim(CStr(Campo_clave_tablas))
                     ' The label shows surname and first name, read by the chosen employee key.
                     Label6.Text = funcion.Descripcion_Tabla("RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)", "EMPLEADO", "CODEMPLEADO", Val(Campo_clave_tablas), EmpCodigo)
                 End If
@@ -384,7 +386,7 @@ Public Class RangoReciboVacaciones
                 "", "", "", "NOMBRE", "Nombre", "DOCUMENTOIDENTIDAD", "DNI", "NUMEROIPS", "Número IPS", "", "", "")
                 If CDbl(Campo_clave_tablas) <> 0 Then
                     TextBox4.Tag = Campo_clave_tablas
-                    TextBox4.Text = Campo_numero_tablas
+                    TextBox4.Text = Trim(CStr(Campo_clave_tablas))
                     Label8.Text = funcion.Descripcion_Tabla("RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)", "EMPLEADO", "CODEMPLEADO", Val(Campo_clave_tablas), EmpCodigo)
                 End If
                 KeyAscii = 0
@@ -414,7 +416,7 @@ Public Class RangoReciboVacaciones
                 Fecha1.Focus()
                 e.Handled = True
             Case Keys.Down
-                TextBox5.Focus()
+                TextBox1.Focus()
                 e.Handled = True
         End Select
     End Sub
