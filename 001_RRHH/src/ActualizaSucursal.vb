@@ -30,8 +30,8 @@ Public Class ActualizaSucursal
 #End Region
 
     ''' <summary>
-    ''' Fires for either picker. The colour names stored here are what _Closing writes back and what
-    ''' Color.FromName reads in Configuraciones.
+    ''' Fires for either picker. _Closing writes the names of the colours shown, and ColorDesdeNombre
+    ''' reads them in Configuraciones.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BottomRightColor.ColorChanged, _
                                                                                            TopLeftColor.ColorChanged
@@ -103,14 +103,23 @@ Public Class ActualizaSucursal
                 If UnNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
                     ' An unrecognised colour name gives a colour with all components zero rather
                     ' than an error.
-                    Me.TopLeftColor.Color = Color.FromName(UnNodo.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(UnNodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If UnNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = Color.FromName(UnNodo.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(UnNodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     ''' <summary>
     ''' Only updates keys that already exist in the file and never adds new ones. The whole file is
@@ -141,10 +150,10 @@ Public Class ActualizaSucursal
                     End If
                 End If
                 If UnNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    UnNodo.Attributes.GetNamedItem("value").Value = Me.Color1
+                    UnNodo.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If UnNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    UnNodo.Attributes.GetNamedItem("value").Value = Me.Color2
+                    UnNodo.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
