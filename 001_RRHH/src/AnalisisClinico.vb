@@ -24,8 +24,8 @@ Public Class AnalisisClinico
     Private Color2 As String
 
     ''' <summary>
-    ''' The gradient reads the pickers directly. The names are stored only so _Closing can write
-    ''' them to the settings file.
+    ''' The gradient reads the pickers directly, and _Closing writes the names of the colours
+    ''' shown.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
@@ -88,18 +88,27 @@ Public Class AnalisisClinico
 
                 If child.Attributes.GetNamedItem("key").Value = _
                 Me.Name.ToString & "Color1" Then
-                    ' Colours are stored as Color.Name and read back with Color.FromName, so only
-                    ' named colours come back as the same colour.
-                    TopLeftColor.Color = Drawing.Color.FromName(child.Attributes.GetNamedItem("value").Value.ToString)
+                    ' Colours are stored as Color.Name and read back with ColorDesdeNombre, which
+                    ' also reads the hexadecimal name of a custom colour.
+                    TopLeftColor.Color = ColorDesdeNombre(child.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If child.Attributes.GetNamedItem("key").Value = _
                Me.Name.ToString & "Color2" Then
                     BottomRightColor.Color = _
-                   Drawing.Color.FromName(child.Attributes.GetNamedItem("value").Value.ToString)
+                   ColorDesdeNombre(child.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     ''' <summary>
     ''' Rewrites the same keys Configuraciones reads and saves the file over itself. Keys missing
     ''' from the file are not added.
@@ -125,11 +134,11 @@ Public Class AnalisisClinico
                     End If
                 End If
                 If child.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    child.Attributes.GetNamedItem("value").Value = Color1
+                    child.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
 
                 End If
                 If child.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    child.Attributes.GetNamedItem("value").Value = Color2
+                    child.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
