@@ -87,16 +87,25 @@ Public Class CargaVacaciones
         For Each XN As Xml.XmlNode In objXmlDo.Item("configuration").Item("Usuario")
             If XN.Name = "add" Then
                 If XN.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    TopLeftColor.Color = Color.FromName(XN.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(XN.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If XN.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    BottomRightColor.Color = Color.FromName(XN.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(XN.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
 
         Next
 
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim ass As [Assembly] = [Assembly].GetExecutingAssembly
         Dim fi As New FileInfo(Path.GetDirectoryName(ass.Location) + "\ElriVo.xml")
@@ -107,10 +116,10 @@ Public Class CargaVacaciones
         For Each XN As Xml.XmlNode In objXmlDo.Item("configuration").Item("Usuario")
             If XN.Name = "add" Then
                 If XN.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    XN.Attributes.GetNamedItem("value").Value = Color1
+                    XN.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If XN.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    XN.Attributes.GetNamedItem("value").Value = Color2
+                    XN.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
 
