@@ -34,8 +34,8 @@ Public Class ConceptosFijos
     Private Sub ColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, _
                                         BottomRightColor.ColorChanged
         Me.Refresh()
-        ' The colour names are kept so _Closing can write them back to the settings file. They
-        ' change only when a picker raises ColorChanged.
+        ' The colour names change only when a picker raises ColorChanged. _Closing writes the names
+        ' of the colours shown.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
 
@@ -96,14 +96,23 @@ Public Class ConceptosFijos
                     End If
                 End If
                 If settings.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    TopLeftColor.Color = Color.FromName(settings.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(settings.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If settings.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = Color.FromName(settings.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(settings.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' Variables
@@ -135,10 +144,10 @@ Public Class ConceptosFijos
                     End If
                 End If
                 If settings.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    settings.Attributes.GetNamedItem("value").Value = Color1
+                    settings.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If settings.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    settings.Attributes.GetNamedItem("value").Value = Color2
+                    settings.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
