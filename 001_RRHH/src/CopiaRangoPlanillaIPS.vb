@@ -25,7 +25,7 @@ Public Class CopiaRangoPlanillaIPS
         Me.Refresh()
 
         ' Color1 and Color2 hold colour names, not ARGB values, because Configuraciones reads them
-        ' back with Color.FromName.
+        ' back with ColorDesdeNombre.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
 
@@ -100,17 +100,26 @@ Public Class CopiaRangoPlanillaIPS
                     End If
                 End If
                 If n.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    ' An unrecognised name makes FromName return a colour whose components are all
-                    ' zero.
-                    TopLeftColor.Color = System.Drawing.Color.FromName(n.Attributes.GetNamedItem("value").Value.ToString)
+                    ' A custom colour's name is its ARGB value in hexadecimal, which ColorDesdeNombre
+                    ' also reads.
+                    TopLeftColor.Color = ColorDesdeNombre(n.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If n.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    BottomRightColor.Color = System.Drawing.Color.FromName(n.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(n.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
 
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
@@ -139,10 +148,10 @@ Public Class CopiaRangoPlanillaIPS
                     End If
                 End If
                 If n.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    n.Attributes.GetNamedItem("value").Value = Color1
+                    n.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If n.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    n.Attributes.GetNamedItem("value").Value = Color2
+                    n.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
