@@ -25,8 +25,8 @@ Public Class CopiaRangoPlanillaIPSREIWIN
     Dim i As Integer
 
     ''' <summary>
-    ''' Color1 and Color2 are set only here. _Closing writes them back to the XML file, so a colour
-    ''' loaded from the file reaches them only through this event.
+    ''' Color1 and Color2 are set only here. _Closing writes the names of the colours shown to the
+    ''' XML file.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
@@ -85,15 +85,24 @@ Public Class CopiaRangoPlanillaIPSREIWIN
                     End If
                 End If
                 If NewXmlnode.Attributes.GetNamedItem("key").Value = Name.ToString & "Color1" Then
-                    TopLeftColor.Color = System.Drawing.Color.FromName(NewXmlnode.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(NewXmlnode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If NewXmlnode.Attributes.GetNamedItem("key").Value = Name.ToString & "Color2" Then
-                    BottomRightColor.Color = System.Drawing.Color.FromName(NewXmlnode.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(NewXmlnode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
 
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     ''' <summary>
     ''' Writes the current window state and colours back into ElriVo.xml. Only existing add entries
     ''' are updated, so all three keys must already be present in the file for their values to be
@@ -121,10 +130,10 @@ Public Class CopiaRangoPlanillaIPSREIWIN
                     End If
                 End If
                 If NewXmlnode.Attributes.GetNamedItem("key").Value = Name.ToString & "Color1" Then
-                    NewXmlnode.Attributes.GetNamedItem("value").Value = Color1
+                    NewXmlnode.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If NewXmlnode.Attributes.GetNamedItem("key").Value = Name.ToString & "Color2" Then
-                    NewXmlnode.Attributes.GetNamedItem("value").Value = Color2
+                    NewXmlnode.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
