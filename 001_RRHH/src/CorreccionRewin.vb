@@ -55,8 +55,8 @@ Public Class CorreccionRewin
     End Sub
 
     ''' <summary>
-    ''' The names are kept so _Closing can store them. The refresh repaints the gradient with the
-    ''' new colors.
+    ''' The names are kept here; _Closing stores the names of the colours shown. The refresh
+    ''' repaints the gradient with the new colors.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
@@ -125,13 +125,13 @@ Public Class CorreccionRewin
 
                 If element.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
 
-                    Me.TopLeftColor.Color = Drawing.Color.FromName(element.Attributes.GetNamedItem("value").Value.ToString())
+                    Me.TopLeftColor.Color = ColorDesdeNombre(element.Attributes.GetNamedItem("value").Value.ToString())
 
                 End If
 
                 If element.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
 
-                    Me.BottomRightColor.Color = Drawing.Color.FromName(element.Attributes.GetNamedItem("value").Value.ToString())
+                    Me.BottomRightColor.Color = ColorDesdeNombre(element.Attributes.GetNamedItem("value").Value.ToString())
 
                 End If
 
@@ -142,6 +142,15 @@ Public Class CorreccionRewin
 
 
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     ''' <summary>
     ''' Writes the window state and the gradient color names back into the same keys read in
@@ -179,11 +188,11 @@ Public Class CorreccionRewin
                 End If
 
                 If element.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    element.Attributes.GetNamedItem("value").Value = Color1
+                    element.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
 
                 If element.Attributes.GetNamedItem("key").Value = Me.Name.ToString() + "Color2" Then
-                    element.Attributes.GetNamedItem("value").Value = Color2
+                    element.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
 
                 End If
 
