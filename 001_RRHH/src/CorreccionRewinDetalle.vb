@@ -40,8 +40,8 @@ Partial Public Class CorreccionRewinDetalle
 
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
-        ' Names are kept so _Closing can write them and Configuraciones can rebuild the colours
-        ' with Color.FromName.
+        ' Names are kept. _Closing writes the names of the colours shown, and Configuraciones
+        ' rebuilds them with ColorDesdeNombre.
         Me.Color1 = TopLeftColor.Color.Name.ToString
         Me.Color2 = BottomRightColor.Color.Name.ToString
     End Sub
@@ -89,14 +89,23 @@ Partial Public Class CorreccionRewinDetalle
                     End If
                 End If
                 If xmlNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    Me.TopLeftColor.Color = System.Drawing.Color.FromName(xmlNode.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(xmlNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If xmlNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = System.Drawing.Color.FromName(xmlNode.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(xmlNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim XmlFile As FileInfo
         Dim xmlNode As XmlNode
@@ -119,10 +128,10 @@ Partial Public Class CorreccionRewinDetalle
                     End If
                 End If
                 If xmlNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    xmlNode.Attributes.GetNamedItem("value").Value = Color1
+                    xmlNode.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If xmlNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    xmlNode.Attributes.GetNamedItem("value").Value = Color2
+                    xmlNode.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
