@@ -11,7 +11,7 @@ Public Class CuotaSocial
   Dim cotizacion2 As String
   Dim cotizacion3 As String
   ''' <summary>
-  ''' _Closing writes back only Color1 and Color2, and in this form they are filled only here.
+  ''' Color1 and Color2 are filled only here. _Closing writes the names of the colours shown.
   ''' </summary>
   Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
     Me.Refresh()
@@ -67,15 +67,24 @@ Public Class CuotaSocial
         End If
 
         If Nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-          Me.TopLeftColor.Color = System.Drawing.Color.FromName(Nodo.Attributes.GetNamedItem("value").Value.ToString)
+          Me.TopLeftColor.Color = ColorDesdeNombre(Nodo.Attributes.GetNamedItem("value").Value.ToString)
         End If
 
         If Nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-          Me.BottomRightColor.Color = System.Drawing.Color.FromName(Nodo.Attributes.GetNamedItem("value").Value.ToString)
+          Me.BottomRightColor.Color = ColorDesdeNombre(Nodo.Attributes.GetNamedItem("value").Value.ToString)
         End If
       End If
     Next
   End Sub
+
+  Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+    Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+    Dim argb As Integer
+    If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+      c = System.Drawing.Color.FromArgb(argb)
+    End If
+    Return c
+  End Function
   ''' <summary>
   ''' Only add nodes already in the file are updated. A missing key is never created, so that
   ''' setting is not saved. Save overwrites the whole file.
@@ -103,11 +112,11 @@ Public Class CuotaSocial
         End If
 
         If Nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-          Nodo.Attributes.GetNamedItem("value").Value = Me.Color1
+          Nodo.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
         End If
 
         If Nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-          Nodo.Attributes.GetNamedItem("value").Value = Me.Color2
+          Nodo.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
         End If
       End If
     Next
