@@ -42,7 +42,7 @@ Public Class DiasHabilesMes
     ''' <summary>
     ''' Reads the "add" entries under configuration/Usuario in ElriVo.xml, next to the running
     ''' assembly. The key equal to the form name holds "1" for maximized. The keys with "Color1" and
-    ''' "Color2" appended hold colour names for Color.FromName.
+    ''' "Color2" appended hold colour names for ColorDesdeNombre.
     ''' </summary>
     Private Sub Configuraciones()
         Dim objXmlDocument As New System.Xml.XmlDocument 'Objeto que representa un documento XML
@@ -64,15 +64,24 @@ Public Class DiasHabilesMes
                 End If
                 'La clave almacenada en la etiqueta "add" coincide con el nombre del formulario más la cadena "Color1"
                 If objXmlNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    Me.TopLeftColor.Color = System.Drawing.Color.FromName(objXmlNode.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(objXmlNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 'La clave almacenada en la etiqueta "add" coincide con el nombre del formulario más la cadena "Color2"
                 If objXmlNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    Me.BottomRightColor.Color = System.Drawing.Color.FromName(objXmlNode.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(objXmlNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Dim objXmlDocument As New System.Xml.XmlDocument 'Objeto que representa un documento XML
