@@ -6,8 +6,8 @@ Public Class ActualizaSalario
     Private Color2 As String
 
     ''' <summary>
-    ''' Repaints with the new colour and keeps the colour names for _Closing to write back. Color1
-    ''' and Color2 are only set here.
+    ''' Repaints with the new colour and keeps the colour names. Color1 and Color2 are only set
+    ''' here; _Closing writes the names of the colours shown.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
@@ -115,10 +115,10 @@ Public Class ActualizaSalario
                     End If
                 End If
                 If objeto.Attributes.GetNamedItem("key").Value = Name.ToString & "Color1" Then
-                    objeto.Attributes.GetNamedItem("value").Value = Color1
+                    objeto.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If objeto.Attributes.GetNamedItem("key").Value = Name.ToString & "Color2" Then
-                    objeto.Attributes.GetNamedItem("value").Value = Color2
+                    objeto.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
