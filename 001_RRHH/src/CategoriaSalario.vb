@@ -141,10 +141,10 @@ Public Class CategoriaSalario
                     End If
                 End If
                 If Nombre.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    Nombre.Attributes.GetNamedItem("value").Value = Color1
+                    Nombre.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If Nombre.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Nombre.Attributes.GetNamedItem("value").Value = Color2
+                    Nombre.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
