@@ -24,8 +24,8 @@ Public Class CategoriaSueldo
 #Region "Color"
 
     ''' <summary>
-    ''' The names are kept so _Closing can write them to the settings file. LeerColor reads
-    ''' them back in Configuraciones.
+    ''' The names are kept here. _Closing writes the names of the colours shown, and LeerColor
+    ''' reads them back in Configuraciones.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
@@ -137,10 +137,10 @@ Public Class CategoriaSueldo
                     End If
                 End If
                 If elemento.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    elemento.Attributes.GetNamedItem("value").Value = Color1
+                    elemento.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If elemento.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    elemento.Attributes.GetNamedItem("value").Value = Color2
+                    elemento.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
