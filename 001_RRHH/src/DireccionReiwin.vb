@@ -188,7 +188,7 @@ Public Class DireccionReiwin
     Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         ' Redraw the form background
         Me.Refresh()
-        ' Stores colour names because Configuraciones restores them with Color.FromName.
+        ' Stores colour names because Configuraciones restores them with LeerColor.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub
@@ -301,10 +301,10 @@ Public Class DireccionReiwin
                 End If
 
                 If item.Attributes.GetNamedItem("key").Value = "MadreColor1" Then
-                    item.Attributes.GetNamedItem("value").Value = Color1
+                    item.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If item.Attributes.GetNamedItem("key").Value = "MadreColor2" Then
-                    item.Attributes.GetNamedItem("value").Value = Color2
+                    item.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
 
             End If
@@ -379,10 +379,10 @@ Public Class DireccionReiwin
 
                 End Try
                 If Fecha = "Color1" Then
-                    item.Attributes.GetNamedItem("value").Value = Color1
+                    item.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If Fecha = "Color2" Then
-                    item.Attributes.GetNamedItem("value").Value = Color2
+                    item.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
 
             End If
