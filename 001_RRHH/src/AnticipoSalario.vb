@@ -62,7 +62,7 @@ Partial Public Class AnticipoSalario
     ''' <summary>
     ''' Reads ElriVo.xml next to the executing assembly. Under configuration/Usuario, add entries
     ''' keyed by the form's Name hold its window state ("1" maximizes, anything else restores). The
-    ''' keys Name &amp; "Color1" and Name &amp; "Color2" hold color names for Color.FromName.
+    ''' keys Name &amp; "Color1" and Name &amp; "Color2" hold color names for ColorDesdeNombre.
     ''' Renaming the form detaches it from these entries. A missing file or section throws here.
     ''' </summary>
     Private Sub Configuraciones()
@@ -87,14 +87,23 @@ Partial Public Class AnticipoSalario
                     End If
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    Me.TopLeftColor.Color = System.Drawing.Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = System.Drawing.Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     ''' <summary>
     ''' Only existing entries are updated and none are added. The file is saved on every close.
@@ -121,10 +130,10 @@ Partial Public Class AnticipoSalario
                     End If
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    nodo.Attributes.GetNamedItem("value").Value = Color1
+                    nodo.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    nodo.Attributes.GetNamedItem("value").Value = Color2
+                    nodo.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
