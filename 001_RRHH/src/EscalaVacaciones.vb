@@ -111,14 +111,23 @@ Public Class EscalaVacaciones
                 If element.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
                     ' Setting the picker colour raises ColorChanged, which is what fills Color1
                     ' and Color2 for saving.
-                    Me.TopLeftColor.Color = System.Drawing.Color.FromName(element.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(element.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If element.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = System.Drawing.Color.FromName(element.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(element.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     ''' <summary>
     ''' Writes the window state and the colour names back into the same entries. Only existing keys
@@ -146,10 +155,10 @@ Public Class EscalaVacaciones
                 If element.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
                     ' Color1 and Color2 hold what ColorChanged last recorded; the pickers are not
                     ' read again here.
-                    element.Attributes.GetNamedItem("value").Value = Color1
+                    element.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If element.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    element.Attributes.GetNamedItem("value").Value = Color2
+                    element.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
