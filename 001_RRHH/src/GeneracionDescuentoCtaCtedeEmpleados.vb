@@ -107,18 +107,27 @@ Public Class GeneracionDescuentoCtaCtedeEmpleados
                     End If
                 End If
                 If Nodo.Attributes.GetNamedItem("key").Value = Name.ToString & "Color1" Then
-                    ' Color.FromName expects a known colour name, which is the form that
-                    ' Color.Name produces in ColorChanged.
-                    TopLeftColor.Color = System.Drawing.Color.FromName(CType(Nodo.Attributes.GetNamedItem("value").Value.ToString, System.String))
+                    ' ColorDesdeNombre reads the names Color.Name produces in ColorChanged, known or
+                    ' hexadecimal.
+                    TopLeftColor.Color = ColorDesdeNombre(CType(Nodo.Attributes.GetNamedItem("value").Value.ToString, System.String))
                 End If
 
                 If Nodo.Attributes.GetNamedItem("key").Value = Name.ToString & "Color2" Then
-                    BottomRightColor.Color = System.Drawing.Color.FromName(CType(Nodo.Attributes.GetNamedItem("value").Value.ToString, System.String))
+                    BottomRightColor.Color = ColorDesdeNombre(CType(Nodo.Attributes.GetNamedItem("value").Value.ToString, System.String))
                 End If
             End If
         Next
 
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     ''' <summary>
     ''' Writes window state and colours back to ElriVo.xml on every close. Only keys already in the
     ''' file are updated; missing keys are not added.
@@ -152,11 +161,11 @@ Public Class GeneracionDescuentoCtaCtedeEmpleados
                     End If
                 End If
                 If Nodo.Attributes.GetNamedItem("key").Value = Name.ToString & "Color1" Then
-                    Nodo.Attributes.GetNamedItem("value").Value = Color1
+                    Nodo.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
 
                 If Nodo.Attributes.GetNamedItem("key").Value = Name.ToString & "Color2" Then
-                    Nodo.Attributes.GetNamedItem("value").Value = Color2
+                    Nodo.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
