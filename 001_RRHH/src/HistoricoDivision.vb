@@ -67,7 +67,7 @@ Public Class HistoricoDivision
     ''' <summary>
     ''' Reads ElriVo.xml from the assembly's folder. It takes the add entries under
     ''' configuration/Usuario whose key is the form name plus Color1 or Color2; their values are
-    ''' colour names for Color.FromName.
+    ''' colour names for ColorDesdeNombre.
     ''' </summary>
     Private Sub Configuraciones()
         Dim Config As New System.Xml.XmlDocument
@@ -85,12 +85,21 @@ Public Class HistoricoDivision
         For Each Elemento In Config("configuration")("Usuario")
             If (Elemento.Name = "add") Then
                 If Elemento.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then _
-                        Me.TopLeftColor.Color = System.Drawing.Color.FromName(Elemento.Attributes.GetNamedItem("value").Value.ToString)
+                        Me.TopLeftColor.Color = ColorDesdeNombre(Elemento.Attributes.GetNamedItem("value").Value.ToString)
                 If Elemento.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then _
-                        Me.BottomRightColor.Color = System.Drawing.Color.FromName(Elemento.Attributes.GetNamedItem("value").Value.ToString)
+                        Me.BottomRightColor.Color = ColorDesdeNombre(Elemento.Attributes.GetNamedItem("value").Value.ToString)
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     ''' <summary>
     ''' Writes the colour names back into the same file. Only keys already present are updated and
     ''' none are added; Color1 and Color2 hold what ColorChanged last recorded.
@@ -111,9 +120,9 @@ Public Class HistoricoDivision
         For Each Elemento In Config("configuration")("Usuario")
             If (Elemento.Name = "add") Then
                 If Elemento.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then _
-                        Elemento.Attributes.GetNamedItem("value").Value = Color1
+                        Elemento.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 If Elemento.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then _
-                        Elemento.Attributes.GetNamedItem("value").Value = Color2
+                        Elemento.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
             End If
         Next
         Config.Save(infoPrograma.FullName)
