@@ -68,7 +68,7 @@ Public Class HistoricoSucursal
     ''' <summary>
     ''' Reads ElriVo.xml beside the executable. Under configuration/Usuario, add entries keyed by
     ''' form name plus Color1 or Color2, such as "HistoricoSucursalColor1", hold a color name for
-    ''' Color.FromName. An unknown name gives a fully transparent color. A missing file or Usuario
+    ''' ColorDesdeNombre, which also reads a custom colour's hexadecimal name. A missing file or Usuario
     ''' node makes this throw.
     ''' </summary>
     Private Sub Configuraciones()
@@ -85,14 +85,23 @@ Public Class HistoricoSucursal
         For Each nodo In xmlCfg("configuration")("Usuario")
             If nodo.Name = "add" Then
                 If nodo.Attributes.GetNamedItem("key").Value = Name.ToString & "Color1" Then
-                    TopLeftColor.Color = System.Drawing.Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Name.ToString & "Color2" Then
-                    BottomRightColor.Color = System.Drawing.Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     ''' <summary>
     ''' Writes Color1 and Color2 back into the existing add entries only, and never creates a key
     ''' that is not in the file. The file is saved on every close, so its folder must be writable.
@@ -111,10 +120,10 @@ Public Class HistoricoSucursal
         For Each nodo In xmlCfg("configuration")("Usuario")
             If nodo.Name = "add" Then
                 If nodo.Attributes.GetNamedItem("key").Value = Name.ToString & "Color1" Then
-                    nodo.Attributes.GetNamedItem("value").Value = Color1
+                    nodo.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Name.ToString & "Color2" Then
-                    nodo.Attributes.GetNamedItem("value").Value = Color2
+                    nodo.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
