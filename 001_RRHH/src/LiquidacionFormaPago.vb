@@ -187,14 +187,23 @@ Public Class LiquidacionFormaPago
                 If nodo.Attributes.GetNamedItem("key").Value = Name.ToString Then
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Name.ToString + "Color1" Then
-                    TopLeftColor.Color = System.Drawing.Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString())
+                    TopLeftColor.Color = ColorDesdeNombre(nodo.Attributes.GetNamedItem("value").Value.ToString())
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Name.ToString + "Color2" Then
-                    BottomRightColor.Color = System.Drawing.Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString())
+                    BottomRightColor.Color = ColorDesdeNombre(nodo.Attributes.GetNamedItem("value").Value.ToString())
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     ''' <summary>
     ''' Writes the current color names back to the same file on every close. Only existing keys are
     ''' updated; missing ones are never added.
@@ -216,10 +225,10 @@ Public Class LiquidacionFormaPago
                 If nodo.Attributes.GetNamedItem("key").Value = Name.ToString Then
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Name.ToString + "Color1" Then
-                    nodo.Attributes.GetNamedItem("value").Value = Color1
+                    nodo.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Name.ToString + "Color2" Then
-                    nodo.Attributes.GetNamedItem("value").Value = Color2
+                    nodo.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
