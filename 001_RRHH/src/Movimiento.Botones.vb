@@ -68,14 +68,23 @@ Partial Class Movimiento
 
                 End If
                 If objNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    TopLeftColor.Color = Color.FromName(objNode.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(objNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If objNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = Color.FromName(objNode.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(objNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 #End Region
 
 #Region " Metodo Closing "
@@ -99,10 +108,10 @@ Partial Class Movimiento
 
                 End If
                 If objNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    objNode.Attributes.GetNamedItem("value").Value = Color1
+                    objNode.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If objNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    objNode.Attributes.GetNamedItem("value").Value = Color2
+                    objNode.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
 
             End If
