@@ -45,7 +45,7 @@ Public Class RangoCargaSueldoFinal
         End Try
     End Sub
     ''' <summary>
-    ''' Colours are kept by name so that Color.FromName can rebuild them on the next load. Refresh
+    ''' Colours are kept by name so that ColorDesdeNombre can rebuild them on the next load. Refresh
     ''' repaints the gradient with the new corner.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
@@ -85,14 +85,23 @@ Public Class RangoCargaSueldoFinal
                     End If
                 End If
                 If (n.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1") Then
-                    Me.TopLeftColor.Color = System.Drawing.Color.FromName(n.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(n.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If (n.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2") Then
-                    Me.BottomRightColor.Color = System.Drawing.Color.FromName(n.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(n.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     ''' <summary>
     ''' Writes the same three entries back on every close and saves over the file. Only entries
     ''' already in the file are updated; a missing key is not added, so that setting is not kept.
@@ -125,10 +134,10 @@ Public Class RangoCargaSueldoFinal
                 'CODIGO PARA PINTAR EL FONDO DEL FORMULARIO'
                 If (n.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1") Then
                     ' Color1 and Color2 are assigned only in ColorChanged.
-                    n.Attributes.GetNamedItem("value").Value = Color1
+                    n.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If (n.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2") Then
-                    n.Attributes.GetNamedItem("value").Value = Color2
+                    n.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
                 'FIN DEL CODIGO PARA EL FONDO DEL FORMULARIO'
             End If
