@@ -25,7 +25,7 @@ Public Class RangoLiquidacionComision
 #Region " Seccion de Codigo "
     ''' <summary>
     ''' Color1 and Color2 are set only here, when a picker raises ColorChanged. They hold what
-    ''' _Closing writes back, and Configuraciones reads them back with Color.FromName.
+    ''' _Closing writes back, and Configuraciones reads them back with ColorDesdeNombre.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         ' Repaints at once so the gradient shows the new colour.
@@ -92,14 +92,23 @@ Public Class RangoLiquidacionComision
                     End If
                 End If
                 If miNodo2.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    Me.TopLeftColor.Color = System.Drawing.Color.FromName(miNodo2.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(miNodo2.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If miNodo2.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = System.Drawing.Color.FromName(miNodo2.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(miNodo2.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     ''' <summary>
     ''' Writes the state back only into entries that already exist. No entry is ever added, so a
@@ -129,10 +138,10 @@ Public Class RangoLiquidacionComision
                     End If
                 End If
                 If miNodo2.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    miNodo2.Attributes.GetNamedItem("value").Value = Color1
+                    miNodo2.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If miNodo2.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    miNodo2.Attributes.GetNamedItem("value").Value = Color2
+                    miNodo2.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
