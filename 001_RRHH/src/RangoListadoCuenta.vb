@@ -103,14 +103,23 @@ Public Class RangoListadoCuenta
                 If Info.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
                     ' Colours are stored by name, the same Color.Name text that ColorChanged keeps
                     ' in Color1 and Color2.
-                    TopLeftColor.Color = System.Drawing.Color.FromName(Info.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(Info.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If Info.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = System.Drawing.Color.FromName(Info.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(Info.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     ' ********************************[ Closing ]********************************
     ' Descripcion: Actualiza los propiedades del formulario en el Archivo Xml
     ' ****************************************************************************
@@ -137,10 +146,10 @@ Public Class RangoListadoCuenta
                 End If
                 If Info.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
                     ' Color1 and Color2 change only when a ColorChanged event fires.
-                    Info.Attributes.GetNamedItem("value").Value = Color1
+                    Info.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If Info.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Info.Attributes.GetNamedItem("value").Value = Color2
+                    Info.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
