@@ -64,7 +64,7 @@ Public Class RangoPlanillaCuotaSocial
     ''' <summary>
     ''' Reads ElriVo.xml from the folder of the running assembly. Under configuration/Usuario, an
     ''' add entry keyed by the form Name with value "1" maximizes the window. Entries keyed
-    ''' Name+"Color1" and Name+"Color2" give colour names for Color.FromName.
+    ''' Name+"Color1" and Name+"Color2" give colour names for ColorDesdeNombre.
     ''' </summary>
     Private Sub Configuraciones()
         Dim myXmlDocument As XmlDocument
@@ -91,14 +91,23 @@ Public Class RangoPlanillaCuotaSocial
                     End If
                 End If
                 If myXmlNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    TopLeftColor.Color = System.Drawing.Color.FromName(myXmlNode.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(myXmlNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If myXmlNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    BottomRightColor.Color = System.Drawing.Color.FromName(myXmlNode.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(myXmlNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     ''' <summary>
     ''' Rewrites the same entries of ElriVo.xml on every close. Only keys that already exist are
     ''' updated; no new entries are added.
@@ -127,10 +136,10 @@ Public Class RangoPlanillaCuotaSocial
                     End If
                 End If
                 If myXmlNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    myXmlNode.Attributes.GetNamedItem("value").Value = Color1
+                    myXmlNode.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If myXmlNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    myXmlNode.Attributes.GetNamedItem("value").Value = Color2
+                    myXmlNode.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
