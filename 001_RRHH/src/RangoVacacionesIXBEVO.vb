@@ -92,16 +92,25 @@ Public Class RangoVacacionesIXBEVO
                     End If
                 End If
                 If itemNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    ' Color.FromName on an unknown name returns a color with all ARGB components
-                    ' zero instead of raising an error.
-                    Me.TopLeftColor.Color = Color.FromName(itemNode.Attributes.GetNamedItem("value").Value.ToString())
+                    ' ColorDesdeNombre reads a known name or a custom colour's hexadecimal name
+                    ' without raising an error.
+                    Me.TopLeftColor.Color = ColorDesdeNombre(itemNode.Attributes.GetNamedItem("value").Value.ToString())
                 End If
                 If itemNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = Color.FromName(itemNode.Attributes.GetNamedItem("value").Value.ToString())
+                    Me.BottomRightColor.Color = ColorDesdeNombre(itemNode.Attributes.GetNamedItem("value").Value.ToString())
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     Private Sub _Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         '--------guardar color--------------
         Dim appPath As [Assembly] = [Assembly].GetExecutingAssembly
@@ -126,10 +135,10 @@ Public Class RangoVacacionesIXBEVO
                 If itemNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
                     ' Color1 and Color2 are assigned only in ColorChanged. Whatever that handler
                     ' last stored is what gets saved.
-                    itemNode.Attributes.GetNamedItem("value").Value = Color1
+                    itemNode.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If itemNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    itemNode.Attributes.GetNamedItem("value").Value = Color2
+                    itemNode.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
