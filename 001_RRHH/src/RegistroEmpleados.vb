@@ -52,7 +52,7 @@ Public Class RegistroEmpleados
     ''' <summary>
     ''' Reads ElriVo.xml from the assembly's folder. Under configuration/Usuario, entries keyed by
     ''' the form name hold "1" for maximized; the name plus "Color1" or "Color2" holds a colour name
-    ''' read back with Color.FromName.
+    ''' read back with ColorDesdeNombre.
     ''' </summary>
     Private Sub Configuraciones()
         Dim ensamblado As Assembly
@@ -76,14 +76,23 @@ Public Class RegistroEmpleados
                     End If
                 End If
                 If docnode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    Me.TopLeftColor.Color = System.Drawing.Color.FromName(docnode.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(docnode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If docnode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = System.Drawing.Color.FromName(docnode.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(docnode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     ''' <summary>
     ''' Rewrites the same ElriVo.xml entries read by Configuraciones. Only keys that already exist
@@ -111,10 +120,10 @@ Public Class RegistroEmpleados
                     End If
                 End If
                 If docnode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    docnode.Attributes.GetNamedItem("value").Value = Color1
+                    docnode.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If docnode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    docnode.Attributes.GetNamedItem("value").Value = Color2
+                    docnode.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
