@@ -15,7 +15,7 @@ Public Class RegistroEmpleadosObrerosExcel
     Dim Tipo As Integer = 0
     ''' <summary>
     ''' Color.Name gives a known name such as "Red" when the colour has one. Configuraciones reads
-    ''' it back with Color.FromName. Color1 and Color2 are set only here, and _Closing writes them
+    ''' it back with ColorDesdeNombre. Color1 and Color2 are set only here, and _Closing writes them
     ''' to the settings file.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
@@ -74,14 +74,23 @@ Public Class RegistroEmpleadosObrerosExcel
                     End If
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then         ''Atributo Clave o Valor (Nombre_FormColor1 = Color)
-                    Me.TopLeftColor.Color = System.Drawing.Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString)  ''El color esta guardado con nombre Ej. Red
+                    Me.TopLeftColor.Color = ColorDesdeNombre(nodo.Attributes.GetNamedItem("value").Value.ToString)  ''El color esta guardado con nombre Ej. Red
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then         ''Atributo Clave o Valor (Nombre_FormColor2 = Color)
-                    Me.BottomRightColor.Color = System.Drawing.Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     ''' <summary>
     ''' Only entries already in the file are updated and none are added, so a form with no keys in
     ''' the file saves nothing. The whole document is loaded and then saved again.
@@ -107,10 +116,10 @@ Public Class RegistroEmpleadosObrerosExcel
                     End If
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then                    ''Atributo Clave o Valor (Nombre_FormColor1= Color)
-                    nodo.Attributes.GetNamedItem("value").Value = Color1
+                    nodo.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then                    ''Atributo Clave o Valor (Nombre_FormColor2= Color)
-                    nodo.Attributes.GetNamedItem("value").Value = Color2
+                    nodo.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
