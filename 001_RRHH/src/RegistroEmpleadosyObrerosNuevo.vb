@@ -23,7 +23,7 @@ Public Class RegistroEmpleadosyObrerosNuevo
     Private dt As New DataTable("PATRONAL")
     Private Sub ColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         Me.Refresh()
-        ' Colours are stored by Color.Name so that Color.FromName in Configuraciones can read them
+        ' Colours are stored by Color.Name so that ColorDesdeNombre in Configuraciones can read them
         ' back, for example "Ivory" or "DarkSeaGreen".
         Color1 = Me.TopLeftColor.Color.Name.ToString
         Color2 = Me.BottomRightColor.Color.Name.ToString
@@ -83,14 +83,23 @@ Public Class RegistroEmpleadosyObrerosNuevo
                     End If
                 End If
                 If daConfiguracion.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    Me.TopLeftColor.Color = Color.FromName(daConfiguracion.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(daConfiguracion.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If daConfiguracion.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = Color.FromName(daConfiguracion.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(daConfiguracion.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     ''' <summary>
     ''' Reloads the settings file and overwrites only the values whose key matches this form, so
     ''' other forms' entries are kept as they are. A key that is absent from the file is never
@@ -116,10 +125,10 @@ Public Class RegistroEmpleadosyObrerosNuevo
                 If daConfiguracion.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
                     ' Writes the string last stored by ColorChanged, not the picker's current
                     ' colour.
-                    daConfiguracion.Attributes.GetNamedItem("value").Value = Color1
+                    daConfiguracion.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If daConfiguracion.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    daConfiguracion.Attributes.GetNamedItem("value").Value = Color2
+                    daConfiguracion.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
