@@ -17,7 +17,7 @@ Public Class RegistroSueldoJornalesSemestrales
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Refresh()
         ' The colour names are kept here because _Closing saves these fields, not the pickers.
-        ' Configuraciones turns them back into colours with Color.FromName.
+        ' Configuraciones turns them back into colours with ColorDesdeNombre.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub
@@ -78,16 +78,25 @@ Public Class RegistroSueldoJornalesSemestrales
 
                 End If
                 If XmlElem.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    Me.TopLeftColor.Color = Color.FromName(XmlElem.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(XmlElem.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If XmlElem.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = Color.FromName(XmlElem.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(XmlElem.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
 
 
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
 
     ''' <summary>
@@ -118,10 +127,10 @@ Public Class RegistroSueldoJornalesSemestrales
                     End If
                 End If
                 If XmlElem.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    XmlElem.Attributes.GetNamedItem("value").Value = Color1
+                    XmlElem.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If XmlElem.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    XmlElem.Attributes.GetNamedItem("value").Value = Color2
+                    XmlElem.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
