@@ -79,7 +79,7 @@ Public Class RegistroSueldosJornales
         ' Settings come from ElriVo.xml in the executable's folder. It must contain a
         ' configuration/Usuario element holding <add key value> entries. The key equal to the form
         ' name holds "1" for maximized; any other value means normal. The keys ending in Color1
-        ' and Color2 hold colour names read with Color.FromName.
+        ' and Color2 hold colour names read with ColorDesdeNombre.
         For Each childNode In xmlDoc("configuration")("Usuario")
             If childNode.Name = "add" Then
                 If childNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString Then
@@ -91,15 +91,24 @@ Public Class RegistroSueldosJornales
                 End If
 
                 If childNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    TopLeftColor.Color = Color.FromName(childNode.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(childNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
 
                 If childNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = Color.FromName(childNode.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(childNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim a As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim filename As String = a.Location
@@ -127,11 +136,11 @@ Public Class RegistroSueldosJornales
                 End If
 
                 If childNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    childNode.Attributes.GetNamedItem("value").Value = Color1
+                    childNode.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
 
                 If childNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    childNode.Attributes.GetNamedItem("value").Value = Color2
+                    childNode.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
