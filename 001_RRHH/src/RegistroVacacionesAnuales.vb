@@ -50,7 +50,7 @@ Public Class RegistroVacacionesAnuales
     ''' <summary>
     ''' Reads per-user settings from ElriVo.xml beside the executing assembly, under
     ''' configuration/Usuario. Key = form Name holds "1" for maximized, anything else gives normal.
-    ''' Keys Name+"Color1" and Name+"Color2" hold colour names for Color.FromName. Load throws if
+    ''' Keys Name+"Color1" and Name+"Color2" hold colour names for ColorDesdeNombre. Load throws if
     ''' the file is missing, and every add node needs both a key and a value attribute.
     ''' </summary>
     Private Sub Configuraciones()
@@ -77,14 +77,23 @@ Public Class RegistroVacacionesAnuales
                 End If
 
                 If Nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    TopLeftColor.Color = Color.FromName(Nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(Nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If Nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    BottomRightColor.Color = Color.FromName(Nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(Nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     ''' <summary>
     ''' Writes window state and colours back over the matching entries and saves the whole file on
@@ -112,10 +121,10 @@ Public Class RegistroVacacionesAnuales
                 End If
 
                 If Nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    Nodo.Attributes.GetNamedItem("value").Value = Color1
+                    Nodo.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If Nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    Nodo.Attributes.GetNamedItem("value").Value = Color2
+                    Nodo.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
 
             End If
