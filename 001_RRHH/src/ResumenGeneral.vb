@@ -56,7 +56,7 @@ Public Class ResumenGeneral
     ''' <summary>
     ''' Reads ElriVo.xml from the folder of the executing assembly. The key equal to Me.Name holds
     ''' "1" for maximized and anything else for normal. The keys Me.Name + "Color1" and Me.Name +
-    ''' "Color2" hold colour names read with Color.FromName.
+    ''' "Color2" hold colour names read with ColorDesdeNombre.
     ''' </summary>
     Private Sub Configuraciones()
         Dim asm As Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
@@ -78,14 +78,23 @@ Public Class ResumenGeneral
                     End If
                 End If
                 If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString() + "Color1" Then
-                    TopLeftColor.Color = Color.FromName(node.Attributes.GetNamedItem("value").Value.ToString())
+                    TopLeftColor.Color = ColorDesdeNombre(node.Attributes.GetNamedItem("value").Value.ToString())
                 End If
                 If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString() + "Color2" Then
-                    BottomRightColor.Color = Color.FromName(node.Attributes.GetNamedItem("value").Value.ToString())
+                    BottomRightColor.Color = ColorDesdeNombre(node.Attributes.GetNamedItem("value").Value.ToString())
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     ''' <summary>
     ''' Updates only add nodes that already exist for this form, so keys missing from the file are
     ''' never created. The whole document is then saved back to the same path.
@@ -110,10 +119,10 @@ Public Class ResumenGeneral
                     End If
                 End If
                 If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString() + "Color1" Then
-                    node.Attributes.GetNamedItem("value").Value = Color1
+                    node.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString() + "Color2" Then
-                    node.Attributes.GetNamedItem("value").Value = Color2
+                    node.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
