@@ -15,7 +15,7 @@ Public Class ResumenPersonasOcupadas
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
         ' Colour names are kept so that _Closing can store them and Configuraciones can restore
-        ' them with Color.FromName.
+        ' them with ColorDesdeNombre.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
 
@@ -54,7 +54,7 @@ Public Class ResumenPersonasOcupadas
     ''' <summary>
     ''' This reads ElriVo.xml from the folder of the executing assembly. That file must hold a
     ''' configuration/Usuario element. Only "add" nodes are used, keyed by the form Name: Name gives
-    ''' "1" for maximized, and Name &amp; "Color1"/"Color2" give colour names for Color.FromName.
+    ''' "1" for maximized, and Name &amp; "Color1"/"Color2" give colour names for ColorDesdeNombre.
     ''' </summary>
     Private Sub Configuraciones()
 
@@ -91,17 +91,26 @@ Public Class ResumenPersonasOcupadas
 
                     ' COLOR1    
                     If xNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                        TopLeftColor.Color = System.Drawing.Color.FromName(xNodo.Attributes.GetNamedItem("value").Value.ToString)
+                        TopLeftColor.Color = ColorDesdeNombre(xNodo.Attributes.GetNamedItem("value").Value.ToString)
                     End If
 
                     If xNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                        BottomRightColor.Color = System.Drawing.Color.FromName(xNodo.Attributes.GetNamedItem("value").Value.ToString)
+                        BottomRightColor.Color = ColorDesdeNombre(xNodo.Attributes.GetNamedItem("value").Value.ToString)
                     End If
 
             End Select
         Next
 
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     ''' <summary>
     ''' This only overwrites keys that already exist in the file; no new "add" entries are created.
@@ -134,10 +143,10 @@ Public Class ResumenPersonasOcupadas
                     End If
                     'COLOR1   
                     If xNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                        xNodo.Attributes.GetNamedItem("value").Value = Color1
+                        xNodo.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                     End If
                     If xNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                        xNodo.Attributes.GetNamedItem("value").Value = Color2
+                        xNodo.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                     End If
             End Select
         Next
