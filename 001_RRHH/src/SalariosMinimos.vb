@@ -76,15 +76,24 @@ Partial Public Class SalariosMinimos
                     End If
                 End If
                 If CurrentNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    Me.TopLeftColor.Color = Color.FromName(CurrentNode.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(CurrentNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If CurrentNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = Color.FromName(CurrentNode.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(CurrentNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
 
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim reader As System.Xml.XmlDocument
@@ -114,10 +123,10 @@ Partial Public Class SalariosMinimos
                 If CurrentNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
                     ' Color1 and Color2 are filled only in ColorChanged. Whatever they hold at
                     ' closing is what gets written.
-                    CurrentNode.Attributes.GetNamedItem("value").Value = Color1
+                    CurrentNode.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If CurrentNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    CurrentNode.Attributes.GetNamedItem("value").Value = Color2
+                    CurrentNode.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
