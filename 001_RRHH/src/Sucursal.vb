@@ -60,7 +60,7 @@ Public Class Sucursal
 
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         ' Repaints with the new gradient. The names are kept so _Closing can save them and
-        ' Configuraciones can restore them with Color.FromName.
+        ' Configuraciones can restore them with ColorDesdeNombre.
         Me.Refresh()
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
@@ -108,14 +108,23 @@ Public Class Sucursal
                     If xmlNode.Attributes.GetNamedItem("value").Value = "1" Then Me.WindowState = Windows.Forms.FormWindowState.Maximized Else Me.WindowState = Windows.Forms.FormWindowState.Normal
                 End If
                 If xmlNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    TopLeftColor.Color = Color.FromName(xmlNode.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(xmlNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If xmlNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = Color.FromName(xmlNode.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(xmlNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim Ejecutable As Assembly = Assembly.GetExecutingAssembly
@@ -135,8 +144,8 @@ Public Class Sucursal
                 If xmlNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString Then
                     If Me.WindowState = Windows.Forms.FormWindowState.Maximized Then xmlNode.Attributes.GetNamedItem("value").Value = "1" Else xmlNode.Attributes.GetNamedItem("value").Value = "0"
                 End If
-                If xmlNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then xmlNode.Attributes.GetNamedItem("value").Value = Color1
-                If xmlNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then xmlNode.Attributes.GetNamedItem("value").Value = Color2
+                If xmlNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then xmlNode.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
+                If xmlNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then xmlNode.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
             End If
         Next
         ' Rewrites the whole file on every close.
