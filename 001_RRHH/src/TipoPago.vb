@@ -26,7 +26,7 @@ Public Class TipoPago
 
     ''' <summary>
     ''' Also runs on Resize. Color.Name is kept so Closing can write it out and Configuraciones can
-    ''' restore it with Color.FromName.
+    ''' restore it with ColorDesdeNombre.
     ''' </summary>
     Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize, BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         Me.Refresh()
@@ -66,7 +66,7 @@ Public Class TipoPago
     ''' <summary>
     ''' Reads ElriVo.xml beside the executing assembly. The file must exist and contain
     ''' configuration/Usuario, or Load throws. A TipoPago value of "1" maximizes the form;
-    ''' TipoPagoColor1 and TipoPagoColor2 are colour names for Color.FromName.
+    ''' TipoPagoColor1 and TipoPagoColor2 are colour names for ColorDesdeNombre.
     ''' </summary>
     Sub Configuraciones()
         'Coloca el Status del form maximizado o Normal dependiendo del último estado antes del Cierre
@@ -92,18 +92,27 @@ Public Class TipoPago
             End If
             If nodo.Name = "add" Then
                 If nodo.Attributes.GetNamedItem("key").Value = "TipoPagoColor1" Then
-                    Me.TopLeftColor.Color = Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
             If nodo.Name = "add" Then
                 If nodo.Attributes.GetNamedItem("key").Value = "TipoPagoColor2" Then
-                    Me.BottomRightColor.Color = Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
 
 
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     ''' <summary>
     ''' Only add entries that already exist are updated; missing keys are not created. color1 and
@@ -134,12 +143,12 @@ Public Class TipoPago
             End If
             If nodo.Name = "add" Then
                 If nodo.Attributes.GetNamedItem("key").Value = "TipoPagoColor1" Then
-                    nodo.Attributes.GetNamedItem("value").Value = color1
+                    nodo.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
             End If
             If nodo.Name = "add" Then
                 If nodo.Attributes.GetNamedItem("key").Value = "TipoPagoColor2" Then
-                    nodo.Attributes.GetNamedItem("value").Value = color2
+                    nodo.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
 
