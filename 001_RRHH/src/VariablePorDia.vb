@@ -121,15 +121,24 @@ Public Class VariablePorDia
                     End If
                 End If
                 If tmpNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    Me.TopLeftColor.Color = Color.FromName(tmpNode.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(tmpNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If tmpNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = Color.FromName(tmpNode.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(tmpNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
 
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     ''' <summary>
     ''' Only keys already present in ElriVo.xml are written back; missing entries are not created.
@@ -166,10 +175,10 @@ Public Class VariablePorDia
                 End If
                 If tmpNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
                     ' Color1 and Color2 hold the colour names recorded by ColorChanged.
-                    tmpNode.Attributes.GetNamedItem("value").Value = Color1
+                    tmpNode.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If tmpNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    tmpNode.Attributes.GetNamedItem("value").Value = Color2
+                    tmpNode.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
 
             End If
