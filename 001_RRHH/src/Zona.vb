@@ -86,16 +86,25 @@ Public Class Zona
                 End If
 
                 If xmlelemd.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    ' A name that is not a known colour makes Color.FromName return a colour with
-                    ' ARGB value 0.
-                    TopLeftColor.Color = Color.FromName(xmlelemd.Attributes.GetNamedItem("value").Value.ToString)
+                    ' A name that is not a known colour is read by ColorDesdeNombre as the
+                    ' hexadecimal ARGB value of a custom colour.
+                    TopLeftColor.Color = ColorDesdeNombre(xmlelemd.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If xmlelemd.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    BottomRightColor.Color = Color.FromName(xmlelemd.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(xmlelemd.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim a As Assembly = Assembly.GetExecutingAssembly()
         Dim aa As String = a.Location
@@ -116,10 +125,10 @@ Public Class Zona
                     End If
                 End If
                 If xmlelemd.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    xmlelemd.Attributes.GetNamedItem("value").Value = Color1
+                    xmlelemd.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If xmlelemd.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    xmlelemd.Attributes.GetNamedItem("value").Value = Color2
+                    xmlelemd.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
