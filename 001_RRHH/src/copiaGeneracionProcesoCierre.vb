@@ -61,14 +61,23 @@ Public Class copiaGeneracionProcesoCierre
                     End If
                 End If
                 If NODO.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    Me.TopLeftColor.Color = System.Drawing.Color.FromName(NODO.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(NODO.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If NODO.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = System.Drawing.Color.FromName(NODO.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(NODO.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 #End Region
 
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
@@ -92,10 +101,10 @@ Public Class copiaGeneracionProcesoCierre
                     End If
                 End If
                 If NODO.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    NODO.Attributes.GetNamedItem("value").Value = color1
+                    NODO.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If NODO.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    NODO.Attributes.GetNamedItem("value").Value = color2
+                    NODO.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
