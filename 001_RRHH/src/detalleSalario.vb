@@ -12,7 +12,7 @@ Public Class detalleSalario
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         Me.Refresh()
         ' Color.Name gives a colour name such as "Ivory", which Configuraciones reads back with
-        ' Color.FromName.
+        ' ColorDesdeNombre.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
 
@@ -69,17 +69,26 @@ Public Class detalleSalario
                     End If
                 End If
                 If objNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    ' Colours are stored by name, so the value must be a name Color.FromName
-                    ' recognises.
-                    TopLeftColor.Color = Color.FromName(objNode.Attributes.GetNamedItem("value").Value.ToString)
+                    ' Colours are stored by name, known or the hexadecimal name of a custom colour,
+                    ' as ColorDesdeNombre reads them.
+                    TopLeftColor.Color = ColorDesdeNombre(objNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If objNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = Color.FromName(objNode.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(objNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
 
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     Public Sub New()
         MyBase.New()
@@ -324,10 +333,10 @@ Public Class detalleSalario
                     End If
                 End If
                 If objNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    objNode.Attributes.GetNamedItem("value").Value = Color1
+                    objNode.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If objNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    objNode.Attributes.GetNamedItem("value").Value = Color2
+                    objNode.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
 
