@@ -22,7 +22,7 @@ Public Class Documentos
     Private Sub ColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         Me.Refresh()
         ' Colour names are kept so _Closing can store them and Configuraciones can restore them
-        ' with Color.FromName.
+        ' with ColorDesdeNombre.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub
@@ -88,14 +88,23 @@ Public Class Documentos
                     End If
                 End If
                 If (Nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1") Then
-                    TopLeftColor.Color = System.Drawing.Color.FromName(Nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(Nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If (Nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2") Then
-                    BottomRightColor.Color = System.Drawing.Color.FromName(Nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(Nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     ''' <summary>
     ''' Writes state and colours back only to add entries that already exist; no entry is created
     ''' for a missing key. Color1 and Color2 hold whatever the last ColorChanged stored.
@@ -123,10 +132,10 @@ Public Class Documentos
                 End If
 
                 If (Nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1") Then
-                    Nodo.Attributes.GetNamedItem("value").Value = Color1
+                    Nodo.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If (Nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2") Then
-                    Nodo.Attributes.GetNamedItem("value").Value = Color2
+                    Nodo.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
