@@ -1165,6 +1165,10 @@ Public Class GeneracionCtaCteProveedores2
 
 #Region "Facturas Sin Forma de Pago"
     Private Sub InfFormaPago()
+        If TxtMoneda1.Text = "" Then
+            Mensaje("No existe una cotización cargada para la fecha " & Me.Fecha3.Text)
+            Exit Sub
+        End If
         Ver = New VerInformes
         reporte = New Reportes.infControlCargaCompraSinFormaPago
 
