@@ -812,10 +812,13 @@ Public Class GeneracionCtaCteProveedores
     Private Sub InfCompras()
         ' Ver and reporte are replaced on each click. The viewer is shown non-modally and
         ' maximized.
+        If TxtMoneda1.Text = "" Then
+            Principal.Mensaje("No existe una cotización cargada para la fecha " & Fecha3.Text)
+            Exit Sub
+        End If
         Ver = New VerInformes
         reporte = New Reportes.infComprasIVA
-        ' CDec(TxtMoneda1.Text) throws if no rate was ever loaded and the box is empty. Label23
-        ' and Label22 pass the From and To branch descriptions.
+        ' Label23 and Label22 pass the From and To branch descriptions.
         reporte.SetDataSource(informe.InfControlFacturas(Me.Label23.Text, Me.Label22.Text, Me.Fecha1.FechaCadena, Me.Fecha2.FechaCadena, condicion, CLng(Val(Me.TextBox8.Tag)), CDec(Me.TxtMoneda1.Text)))
         Ver.MyCrystalReportViewer1.DisplayGroupTree = False
         Ver.MyCrystalReportViewer1.ReportSource = reporte
@@ -824,6 +827,10 @@ Public Class GeneracionCtaCteProveedores
     End Sub
 
     Private Sub InfFormaPago()
+        If TxtMoneda1.Text = "" Then
+            Principal.Mensaje("No existe una cotización cargada para la fecha " & Fecha3.Text)
+            Exit Sub
+        End If
         Ver = New VerInformes
         reporte = New Reportes.infControlCargaCompraSinFormaPago
         ' canDecimales comes from the last currency load. If none was loaded, it keeps its default
