@@ -528,6 +528,7 @@ Public Class GeneracionMovimientosFijosVital
             End If
 
         Catch ex As Exception
+            Principal.Mensaje(ex.Message)
         Finally
 
         End Try
@@ -535,8 +536,8 @@ Public Class GeneracionMovimientosFijosVital
     End Sub
 
     ''' <summary>
-    ''' The rate is looked up for Fecha1's date. If no row comes back or an error occurs,
-    ''' cotizacion1 and cotizacion2 keep their previous values.
+    ''' The rate is looked up for Fecha1's date. If no row comes back, cotizacion1 and cotizacion2
+    ''' keep their previous values; an error is shown and clears them.
     ''' </summary>
     Private Sub MonedaCotizacion()
         Dim objDatos As DataSet
@@ -556,6 +557,9 @@ Public Class GeneracionMovimientosFijosVital
             End If
 
         Catch ex As Exception
+            cotizacion1 = Nothing
+            cotizacion2 = Nothing
+            Principal.Mensaje(ex.Message)
         Finally
             m_Data.Dispose()
         End Try
