@@ -390,6 +390,7 @@ Public Class GrupoSanguineo
                     mensaje("Registro no fue Eliminado")
                 End If
             End If
+            msg.Dispose()
         End If
         cmdNuevo.Focus()
     End Sub
