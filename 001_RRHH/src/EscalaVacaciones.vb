@@ -442,6 +442,7 @@ Public Class EscalaVacaciones
                     Mensaje("Registro no fue Eliminado")
                 End If
             End If
+            frm.Dispose()
         End If
         cmdNuevo.Focus()
     End Sub

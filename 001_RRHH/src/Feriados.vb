@@ -382,6 +382,7 @@ Public Class Feriados
                     Call Mensaje("Registro no fue Eliminado")
                 End If
             End If
+            frm.Dispose()
         End If
         cmdNuevo.Focus()
 

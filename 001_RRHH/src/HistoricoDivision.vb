@@ -284,6 +284,7 @@ Public Class HistoricoDivision
                     Mensaje("Registro no fue Eliminado")
                 End If
             End If
+            Msg.Dispose()
         End If
         AgregarNuevosSalarios()
         '~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~

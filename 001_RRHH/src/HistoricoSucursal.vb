@@ -280,6 +280,7 @@ Public Class HistoricoSucursal
                     Mensaje("Registro no fue Eliminado", Nothing)
                 End If
             End If
+            Dialogo.Dispose()
         End If
         AgregarNuevosSalarios()
     End Sub

@@ -258,6 +258,7 @@ Public Class Horario1
                     Principal.mensaje("Registro no fue Eliminado")
                 End If
             End If
+            frm.Dispose()
         End If
         AgregarNuevosHorarios()
     End Sub

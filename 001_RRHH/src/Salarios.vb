@@ -294,6 +294,7 @@ Public Class Salarios
                     Mensaje("Registro no fue Eliminado", Nothing)
                 End If
             End If
+            confirmacion.Dispose()
 
         End If
         Call AgregarNuevosSalarios()

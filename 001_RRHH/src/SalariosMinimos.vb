@@ -416,6 +416,7 @@ Partial Public Class SalariosMinimos
                     Mensaje("Registro no fue Eliminado")
                 End If
             End If
+            confirmacion.Dispose()
         End If
         cmdNuevo.Focus()
     End Sub

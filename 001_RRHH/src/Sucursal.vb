@@ -417,6 +417,7 @@ Public Class Sucursal
                     Mensaje("Registro no fue Eliminado")
                 End If
             End If
+            ventana.Dispose()
         End If
         cmdNuevo.Focus()
     End Sub

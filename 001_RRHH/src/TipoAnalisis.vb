@@ -380,6 +380,7 @@ Public Class TipoAnalisis
                     mensaje("Registro no fue Eliminado", Nothing)
                 End If
             End If
+            Borrar.Dispose()
         End If
         cmdNuevo.Focus()
     End Sub

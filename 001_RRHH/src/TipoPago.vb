@@ -573,6 +573,7 @@ Public Class TipoPago
                 End If
 
             End If
+            frmConfirmar.Dispose()
         End If
     End Sub
     Sub Primero()

@@ -340,6 +340,7 @@ Public Class VariablePorDia
                     mensaje("Registro no fue Eliminado")
                 End If
             End If
+            frmMsg.Dispose()
         End If
         AgregarNuevosHorarios()
 

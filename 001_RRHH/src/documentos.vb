@@ -311,6 +311,7 @@ Public Class Documentos
                     Mensaje("Registro no fue Eliminado")
                 End If
             End If
+            obj.Dispose()
         End If
         AgregarNuevoDocumento()
     End Sub
