@@ -77,19 +77,24 @@ Public Class InformeCierre
                 End If
                 If miNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString() & "Color1" Then
                     ' Colours are stored by name. A colour with no known name is saved by
-                    ' Color.Name as a hex string, which FromName does not turn back into that
-                    ' colour.
-                    TopLeftColor.Color = System.Drawing.Color.FromName(miNodo.Attributes.GetNamedItem("value").Value.ToString)
+                    ' Color.Name as a hex string, which is read back as its ARGB value.
+                    TopLeftColor.Color = ColorDesdeNombre(miNodo.Attributes.GetNamedItem("value").Value.ToString)
 
                 End If
                 If miNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString() & "Color2" Then
-                    BottomRightColor.Color = System.Drawing.Color.FromName(miNodo.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(miNodo.Attributes.GetNamedItem("value").Value.ToString)
 
                 End If
             End If
 
         Next
     End Sub
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Globalization.CultureInfo.InvariantCulture, argb) Then c = System.Drawing.Color.FromArgb(argb)
+        Return c
+    End Function
     ''' <summary>
     ''' Refresh repaints the gradient, and the names are cached for _Closing to write back.
     ''' </summary>

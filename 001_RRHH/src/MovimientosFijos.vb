@@ -95,15 +95,22 @@ Partial Class MovimientosFijos
                     End If
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    ' Colors are stored by name, so they are read back with Color.FromName.
-                    TopLeftColor.Color = System.Drawing.Color.FromName((nodo.Attributes.GetNamedItem("value").Value.ToString))
+                    ' Colors are stored by name; a name that is not a known colour is read back as
+                    ' its hex ARGB value.
+                    TopLeftColor.Color = ColorDesdeNombre((nodo.Attributes.GetNamedItem("value").Value.ToString))
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    BottomRightColor.Color = System.Drawing.Color.FromName((nodo.Attributes.GetNamedItem("value").Value.ToString))
+                    BottomRightColor.Color = ColorDesdeNombre((nodo.Attributes.GetNamedItem("value").Value.ToString))
                 End If
             End If
         Next nodo
     End Sub
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Globalization.CultureInfo.InvariantCulture, argb) Then c = System.Drawing.Color.FromArgb(argb)
+        Return c
+    End Function
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim MyAssembly As System.Reflection.Assembly
         MyAssembly = System.Reflection.Assembly.GetExecutingAssembly
