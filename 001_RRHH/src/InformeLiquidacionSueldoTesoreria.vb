@@ -114,10 +114,10 @@ Public Class InformeLiquidacionSueldoTesoreria
                     End If
                 End If
                 If x.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    x.Attributes.GetNamedItem("value").Value = Color1
+                    x.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString()
                 End If
                 If x.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    x.Attributes.GetNamedItem("value").Value = Color2
+                    x.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString()
                 End If
             End If
         Next

@@ -7,8 +7,6 @@ Partial Public Class LiquidacionFinal
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles _
      BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         Me.Refresh()
-        ' The colour names are kept in Color1 and Color2 so _Closing can write them back to the
-        ' settings file.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub
@@ -112,10 +110,10 @@ Partial Public Class LiquidacionFinal
                     End If
                 End If
                 If Nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    Nodo.Attributes.GetNamedItem("value").Value = Color1
+                    Nodo.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
                 If Nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    Nodo.Attributes.GetNamedItem("value").Value = Color2
+                    Nodo.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

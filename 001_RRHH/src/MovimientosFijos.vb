@@ -134,12 +134,11 @@ Partial Class MovimientosFijos
                     End If
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    ' Color1 and Color2 are set only in ColorChanged; they hold color names to
-                    ' match Configuraciones.
-                    nodo.Attributes.GetNamedItem("value").Value = Color1
+                    ' The pickers' current colours are written by name, to match Configuraciones.
+                    nodo.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    nodo.Attributes.GetNamedItem("value").Value = Color2
+                    nodo.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next nodo
