@@ -186,7 +186,8 @@ Partial Public Class Movimiento
             Else
                 Mensaje("No existe una moneda predeterminada", WinPopup1)
             End If
-        Catch
+        Catch ex As Exception
+            Mensaje(ex.Message, WinPopup1)
         Finally
         End Try
     End Sub

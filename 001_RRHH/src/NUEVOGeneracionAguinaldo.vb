@@ -856,8 +856,8 @@ Public Class NUEVOGeneracionAguinaldo
     End Sub
     ''' <summary>
     ''' Takes the first row returned for the company's default currency. DecimalMoneda must run
-    ''' before MonedaCotizacion, because both depend on TextBox8.Tag set just above. Any exception
-    ''' is swallowed, leaving the previous currency on screen.
+    ''' before MonedaCotizacion, because both depend on TextBox8.Tag set just above. An exception
+    ''' is shown and leaves the previous currency on screen.
     ''' </summary>
     Private Sub MonedaPredeterminada()
         Try
@@ -872,7 +872,8 @@ Public Class NUEVOGeneracionAguinaldo
             Else
                 Mensaje("No existe una moneda predeterminada", Nothing)
             End If
-        Catch
+        Catch ex As Exception
+            Mensaje(ex.Message, Nothing)
         Finally
 
         End Try
