@@ -663,13 +663,13 @@ Public Class InformeCierre
         End If
 
         If TextBox5.Text.Trim.Length > 0 And TextBox6.Text.Trim.Length > 0 Then
-            condiciones &= "AND E.CODEMPLEADO >= '" & Escapar(TextBox5.Text.Trim) & "' AND E.CODEMPLEADO <= '" & Escapar(TextBox6.Text.Trim) & "'  "
+            condiciones &= "AND E.NUMEMPLEADO >= '" & Escapar(TextBox5.Text.Trim) & "' AND E.NUMEMPLEADO <= '" & Escapar(TextBox6.Text.Trim) & "'  "
         End If
         If TextBox5.Text.Trim.Length = 0 And TextBox6.Text.Trim.Length > 0 Then
-            condiciones &= " AND E.CODEMPLEADO <='" & Escapar(TextBox6.Text.Trim) & "'  "
+            condiciones &= " AND E.NUMEMPLEADO <='" & Escapar(TextBox6.Text.Trim) & "'  "
         End If
         If TextBox5.Text.Trim.Length > 0 And TextBox6.Text.Trim.Length = 0 Then
-            condiciones &= " AND E.CODEMPLEADO >='" & Escapar(TextBox5.Text.Trim) & "'  "
+            condiciones &= " AND E.NUMEMPLEADO >='" & Escapar(TextBox5.Text.Trim) & "'  "
         End If
     End Sub
     Private Sub infMovimientos()
@@ -758,12 +758,12 @@ Public Class InformeCierre
     End Sub
 
     Private Sub TextBox5_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox5.Validated
-        Mensaje(funcion.descripcion_rango(TextBox5, Label9, "CODEMPLEADO", "EMPLEADO", "APELLIDO +' '+ NOMBRE", EmpCodigo), Nothing)
+        Mensaje(funcion.descripcion_rango(TextBox5, Label9, "NUMEMPLEADO", "EMPLEADO", "APELLIDO +' '+ NOMBRE", EmpCodigo), Nothing)
 
     End Sub
 
     Private Sub TextBox6_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox6.Validated
-        Mensaje(funcion.descripcion_rango(TextBox6, Label13, "CODEMPLEADO", "EMPLEADO", "APELLIDO +' '+ NOMBRE", EmpCodigo), Nothing)
+        Mensaje(funcion.descripcion_rango(TextBox6, Label13, "NUMEMPLEADO", "EMPLEADO", "APELLIDO +' '+ NOMBRE", EmpCodigo), Nothing)
 
     End Sub
 

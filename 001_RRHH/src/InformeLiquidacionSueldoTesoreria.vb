@@ -538,10 +538,10 @@ Public Class InformeLiquidacionSueldoTesoreria
     End Sub
 
     Private Sub TextBox3_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox3.Validated
-        Principal.Mensaje(Principal.funcion.descripcion_rango(TextBox3, Label6, "CODEMPLEADO", "EMPLEADO", "APELLIDO +' '+ NOMBRE", CStr(Principal.EmpCodigo)), Nothing)
+        Principal.Mensaje(Principal.funcion.descripcion_rango(TextBox3, Label6, "NUMEMPLEADO", "EMPLEADO", "APELLIDO +' '+ NOMBRE", CStr(Principal.EmpCodigo)), Nothing)
     End Sub
     Private Sub TextBox4_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox4.Validated
-        Principal.Mensaje(Principal.funcion.descripcion_rango(TextBox4, Label8, "CODEMPLEADO", "EMPLEADO", "APELLIDO +' '+ NOMBRE", CStr(Principal.EmpCodigo)), Nothing)
+        Principal.Mensaje(Principal.funcion.descripcion_rango(TextBox4, Label8, "NUMEMPLEADO", "EMPLEADO", "APELLIDO +' '+ NOMBRE", CStr(Principal.EmpCodigo)), Nothing)
     End Sub
 
     Private Sub TextBox9_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox9.Validated
