@@ -754,7 +754,7 @@ Public Class RangoLiquidacionSueldo
                 Me.cotizacion1 = CDec(registro.Rows(0).Item("COTIZACION1VENTA"))
                 Me.cotizacion2 = CDec(registro.Rows(0).Item("COTIZACION2VENTA"))
             Else
-                Mensaje("No existe una cotización cargada para la fecha " & Fecha1.Text)
+                Mensaje("No existe una cotización cargada para la fecha " & Fecha2.Text)
             End If
         Catch ex As Exception
             errorCotizacion = True
