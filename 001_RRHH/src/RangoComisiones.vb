@@ -618,7 +618,7 @@ Public Class RangoComisiones
                 End If
             End If
             If (TextBox3.Text.Length <> 0) And (TextBox4.Text.Length <> 0) Then
-                If TextBox4.Text < TextBox3.Text Then
+                If Val(TextBox4.Text) < Val(TextBox3.Text) Then
                     Mensaje("El Hasta no puede ser menor al desde. Favor Verifique....")
                     TextBox4.Focus()
                     Return False
