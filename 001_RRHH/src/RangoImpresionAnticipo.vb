@@ -587,6 +587,7 @@ Public Class RangoImpresionAnticipo
                 Call Mensaje("La Fecha desde debe ser del mismo mes y del mismo año que la Fecha hasta")
                 Me.Fecha2.ResetText()
                 Call Me.Fecha2.Focus()
+                Return (False)
             End If
         End If
         If Me.Fecha2.FechaDate < Me.Fecha1.FechaDate Then
