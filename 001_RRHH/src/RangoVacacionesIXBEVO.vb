@@ -461,6 +461,7 @@ Public Class RangoVacacionesIXBEVO
                 mensaje("La Fecha desde debe ser del mismo mes y del mismo año que la Fecha hasta", Nothing)
                 Me.Fecha2.ResetText()
                 Me.Fecha2.Focus()
+                Return False
             End If
         End If
         ' Equal dates pass; only a Fecha2 earlier than Fecha1 is rejected.
