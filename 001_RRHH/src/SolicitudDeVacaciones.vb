@@ -537,7 +537,7 @@ Public Class SolicitudDeVacaciones
         End If
 
         If n = 42 Then
-            Mensaje(Fecha2.Mensaje)
+            Mensaje(Fecha3.Mensaje)
         End If
 
 
