@@ -39,7 +39,7 @@ Public Class PAGOSALARIOITAUPRUEBA
 
 #Region "Colores"
     ''' <summary>
-    ''' Keeps the picked colours' names for _Closing to save. Refresh repaints the gradient with the
+    ''' Keeps the picked colours' names. Refresh repaints the gradient with the
     ''' new colours.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
@@ -102,10 +102,10 @@ Public Class PAGOSALARIOITAUPRUEBA
                 End If
                 If asNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
                     ' The value is a colour name, as written by _Closing from Color.Name.
-                    TopLeftColor.Color = Color.FromName(asNodo.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(asNodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If asNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = Color.FromName(asNodo.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(asNodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
@@ -132,10 +132,10 @@ Public Class PAGOSALARIOITAUPRUEBA
                     End If
                 End If
                 If asNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    asNodo.Attributes.GetNamedItem("value").Value = Me.Color1
+                    asNodo.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
                 If asNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    asNodo.Attributes.GetNamedItem("value").Value = Me.Color2
+                    asNodo.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
@@ -828,5 +828,18 @@ Public Class PAGOSALARIOITAUPRUEBA
     Private Sub TextBox10_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox10.TextChanged
 
     End Sub
+
+    ''' <summary>
+    ''' A known colour comes back by name; a custom colour is saved as its hex ARGB name and is
+    ''' read back from that value.
+    ''' </summary>
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
 End Class

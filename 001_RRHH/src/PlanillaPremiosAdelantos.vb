@@ -29,8 +29,7 @@ Public Class PlanillaPremiosAdelantos
     End Sub
 
     ''' <summary>
-    ''' Color1 and Color2 only change here. _Closing writes them to the settings file, so they hold
-    ''' whatever the last colour change set.
+    ''' Color1 and Color2 only change here. _Closing writes the pickers' current colours.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
@@ -91,10 +90,10 @@ Public Class PlanillaPremiosAdelantos
                     End If
                 End If
                 If Nodo.Attributes.GetNamedItem("key").Value = (Name.ToString + "Color1") Then
-                    TopLeftColor.Color = Color.FromName((Nodo.Attributes.GetNamedItem("value").Value.ToString))
+                    TopLeftColor.Color = ColorDesdeNombre((Nodo.Attributes.GetNamedItem("value").Value.ToString))
                 End If
                 If Nodo.Attributes.GetNamedItem("key").Value = (Name.ToString + "Color2") Then
-                    BottomRightColor.Color = Color.FromName((Nodo.Attributes.GetNamedItem("value").Value.ToString))
+                    BottomRightColor.Color = ColorDesdeNombre((Nodo.Attributes.GetNamedItem("value").Value.ToString))
                 End If
             End If
         Next
@@ -126,10 +125,10 @@ Public Class PlanillaPremiosAdelantos
                 End If
 
                 If Nodo.Attributes.GetNamedItem("key").Value = (Name.ToString + "Color1") Then
-                    Nodo.Attributes.GetNamedItem("value").Value = Color1
+                    Nodo.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
                 If Nodo.Attributes.GetNamedItem("key").Value = (Name.ToString + "Color2") Then
-                    Nodo.Attributes.GetNamedItem("value").Value = Color2
+                    Nodo.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
@@ -897,4 +896,17 @@ Public Class PlanillaPremiosAdelantos
     Private Sub TextBox4_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox4.TextChanged
 
     End Sub
+    ''' <summary>
+    ''' A known colour comes back by name; a custom colour is saved as its hex ARGB name and is
+    ''' read back from that value.
+    ''' </summary>
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
+
 End Class

@@ -9,8 +9,8 @@ Public Class PlanillaPremiosIncentivos
     Dim tipo As Integer
 
     ''' <summary>
-    ''' Keeps the colour names for _Closing to write back. Configuraciones turns them into colours
-    ''' again with Color.FromName, so both sides must use the name form.
+    ''' Keeps the colour names. _Closing writes the pickers' current colours by name, and
+    ''' Configuraciones turns them into colours again with ColorDesdeNombre.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
@@ -78,10 +78,10 @@ Public Class PlanillaPremiosIncentivos
                     End If
                 End If
                 If conEvent.Attributes().GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    Me.TopLeftColor.Color = System.Drawing.Color.FromName(conEvent.Attributes().GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(conEvent.Attributes().GetNamedItem("value").Value.ToString)
                 End If
                 If conEvent.Attributes().GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = System.Drawing.Color.FromName(conEvent.Attributes().GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(conEvent.Attributes().GetNamedItem("value").Value.ToString)
                 End If
 
             End If
@@ -112,11 +112,10 @@ Public Class PlanillaPremiosIncentivos
                     End If
                 End If
                 If conEvent.Attributes().GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    ' Color1 holds the last name stored by ColorChanged.
-                    conEvent.Attributes().GetNamedItem("value").Value = Color1
+                    conEvent.Attributes().GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
                 If conEvent.Attributes().GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    conEvent.Attributes().GetNamedItem("value").Value = Color2
+                    conEvent.Attributes().GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
@@ -744,4 +743,17 @@ Public Class PlanillaPremiosIncentivos
     Private Sub Fecha3_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Fecha3.TextChanged
 
     End Sub
+    ''' <summary>
+    ''' A known colour comes back by name; a custom colour is saved as its hex ARGB name and is
+    ''' read back from that value.
+    ''' </summary>
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
+
 End Class

@@ -101,10 +101,10 @@ Public Class ProcesoSueldo
                     End If
                 End If
                 If xmlnodo.Attributes.GetNamedItem("key").Value = (Me.Name.ToString & "Color1") Then
-                    TopLeftColor.Color = Color.FromName(xmlnodo.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(xmlnodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If xmlnodo.Attributes.GetNamedItem("key").Value = (Me.Name.ToString & "Color2") Then
-                    BottomRightColor.Color = Color.FromName(xmlnodo.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(xmlnodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
@@ -397,5 +397,18 @@ Public Class ProcesoSueldo
                 e.Handled = True
         End Select
     End Sub
+
+    ''' <summary>
+    ''' A known colour comes back by name; a custom colour is saved as its hex ARGB name and is
+    ''' read back from that value.
+    ''' </summary>
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
 End Class

@@ -57,10 +57,10 @@ Public Class RangoPagoAdelantoBancoFamiliar
                     End If
                 End If
                 If NodUsu.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    TopLeftColor.Color = Color.FromName(NodUsu.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(NodUsu.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If NodUsu.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = Color.FromName(NodUsu.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(NodUsu.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
@@ -87,11 +87,11 @@ Public Class RangoPagoAdelantoBancoFamiliar
                 End If
 
                 If NodUsu.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    NodUsu.Attributes.GetNamedItem("value").Value = Color1
+                    NodUsu.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
 
                 If NodUsu.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    NodUsu.Attributes.GetNamedItem("value").Value = Color2
+                    NodUsu.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
@@ -1096,4 +1096,17 @@ Public Class RangoPagoAdelantoBancoFamiliar
             e.Handled = True
         End If
     End Sub
+    ''' <summary>
+    ''' A known colour comes back by name; a custom colour is saved as its hex ARGB name and is
+    ''' read back from that value.
+    ''' </summary>
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
+
 End Class

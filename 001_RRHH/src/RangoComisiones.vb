@@ -9,8 +9,8 @@ Public Class RangoComisiones
     ''' </summary>
     Dim condicion As String
     ''' <summary>
-    ''' Colour names as last seen by ColorChanged. _Closing writes them back to the settings file
-    ''' under this form's name.
+    ''' Colour names as last seen by ColorChanged. _Closing writes the pickers' current colours
+    ''' back to the settings file under this form's name.
     ''' </summary>
     Dim Color1, Color2 As String
     Dim canDecimales As Integer
@@ -85,12 +85,12 @@ Public Class RangoComisiones
                     End If
                 End If
                 If elemento.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    ' Color.FromName is the counterpart of Color.Name in ColorChanged, so the
+                    ' ColorDesdeNombre is the counterpart of Color.Name in _Closing, so the
                     ' saved and loaded forms must stay in step.
-                    TopLeftColor.Color = Color.FromName(elemento.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(elemento.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If elemento.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    BottomRightColor.Color = Color.FromName(elemento.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(elemento.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
 
@@ -122,10 +122,10 @@ Public Class RangoComisiones
 
                 End If
                 If elemento.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    elemento.Attributes.GetNamedItem("value").Value = Color1
+                    elemento.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
                 If elemento.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    elemento.Attributes.GetNamedItem("value").Value = Color2
+                    elemento.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
@@ -768,4 +768,17 @@ Public Class RangoComisiones
     Private Sub TextBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox1.TextChanged
 
     End Sub
+    ''' <summary>
+    ''' A known colour comes back by name; a custom colour is saved as its hex ARGB name and is
+    ''' read back from that value.
+    ''' </summary>
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
+
 End Class

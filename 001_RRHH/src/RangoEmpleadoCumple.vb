@@ -29,8 +29,7 @@ Public Class RangoEmpleadoCumple
 
 
     ''' <summary>
-    ''' Color1 and Color2 are assigned only here, so _Closing saves the colours last reported by
-    ''' this event. If it never fires, the fields stay unset.
+    ''' Color1 and Color2 are assigned only here. _Closing saves the pickers' current colours.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) _
         Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
@@ -97,15 +96,15 @@ Public Class RangoEmpleadoCumple
                 End If
 
                 If objNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    ' Color.FromName expects a colour name, such as "Ivory", as written by
-                    ' ColorChanged.
-                    Me.TopLeftColor.Color = Color.FromName(objNodo.Attributes.GetNamedItem("value").Value.ToString)
+                    ' The value is a colour name, such as "Ivory", or the hex ARGB name of a
+                    ' custom colour.
+                    Me.TopLeftColor.Color = ColorDesdeNombre(objNodo.Attributes.GetNamedItem("value").Value.ToString)
 
                 End If
 
 
                 If objNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = Color.FromName(objNodo.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(objNodo.Attributes.GetNamedItem("value").Value.ToString)
 
                 End If
 
@@ -142,11 +141,11 @@ Public Class RangoEmpleadoCumple
                 End If
 
                 If objNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    objNodo.Attributes.GetNamedItem("value").Value = Me.Color1
+                    objNodo.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
 
                 If objNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    objNodo.Attributes.GetNamedItem("value").Value = Me.Color2
+                    objNodo.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
 
             End If
@@ -727,5 +726,18 @@ Public Class RangoEmpleadoCumple
         Ver.Show()
     End Sub
 
+
+    ''' <summary>
+    ''' A known colour comes back by name; a custom colour is saved as its hex ARGB name and is
+    ''' read back from that value.
+    ''' </summary>
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
 End Class

@@ -21,7 +21,8 @@ Public Class RangoImpresion
 #Region "CONFIGURACIONES"
 
     ''' <summary>
-    ''' Color1 and Color2 keep the picker colours as names, because _Closing stores them as text.
+    ''' Color1 and Color2 keep the picker colours as names; _Closing stores the pickers' colours as
+    ''' text.
     ''' Refresh repaints the gradient with the new colour.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles _
@@ -83,10 +84,10 @@ Public Class RangoImpresion
                     End If
                 End If
                 If n.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    TopLeftColor.Color = Color.FromName(n.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(n.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If n.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = Color.FromName(n.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(n.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next n
@@ -119,10 +120,10 @@ Public Class RangoImpresion
                     End If
                 End If
                 If n.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    n.Attributes.GetNamedItem("value").Value = Color1
+                    n.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
                 If n.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    n.Attributes.GetNamedItem("value").Value = Color2
+                    n.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next n
@@ -680,4 +681,17 @@ Public Class RangoImpresion
     End Sub
 
 #End Region
+    ''' <summary>
+    ''' A known colour comes back by name; a custom colour is saved as its hex ARGB name and is
+    ''' read back from that value.
+    ''' </summary>
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
+
 End Class

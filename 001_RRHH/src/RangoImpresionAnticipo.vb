@@ -32,8 +32,8 @@ Public Class RangoImpresionAnticipo
 	Private Sub ColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
 		'Cada vez que se elige un nuevo Color se llama al formulario para su repintado
 		Me.Refresh()
-		' Color1 and Color2 are only assigned here, and _Closing writes them back to the settings
-		' file. Colours are kept by Name so Configuraciones can restore them with Color.FromName.
+		' Color1 and Color2 are only assigned here. _Closing writes the pickers' colours back to the
+		' settings file by Name, and Configuraciones restores them with LeerColor.
 		Color1 = TopLeftColor.Color.Name.ToString
 		Color2 = BottomRightColor.Color.Name.ToString
 	End Sub
@@ -134,10 +134,10 @@ Public Class RangoImpresionAnticipo
 					End If
 				End If
 				If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-					nodo.Attributes.GetNamedItem("value").Value = Color1
+					nodo.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
 				End If
 				If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-					nodo.Attributes.GetNamedItem("value").Value = Color2
+					nodo.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
 				End If
 			End If
 		Next

@@ -22,7 +22,7 @@ Public Class RangoLiquidacionSalarios
     Private tipo As Integer
 
     ''' <summary>
-    ''' Repaints with the new gradient and keeps the colour names so _Closing can save them.
+    ''' Repaints with the new gradient and keeps the colour names.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         Me.Refresh()
@@ -81,10 +81,10 @@ Public Class RangoLiquidacionSalarios
                     End If
                 End If
                 If xnx.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    TopLeftColor.Color = System.Drawing.Color.FromName(xnx.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(xnx.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If xnx.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = System.Drawing.Color.FromName(xnx.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(xnx.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
@@ -113,10 +113,10 @@ Public Class RangoLiquidacionSalarios
                     End If
                 End If
                 If xnx.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    xnx.Attributes.GetNamedItem("value").Value = Color1
+                    xnx.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
                 If xnx.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    xnx.Attributes.GetNamedItem("value").Value = Color2
+                    xnx.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
@@ -717,4 +717,17 @@ Public Class RangoLiquidacionSalarios
         documento.Dispose()
 
     End Sub
+    ''' <summary>
+    ''' A known colour comes back by name; a custom colour is saved as its hex ARGB name and is
+    ''' read back from that value.
+    ''' </summary>
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
+
 End Class

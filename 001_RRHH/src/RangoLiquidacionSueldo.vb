@@ -56,8 +56,8 @@ Public Class RangoLiquidacionSueldo
 #Region "DEGRADE"
 
     ''' <summary>
-    ''' Color1 and Color2 hold colour names, not ARGB values, because _Closing writes them back and
-    ''' Configuraciones reads them with Color.FromName.
+    ''' Color1 and Color2 hold colour names, not ARGB values. _Closing writes the pickers' colours
+    ''' back by name and Configuraciones reads them with ColorDesdeNombre.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
@@ -120,12 +120,11 @@ Public Class RangoLiquidacionSueldo
                     End If
                 End If
                 If Child.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    ' An unknown colour name makes Color.FromName return a colour with all ARGB
-                    ' components zero.
-                    Me.TopLeftColor.Color = System.Drawing.Color.FromName(Child.Attributes.GetNamedItem("value").Value.ToString)
+                    ' A custom colour comes back from its hex ARGB name.
+                    Me.TopLeftColor.Color = ColorDesdeNombre(Child.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If Child.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = System.Drawing.Color.FromName(Child.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(Child.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
@@ -157,10 +156,10 @@ Public Class RangoLiquidacionSueldo
                     End If
                 End If
                 If Child.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    Child.Attributes.GetNamedItem("value").Value = Color1
+                    Child.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
                 If Child.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    Child.Attributes.GetNamedItem("value").Value = Color2
+                    Child.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
             End If
 
@@ -819,4 +818,17 @@ Public Class RangoLiquidacionSueldo
             End If
         End If
     End Sub
+    ''' <summary>
+    ''' A known colour comes back by name; a custom colour is saved as its hex ARGB name and is
+    ''' read back from that value.
+    ''' </summary>
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
+
 End Class
