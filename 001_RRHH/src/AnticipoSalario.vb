@@ -224,7 +224,7 @@ Partial Public Class AnticipoSalario
         ' that puts the day first. DaysInMonth gives 28 to 31, which makes Fecha1 the first day
         ' and Fecha3 the last day of the current month. This runs after Limpiar in _Load, so it
         ' overrides the date Limpiar sets.
-        Fecha1.Text = CDate("01/" & Now.Month.ToString & "/" & Now.Year.ToString).ToShortDateString : Fecha3.Text = CDate(System.DateTime.DaysInMonth(Now.Year, Now.Month) & "/" & Now.Month.ToString & "/" & Now.Year.ToString).ToShortDateString
+        Fecha1.FechaDate = New Date(Now.Year, Now.Month, 1) : Fecha3.FechaDate = New Date(Now.Year, Now.Month, DateTime.DaysInMonth(Now.Year, Now.Month))
         Tool1.SetToolTip(cmdGenerar, "Inicia la Generación del Movimiento")
         Tool1.SetToolTip(cmdLimpiar, "Limpia los criterios del informe")
         AddHandler Me.KeyPress, AddressOf Salir

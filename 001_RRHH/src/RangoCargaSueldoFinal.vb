@@ -185,8 +185,8 @@ Public Class RangoCargaSueldoFinal
         ' with CDate, which reads them in the order of the current culture, so this relies on a
         ' day-first date format. In February of a leap year DaysInMonth returns 29, giving "29/2/"
         ' followed by the year.
-        Fecha1.Text = CDate("01/" & Now.Month.ToString & "/" & Now.Year.ToString).ToShortDateString
-        Fecha2.Text = CDate(DateTime.DaysInMonth(Now.Year, Now.Month) & "/" & Now.Month.ToString & "/" & Now.Year.ToString).ToShortDateString
+        Fecha1.FechaDate = New Date(Now.Year, Now.Month, 1)
+        Fecha2.FechaDate = New Date(Now.Year, Now.Month, DateTime.DaysInMonth(Now.Year, Now.Month))
         Fecha1.Focus()
     End Sub
 

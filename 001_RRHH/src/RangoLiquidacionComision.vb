@@ -184,11 +184,10 @@ Public Class RangoLiquidacionComision
         FlatCheckBox1.Checked = True
         FlatCheckBox2.Checked = False
         RadioButton1.Checked = True
-        ' The date string is built day first, so it parses as intended only under a day-first
-        ' culture. In February 2024 it gives 1/2/2024 and 29/2/2024, because DaysInMonth returns
-        ' 29.
-        Fecha1.Text = CDate("01/" & Now.Month.ToString & "/" & Now.Year.ToString).ToShortDateString
-        Fecha2.Text = CDate(System.DateTime.DaysInMonth(Now.Year, Now.Month) & "/" & Now.Month.ToString & "/" & Now.Year.ToString).ToShortDateString
+        ' The dates are built from their parts, so any culture gives the same days. In February
+        ' 2024 they are 01/02/2024 and 29/02/2024, because DaysInMonth returns 29.
+        Fecha1.FechaDate = New Date(Now.Year, Now.Month, 1)
+        Fecha2.FechaDate = New Date(Now.Year, Now.Month, DateTime.DaysInMonth(Now.Year, Now.Month))
     End Sub
 
     ''' <summary>

@@ -153,9 +153,9 @@ Public Class RangoLiquidacionSalarios
         Me.Label13.Text = ""
         Me.RadioButton1.Checked = True
         ' Default range is the current month, from day 1 to DaysInMonth, so a leap-year February
-        ' ends on 29. The text is built day first and parsed by CDate with the current culture.
-        Me.Fecha1.Text = CDate("01/" & Now.Month.ToString & "/" & Now.Year.ToString).ToShortDateString
-        Me.Fecha2.Text = CDate(CStr(DateTime.DaysInMonth(Now.Year, Now.Month)) & "/" & Now.Month.ToString & "/" & Now.Year.ToString).ToShortDateString
+        ' ends on 29. The dates are built from their parts, so any culture gives the same days.
+        Me.Fecha1.FechaDate = New Date(Now.Year, Now.Month, 1)
+        Me.Fecha2.FechaDate = New Date(Now.Year, Now.Month, DateTime.DaysInMonth(Now.Year, Now.Month))
     End Sub
 
 

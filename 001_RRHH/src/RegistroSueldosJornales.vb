@@ -264,9 +264,8 @@ Public Class RegistroSueldosJornales
             Fecha2.Focus()
         End If
         If KeyAscii = 42 Then
-            ' "*" fills in the first day of the current month. The built string is parsed by the
-            ' current culture, which assumes day/month/year order.
-            Fecha1.Text = CDate("01/" & Now.Month & "/" & Now.Year).ToShortDateString
+            ' "*" fills in the first day of the current month.
+            Fecha1.FechaDate = New Date(Now.Year, Now.Month, 1)
         End If
     End Sub
 

@@ -404,7 +404,7 @@ Public Class copiaGeneracionProcesoCierreREIWIN
             If key = System.Windows.Forms.Keys.Enter Then Fecha2.Focus()
             If key = 42 Then
                 ' The text is built day/month/year, so CDate depends on a day-first date culture.
-                Fecha1.Text = CDate("01/" & Now.Month & "/" & Now.Year).ToShortDateString
+                Fecha1.FechaDate = New Date(Now.Year, Now.Month, 1)
             End If
 
         End If
