@@ -406,7 +406,6 @@ Public Class RangoPagoAguinaldoRegional
             InformeExcel()
 
 
-            mensaje("Exportación finalizada", popup)
         Else
             mensaje("Seleccione una carpeta para exportar el Archivo", popup)
         End If
@@ -433,6 +432,7 @@ Public Class RangoPagoAguinaldoRegional
         End Try
         myds = informe.InfControlPagoAguinaldoRegional(Fecha1.FechaCadena, Fecha3.FechaCadena, TextBox2.Text, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, SUELDO, TextBox1.Text, TextBox10.Text, 0, canDecimales, TextBox2.Tag, TextBox1.Tag, UsuCodigo, codmoneda, cotizacion1, cotizacion2)
         CreaObjetoExcel(myds, fname)
+        mensaje("Exportación finalizada", popup)
     End Sub
     Sub CreaObjetoExcel(ByVal dsEx As DataSet, ByVal fileName As String)
         Dim dt As New DataTable
