@@ -706,7 +706,7 @@ Public Class RangoPagoAdelantoITAU
             Dim ArchNombre As String = InputBox("Ingrese Nombre del Archivo", "Exportar a Excel")
 
             If ArchNombre = "" Then
-                ArchNombre = Date.Today & Now.Month & Date.Today
+                ArchNombre = Date.Today.ToString("ddMMyyyy") & Now.Month & Date.Today.ToString("ddMMyyyy")
 
             End If
             reporte.ExportToDisk(CrystalDecisions.[Shared].ExportFormatType.Excel, direcc + ArchNombre + ".xls")
@@ -716,7 +716,6 @@ Public Class RangoPagoAdelantoITAU
             objProcess.StartInfo.WorkingDirectory = Unidad + ":"
             objProcess.StartInfo.FileName = direcc + ArchNombre + ".xls"
             objProcess.Start()
-            objProcess.WaitForExit()
             objProcess.Close()
 
         End If
