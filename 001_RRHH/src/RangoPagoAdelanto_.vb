@@ -537,8 +537,6 @@ Partial Public Class RangoPagoAdelanto_
                 objetoProceso.StartInfo.WorkingDirectory = ruta(0) & ":"
                 objetoProceso.StartInfo.FileName = rutaExcell & NombreArchivo & ".xls"
                 objetoProceso.Start()
-                'wait here for the application to be closed
-                objetoProceso.WaitForExit()
                 objetoProceso.Close()
             End If
         End If
