@@ -480,6 +480,7 @@ Public Class RangoPagoAdelantoIXBEVO
         Dim diaH As String
         d = CDate(Fecha1.FechaCadena)
         Call ArmarCondicion()
+        codmoneda = 1
         Call MonedaCotizacion()
 
 
