@@ -585,10 +585,10 @@ Public Class RangoPagoVacacionesContinental
                 dtBanco = informe.InfPagoAdelantoContinental(Fecha1.FechaCadena, Fecha1.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, TextBox2.Text, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, CStr(HORASLABORALES), HORASLABORALES, CStr(DIASLABORALES), INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, TextBox1.Text, TextBox10.Text, CLng(TextBox1.Tag), CLng(TextBox2.Tag), canDecimales, UsuCodigo, codmoneda, cotizacion1, cotizacion2, condicion)
 
                 ' The last row of the result is written first, as the debit line carrying the
-                ' count and total, and the loop runs exactly once with i at that index. The file's
-                ' layout depends on this: one debit line on top, then one credit line per
-                ' remaining row.
-                For i = dtBanco.Rows.Count - 1 To dtBanco.Rows.Count - 1
+                ' count and total, and the loop runs once with i at that index when there are rows,
+                ' and not at all when there are none. The file's layout depends on this: one debit
+                ' line on top, then one credit line per remaining row.
+                For i = Math.Max(dtBanco.Rows.Count - 1, 0) To dtBanco.Rows.Count - 1
                     archivo.AppendText(dtBanco.Rows(i).Item("SUCURSALDEBE") & dtBanco.Rows(i).Item("MONCUENTADEBE") & dtBanco.Rows(i).Item("NROCUENTADEBE") & dtBanco.Rows(i).Item("SUBCUENTADEBE") & dtBanco.Rows(i).Item("RUC") & dtBanco.Rows(i).Item("MONTO") & dtBanco.Rows(i).Item("FECHA") & dtBanco.Rows(i).Item("CANTREGISTROS") & dtBanco.Rows(i).Item("ESPACIO") & dtBanco.Rows(i).Item("TIPOCUENTADEBE") & dtBanco.Rows(i).Item("INDICADOR") & dtBanco.Rows(i).Item("CONCEPTO") & dtBanco.Rows(i).Item("CEROS") & vbNewLine)
                 Next
 
