@@ -792,7 +792,7 @@ Public Class RangoVacacionesIXBEVO
             ' An empty name, which is also what Cancel returns, falls back to a name built from
             ' the current date.
             If archivo = "" Then
-                archivo = Today & Now.Month & Today
+                archivo = Today.ToString("ddMMyyyy") & Now.Month & Today.ToString("ddMMyyyy")
             End If
             ' The export is always Crystal's Excel format, with ".xls" appended to the typed name.
             rptControl.ExportToDisk(CrystalDecisions.[Shared].ExportFormatType.Excel, System.IO.Path.Combine(ubica, archivo & ".xls"))
@@ -804,10 +804,8 @@ Public Class RangoVacacionesIXBEVO
             arch = System.IO.Path.Combine(ubica, archivo & ".xls")
             pross.StartInfo.WorkingDirectory = direc
             pross.StartInfo.FileName = arch
-            ' Opens the exported file with the program associated with .xls. WaitForExit blocks
-            ' this form until that program closes.
+            ' Opens the exported file with the program associated with .xls.
             pross.Start()
-            pross.WaitForExit()
             pross.Close()
             Exit Sub
         End If
