@@ -842,10 +842,8 @@ Public Class RangoPagoVacacionesIXBEVO
                 llegada = dir.Split(":")
                 proceso.StartInfo.WorkingDirectory = llegada(0) & ":"
                 proceso.StartInfo.FileName = dir & nombre & ".xls"
-                ' The .xls opens in the program associated with it. WaitForExit blocks this form
-                ' until that process ends.
+                ' The .xls opens in the program associated with it.
                 proceso.Start()
-                proceso.WaitForExit()
                 proceso.Close()
             End If
         End If
