@@ -851,8 +851,13 @@ Public Class RangoPagoComplementoSudameris
 
                 ' Sets codmoneda, canDecimales and the two rates passed below. When no default
                 ' currency or rate is found, only a message is shown and those fields keep their
-                ' earlier values.
-                MonedaPredeterminada()
+                ' earlier values; when the lookup fails, no file is written.
+                Try
+                    MonedaPredeterminada()
+                Catch ex As Exception
+                    Mensaje(ex.Message)
+                    Exit Sub
+                End Try
 
                 dtBanco = informe.InfPagoSalarioComplementoSudameris(Fecha1.FechaCadena, Fecha2.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, TextBox1.Text, TextBox10.Text, TextBox1.Tag, monto, canDecimales, codmoneda, cotizacion1, cotizacion2, UsuCodigo, condicion, 3, DateTimePicker1.Value.ToLongTimeString, TextBox2.Text, TextBox5.Text, TextBox2.Tag, TextBox5.Tag, CODEMPRESABANCO, CODCONTRATOEMPRESA, CODEMPRESABANCOOTROS)
                 Dim Contador As String = ""
@@ -1038,7 +1043,7 @@ Public Class RangoPagoComplementoSudameris
     Dim codmoneda As Long
     ''' <summary>
     ''' Takes the first row returned as the default currency, then runs DecimalMoneda and
-    ''' MonedaCotizacion, which reads codmoneda. Any exception is swallowed.
+    ''' MonedaCotizacion, which reads codmoneda. Any exception is passed on to the caller.
     ''' </summary>
     Private Sub MonedaPredeterminada()
         Dim Tabla As DataTable
@@ -1057,6 +1062,7 @@ Public Class RangoPagoComplementoSudameris
                 Mensaje(MensajeProceso)
             End If
         Catch
+            Throw
         Finally
         End Try
     End Sub
@@ -1076,7 +1082,7 @@ Public Class RangoPagoComplementoSudameris
     ''' <summary>
     ''' Looks up the sell rates for the date in Fecha2. Both rates are stored as strings, so the
     ''' decimal separator follows the current culture: 7250.5 becomes "7250,5" under a comma-decimal
-    ''' culture. Conversion errors are swallowed and leave the earlier values.
+    ''' culture. Conversion errors are passed on to the caller.
     ''' </summary>
     Private Sub MonedaCotizacion()
 
@@ -1096,8 +1102,7 @@ Public Class RangoPagoComplementoSudameris
                 Mensaje(MensajeProceso)
             End If
         Catch ex As Exception
-
-
+            Throw
         Finally
             Tabla.Dispose()
         End Try
@@ -1144,7 +1149,12 @@ Public Class RangoPagoComplementoSudameris
 
                 archivo.Clear()
 
-                MonedaPredeterminada()
+                Try
+                    MonedaPredeterminada()
+                Catch ex As Exception
+                    Mensaje(ex.Message)
+                    Exit Sub
+                End Try
 
                 dtBanco = informe.InfPagoSalarioWeb(Fecha1.FechaCadena, Fecha2.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, TextBox1.Text, TextBox10.Text, TextBox1.Tag, monto, canDecimales, codmoneda, cotizacion1, cotizacion2, UsuCodigo, condicion, 3)
                 For i = 0 To dtBanco.Rows.Count - 1
