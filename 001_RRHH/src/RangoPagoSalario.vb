@@ -376,7 +376,7 @@ Public Class RangoPagoSalario
         End If
 
         If caracter = 42 Then
-            Mensaje(Fecha2.Mensaje)
+            Mensaje(Fecha3.Mensaje)
         End If
     End Sub
     Private Sub Textbox3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox3.KeyPress
