@@ -652,7 +652,7 @@ Public Class RangoPagoSalarioRegional
 
                 Dim Nombre As String = InputBox("Ingrese Nombre del Archivo", "Exportar a Excel")
                 If Nombre = "" Then
-                    Nombre = Date.Today & Now.Month & Date.Today
+                    Nombre = Date.Today.ToString("ddMMyyyy") & Now.Month & Date.Today.ToString("ddMMyyyy")
                 End If
 
                 reporte2.ExportToDisk(ExportFormatType.Excel, Path.Combine(rutaDestino, Nombre & ".xls"))

@@ -884,7 +884,7 @@ Public Class RangoPagoSalarioSudameris
                 Dim input As String = InputBox("Ingrese Nombre del Archivo", "Exportar a Excel")
                 ' An empty name falls back to text made from today's date.
                 If input = "" Then
-                    input = CStr(Date.Today & Now.Month & Date.Today())
+                    input = Date.Today.ToString("ddMMyyyy") & Now.Month & Date.Today.ToString("ddMMyyyy")
                 End If
                 reportec.ExportToDisk(CrystalDecisions.[Shared].ExportFormatType.Excel, path & input & ".xls")
                 Dim process As New System.Diagnostics.Process()
