@@ -886,11 +886,11 @@ Public Class RangoPagoSalarioSudameris
                 If input = "" Then
                     input = Date.Today.ToString("ddMMyyyy") & Now.Month & Date.Today.ToString("ddMMyyyy")
                 End If
-                reportec.ExportToDisk(CrystalDecisions.[Shared].ExportFormatType.Excel, path & input & ".xls")
+                reportec.ExportToDisk(CrystalDecisions.[Shared].ExportFormatType.Excel, IO.Path.Combine(path, input & ".xls"))
                 Dim process As New System.Diagnostics.Process()
                 Dim ruta() As String = path.Split(":")
                 process.StartInfo.WorkingDirectory = ruta(0) & ":"
-                process.StartInfo.FileName = path & input & ".xls"
+                process.StartInfo.FileName = IO.Path.Combine(path, input & ".xls")
                 process.Start()
                 ' WaitForExit blocks this form until the program that opened the spreadsheet
                 ' exits.
