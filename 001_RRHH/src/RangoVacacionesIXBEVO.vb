@@ -13,6 +13,7 @@ Public Class RangoVacacionesIXBEVO
     Dim Color1 As String
     Dim Color2 As String
     Dim canDecimales As Integer
+    Dim errorMoneda As Boolean
     Dim porcentaje As Decimal
     Dim importe As Decimal
     Dim tipo As Integer
@@ -216,6 +217,7 @@ Public Class RangoVacacionesIXBEVO
         vali = Validaciones()
         If vali = True Then
             MonedaPredeterminada()
+            If errorMoneda Then Exit Sub
             ' VerificacionIPS returns no result, so the report below runs whether generation
             ' finished, failed or stopped for missing working days.
             VerificacionIPS()
@@ -547,6 +549,7 @@ Public Class RangoVacacionesIXBEVO
         Dim dialogo As FolderBrowserDialog
         desdefecha = CDate(Fecha2.FechaCadena)
         MonedaCotizacion()
+        If errorMoneda Then Exit Sub
         rta = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = MONTH('" & Fecha2.FechaCadena & "') AND ANUAL", CStr(desdefecha.Year), EmpCodigo)
         ' An empty or zero working-days count for Fecha2's month stops the export before the save
         ' dialog is shown.
@@ -590,6 +593,7 @@ Public Class RangoVacacionesIXBEVO
         Dim dialogo As FolderBrowserDialog
         desdefecha = CDate(Fecha2.FechaCadena)
         MonedaCotizacion()
+        If errorMoneda Then Exit Sub
         rta = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = MONTH('" & Fecha2.FechaCadena & "') AND ANUAL", CStr(desdefecha.Year), EmpCodigo)
         If rta = "" Or rta = "0" Then
             mensaje("Debe ingresar la cantidad de días habiles para este periodo de fecha", Nothing)
@@ -827,11 +831,12 @@ Public Class RangoVacacionesIXBEVO
 
     Private Sub MonedaPredeterminada()
         Try
+            errorMoneda = False
             Dim dtMoneda As New DataTable
             dtMoneda = funcion.Predeterminado("CODMONEDA", "NUMMONEDA", "DESMONEDA", "MONEDA", EmpCodigo, "PRIORIDAD").Tables("Table")
             If dtMoneda.Rows.Count <> 0 Then
-                ' Takes the first row returned by Predeterminado. Any exception is swallowed,
-                ' leaving codmoneda, canDecimales and the rates as they were.
+                ' Takes the first row returned by Predeterminado. Any exception is shown and
+                ' sets errorMoneda, so that the callers stop.
                 codmoneda = CLng(dtMoneda.Rows(0).Item("CODMONEDA"))
                 DecimalMoneda()
                 MonedaCotizacion()
@@ -841,8 +846,9 @@ Public Class RangoVacacionesIXBEVO
                 mensaje("No existe una moneda predeterminada", Nothing)
 
             End If
-        Catch
-
+        Catch ex As Exception
+            errorMoneda = True
+            mensaje(ex.Message, Nothing)
         Finally
 
         End Try
@@ -857,11 +863,12 @@ Public Class RangoVacacionesIXBEVO
         Dim dtMoneda As New DataTable
 
         Try
+            errorMoneda = False
             ' The rate is looked up for Fecha2's date and the current codmoneda.
             dtMoneda = funcion.Moneda_Cotizacion(EmpCodigo, codmoneda, Fecha2.FechaCadena).Tables("Table")
             If dtMoneda.Rows.Count <> 0 Then
                 ' Rates are read as Decimal but stored in String fields, so they become text in
-                ' the current culture. Exceptions are swallowed, leaving the previous rates.
+                ' the current culture. Exceptions are shown and set errorMoneda.
                 cotizacion1 = CDec(dtMoneda.Rows(0).Item("COTIZACION1VENTA"))
                 cotizacion2 = CDec(dtMoneda.Rows(0).Item("COTIZACION2VENTA"))
             Else
@@ -869,7 +876,8 @@ Public Class RangoVacacionesIXBEVO
 
             End If
         Catch ex As Exception
-
+            errorMoneda = True
+            mensaje(ex.Message, Nothing)
         Finally
             dtMoneda.Dispose()
         End Try
