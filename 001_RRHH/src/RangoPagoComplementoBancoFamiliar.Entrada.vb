@@ -507,6 +507,7 @@ Partial Public Class RangoPagoComplementoBancoFamiliar
                 Mensaje("La Fecha desde debe ser del mismo mes y del mismo año que la Fecha hasta")
                 Fecha2.ResetText()
                 Fecha2.Focus()
+                Return False
             End If
         End If
 

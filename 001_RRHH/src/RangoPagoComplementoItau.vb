@@ -731,12 +731,12 @@ Public Class RangoPagoComplementoItau
             Return False
         End If
         If Fecha1.FechaCadena <> "" Then
-            ' A month or year mismatch clears the end date and moves focus back. This check does
-            ' not return False by itself.
+            ' A month or year mismatch clears the end date and moves focus back.
             If Fecha1.FechaDate.Month <> (Fecha2.FechaDate.Month) Or Fecha1.FechaDate.Year <> Fecha2.FechaDate.Year Then
                 Mensaje("La Fecha desde debe ser del mismo mes y del mismo año que la Fecha hasta")
                 Fecha2.ResetText()
                 Fecha2.Focus()
+                Return False
             End If
         End If
 

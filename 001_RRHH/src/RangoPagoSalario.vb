@@ -644,7 +644,7 @@ Public Class RangoPagoSalario
                 Mensaje("La Fecha desde debe ser del mismo mes y del mismo año que la Fecha hasta")
                 Fecha2.ResetText()
                 Fecha2.Focus()
-
+                Return False
             End If
         End If
         If Fecha2.FechaDate < Fecha1.FechaDate Then
