@@ -379,7 +379,7 @@ Public Class RangoReciboComision
                 Buscar_Tabla("EMPLEADO", "APELLIDO", "CODEMPLEADO", "NUMEMPLEADO", "Buscar Empleado", "", "", "", "NOMBRE", "Nombre", "DOCUMENTOIDENTIDAD", "DNI", "NUMEROIPS", "Número IPS", "", "", "")
                 If Campo_clave_tablas <> 0 Then
                     TextBox3.Tag = Campo_clave_tablas
-                    TextBox3.Text = Campo_numero_tablas
+                    TextBox3.Text = Campo_clave_tablas
                     ' The employee label is rebuilt from the picked key as trimmed surname and
                     ' name.
                     Label6.Text = funcion.Descripcion_Tabla("RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)", "EMPLEADO", "CODEMPLEADO", Val(Campo_clave_tablas), EmpCodigo)
@@ -404,7 +404,7 @@ Public Class RangoReciboComision
                 Buscar_Tabla("EMPLEADO", "APELLIDO", "CODEMPLEADO", "NUMEMPLEADO", "Buscar Empleado", "", "", "", "NOMBRE", "Nombre", "DOCUMENTOIDENTIDAD", "DNI", "NUMEROIPS", "Número IPS", "", "", "")
                 If Campo_clave_tablas <> 0 Then
                     TextBox4.Tag = Campo_clave_tablas
-                    TextBox4.Text = Campo_numero_tablas
+                    TextBox4.Text = Campo_clave_tablas
                     Label8.Text = funcion.Descripcion_Tabla("RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)", "EMPLEADO", "CODEMPLEADO", Val(Campo_clave_tablas), EmpCodigo)
                 End If
                 key = 0

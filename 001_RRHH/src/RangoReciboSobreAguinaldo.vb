@@ -348,7 +348,7 @@ Partial Public Class RangoReciboSobreAguinaldo
                 Buscar_Tabla("EMPLEADO", "APELLIDO", "CODEMPLEADO", "NUMEMPLEADO", "Buscar Empleado", "", "", "", "NOMBRE", "Nombre", "DOCUMENTOIDENTIDAD", "DNI", "NUMEROIPS", "Número IPS", "", "", "")
                 If CDbl(Campo_clave_tablas) <> 0 Then
                     TextBox3.Tag = Campo_clave_tablas
-                    TextBox3.Text = Campo_numero_tablas
+                    TextBox3.Text = Campo_clave_tablas
                     Label6.Text = funcion.Descripcion_Tabla("RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)", "EMPLEADO", "CODEMPLEADO", Val(Campo_clave_tablas), EmpCodigo)
                 End If
                 key = 0
@@ -373,7 +373,7 @@ Partial Public Class RangoReciboSobreAguinaldo
                 Buscar_Tabla("EMPLEADO", "APELLIDO", "CODEMPLEADO", "NUMEMPLEADO", "Buscar Empleado", "", "", "", "NOMBRE", "Nombre", "DOCUMENTOIDENTIDAD", "DNI", "NUMEROIPS", "Número IPS", "", "", "")
                 If CDbl(Campo_clave_tablas) <> 0 Then
                     TextBox4.Tag = Campo_clave_tablas
-                    TextBox4.Text = Campo_numero_tablas
+                    TextBox4.Text = Campo_clave_tablas
                     Label8.Text = funcion.Descripcion_Tabla("RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)", "EMPLEADO", "CODEMPLEADO", Val(Campo_clave_tablas), EmpCodigo)
                 End If
                 key = 0
