@@ -157,7 +157,8 @@ Public Class RangoReciboAguinaldo2
     ''' <summary>
     ''' Resets the range to the current month. Example: in a 30-day month numbered 4 this writes
     ''' 01/4/&lt;year&gt; and 30/4/&lt;year&gt;, with the month not zero-padded. Only CheckBox2 is
-    ''' cleared; CheckBox4, CheckBox1, the Tag values and tipo keep their state.
+    ''' cleared; CheckBox4, CheckBox1, the Tag values other than the employee ones and tipo keep
+    ''' their state.
     ''' </summary>
     Private Sub Limpiar()
         condicion = ""
@@ -167,6 +168,8 @@ Public Class RangoReciboAguinaldo2
         TextBox2.Text = ""
         TextBox3.Text = ""
         TextBox4.Text = ""
+        TextBox3.Tag = Nothing
+        TextBox4.Tag = Nothing
         TextBox5.Text = ""
         TextBox6.Text = ""
         CheckBox2.Checked = False

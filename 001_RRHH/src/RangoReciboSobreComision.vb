@@ -127,6 +127,8 @@ Public Class RangoReciboSobreComision
         TextBox2.Text = ""
         TextBox3.Text = ""
         TextBox4.Text = ""
+        TextBox3.Tag = Nothing
+        TextBox4.Tag = Nothing
         TextBox5.Text = ""
         TextBox6.Text = ""
         Label2.Text = ""
