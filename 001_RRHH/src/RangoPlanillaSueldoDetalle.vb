@@ -674,12 +674,13 @@ Public Class RangoPlanillaSueldoDetalle
             Return False
         End If
         If Fecha1.FechaCadena <> "" Then
-            ' When the months or years differ, the message is shown and Fecha2 is cleared, but
-            ' this branch does not return. The next check then decides the result.
+            ' When the months or years differ, the message is shown, Fecha2 is cleared and the
+            ' validation fails.
             If Fecha1.FechaDate.Month <> Fecha2.FechaDate.Month Or Fecha1.FechaDate.Year <> Fecha2.FechaDate.Year Then
                 Mensaje("La Fecha desde debe ser del mismo mes y del mismo año que la Fecha hasta", Nothing)
                 Fecha2.ResetText()
                 Fecha2.Focus()
+                Return False
             End If
         End If
         ' Equal dates are accepted, so a single-day range is allowed.
