@@ -29,8 +29,8 @@ Public Class RangoPagoVacacionesContinental
     Dim sentFuncion As New Funcion.Funcion
 
     ''' <summary>
-    ''' Refresh repaints the gradient with the new colors. The color names are kept so _Closing can
-    ''' write them back to ElriVo.xml.
+    ''' Refresh repaints the gradient with the new colors. _Closing writes the pickers' current
+    ''' color names back to ElriVo.xml.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
@@ -111,10 +111,10 @@ Public Class RangoPagoVacacionesContinental
                     End If
                 End If
                 If elemento.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    elemento.Attributes.GetNamedItem("value").Value = Color1
+                    elemento.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
                 If elemento.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    elemento.Attributes.GetNamedItem("value").Value = Color2
+                    elemento.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

@@ -51,7 +51,8 @@ Public Class RangoPagoVacacionesIXBEVO
 #End Region
 
     ''' <summary>
-    ''' Color1 and Color2 are only set here, and they are what _Closing writes back to ElriVo.xml.
+    ''' Color1 and Color2 are only set here. _Closing writes the pickers' current colours back to
+    ''' ElriVo.xml.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
@@ -141,10 +142,10 @@ Public Class RangoPagoVacacionesIXBEVO
                     End If
                 End If
                 If nodos.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    nodos.Attributes.GetNamedItem("value").Value = Color1
+                    nodos.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
                 If nodos.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    nodos.Attributes.GetNamedItem("value").Value = Color2
+                    nodos.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

@@ -31,8 +31,8 @@ Public Class RangoPlanillaAguinaldo1TXT
 
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) _
      Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
-        ' Refresh repaints the gradient with the new colour. Color1 and Color2 are what _Closing
-        ' writes back to the settings file.
+        ' Refresh repaints the gradient with the new colour. _Closing writes the pickers' current
+        ' colours back to the settings file.
         Me.Refresh()  'except for the text and ellipsis, there's no autmatic refresh 
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
@@ -117,10 +117,10 @@ Public Class RangoPlanillaAguinaldo1TXT
                     End If
                 End If
                 If xmlNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    xmlNode.Attributes.GetNamedItem("value").Value = Color1
+                    xmlNode.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
                 If xmlNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    xmlNode.Attributes.GetNamedItem("value").Value = Color2
+                    xmlNode.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

@@ -14,7 +14,7 @@ Public Class RangoPlanillaSueldoCuentaPorTipoSalario
     Inherits System.Windows.Forms.Form
     ''' <summary>
     ''' condicion, condiciones1 and condiciones2 are rebuilt on every Mostrar click. Color1 and
-    ''' Color2 hold the colour names written back on close and are assigned only in ColorChanged.
+    ''' Color2 hold the colour names of the last change and are assigned only in ColorChanged.
     ''' </summary>
     Dim condicion, condiciones1, condiciones2, Color1, Color2 As String
     Dim canDecimales As Integer
@@ -127,10 +127,10 @@ Public Class RangoPlanillaSueldoCuentaPorTipoSalario
                     End If
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    nodo.Attributes.GetNamedItem("value").Value = Color1
+                    nodo.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    nodo.Attributes.GetNamedItem("value").Value = Color2
+                    nodo.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

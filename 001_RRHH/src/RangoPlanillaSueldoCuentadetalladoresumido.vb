@@ -14,8 +14,8 @@ Public Class RangoPlanillaSueldoCuentadetalladoresumido
 #Region " CODE "
 
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
-        ' Repaints the gradient with the new colors. The color names are kept so _Closing can save
-        ' them and Color.FromName can restore them on the next load.
+        ' Repaints the gradient with the new colors. _Closing saves the pickers' current color names
+        ' and Color.FromName restores them on the next load.
         Me.Refresh()
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
@@ -103,10 +103,10 @@ Public Class RangoPlanillaSueldoCuentadetalladoresumido
                     End If
                 End If
                 If xmlnode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    xmlnode.Attributes.GetNamedItem("value").Value = Color1
+                    xmlnode.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
                 If xmlnode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    xmlnode.Attributes.GetNamedItem("value").Value = Color2
+                    xmlnode.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

@@ -20,7 +20,7 @@ Public Class RangoPlanillaSueldoDetalle
     Dim importe As Decimal
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
-        ' Color1 and Color2 are only assigned here, and _Closing writes them back to the file.
+        ' Color1 and Color2 are only assigned here. _Closing writes the pickers' current colours.
         ' Color.Name gives a name for known colours. Color.FromName in Configuraciones only
         ' reproduces named colours.
         Color1 = TopLeftColor.Color.Name.ToString
@@ -107,10 +107,10 @@ Public Class RangoPlanillaSueldoDetalle
 
                 End If
                 If LineaItem.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    LineaItem.Attributes.GetNamedItem("value").Value = Color1
+                    LineaItem.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
                 If LineaItem.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    LineaItem.Attributes.GetNamedItem("value").Value = Color2
+                    LineaItem.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

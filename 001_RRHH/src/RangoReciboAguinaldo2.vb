@@ -130,12 +130,11 @@ Public Class RangoReciboAguinaldo2
                     End If
                 End If
                 If nod.Attributes.GetNamedItem("key").Value = Name.ToString + "Color1" Then
-                    ' Color1 and Color2 are assigned only in ColorChanged, so these writes store
-                    ' whatever that handler last recorded.
-                    nod.Attributes.GetNamedItem("value").Value = Color1
+                    ' The pickers' current colours are written, also when no ColorChanged fired.
+                    nod.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
                 If nod.Attributes.GetNamedItem("key").Value = Name.ToString + "Color2" Then
-                    nod.Attributes.GetNamedItem("value").Value = Color2
+                    nod.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

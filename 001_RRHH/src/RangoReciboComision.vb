@@ -17,8 +17,8 @@ Public Class RangoReciboComision
     Dim tipo As Integer
 
     ''' <summary>
-    ''' Colours are kept by name so Configuraciones can rebuild them with Color.FromName. These two
-    ''' fields are what _Closing writes back.
+    ''' Colours are kept by name so Configuraciones can rebuild them with Color.FromName. _Closing
+    ''' writes the pickers' current colours back.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
@@ -144,11 +144,11 @@ Public Class RangoReciboComision
                 End If
 
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    nodo.Attributes.GetNamedItem("value").Value = Color1
+                    nodo.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
 
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    nodo.Attributes.GetNamedItem("value").Value = Color2
+                    nodo.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
             End If
 

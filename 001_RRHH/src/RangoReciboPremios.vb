@@ -29,7 +29,7 @@ Public Class RangoReciboPremios
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         ' Repaints so the background shows the new colours at once.
         Me.Refresh()
-        ' Color1 and Color2 are set only here, and _Closing writes them back as they stand.
+        ' Color1 and Color2 are set only here. _Closing writes the pickers' current colours.
         ' Configuraciones later passes the stored colour name to Color.FromName.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
@@ -143,10 +143,10 @@ Public Class RangoReciboPremios
 
 
                 If elemento.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    elemento.Attributes.GetNamedItem("value").Value = Color1
+                    elemento.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
                 If elemento.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    elemento.Attributes.GetNamedItem("value").Value = Color2
+                    elemento.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

@@ -7,7 +7,7 @@ Public Class RangoReciboSobre
     Inherits System.Windows.Forms.Form
     Dim condicion As String
     ''' <summary>
-    ''' Colour names written back on close; set only in ColorChanged.
+    ''' Colour names of the last change; set only in ColorChanged.
     ''' </summary>
     Dim Color1 As String
     Dim Color2 As String
@@ -119,10 +119,10 @@ Public Class RangoReciboSobre
                     End If
                 End If
                 If aux.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    aux.Attributes.GetNamedItem("value").Value = Color1
+                    aux.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
                 If aux.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    aux.Attributes.GetNamedItem("value").Value = Color2
+                    aux.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

@@ -5,7 +5,7 @@ Partial Public Class RangoReciboSobreAguinaldo
     Inherits System.Windows.Forms.Form
     Dim condicion As String
     ''' <summary>
-    ''' Repaints the gradient and records the colour names for _Closing to save.
+    ''' Repaints the gradient and records the colour names.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
@@ -101,12 +101,12 @@ Partial Public Class RangoReciboSobreAguinaldo
                         X.Attributes.GetNamedItem("value").Value = "0"
                     End If
                 End If
-                ' Color1 and Color2 hold the names recorded by ColorChanged.
+                ' The pickers' current colours are written by name.
                 If X.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    X.Attributes.GetNamedItem("value").Value = Color1
+                    X.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
                 If X.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    X.Attributes.GetNamedItem("value").Value = Color2
+                    X.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

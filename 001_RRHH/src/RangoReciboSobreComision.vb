@@ -15,7 +15,7 @@ Public Class RangoReciboSobreComision
 
 #Region " Windows Form Designer generated code "
     ''' <summary>
-    ''' Color names are kept so _Closing can store them and Configuraciones can rebuild them with
+    ''' _Closing stores the pickers' color names and Configuraciones rebuilds them with
     ''' Color.FromName. That round trip holds for known color names.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
@@ -99,10 +99,10 @@ Public Class RangoReciboSobreComision
                     End If
                 End If
                 If Lnodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    Lnodo.Attributes.GetNamedItem("value").Value = Color1
+                    Lnodo.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
                 If Lnodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Lnodo.Attributes.GetNamedItem("value").Value = Color2
+                    Lnodo.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

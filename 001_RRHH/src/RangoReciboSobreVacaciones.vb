@@ -11,8 +11,8 @@ Public Class RangoReciboSobreVacaciones
     ''' </summary>
     Dim condicion As String
     ''' <summary>
-    ''' Colour names that _Closing writes back to ElriVo.xml. They are only updated in
-    ''' ColorChanged.
+    ''' Colour names of the last change. They are only updated in ColorChanged; _Closing writes
+    ''' the pickers' current colours back to ElriVo.xml.
     ''' </summary>
     Dim Color1, Color2 As String
     Dim canDecimales As Integer
@@ -128,10 +128,10 @@ Public Class RangoReciboSobreVacaciones
                     End If
                 End If
                 If NodoHijo.Attributes().GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    NodoHijo.Attributes().GetNamedItem("value").Value() = Color1
+                    NodoHijo.Attributes().GetNamedItem("value").Value() = TopLeftColor.Color.Name.ToString
                 End If
                 If NodoHijo.Attributes().GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    NodoHijo.Attributes().GetNamedItem("value").Value() = Color2
+                    NodoHijo.Attributes().GetNamedItem("value").Value() = BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

@@ -24,8 +24,8 @@ Public Class RangoReciboVacaciones
     End Sub
 
     ''' <summary>
-    ''' Repaints with the new gradient and keeps the colour names that _Closing writes back to the
-    ''' settings file.
+    ''' Repaints with the new gradient and keeps the colour names. _Closing writes the pickers'
+    ''' current colours back to the settings file.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) _
       Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
@@ -125,11 +125,11 @@ Public Class RangoReciboVacaciones
                 End If
 
                 If o.Attributes.GetNamedItem("key").Value = Name.ToString & "Color1" Then
-                    o.Attributes.GetNamedItem("value").Value = Color1
+                    o.Attributes.GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
 
                 If o.Attributes.GetNamedItem("key").Value = Name.ToString & "Color2" Then
-                    o.Attributes.GetNamedItem("value").Value = Color2
+                    o.Attributes.GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
