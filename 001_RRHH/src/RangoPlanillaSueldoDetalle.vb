@@ -21,8 +21,8 @@ Public Class RangoPlanillaSueldoDetalle
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
         ' Color1 and Color2 are only assigned here. _Closing writes the pickers' current colours.
-        ' Color.Name gives a name for known colours. Color.FromName in Configuraciones only
-        ' reproduces named colours.
+        ' Color.Name gives a name for known colours and a hexadecimal ARGB value for others;
+        ' Configuraciones reads both back.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub
@@ -72,15 +72,28 @@ Public Class RangoPlanillaSueldoDetalle
                 End If
 
                 If LineaItem.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    Me.TopLeftColor.Color = Color.FromName(LineaItem.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(LineaItem.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If LineaItem.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = Color.FromName(LineaItem.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(LineaItem.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
 
     End Sub
+
+    ''' <summary>
+    ''' Known colour names are rebuilt with Color.FromName; other names are read as the hexadecimal
+    ''' ARGB value that Color.Name gives for custom colours.
+    ''' </summary>
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     ''' <summary>
     ''' Only existing entries are rewritten. Keys that are not already in the file are never added,
     ''' so their settings are not kept between sessions.

@@ -16,7 +16,7 @@ Public Class RangoReciboSobreComision
 #Region " Windows Form Designer generated code "
     ''' <summary>
     ''' _Closing stores the pickers' color names and Configuraciones rebuilds them with
-    ''' Color.FromName. That round trip holds for known color names.
+    ''' ColorDesdeNombre, for known color names and for custom colors alike.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Refresh()
@@ -70,14 +70,27 @@ Public Class RangoReciboSobreComision
                     End If
                 End If
                 If Lnodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    TopLeftColor.Color = Drawing.Color.FromName(Lnodo.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(Lnodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If Lnodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = Drawing.Color.FromName(Lnodo.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(Lnodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    ''' <summary>
+    ''' Known colour names are rebuilt with Color.FromName; other names are read as the hexadecimal
+    ''' ARGB value that Color.Name gives for custom colours.
+    ''' </summary>
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     ''' <summary>
     ''' Only updates add entries that already exist; keys missing from the file are never created.
     ''' The whole document is written back on every close.

@@ -25,7 +25,7 @@ Public Class RangoReciboSobreVacaciones
 
     ''' <summary>
     ''' Refresh so the gradient repaints with the new colour. Color.Name is stored because
-    ''' Configuraciones restores it with Color.FromName.
+    ''' Configuraciones restores it with ColorDesdeNombre.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
@@ -91,14 +91,27 @@ Public Class RangoReciboSobreVacaciones
                     End If
                 End If
                 If NodoHijo.Attributes().GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    TopLeftColor.Color = Drawing.Color.FromName(NodoHijo.Attributes().GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(NodoHijo.Attributes().GetNamedItem("value").Value.ToString)
                 End If
                 If NodoHijo.Attributes().GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = Drawing.Color.FromName(NodoHijo.Attributes().GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(NodoHijo.Attributes().GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    ''' <summary>
+    ''' Known colour names are rebuilt with Color.FromName; other names are read as the hexadecimal
+    ''' ARGB value that Color.Name gives for custom colours.
+    ''' </summary>
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     ''' <summary>
     ''' Rewrites only entries already in the file and never adds keys, then saves the whole document
