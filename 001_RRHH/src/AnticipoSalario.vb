@@ -553,7 +553,7 @@ Partial Public Class AnticipoSalario
                           "", "", "")
             If Campo_clave_tablas <> 0 Then
                 TextBox3.Tag = Campo_clave_tablas
-                TextBox3.Text = Campo_numero_tablas
+                TextBox3.Text = Campo_clave_tablas
                 ' The label shows RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE) rather than the search's
                 ' description column.
                 Label6.Text = funcion.Descripcion_Tabla("RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)", "EMPLEADO", "CODEMPLEADO", Val(Campo_clave_tablas), EmpCodigo)
@@ -584,7 +584,7 @@ Partial Public Class AnticipoSalario
                           "", "", "")
             If Campo_clave_tablas <> 0 Then
                 TextBox4.Tag = Campo_clave_tablas
-                TextBox4.Text = Campo_numero_tablas
+                TextBox4.Text = Campo_clave_tablas
                 Label8.Text = funcion.Descripcion_Tabla("RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)", "EMPLEADO", "CODEMPLEADO", Val(Campo_clave_tablas), EmpCodigo)
             End If
             tecla = Nothing
