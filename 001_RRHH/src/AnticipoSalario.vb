@@ -166,6 +166,8 @@ Partial Public Class AnticipoSalario
         TextBox2.Text = ""
         TextBox3.Text = ""
         TextBox4.Text = ""
+        TextBox3.Tag = Nothing
+        TextBox4.Tag = Nothing
         TextBox5.Text = ""
         TextBox6.Text = ""
         TextBox8.Text = ""
