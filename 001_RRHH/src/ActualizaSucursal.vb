@@ -112,15 +112,6 @@ Public Class ActualizaSucursal
         Next
     End Sub
 
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-            c = System.Drawing.Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
-
     ''' <summary>
     ''' Only updates keys that already exist in the file and never adds new ones. The whole file is
     ''' saved on every close.

@@ -18,7 +18,7 @@ Public Class AnalisisClinico
     Dim Cod_analisis As Integer
     Dim codigo_main As Integer
     ''' <summary>
-    ''' Colour names written back at closing. They are set only in ColorChanged.
+    ''' Colour names of the last change; set only in ColorChanged.
     ''' </summary>
     Private Color1 As String
     Private Color2 As String
@@ -100,15 +100,6 @@ Public Class AnalisisClinico
             End If
         Next
     End Sub
-
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-            c = System.Drawing.Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
     ''' <summary>
     ''' Rewrites the same keys Configuraciones reads and saves the file over itself. Keys missing
     ''' from the file are not added.

@@ -103,14 +103,6 @@ Public Class CategoriaSalario
             End If
         Next
     End Sub
-    Private Function ColorDesdeNombre(ByVal valor As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(valor)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(valor, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-            c = System.Drawing.Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
     ''' <summary>
     ''' Writes the window state and colours back to ElriVo.xml. Only add entries that already exist
     ''' are updated, so if a key is missing, that setting is not saved.

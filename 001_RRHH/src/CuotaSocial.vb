@@ -76,15 +76,6 @@ Public Class CuotaSocial
       End If
     Next
   End Sub
-
-  Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-    Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-    Dim argb As Integer
-    If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-      c = System.Drawing.Color.FromArgb(argb)
-    End If
-    Return c
-  End Function
   ''' <summary>
   ''' Only add nodes already in the file are updated. A missing key is never created, so that
   ''' setting is not saved. Save overwrites the whole file.

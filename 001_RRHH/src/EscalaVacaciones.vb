@@ -120,15 +120,6 @@ Public Class EscalaVacaciones
         Next
     End Sub
 
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-            c = System.Drawing.Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
-
     ''' <summary>
     ''' Writes the window state and the colour names back into the same entries. Only existing keys
     ''' are updated, and no new entries are added.
@@ -153,8 +144,7 @@ Public Class EscalaVacaciones
                     End If
                 End If
                 If element.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    ' Color1 and Color2 hold what ColorChanged last recorded; the pickers are not
-                    ' read again here.
+                    ' The colours that the pickers show now are written.
                     element.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If element.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then

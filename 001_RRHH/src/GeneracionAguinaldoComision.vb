@@ -76,10 +76,10 @@ Public Class GeneracionAguinaldoComision
                     End If
                 End If
                 If xaAttributosPath.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    TopLeftColor.Color = Color.FromName(xaAttributosPath.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(xaAttributosPath.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If xaAttributosPath.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    BottomRightColor.Color = Color.FromName(xaAttributosPath.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(xaAttributosPath.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
@@ -108,10 +108,10 @@ Public Class GeneracionAguinaldoComision
                     End If
                 End If
                 If xaAttributosPath.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    xaAttributosPath.Attributes.GetNamedItem("value").Value = Color1
+                    xaAttributosPath.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If xaAttributosPath.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    xaAttributosPath.Attributes.GetNamedItem("value").Value = Color2
+                    xaAttributosPath.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

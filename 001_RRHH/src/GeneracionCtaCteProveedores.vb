@@ -85,8 +85,8 @@ Public Class GeneracionCtaCteProveedores
                         Me.WindowState = FormWindowState.Normal
                     End If
                 End If
-                If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then TopLeftColor.Color = System.Drawing.Color.FromName(node.Attributes.GetNamedItem("value").Value.ToString)
-                If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then BottomRightColor.Color = System.Drawing.Color.FromName(node.Attributes.GetNamedItem("value").Value.ToString)
+                If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then TopLeftColor.Color = ColorDesdeNombre(node.Attributes.GetNamedItem("value").Value.ToString)
+                If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then BottomRightColor.Color = ColorDesdeNombre(node.Attributes.GetNamedItem("value").Value.ToString)
             End If
         Next
 
@@ -119,8 +119,8 @@ Public Class GeneracionCtaCteProveedores
                         node.Attributes.GetNamedItem("value").Value = "0"
                     End If
                 End If
-                If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then node.Attributes.GetNamedItem("value").Value = Color1
-                If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then node.Attributes.GetNamedItem("value").Value = Color2
+                If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then node.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
+                If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then node.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
             End If
         Next
         doc.Save(file.FullName)

@@ -109,10 +109,10 @@ Public Class GeneracionCtaCteProveedores2
                 End If
             End If
             If Reg.Name = "add" AndAlso Reg.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                TopLeftColor.Color = Color.FromName(Reg.Attributes.GetNamedItem("value").Value.ToString)
+                TopLeftColor.Color = ColorDesdeNombre(Reg.Attributes.GetNamedItem("value").Value.ToString)
             End If
             If Reg.Name = "add" AndAlso Reg.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                BottomRightColor.Color = Color.FromName(Reg.Attributes.GetNamedItem("value").Value.ToString)
+                BottomRightColor.Color = ColorDesdeNombre(Reg.Attributes.GetNamedItem("value").Value.ToString)
             End If
         Next
     End Sub
@@ -137,10 +137,10 @@ Public Class GeneracionCtaCteProveedores2
                 End If
             End If
             If Reg.Name = "add" AndAlso Reg.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                Reg.Attributes.GetNamedItem("value").Value = Color1
+                Reg.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
             End If
             If Reg.Name = "add" AndAlso Reg.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                Reg.Attributes.GetNamedItem("value").Value = Color2
+                Reg.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
             End If
         Next
         ' Overwrites the whole file with the modified document.

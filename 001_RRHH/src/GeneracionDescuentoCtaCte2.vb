@@ -87,10 +87,10 @@ Public Class GeneracionDescuentoCtaCte2
                 End If
 
                 If nodeLocal.Attributes.GetNamedItem("key").Value = Me.Name.ToString() + "Color1" Then
-                    TopLeftColor.Color = Color.FromName(nodeLocal.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(nodeLocal.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If nodeLocal.Attributes.GetNamedItem("key").Value = Me.Name.ToString() + "Color2" Then
-                    BottomRightColor.Color = Color.FromName(nodeLocal.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(nodeLocal.Attributes.GetNamedItem("value").Value.ToString)
                 End If
 
             End If
@@ -123,10 +123,10 @@ Public Class GeneracionDescuentoCtaCte2
                 End If
 
                 If nodeLocal.Attributes.GetNamedItem("key").Value = Me.Name.ToString() + "Color1" Then
-                    nodeLocal.Attributes.GetNamedItem("value").Value = Color1
+                    nodeLocal.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If nodeLocal.Attributes.GetNamedItem("key").Value = Me.Name.ToString() + "Color2" Then
-                    nodeLocal.Attributes.GetNamedItem("value").Value = Color2
+                    nodeLocal.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
 
             End If

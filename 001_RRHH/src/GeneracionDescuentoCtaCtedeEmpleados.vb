@@ -119,15 +119,6 @@ Public Class GeneracionDescuentoCtaCtedeEmpleados
         Next
 
     End Sub
-
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-            c = System.Drawing.Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
     ''' <summary>
     ''' Writes window state and colours back to ElriVo.xml on every close. Only keys already in the
     ''' file are updated; missing keys are not added.

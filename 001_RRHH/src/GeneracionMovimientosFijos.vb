@@ -93,12 +93,12 @@ Public Class GeneracionMovimientosFijos
                 End If
                 If nodoSecundario.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
 
-                    Me.TopLeftColor.Color = System.Drawing.Color.FromName(nodoSecundario.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(nodoSecundario.Attributes.GetNamedItem("value").Value.ToString)
 
                 End If
                 If nodoSecundario.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
 
-                    Me.BottomRightColor.Color = System.Drawing.Color.FromName(nodoSecundario.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(nodoSecundario.Attributes.GetNamedItem("value").Value.ToString)
 
                 End If
 
@@ -133,10 +133,10 @@ Public Class GeneracionMovimientosFijos
                 End If
 
                 If nodoSecundario.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    nodoSecundario.Attributes.GetNamedItem("value").Value = Color1
+                    nodoSecundario.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If nodoSecundario.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    nodoSecundario.Attributes.GetNamedItem("value").Value = Color2
+                    nodoSecundario.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
 

@@ -84,10 +84,10 @@ Public Class GeneracionMovimientosFijos1
                End If
             End If
             If (nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1") Then
-               TopLeftColor.Color = Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString)
+               TopLeftColor.Color = ColorDesdeNombre(nodo.Attributes.GetNamedItem("value").Value.ToString)
             End If
             If (nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2") Then
-               BottomRightColor.Color = Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString)
+               BottomRightColor.Color = ColorDesdeNombre(nodo.Attributes.GetNamedItem("value").Value.ToString)
             End If
          End If
       Next
@@ -121,11 +121,11 @@ Public Class GeneracionMovimientosFijos1
             End If
             If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
                ' Reemplazamos su valor
-               nodo.Attributes.GetNamedItem("value").Value = Color1
+               nodo.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
             End If
             If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
                ' Reemplazamos su valor
-               nodo.Attributes.GetNamedItem("value").Value = Color2
+               nodo.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
             End If
          End If
       Next

@@ -81,10 +81,10 @@ Public Class GenerarVacaciones
                 End If
 
                 If configNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    TopLeftColor.Color = System.Drawing.Color.FromName(configNode.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(configNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If configNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = System.Drawing.Color.FromName(configNode.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(configNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
 
             End If
@@ -117,12 +117,11 @@ Public Class GenerarVacaciones
                     End If
                 End If
                 If configNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    ' Color1 and Color2 are set only by ColorChanged, so they hold values only
-                    ' after a picker has changed.
-                    configNode.Attributes.GetNamedItem("value").Value = Me.Color1
+                    ' The colours that the pickers show now are written.
+                    configNode.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If configNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    configNode.Attributes.GetNamedItem("value").Value = Me.Color2
+                    configNode.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
 

@@ -96,12 +96,11 @@ Public Class GenerarVacacionesAnticipadas
                     End If
                 End If
                 If getNod.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    ' Color.FromName gives ARGB zero for any name that is not a predefined colour,
-                    ' so only named colours survive the round trip through the file.
-                    TopLeftColor.Color = Color.FromName(getNod.Attributes.GetNamedItem("value").Value.ToString)
+                    ' A custom colour is saved as its hexadecimal ARGB name, which ColorDesdeNombre reads back.
+                    TopLeftColor.Color = ColorDesdeNombre(getNod.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If getNod.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = Color.FromName(getNod.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(getNod.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
@@ -129,10 +128,10 @@ Public Class GenerarVacacionesAnticipadas
                     End If
                 End If
                 If getNod.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    getNod.Attributes.GetNamedItem("value").Value = Color1
+                    getNod.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If getNod.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    getNod.Attributes.GetNamedItem("value").Value = Color2
+                    getNod.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

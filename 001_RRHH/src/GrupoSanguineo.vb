@@ -44,15 +44,6 @@ Public Class GrupoSanguineo
         Refresh()
     End Sub
 
-    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
-        Dim c As Color = Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-            c = Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
-
     Private Sub Configuraciones()
 
         ' si existe el archivo es porque se han guardado algunos controles
@@ -136,10 +127,10 @@ Public Class GrupoSanguineo
                     End If
                 End If
                 If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    node.Attributes.GetNamedItem("value").Value = Color1
+                    node.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    node.Attributes.GetNamedItem("value").Value = Color2
+                    node.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

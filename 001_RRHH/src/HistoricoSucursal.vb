@@ -93,15 +93,6 @@ Public Class HistoricoSucursal
             End If
         Next
     End Sub
-
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-            c = System.Drawing.Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
     ''' <summary>
     ''' Writes Color1 and Color2 back into the existing add entries only, and never creates a key
     ''' that is not in the file. The file is saved on every close, so its folder must be writable.

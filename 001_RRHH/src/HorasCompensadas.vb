@@ -113,10 +113,10 @@ Public Class HorasCompensadas
                     End If
                 End If
                 If nodos.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    Me.TopLeftColor.Color = Color.FromName(nodos.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(nodos.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If nodos.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    Me.BottomRightColor.Color = Color.FromName(nodos.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(nodos.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
@@ -147,10 +147,10 @@ Public Class HorasCompensadas
                     End If
                 End If
                 If nodos.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    nodos.Attributes.GetNamedItem("value").Value = Color1
+                    nodos.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If nodos.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    nodos.Attributes.GetNamedItem("value").Value = Color2
+                    nodos.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

@@ -89,12 +89,6 @@ Public Class InformeCierre
 
         Next
     End Sub
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Globalization.CultureInfo.InvariantCulture, argb) Then c = System.Drawing.Color.FromArgb(argb)
-        Return c
-    End Function
     ''' <summary>
     ''' Refresh repaints the gradient, and the names are cached for _Closing to write back.
     ''' </summary>

@@ -90,14 +90,6 @@ Partial Class InformeLiquidacion
             End If
         Next
     End Sub
-    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
-        Dim c As Color = Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Globalization.CultureInfo.InvariantCulture, argb) Then
-            c = Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
     ''' <summary>
     ''' Updates only entries that already exist and never adds new ones. It then saves the whole
     ''' document back beside the assembly, so that folder must be writable.
@@ -125,10 +117,10 @@ Partial Class InformeLiquidacion
                     End If
                 End If
                 If nodes.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    nodes.Attributes.GetNamedItem("value").Value = Color1
+                    nodes.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If nodes.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    nodes.Attributes.GetNamedItem("value").Value = Color2
+                    nodes.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

@@ -86,12 +86,6 @@ Public Class InformeLiquidacionSueldoTesoreria
             End If
         Next
     End Sub
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Globalization.CultureInfo.InvariantCulture, argb) Then c = System.Drawing.Color.FromArgb(argb)
-        Return c
-    End Function
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         'Guarda los valores en el archivo de configuracion
         Dim a As [Assembly]

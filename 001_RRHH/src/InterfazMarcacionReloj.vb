@@ -93,10 +93,10 @@ Public Class InterfazMarcacionReloj
                     End If
                 End If
                 If n.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    n.Attributes.GetNamedItem("value").Value = Color1
+                    n.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If n.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    n.Attributes.GetNamedItem("value").Value = Color2
+                    n.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

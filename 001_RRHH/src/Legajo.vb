@@ -93,13 +93,6 @@ Public Class Legajo
         Next
     End Sub
 
-    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
-        Dim c As Color = Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Globalization.CultureInfo.InvariantCulture, argb) Then c = Color.FromArgb(argb)
-        Return c
-    End Function
-
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim sLocation As String = myAssembly.Location
@@ -119,11 +112,11 @@ Public Class Legajo
                 End If
 
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    nodo.Attributes.GetNamedItem("value").Value = Color1
+                    nodo.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
 
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    nodo.Attributes.GetNamedItem("value").Value = Color2
+                    nodo.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

@@ -76,15 +76,6 @@ Partial Class Movimiento
             End If
         Next
     End Sub
-
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-            c = System.Drawing.Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
 #End Region
 
 #Region " Metodo Closing "

@@ -105,12 +105,6 @@ Partial Class MovimientosFijos
             End If
         Next nodo
     End Sub
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Globalization.CultureInfo.InvariantCulture, argb) Then c = System.Drawing.Color.FromArgb(argb)
-        Return c
-    End Function
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim MyAssembly As System.Reflection.Assembly
         MyAssembly = System.Reflection.Assembly.GetExecutingAssembly

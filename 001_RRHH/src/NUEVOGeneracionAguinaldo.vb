@@ -122,15 +122,6 @@ Public Class NUEVOGeneracionAguinaldo
 
     End Sub
 
-    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
-        Dim c As Color = Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then
-            c = Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
-
     ''' <summary>
     ''' Writes the current window state and colours back into the same file. Only keys that already
     ''' exist are updated; no new add elements are created. The file must be present again at close,
@@ -166,11 +157,11 @@ Public Class NUEVOGeneracionAguinaldo
                     End If
                 End If
                 If miNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    miNodo.Attributes.GetNamedItem("value").Value = Color1
+                    miNodo.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
 
                 If miNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    miNodo.Attributes.GetNamedItem("value").Value = Color2
+                    miNodo.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
 
             End If

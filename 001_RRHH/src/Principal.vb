@@ -96,6 +96,19 @@ Public Module Principal
         Next
     End Sub
 
+    ''' <summary>
+    ''' A colour saved in ElriVo.xml by its Color.Name: a known colour's name, or the hexadecimal
+    ''' ARGB value that Color.Name gives a custom colour.
+    ''' </summary>
+    Public Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
+
     Private Sub Estilo(ByVal ctrl As Control, ByVal tamano As Single, ByVal color As String)
         ctrl.Font = New Font("Microsoft Sans Serif", tamano, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
         ctrl.ForeColor = System.Drawing.Color.FromArgb(funcion.ColorRed(color), funcion.ColorGreen(color), funcion.ColorBlue(color))

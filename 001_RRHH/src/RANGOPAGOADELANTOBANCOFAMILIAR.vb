@@ -1096,17 +1096,5 @@ Public Class RangoPagoAdelantoBancoFamiliar
             e.Handled = True
         End If
     End Sub
-    ''' <summary>
-    ''' A known colour comes back by name; a custom colour is saved as its hex ARGB name and is
-    ''' read back from that value.
-    ''' </summary>
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then
-            c = System.Drawing.Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
 
 End Class

@@ -92,14 +92,6 @@ Public Class RangoMonedaCotizacion
         Next
     End Sub
 
-    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
-        Dim c As Color = Color.FromName(nombre)
-        If c.IsKnownColor Then Return c
-        Dim argb As Integer
-        If Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, Nothing, argb) Then Return Color.FromArgb(argb)
-        Return c
-    End Function
-
     ''' <summary>
     ''' Rewrites ElriVo.xml next to the assembly on every close. Values are updated only for keys
     ''' already present; no entry is ever added.

@@ -49,10 +49,10 @@ Public Class RangoPagoAdelantoBancoRegional
                     End If
                 End If
                 If xNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    TopLeftColor.Color = System.Drawing.Color.FromName(xNodo.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(xNodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If xNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = System.Drawing.Color.FromName(xNodo.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(xNodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
@@ -73,10 +73,10 @@ Public Class RangoPagoAdelantoBancoRegional
                     End If
                 End If
                 If xNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    xNodo.Attributes.GetNamedItem("value").Value = Color1
+                    xNodo.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If xNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    xNodo.Attributes.GetNamedItem("value").Value = Color2
+                    xNodo.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

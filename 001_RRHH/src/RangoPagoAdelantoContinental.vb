@@ -53,10 +53,10 @@ Public Class RangoPagoAdelantoContinental
                     End If
                 End If
                 If NodeLevel2.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    TopLeftColor.Color = Color.FromName(NodeLevel2.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(NodeLevel2.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If NodeLevel2.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    BottomRightColor.Color = Color.FromName(NodeLevel2.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(NodeLevel2.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
@@ -79,10 +79,10 @@ Public Class RangoPagoAdelantoContinental
                     End If
                 End If
                 If NodeLevel2.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    NodeLevel2.Attributes.GetNamedItem("value").Value = Color1
+                    NodeLevel2.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If NodeLevel2.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    NodeLevel2.Attributes.GetNamedItem("value").Value = Color2
+                    NodeLevel2.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

@@ -86,13 +86,13 @@ Public Class RangoPagoAdelantoITAU
 
                 If Nodo.Attributes.GetNamedItem("key").Value = (Me.Name.ToString & "Color1") Then
 
-                    TopLeftColor.Color = System.Drawing.Color.FromName(Nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(Nodo.Attributes.GetNamedItem("value").Value.ToString)
 
                 End If
 
                 If Nodo.Attributes.GetNamedItem("key").Value = (Me.Name.ToString & "Color2") Then
 
-                    BottomRightColor.Color = System.Drawing.Color.FromName(Nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(Nodo.Attributes.GetNamedItem("value").Value.ToString)
 
                 End If
 
@@ -135,13 +135,13 @@ Public Class RangoPagoAdelantoITAU
 
                 If Nodo.Attributes.GetNamedItem("key").Value = (Me.Name.ToString & "Color1") Then
 
-                    Nodo.Attributes.GetNamedItem("value").Value = Color1
+                    Nodo.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
 
                 End If
 
                 If Nodo.Attributes.GetNamedItem("key").Value = (Me.Name.ToString & "Color2") Then
 
-                    Nodo.Attributes.GetNamedItem("value").Value = Color2
+                    Nodo.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
 
                 End If
 

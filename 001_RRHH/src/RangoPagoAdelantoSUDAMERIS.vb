@@ -66,10 +66,10 @@ Public Class RangoPagoAdelantoSUDAMERIS
                     End If
                 End If
                 If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    Me.TopLeftColor.Color = Color.FromName(CType(node.Attributes.GetNamedItem("value").Value.ToString, String))
+                    Me.TopLeftColor.Color = ColorDesdeNombre(CType(node.Attributes.GetNamedItem("value").Value.ToString, String))
                 End If
                 If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = Color.FromName(CType(node.Attributes.GetNamedItem("value").Value.ToString, String))
+                    Me.BottomRightColor.Color = ColorDesdeNombre(CType(node.Attributes.GetNamedItem("value").Value.ToString, String))
                 End If
             End If
         Next
@@ -100,10 +100,10 @@ Public Class RangoPagoAdelantoSUDAMERIS
                     End If
                 End If
                 If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    node.Attributes.GetNamedItem("value").Value = Color1
+                    node.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    node.Attributes.GetNamedItem("value").Value = Color2
+                    node.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

@@ -71,10 +71,10 @@ Public Class RangoPagoAguinaldo
                     End If
                 End If
                 If _Nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    TopLeftColor.Color = Color.FromName(_Nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(_Nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If _Nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    BottomRightColor.Color = Color.FromName(_Nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(_Nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
 
@@ -111,10 +111,10 @@ Public Class RangoPagoAguinaldo
 
                 End If
                 If _Nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    _Nodo.Attributes.GetNamedItem("value").Value = Color1
+                    _Nodo.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If _Nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    _Nodo.Attributes.GetNamedItem("value").Value = Color2
+                    _Nodo.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
 
             End If

@@ -59,10 +59,10 @@ Public Class RangoPagoAguinaldoIXBEVO
                     End If
                 End If
                 If NodoXML.Attributes.GetNamedItem("key").Value = (Me.Name.ToString & "Color1") Then
-                    Me.TopLeftColor.Color = Color.FromName(NodoXML.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(NodoXML.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If NodoXML.Attributes.GetNamedItem("key").Value = (Me.Name.ToString & "Color2") Then
-                    Me.BottomRightColor.Color = Color.FromName(NodoXML.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(NodoXML.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
 
@@ -94,10 +94,10 @@ Public Class RangoPagoAguinaldoIXBEVO
                     End If
                 End If
                 If NodoXML.Attributes.GetNamedItem("key").Value = (Me.Name.ToString & "Color1") Then
-                    NodoXML.Attributes.GetNamedItem("value").Value = Color1
+                    NodoXML.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If NodoXML.Attributes.GetNamedItem("key").Value = (Me.Name.ToString & "Color2") Then
-                    NodoXML.Attributes.GetNamedItem("value").Value = Color2
+                    NodoXML.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
 

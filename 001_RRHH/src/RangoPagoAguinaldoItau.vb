@@ -101,11 +101,11 @@ Public Class RangoPagoAguinaldoItau
 
                 End If
                 If unNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    TopLeftColor.Color = System.Drawing.Color.FromName(unNodo.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(unNodo.Attributes.GetNamedItem("value").Value.ToString)
 
                 End If
                 If unNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = System.Drawing.Color.FromName(unNodo.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(unNodo.Attributes.GetNamedItem("value").Value.ToString)
 
                 End If
             End If
@@ -145,13 +145,12 @@ Public Class RangoPagoAguinaldoItau
                     End If
                 End If
                 If unNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    ' Color1 and Color2 are set only in ColorChanged, so this saves the colour
-                    ' names the pickers last reported.
-                    unNodo.Attributes.GetNamedItem("value").Value = Color1
+                    ' The colours that the pickers show now are written.
+                    unNodo.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
 
                 End If
                 If unNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    unNodo.Attributes.GetNamedItem("value").Value = Color2
+                    unNodo.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
 
                 End If
             End If

@@ -82,11 +82,11 @@ Public Class RangoPagoAguinaldoSudameris
                     End If
                 End If
                 If objnode.Attributes.GetNamedItem("key").Value = Me.Name.ToString() + "Color1" Then
-                    ' The stored value is a colour name, resolved with Color.FromName.
-                    Me.TopLeftColor.Color = System.Drawing.Color.FromName(objnode.Attributes.GetNamedItem("value").Value.ToString)
+                    ' The stored value is a colour name, resolved with ColorDesdeNombre.
+                    Me.TopLeftColor.Color = ColorDesdeNombre(objnode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If objnode.Attributes.GetNamedItem("key").Value = Me.Name.ToString() + "Color2" Then
-                    Me.BottomRightColor.Color = System.Drawing.Color.FromName(objnode.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(objnode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
@@ -116,11 +116,11 @@ Public Class RangoPagoAguinaldoSudameris
                     End If
                 End If
                 If objnode.Attributes.GetNamedItem("key").Value = Me.Name.ToString() + "Color1" Then
-                    ' Color1 and Color2 are filled only by ColorChanged.
-                    objnode.Attributes.GetNamedItem("value").Value = Color1
+                    ' The colours that the pickers show now are written.
+                    objnode.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If objnode.Attributes.GetNamedItem("key").Value = Me.Name.ToString() + "Color2" Then
-                    objnode.Attributes.GetNamedItem("value").Value = Color2
+                    objnode.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

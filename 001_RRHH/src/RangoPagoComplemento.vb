@@ -94,11 +94,11 @@ Public Class RangoPagoComplemento
                 End If
 
                 If xnode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    Me.TopLeftColor.Color = Color.FromName(xnode.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(xnode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
 
                 If xnode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = Color.FromName(xnode.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(xnode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
@@ -132,11 +132,11 @@ Public Class RangoPagoComplemento
                 End If
 
                 If xnode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    xnode.Attributes.GetNamedItem("value").Value = Me.Color1
+                    xnode.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
 
                 If xnode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    xnode.Attributes.GetNamedItem("value").Value = Me.Color2
+                    xnode.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

@@ -110,10 +110,10 @@ Public Class RangoPagoComplementoItau
                     End If
                 End If
                 If c.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    TopLeftColor.Color = Color.FromName(c.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(c.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If c.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = Color.FromName(c.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(c.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
@@ -145,10 +145,10 @@ Public Class RangoPagoComplementoItau
                     End If
                 End If
                 If c.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    c.Attributes.GetNamedItem("value").Value = Color1
+                    c.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If c.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    c.Attributes.GetNamedItem("value").Value = Color2
+                    c.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

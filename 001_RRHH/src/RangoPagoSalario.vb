@@ -74,10 +74,10 @@ Public Class RangoPagoSalario
                     End If
                 End If
                 If Nodos.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    Me.TopLeftColor.Color = Color.FromName(Nodos.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(Nodos.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If Nodos.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    Me.BottomRightColor.Color = Color.FromName(Nodos.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(Nodos.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
 
@@ -115,10 +115,10 @@ Public Class RangoPagoSalario
                     End If
                 End If
                 If Nodos.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    Nodos.Attributes.GetNamedItem("value").Value = Color1
+                    Nodos.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If Nodos.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    Nodos.Attributes.GetNamedItem("value").Value = Color2
+                    Nodos.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
 
             End If

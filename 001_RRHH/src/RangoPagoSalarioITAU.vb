@@ -95,10 +95,10 @@ Public Class RangoPagoSalarioITAU
                     End If
                 End If
                 If child.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    Me.TopLeftColor.Color = Drawing.Color.FromName(child.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(child.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If child.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    Me.BottomRightColor.Color = Drawing.Color.FromName(child.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(child.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
@@ -128,12 +128,11 @@ Public Class RangoPagoSalarioITAU
                     End If
                 End If
                 If child.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    ' Color1 and Color2 are set only in ColorChanged; if that event never fired,
-                    ' they are still Nothing when written here.
-                    child.Attributes.GetNamedItem("value").Value = Color1
+                    ' The colours that the pickers show now are written.
+                    child.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If child.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    child.Attributes.GetNamedItem("value").Value = Color2
+                    child.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

@@ -73,10 +73,10 @@ Public Class RangoPagoSalarioIXBEVO
                 End If
 
                 If xNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    TopLeftColor.Color = Color.FromName(xNodo.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(xNodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If xNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = Color.FromName(xNodo.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(xNodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next xNodo
@@ -105,10 +105,10 @@ Public Class RangoPagoSalarioIXBEVO
                 End If
 
                 If xNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    xNodo.Attributes.GetNamedItem("value").Value = Color1
+                    xNodo.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If xNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    xNodo.Attributes.GetNamedItem("value").Value = Color2
+                    xNodo.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next xNodo

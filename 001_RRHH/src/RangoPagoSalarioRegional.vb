@@ -81,8 +81,8 @@ Public Class RangoPagoSalarioRegional
                     Else : Me.WindowState = FormWindowState.Normal
                     End If
                 End If
-                If nd.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then TopLeftColor.Color = System.Drawing.Color.FromName(nd.Attributes.GetNamedItem("value").Value.ToString)
-                If nd.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then BottomRightColor.Color = System.Drawing.Color.FromName(nd.Attributes.GetNamedItem("value").Value.ToString)
+                If nd.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then TopLeftColor.Color = ColorDesdeNombre(nd.Attributes.GetNamedItem("value").Value.ToString)
+                If nd.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then BottomRightColor.Color = ColorDesdeNombre(nd.Attributes.GetNamedItem("value").Value.ToString)
             End If
         Next
 
@@ -110,9 +110,9 @@ Public Class RangoPagoSalarioRegional
                     Else : nd.Attributes.GetNamedItem("value").Value = "0"
                     End If
                 End If
-                ' Color1 and Color2 hold only what ColorChanged last recorded from the pickers.
-                If nd.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then nd.Attributes.GetNamedItem("value").Value = Color1
-                If nd.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then nd.Attributes.GetNamedItem("value").Value = Color2
+                ' The colours that the pickers show now are written.
+                If nd.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then nd.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
+                If nd.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then nd.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
             End If
         Next
 

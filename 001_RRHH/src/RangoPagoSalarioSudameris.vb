@@ -97,10 +97,10 @@ Public Class RangoPagoSalarioSudameris
                     End If
                 End If
                 If NodoAux.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    Me.TopLeftColor.Color = Color.FromName(NodoAux.Attributes.GetNamedItem("value").Value.ToString())
+                    Me.TopLeftColor.Color = ColorDesdeNombre(NodoAux.Attributes.GetNamedItem("value").Value.ToString())
                 End If
                 If NodoAux.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = Color.FromName(NodoAux.Attributes.GetNamedItem("value").Value.ToString())
+                    Me.BottomRightColor.Color = ColorDesdeNombre(NodoAux.Attributes.GetNamedItem("value").Value.ToString())
                 End If
             End If
         Next
@@ -129,10 +129,10 @@ Public Class RangoPagoSalarioSudameris
                     End If
                 End If
                 If NodoAux.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    NodoAux.Attributes.GetNamedItem("value").Value = Color1
+                    NodoAux.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If NodoAux.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    NodoAux.Attributes.GetNamedItem("value").Value = Color2
+                    NodoAux.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next

@@ -80,19 +80,6 @@ Public Class RangoPlanillaSueldoCuentadetalladoresumido
         Next
     End Sub
 
-    ''' <summary>
-    ''' Known colour names are rebuilt with Color.FromName; other names are read as the hexadecimal
-    ''' ARGB value that Color.Name gives for custom colours.
-    ''' </summary>
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-            c = System.Drawing.Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
-
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim Config As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim ruta As String = Config.Location

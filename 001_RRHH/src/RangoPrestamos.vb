@@ -129,19 +129,6 @@ Public Class RangoPrestamos
     End Sub
 
     ''' <summary>
-    ''' Known colour names are rebuilt with Color.FromName; other names are read as the hexadecimal
-    ''' ARGB value that Color.Name gives for custom colours.
-    ''' </summary>
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-            c = System.Drawing.Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
-
-    ''' <summary>
     ''' Writes the window state and colours back into the same file. Only keys already present are
     ''' updated; a missing key is never added, so that setting is not kept.
     ''' </summary>

@@ -94,19 +94,6 @@ Public Class RangoReciboAguinaldo2
         Next
     End Sub
     ''' <summary>
-    ''' Known colour names are rebuilt with Color.FromName; other names are read as hex ARGB values.
-    ''' </summary>
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        If Not c.IsKnownColor Then
-            Dim argb As Integer
-            If Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-                c = System.Drawing.Color.FromArgb(argb)
-            End If
-        End If
-        Return c
-    End Function
-    ''' <summary>
     ''' Only keys already present under configuration/Usuario are updated. Missing keys are never
     ''' added, so they are not persisted. The whole file is rewritten on every close.
     ''' </summary>

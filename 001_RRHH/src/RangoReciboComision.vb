@@ -109,15 +109,6 @@ Public Class RangoReciboComision
         Next
     End Sub
 
-    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
-        Dim c As Color = Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-            c = Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
-
     ''' <summary>
     ''' Only entries already in the file are updated; missing keys are not added. "1" marks a
     ''' maximised window and "0" anything else, matching what Configuraciones reads.

@@ -93,19 +93,6 @@ Public Class RangoReciboSobre
             End If
         Next
     End Sub
-
-    ''' <summary>
-    ''' Known colour names are rebuilt with Color.FromName; other names are read as the hexadecimal
-    ''' ARGB value that Color.Name gives for custom colours.
-    ''' </summary>
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-            c = System.Drawing.Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
     ''' <summary>
     ''' Writes the same entries back; only keys already present in the file are updated, none are
     ''' added.

@@ -78,19 +78,6 @@ Public Class RangoReciboSobreComision
             End If
         Next
     End Sub
-
-    ''' <summary>
-    ''' Known colour names are rebuilt with Color.FromName; other names are read as the hexadecimal
-    ''' ARGB value that Color.Name gives for custom colours.
-    ''' </summary>
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-            c = System.Drawing.Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
     ''' <summary>
     ''' Only updates add entries that already exist; keys missing from the file are never created.
     ''' The whole document is written back on every close.

@@ -91,15 +91,6 @@ Public Class RegistroEmpleadosyObrerosNuevo
             End If
         Next
     End Sub
-
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-            c = System.Drawing.Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
     ''' <summary>
     ''' Reloads the settings file and overwrites only the values whose key matches this form, so
     ''' other forms' entries are kept as they are. A key that is absent from the file is never

@@ -100,15 +100,6 @@ Public Class RegistroSueldosJornales
             End If
         Next
     End Sub
-
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-            c = System.Drawing.Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim a As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim filename As String = a.Location

@@ -86,15 +86,6 @@ Public Class RegistroVacacionesAnuales
         Next
     End Sub
 
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-            c = System.Drawing.Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
-
     ''' <summary>
     ''' Writes window state and colours back over the matching entries and saves the whole file on
     ''' every close. Keys not already present are not added.

@@ -91,15 +91,6 @@ Public Class ResumenPersonasOcupadasExcel
         Next
 
     End Sub
-
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-            c = System.Drawing.Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
     ''' <summary>
     ''' This mirrors Configuraciones. It only updates keys that already exist and never adds new
     ''' ones, then saves the whole file over itself.

@@ -89,15 +89,6 @@ Public Class TipoAnalisis
         Next
     End Sub
 
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-            c = System.Drawing.Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
-
     ''' <summary>
     ''' Writes the window state and colour names back to ElriVo.xml. Only keys already in the file
     ''' are updated; a missing key is never created. Color1 and Color2 hold the names last reported

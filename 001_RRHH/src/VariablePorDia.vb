@@ -131,15 +131,6 @@ Public Class VariablePorDia
         Next
     End Sub
 
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-            c = System.Drawing.Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
-
     ''' <summary>
     ''' Only keys already present in ElriVo.xml are written back; missing entries are not created.
     ''' Any state other than maximized, including minimized, is stored as "0".

@@ -96,15 +96,6 @@ Public Class Documentos
             End If
         Next
     End Sub
-
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-            c = System.Drawing.Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
     ''' <summary>
     ''' Writes state and colours back only to add entries that already exist; no entry is created
     ''' for a missing key. Color1 and Color2 hold whatever the last ColorChanged stored.
