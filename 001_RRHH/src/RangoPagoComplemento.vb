@@ -902,8 +902,6 @@ Public Class RangoPagoComplemento
             p.StartInfo.WorkingDirectory = strDirectorio(0) & ":"
             p.StartInfo.FileName = IO.Path.Combine(ruta, nombreArchivo & ".xls")
             p.Start()
-            ' The form waits here until the program that opened the .xls file exits.
-            p.WaitForExit()
             p.Close()
         End If
     End Sub

@@ -957,8 +957,6 @@ Public Class RangoPagoComplementoItau
                 ' The .xls file is opened through its associated application.
                 exec.StartInfo.FileName = ruta & archivo & ".xls"
                 exec.Start()
-                ' This blocks the form until that application exits.
-                exec.WaitForExit()
                 exec.Close()
             End If
         End If

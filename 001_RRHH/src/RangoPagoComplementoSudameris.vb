@@ -1034,10 +1034,8 @@ Public Class RangoPagoComplementoSudameris
         Dim r() As String = ruta.Split(CChar(":"))
         proceso.StartInfo.WorkingDirectory = r(0) & ":"
         proceso.StartInfo.FileName = ruta & Nombre & ".xls"
-        ' Opens the .xls with its associated program. WaitForExit blocks this form until that
-        ' program closes.
+        ' Opens the .xls with its associated program.
         proceso.Start()
-        proceso.WaitForExit()
         proceso.Close()
     End Sub
     Dim codmoneda As Long

@@ -749,7 +749,6 @@ Public Class RangoPagoSalarioIXBEVO
             archivo.StartInfo.WorkingDirectory = ruta(0) & ":"
             archivo.StartInfo.FileName = rutaCompleta & nomArchivo & ".xls"
             archivo.Start()
-            archivo.WaitForExit()
             archivo.Close()
         End If
     End Sub

@@ -664,8 +664,6 @@ Public Class RangoPagoSalarioRegional
                 processz.StartInfo.WorkingDirectory = ruta(0) & ":"
                 processz.StartInfo.FileName = Path.Combine(rutaDestino, Nombre & ".xls")
                 processz.Start()
-                ' The form waits here until the program that opened the exported file exits.
-                processz.WaitForExit()
                 processz.Close()
 
             End If

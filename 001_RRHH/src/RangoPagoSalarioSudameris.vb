@@ -892,9 +892,6 @@ Public Class RangoPagoSalarioSudameris
                 process.StartInfo.WorkingDirectory = ruta(0) & ":"
                 process.StartInfo.FileName = IO.Path.Combine(path, input & ".xls")
                 process.Start()
-                ' WaitForExit blocks this form until the program that opened the spreadsheet
-                ' exits.
-                process.WaitForExit()
                 process.Close()
 
             End If
