@@ -833,7 +833,7 @@ Public Class RangoPagoAdelantoBancoFamiliar
             objHoja.Cells(13, 1).Font.Name = "ARIAL"
             objHoja.Range("A13", "A13").MergeCells = True
             objHoja.Range("A13", "A13").HorizontalAlignment = -4108
-            objHoja.Range("A13:A13", System.Reflection.Missing.Value).BorderAround(8, 2)
+            objHoja.Range("A13:A13", System.Reflection.Missing.Value).BorderAround(Excel.XlLineStyle.xlContinuous, 2)
 
             objHoja.Cells(13, 2) = "Nro. Documento"
             objHoja.Cells(13, 2).Font.Bold = True
@@ -841,28 +841,28 @@ Public Class RangoPagoAdelantoBancoFamiliar
             objHoja.Cells(13, 2).Font.Name = "ARIAL"
             objHoja.Range("B13", "B13").MergeCells = True
             objHoja.Range("B13", "B13").HorizontalAlignment = -4108
-            objHoja.Range("B13:B13", System.Reflection.Missing.Value).BorderAround(8, 2)
+            objHoja.Range("B13:B13", System.Reflection.Missing.Value).BorderAround(Excel.XlLineStyle.xlContinuous, 2)
 
             objHoja.Cells(13, 3) = "Nombre"
             objHoja.Cells(13, 3).Font.Bold = True
             objHoja.Cells(13, 3).Font.Size = 10
             objHoja.Cells(13, 3).Font.Name = "ARIAL"
             objHoja.Range("C13", "C13").HorizontalAlignment = -4108
-            objHoja.Range("C13:C13", System.Reflection.Missing.Value).BorderAround(8, 2)
+            objHoja.Range("C13:C13", System.Reflection.Missing.Value).BorderAround(Excel.XlLineStyle.xlContinuous, 2)
 
             objHoja.Cells(13, 4) = "Monto"
             objHoja.Cells(13, 4).Font.Bold = True
             objHoja.Cells(13, 4).Font.Size = 10
             objHoja.Cells(13, 4).Font.Name = "ARIAL"
             objHoja.Range("D13", "D13").HorizontalAlignment = -4108
-            objHoja.Range("D13:D13", System.Reflection.Missing.Value).BorderAround(8, 2)
+            objHoja.Range("D13:D13", System.Reflection.Missing.Value).BorderAround(Excel.XlLineStyle.xlContinuous, 2)
 
             objHoja.Cells(13, 5) = "Notas"
             objHoja.Cells(13, 5).Font.Bold = True
             objHoja.Cells(13, 5).Font.Size = 10
             objHoja.Cells(13, 5).Font.Name = "ARIAL"
             objHoja.Range("E13", "E13").HorizontalAlignment = -4108
-            objHoja.Range("E13:E13", System.Reflection.Missing.Value).BorderAround(8, 2)
+            objHoja.Range("E13:E13", System.Reflection.Missing.Value).BorderAround(Excel.XlLineStyle.xlContinuous, 2)
 
             objHoja.Cells(fila, 1) = "CI"
             objHoja.Cells(fila, 1).Font.Size = 10
@@ -985,28 +985,28 @@ Public Class RangoPagoAdelantoBancoFamiliar
             objHoja.Cells(13, 1).Font.Name = "ARIAL"
             objHoja.Range("A13", "B13").MergeCells = True
             objHoja.Range("A13", "B13").HorizontalAlignment = -4108
-            objHoja.Range("A13:B13", System.Reflection.Missing.Value).BorderAround(8, 2)
+            objHoja.Range("A13:B13", System.Reflection.Missing.Value).BorderAround(Excel.XlLineStyle.xlContinuous, 2)
 
             objHoja.Cells(13, 3) = "NOMBRE"
             objHoja.Cells(13, 3).Font.Bold = True
             objHoja.Cells(13, 3).Font.Size = 10
             objHoja.Cells(13, 3).Font.Name = "ARIAL"
             objHoja.Range("C13", "C13").HorizontalAlignment = -4108
-            objHoja.Range("C13:C13", System.Reflection.Missing.Value).BorderAround(8, 2)
+            objHoja.Range("C13:C13", System.Reflection.Missing.Value).BorderAround(Excel.XlLineStyle.xlContinuous, 2)
 
             objHoja.Cells(13, 4) = "NROCUENTA"
             objHoja.Cells(13, 4).Font.Bold = True
             objHoja.Cells(13, 4).Font.Size = 10
             objHoja.Cells(13, 4).Font.Name = "ARIAL"
             objHoja.Range("D13", "D13").HorizontalAlignment = -4108
-            objHoja.Range("D13:D13", System.Reflection.Missing.Value).BorderAround(8, 2)
+            objHoja.Range("D13:D13", System.Reflection.Missing.Value).BorderAround(Excel.XlLineStyle.xlContinuous, 2)
 
             objHoja.Cells(13, 5) = "GUARANIES"
             objHoja.Cells(13, 5).Font.Bold = True
             objHoja.Cells(13, 5).Font.Size = 10
             objHoja.Cells(13, 5).Font.Name = "ARIAL"
             objHoja.Range("E13", "E13").HorizontalAlignment = -4108
-            objHoja.Range("E13:E13", System.Reflection.Missing.Value).BorderAround(8, 2)
+            objHoja.Range("E13:E13", System.Reflection.Missing.Value).BorderAround(Excel.XlLineStyle.xlContinuous, 2)
 
             objHoja.Cells(fila, 1) = dsEx.Tables("detalle").DefaultView(nIndice)("Campo10")
             objHoja.Cells(fila, 1).Font.Size = 10
@@ -1028,14 +1028,14 @@ Public Class RangoPagoAdelantoBancoFamiliar
                 objHoja.Cells(fila, 5).Font.Bold = True
                 objHoja.Cells(fila, 5).Font.Size = 10
                 objHoja.Cells(fila, 5).Font.Name = "ARIAL"
-                objHoja.Range("E" & fila, "E" & fila).NumberFormat = "#.##0"
+                objHoja.Range("E" & fila, "E" & fila).NumberFormat = "#,##0"
 
                 objHoja.Cells(9, 2) = dsEx.Tables("detalle").DefaultView(nIndice)("Numero3")
                 objHoja.Cells(9, 2).ColumnWidth = 10
                 objHoja.Cells(9, 2).Font.Bold = True
                 objHoja.Cells(9, 2).Font.Size = 10
                 objHoja.Cells(9, 2).Font.Name = "ARIAL"
-                objHoja.Range("B9", "B9").NumberFormat = "#.##0"
+                objHoja.Range("B9", "B9").NumberFormat = "#,##0"
 
                 objHoja.Cells(9, 3) = "  (Son Guaranies " & dsEx.Tables("detalle").DefaultView.Item(nIndice)("Campo3") & ")"
                 objHoja.Cells(9, 3).Font.Bold = True
@@ -1047,7 +1047,7 @@ Public Class RangoPagoAdelantoBancoFamiliar
                 objHoja.Cells(fila, 5) = dsEx.Tables("detalle").DefaultView(nIndice)("Numero3")
                 objHoja.Cells(fila, 5).Font.Size = 10
                 objHoja.Cells(fila, 5).Font.Name = "ARIAL"
-                objHoja.Range("E" & fila, "E" & fila).NumberFormat = "#.##0"
+                objHoja.Range("E" & fila, "E" & fila).NumberFormat = "#,##0"
             End If
 
         Next

@@ -359,7 +359,7 @@ Public Class RangoPagoAguinaldoCOPIA
             hoja.Cells(13, 1).font.name = "ARIAL"
             hoja.Range("A13", "A13").MergeCells = True
             hoja.Range("A13", "A13").HorizontalAlignment = -4108
-            hoja.Range("A13:A13").BorderAround(8, 2)
+            hoja.Range("A13:A13").BorderAround(Excel.XlLineStyle.xlContinuous, 2)
 
             hoja.Cells(13, 2) = "Nro. Documento"
             hoja.Cells(13, 2).font.bold = True
@@ -367,28 +367,28 @@ Public Class RangoPagoAguinaldoCOPIA
             hoja.Cells(13, 2).font.name = "ARIAL"
             hoja.Range("B13", "B13").MergeCells = True
             hoja.Range("B13", "B13").HorizontalAlignment = -4108
-            hoja.Range("B13:B13").BorderAround(8, 2)
+            hoja.Range("B13:B13").BorderAround(Excel.XlLineStyle.xlContinuous, 2)
 
             hoja.Cells(13, 3) = "Nombre"
             hoja.Cells(13, 3).font.bold = True
             hoja.Cells(13, 3).font.Size = 10
             hoja.Cells(13, 3).font.name = "ARIAL"
             hoja.Range("C13", "C13").HorizontalAlignment = -4108
-            hoja.Range("C13:C13").BorderAround(8, 2)
+            hoja.Range("C13:C13").BorderAround(Excel.XlLineStyle.xlContinuous, 2)
 
             hoja.Cells(13, 4) = "Monto"
             hoja.Cells(13, 4).font.bold = True
             hoja.Cells(13, 4).font.Size = 10
             hoja.Cells(13, 4).font.name = "ARIAL"
             hoja.Range("D13", "D13").HorizontalAlignment = -4108
-            hoja.Range("D13:D13").BorderAround(8, 2)
+            hoja.Range("D13:D13").BorderAround(Excel.XlLineStyle.xlContinuous, 2)
 
             hoja.Cells(13, 5) = "Notas"
             hoja.Cells(13, 5).font.bold = True
             hoja.Cells(13, 5).font.Size = 10
             hoja.Cells(13, 5).font.name = "ARIAL"
             hoja.Range("E13", "E13").HorizontalAlignment = -4108
-            hoja.Range("E13:E13").BorderAround(8, 2)
+            hoja.Range("E13:E13").BorderAround(Excel.XlLineStyle.xlContinuous, 2)
 
 
             hoja.Cells(contC, 1) = "CI"
@@ -1085,28 +1085,28 @@ Public Class RangoPagoAguinaldoCOPIA
             hoja.Cells(13, 1).font.name = "ARIAL"
             hoja.Range("A13", "B13").MergeCells = True
             hoja.Range("A13", "B13").HorizontalAlignment = -4108
-            hoja.Range("A13:B13").BorderAround(8, 2)
+            hoja.Range("A13:B13").BorderAround(Excel.XlLineStyle.xlContinuous, 2)
 
             hoja.Cells(13, 3) = "NOMBRE"
             hoja.Cells(13, 3).font.bold = True
             hoja.Cells(13, 3).font.Size = 10
             hoja.Cells(13, 3).font.name = "ARIAL"
             hoja.Range("C13", "C13").HorizontalAlignment = -4108
-            hoja.Range("C13:C13").BorderAround(8, 2)
+            hoja.Range("C13:C13").BorderAround(Excel.XlLineStyle.xlContinuous, 2)
 
             hoja.Cells(13, 4) = "NROCUENTA"
             hoja.Cells(13, 4).font.bold = True
             hoja.Cells(13, 4).font.Size = 10
             hoja.Cells(13, 4).font.name = "ARIAL"
             hoja.Range("D13", "D13").HorizontalAlignment = -4108
-            hoja.Range("D13:D13").BorderAround(8, 2)
+            hoja.Range("D13:D13").BorderAround(Excel.XlLineStyle.xlContinuous, 2)
 
             hoja.Cells(13, 5) = "GUARANIES"
             hoja.Cells(13, 5).font.bold = True
             hoja.Cells(13, 5).font.Size = 10
             hoja.Cells(13, 5).font.name = "ARIAL"
             hoja.Range("E13", "E13").HorizontalAlignment = -4108
-            hoja.Range("E13:E13").BorderAround(8, 2)
+            hoja.Range("E13:E13").BorderAround(Excel.XlLineStyle.xlContinuous, 2)
 
 
             hoja.Cells(contC, 1) = dsEx.Tables("detalle").DefaultView.Item(contF).Item("Campo10")
@@ -1129,13 +1129,13 @@ Public Class RangoPagoAguinaldoCOPIA
                 hoja.Cells(contC, 5).font.bold = True
                 hoja.Cells(contC, 5).font.Size = 10
                 hoja.Cells(contC, 5).font.name = "ARIAL"
-                hoja.Range("E" & contC, "E" & contC).NumberFormat = "#.##0"
+                hoja.Range("E" & contC, "E" & contC).NumberFormat = "#,##0"
                 hoja.Cells(9, 2) = dsEx.Tables("detalle").DefaultView.Item(contF).Item("Numero3")
                 hoja.Cells(9, 2).ColumnWidth = 10
                 hoja.Cells(9, 2).font.bold = True
                 hoja.Cells(9, 2).font.Size = 10
                 hoja.Cells(9, 2).font.name = "ARIAL"
-                hoja.Range("B9", "B9").NumberFormat = "#.##0"
+                hoja.Range("B9", "B9").NumberFormat = "#,##0"
                 hoja.Cells(9, 3) = "  (Son Guaranies " & dsEx.Tables("detalle").DefaultView.Item(contF).Item("Campo3") & ")"
                 hoja.Cells(9, 3).font.bold = True
                 hoja.Cells(9, 3).font.Size = 10
@@ -1145,7 +1145,7 @@ Public Class RangoPagoAguinaldoCOPIA
                 hoja.Cells(contC, 5) = dsEx.Tables("detalle").DefaultView.Item(contF).Item("Numero3")
                 hoja.Cells(contC, 5).font.Size = 10
                 hoja.Cells(contC, 5).font.name = "ARIAL"
-                hoja.Range("E" & contC, "E" & contC).NumberFormat = "#.##0"
+                hoja.Range("E" & contC, "E" & contC).NumberFormat = "#,##0"
             End If
 
         Next

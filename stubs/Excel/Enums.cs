@@ -1,5 +1,5 @@
 // Stand-in for Excel's interop types (Excel is not to be had here): the enumerations that the program names.
-// The values are those that the program also writes as plain numbers (-4108 centre, -4131 left, BorderAround(8, 2)).
+// The values are those that the program also writes as plain numbers (-4108 centre, -4131 left, BorderAround's weight 2).
 namespace Microsoft.Office.Interop.Excel
 {
     /// <summary>Horizontal alignment of a cell. The program also uses xlHAlignCenter for the vertical alignment.</summary>
@@ -27,12 +27,6 @@ namespace Microsoft.Office.Interop.Excel
     public enum XlLineStyle
     {
         xlContinuous = 1
-    }
-
-    /// <summary>Edge of a range; the program passes it as BorderAround's first argument.</summary>
-    public enum XlBordersIndex
-    {
-        xlEdgeTop = 8
     }
 
     /// <summary>Colour of a border.</summary>
