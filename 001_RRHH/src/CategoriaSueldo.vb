@@ -401,6 +401,7 @@ Public Class CategoriaSueldo
                     Mensaje("Registro no fue Eliminado", Nothing)
                 End If
             End If
+            msgBox.Dispose()
         End If
         cmdNuevo.Focus()
     End Sub

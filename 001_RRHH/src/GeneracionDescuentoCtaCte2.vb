@@ -549,6 +549,7 @@ Public Class GeneracionDescuentoCtaCte2
             message.lblMensaje.Text = "Ya existe un movimiento generado en el período " & Fecha3.FechaCadena.Substring(3, 7) & vbNewLine &
                 "¿Desea generar este movimiento de todos modos?"
             message.ShowDialog()
+            message.Dispose()
             If message.DialogResult <> DialogResult.Yes Then
                 Exit Sub
             End If
