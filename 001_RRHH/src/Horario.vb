@@ -432,7 +432,7 @@ Public Class Horario
             TxtMoneda1.Focus()
         End If
         If KeyAscii = 42 Then
-            Mensaje(Fecha1.Mensaje)
+            Mensaje(Fecha2.Mensaje)
         End If
     End Sub
     Private Sub Txtmoneda1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtMoneda1.KeyPress
