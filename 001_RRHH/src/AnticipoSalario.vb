@@ -20,7 +20,7 @@ Partial Public Class AnticipoSalario
     End Sub
 
     ''' <summary>
-    ''' Color1 and Color2 hold the color names that _Closing writes back to ElriVo.xml.
+    ''' Color1 and Color2 hold the color names of the last change.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
 

@@ -24,8 +24,7 @@ Public Class CopiaRangoPlanillaIPS
         'Repaint
         Me.Refresh()
 
-        ' Color1 and Color2 hold colour names, not ARGB values, because Configuraciones reads them
-        ' back with ColorDesdeNombre.
+        ' Color1 and Color2 hold the colour names of the last change.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
 
@@ -228,7 +227,7 @@ Public Class CopiaRangoPlanillaIPS
         Limpiar()
         Texto()
         ' Setting the pickers here raises ColorChanged, which is the only place Color1 and Color2
-        ' get filled before _Closing writes them back.
+        ' get filled.
         Configuraciones()
 
     End Sub

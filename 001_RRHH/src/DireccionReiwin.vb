@@ -188,7 +188,7 @@ Public Class DireccionReiwin
     Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         ' Redraw the form background
         Me.Refresh()
-        ' Stores colour names because Configuraciones restores them with LeerColor.
+        ' Stores the colour names of the last change.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub

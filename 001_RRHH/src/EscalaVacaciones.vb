@@ -36,8 +36,7 @@ Public Class EscalaVacaciones
     Private Sub ColorChanged(ByVal sender As System.Object, _
     ByVal e As System.EventArgs) _
     Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
-        ' Repaints the background with the new colours. The colour names are kept so _Closing can
-        ' store them.
+        ' Repaints the background with the new colours. The last colour names are kept.
         Me.Refresh()
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
@@ -110,7 +109,7 @@ Public Class EscalaVacaciones
                 End If
                 If element.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
                     ' Setting the picker colour raises ColorChanged, which is what fills Color1
-                    ' and Color2 for saving.
+                    ' and Color2.
                     Me.TopLeftColor.Color = ColorDesdeNombre(element.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If element.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then

@@ -15,7 +15,7 @@ Public Class Feriados
     Dim dtDescripcion As DataTable
 
     ''' <summary>
-    ''' Colour names that _Closing writes back; they are assigned only in ColorChanged.
+    ''' Colour names of the last change; they are assigned only in ColorChanged.
     ''' </summary>
     Private Color1 As String
     Private Color2 As String

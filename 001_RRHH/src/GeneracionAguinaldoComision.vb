@@ -20,7 +20,7 @@ Public Class GeneracionAguinaldoComision
     Dim tipo As Integer
     Dim control As Integer
     ''' <summary>
-    ''' Keeps the color names so _Closing can write them back to the settings file.
+    ''' Keeps the color names of the last change.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()

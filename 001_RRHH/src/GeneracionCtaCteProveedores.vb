@@ -27,7 +27,7 @@ Public Class GeneracionCtaCteProveedores
     Private porcentaje As Decimal
 
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
-        ' Color names are kept so _Closing can write them back to the configuration file.
+        ' Color names of the last change are kept.
         Me.Refresh()
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString

@@ -32,8 +32,7 @@ Public Class GeneracionCtaCteProveedores2
     ''' </summary>
     Dim condicion As String
     ''' <summary>
-    ''' Color1 and Color2 are assigned only in ColorChanged and are written back to ElriVo.xml when
-    ''' the form closes.
+    ''' Color1 and Color2 are assigned only in ColorChanged.
     ''' </summary>
     Dim Color1 As String
     Dim Color2 As String
@@ -48,8 +47,7 @@ Public Class GeneracionCtaCteProveedores2
 
 #Region "Fondo"
     ''' <summary>
-    ''' The color names are stored through Color.Name so that Color.FromName in Configuraciones can
-    ''' restore them.
+    ''' The color names are kept through Color.Name.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()

@@ -9,7 +9,7 @@ Public Class GeneracionDescuentoCtaCtedeEmpleados
     ''' </summary>
     Private sentGenerar As New MireVia.Generacion
     ''' <summary>
-    ''' Color1 and Color2 hold the colour names that _Closing writes back to ElriVo.xml. condicion
+    ''' Color1 and Color2 hold the colour names of the last change. condicion
     ''' is rebuilt on every Generar click.
     ''' </summary>
     Dim condicion, Color1, Color2 As String

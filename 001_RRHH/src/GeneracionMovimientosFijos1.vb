@@ -18,7 +18,7 @@ Public Class GeneracionMovimientosFijos1
    Private Porcentaje As Decimal
 #Region "Pintado Pantalla"
    ''' <summary>
-   ''' Color1 and Color2 are set only here, and _Closing writes them back to the settings file.
+   ''' Color1 and Color2 are set only here.
    ''' </summary>
    Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
       Me.Refresh()

@@ -24,8 +24,7 @@ Public Class GeneracionMovimientosFijos2
     Dim cotizacion3 As String
     Dim Porcentaje As Decimal
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
-        ' Repaint so the gradient shows the new colour. Colour names are kept because
-        ' Color.FromName restores them in Configuraciones.
+        ' Repaint so the gradient shows the new colour. Colour names of the last change are kept.
         Me.Refresh()
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString

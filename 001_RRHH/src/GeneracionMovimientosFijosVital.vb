@@ -23,8 +23,7 @@ Public Class GeneracionMovimientosFijosVital
     Private cotizacion1, cotizacion2, cotizacion3 As String
     Private Porcentaje As Decimal
     ''' <summary>
-    ''' Refresh repaints the gradient with the new colour. The names are kept so they can be saved
-    ''' on close.
+    ''' Refresh repaints the gradient with the new colour. The names of the last change are kept.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
 

@@ -26,7 +26,7 @@ Public Class GenerarVacaciones
     End Sub
 
     ''' <summary>
-    ''' Stores the colour names so _Closing can save them, and repaints with the new gradient.
+    ''' Stores the colour names of the last change, and repaints with the new gradient.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()

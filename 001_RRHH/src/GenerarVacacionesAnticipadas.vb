@@ -36,8 +36,8 @@ Public Class GenerarVacacionesAnticipadas
     End Sub
 
     ''' <summary>
-    ''' Color1 and Color2 are assigned only here, and they are what _Closing writes back to
-    ''' ElriVo.xml. Color.Name returns the known name for predefined colours and a hex ARGB string
+    ''' Color1 and Color2 are assigned only here.
+    ''' Color.Name returns the known name for predefined colours and a hex ARGB string
     ''' otherwise.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged

@@ -31,7 +31,7 @@ Public Class HistoricoDivision
     ''' </summary>
     Private i, tipo, adicional, canDecimales As Integer
     ''' <summary>
-    ''' Records the names so _Closing can store them; Refresh repaints the gradient with the new
+    ''' Records the names of the last change; Refresh repaints the gradient with the new
     ''' colours.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged

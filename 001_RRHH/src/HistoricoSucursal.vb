@@ -36,7 +36,7 @@ Public Class HistoricoSucursal
 #End Region
 
     ''' <summary>
-    ''' Keeps the color names for _Closing to save.
+    ''' Keeps the color names of the last change.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Refresh()
@@ -94,7 +94,7 @@ Public Class HistoricoSucursal
         Next
     End Sub
     ''' <summary>
-    ''' Writes Color1 and Color2 back into the existing add entries only, and never creates a key
+    ''' Writes the picker colours back into the existing add entries only, and never creates a key
     ''' that is not in the file. The file is saved on every close, so its folder must be writable.
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles MyBase.Closing

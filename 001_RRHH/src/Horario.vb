@@ -16,8 +16,7 @@ Public Class Horario
     Private linea As Integer 'Indicador de la columna del detalle seleccionada
 
     ''' <summary>
-    ''' Color1 and Color2 keep the picked colors by name because _Closing writes these names back to
-    ''' ElriVo.xml.
+    ''' Color1 and Color2 keep the picked colors by name.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()

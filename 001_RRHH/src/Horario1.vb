@@ -31,8 +31,7 @@ Public Class Horario1
     'Reasignar los Controles con las Clases Asignadas 
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
-        ' These names are what _Closing stores and Configuraciones reads back through
-        ' ColorDesdeNombre.
+        ' Keeps the names of the last change.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub

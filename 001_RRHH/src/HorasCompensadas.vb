@@ -53,7 +53,7 @@ Public Class HorasCompensadas
 #Region " configuracion de pantalla "
 
     ''' <summary>
-    ''' Keeps the colour names so _Closing can write them back to the settings file. Refresh
+    ''' Keeps the colour names of the last change. Refresh
     ''' repaints the gradient with the new colours.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged

@@ -90,7 +90,7 @@ Public Class InformeCierre
         Next
     End Sub
     ''' <summary>
-    ''' Refresh repaints the gradient, and the names are cached for _Closing to write back.
+    ''' Refresh repaints the gradient, and the names of the last change are kept.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         Me.Refresh()

@@ -15,8 +15,7 @@ Partial Class InformeLiquidacion
     'Capturo los colores que cambio el Usuario
     Dim condicion As String
     ''' <summary>
-    ''' Color1 and Color2 are assigned only here, and _Closing writes them back to the settings
-    ''' file.
+    ''' Color1 and Color2 are assigned only here.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()

@@ -11,8 +11,7 @@ Public Class InterfazMarcacionReloj
     Dim i As Integer
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         ' The gradient is drawn in OnPaintBackground, so a repaint is needed to show a new colour.
-        ' Color1 and Color2 keep the colour names that _Closing writes back and Configuraciones
-        ' reads with Color.FromName, or as hex ARGB for colours without a known name.
+        ' Color1 and Color2 keep the colour names of the last change.
         Me.Refresh()
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString

@@ -35,8 +35,7 @@ Public Class Legajo
 
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
-        ' Colour names are kept so _Closing can store them and Configuraciones can rebuild them
-        ' with ColorDesdeNombre.
+        ' Colour names of the last change are kept.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub

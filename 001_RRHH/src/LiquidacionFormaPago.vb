@@ -138,7 +138,7 @@ Public Class LiquidacionFormaPago
 #Region "Pozo generador de colores"
 
     ''' <summary>
-    ''' _Closing saves Color1 and Color2, so they must follow every picker change.
+    ''' Color1 and Color2 follow every picker change.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()

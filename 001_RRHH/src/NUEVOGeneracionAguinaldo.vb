@@ -22,8 +22,7 @@ Public Class NUEVOGeneracionAguinaldo
     Dim control As Integer
 
     ''' <summary>
-    ''' Color1 and Color2 are assigned only here. _Closing writes whatever they hold at close back
-    ''' into the settings file.
+    ''' Color1 and Color2 are assigned only here.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
 

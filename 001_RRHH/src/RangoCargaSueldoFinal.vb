@@ -45,7 +45,7 @@ Public Class RangoCargaSueldoFinal
         End Try
     End Sub
     ''' <summary>
-    ''' Colours are kept by name so that ColorDesdeNombre can rebuild them on the next load. Refresh
+    ''' Colours are kept by name. Refresh
     ''' repaints the gradient with the new corner.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
@@ -124,7 +124,7 @@ Public Class RangoCargaSueldoFinal
                 End If
                 'CODIGO PARA PINTAR EL FONDO DEL FORMULARIO'
                 If (n.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1") Then
-                    ' Color1 and Color2 are assigned only in ColorChanged.
+                    ' The colours that the pickers show now are written.
                     n.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If (n.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2") Then

@@ -24,8 +24,7 @@ Public Class RangoLiquidacionComision
 #End Region
 #Region " Seccion de Codigo "
     ''' <summary>
-    ''' Color1 and Color2 are set only here, when a picker raises ColorChanged. They hold what
-    ''' _Closing writes back, and Configuraciones reads them back with ColorDesdeNombre.
+    ''' Color1 and Color2 are set only here, when a picker raises ColorChanged.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         ' Repaints at once so the gradient shows the new colour.

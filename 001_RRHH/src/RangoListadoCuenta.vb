@@ -42,7 +42,7 @@ Public Class RangoListadoCuenta
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         ' Repaints the background with the new picker colours.
         Me.Refresh()
-        ' The names are kept so _Closing can save them.
+        ' The names of the last change are kept.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
 
@@ -136,7 +136,7 @@ Public Class RangoListadoCuenta
                     End If
                 End If
                 If Info.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    ' Color1 and Color2 change only when a ColorChanged event fires.
+                    ' The colours that the pickers show now are written.
                     Info.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If Info.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then

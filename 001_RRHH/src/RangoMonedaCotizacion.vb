@@ -24,8 +24,7 @@ Public Class RangoMonedaCotizacion
     End Sub
 
     ''' <summary>
-    ''' Repaints the gradient and keeps the colour names so that _Closing can write them back to the
-    ''' settings file.
+    ''' Repaints the gradient and keeps the colour names of the last change.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles _
         BottomRightColor.ColorChanged, _
@@ -64,7 +63,7 @@ Public Class RangoMonedaCotizacion
     ''' <summary>
     ''' Only entries that already exist under configuration/Usuario are read. A key equal to the
     ''' form name holds "1" for maximized, and Name &amp; "Color1"/"Color2" hold colour names for
-    ''' Color.FromName.
+    ''' ColorDesdeNombre.
     ''' </summary>
     Private Sub Configuraciones()
         Dim assem As Assembly = Assembly.GetExecutingAssembly()

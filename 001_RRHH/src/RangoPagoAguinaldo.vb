@@ -21,7 +21,7 @@ Public Class RangoPagoAguinaldo
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         ' Repaint so the gradient picks up the new picker colors.
         Me.Refresh()
-        ' These names are what _Closing writes back to the settings file.
+        ' Keeps the names of the last change.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub

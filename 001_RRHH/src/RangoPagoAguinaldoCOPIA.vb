@@ -17,7 +17,7 @@ Public Class RangoPagoAguinaldoCOPIA
     Dim cotizacion2 As String
 
     ''' <summary>
-    ''' Refresh repaints with the new colour, and the names are kept so _Closing can store them.
+    ''' Refresh repaints with the new colour, and the names of the last change are kept.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()

@@ -35,7 +35,7 @@ Public Class RangoPagoAguinaldoItau
     End Sub
 
     ''' <summary>
-    ''' Repaints the gradient and keeps the colour names for _Closing to save.
+    ''' Repaints the gradient and keeps the colour names of the last change.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         Me.Refresh()

@@ -25,7 +25,7 @@ Public Class RangoPagoAguinaldoSudameris
     Dim codmoneda As Long
     Dim errorMoneda As Boolean
     ''' <summary>
-    ''' This keeps the colour names for _Closing to save, and repaints the gradient.
+    ''' This keeps the colour names of the last change, and repaints the gradient.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         Me.Refresh()

@@ -32,8 +32,7 @@ Public Class RangoPagoComplemento
     Dim cotizacion2 As String
 
     ''' <summary>
-    ''' Refresh repaints the gradient right away. The color names are kept so _Closing can write
-    ''' them to the settings file.
+    ''' Refresh repaints the gradient right away. The color names of the last change are kept.
     ''' </summary>
     Private Sub ColorChanged(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         Me.Refresh()
@@ -106,7 +105,7 @@ Public Class RangoPagoComplemento
 
     ''' <summary>
     ''' This writes back only keys that already exist in the file; missing keys are not added.
-    ''' Color1 and Color2 hold whatever ColorChanged last stored.
+    ''' The pickers' current colours are written.
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim RRHH As System.Reflection.Assembly

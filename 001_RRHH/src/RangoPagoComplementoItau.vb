@@ -42,8 +42,7 @@ Public Class RangoPagoComplementoItau
 
 #End Region
     ''' <summary>
-    ''' The colour names are kept so that _Closing can save them under the form name plus "Color1"
-    ''' and "Color2".
+    ''' The colour names of the last change are kept.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         Me.Refresh()

@@ -8,7 +8,7 @@ Public Class RangoPagoComplementoSudameris
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' The names kept here are what _Closing writes to ElriVo.xml.
+    ''' Keeps the names of the last change.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
@@ -63,7 +63,7 @@ Public Class RangoPagoComplementoSudameris
     ''' Reads ElriVo.xml from the executable's folder. The file must exist and contain
     ''' configuration/Usuario, or Load or the For Each throws during form load. Keys are the form
     ''' name (value "1" maximizes) and the form name plus "Color1" or "Color2", read with
-    ''' Color.FromName.
+    ''' ColorDesdeNombre.
     ''' </summary>
     Private Sub Configuraciones()
 

@@ -31,7 +31,7 @@ Public Class RangoPagoSalarioITAU
 #Region "BACKCOLOR"
 
     ''' <summary>
-    ''' Color1 and Color2 hold the color names that _Closing saves to ElriVo.xml.
+    ''' Color1 and Color2 hold the color names of the last change.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()

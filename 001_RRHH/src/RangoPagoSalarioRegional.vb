@@ -24,8 +24,7 @@ Public Class RangoPagoSalarioRegional
     Private SentGenerar As New MireVia.Generacion
 
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
-        ' The form is repainted with the new colours, and their names are kept for saving on
-        ' close.
+        ' The form is repainted with the new colours, and their names are kept.
         Me.Refresh()
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString

@@ -35,7 +35,7 @@ Public Class RangoPagoSalarioSudameris
     End Sub
 
     ''' <summary>
-    ''' Repaints with the new colours and keeps their names for _Closing to store.
+    ''' Repaints with the new colours and keeps their names.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()

@@ -26,8 +26,7 @@ Public Class RangoPlanillaCuotaSocial
     Dim tipo As Integer
 
     ''' <summary>
-    ''' Keeps the colour names in Color1 and Color2 so that _Closing can save them. _Closing writes
-    ''' these fields, not the pickers.
+    ''' Keeps the colour names in Color1 and Color2. _Closing writes the pickers' colours.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()

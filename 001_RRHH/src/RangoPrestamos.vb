@@ -36,8 +36,8 @@ Public Class RangoPrestamos
 #Region " Controles de Formulario "
 
     ''' <summary>
-    ''' Refresh repaints the gradient with the new colours. Color1 and Color2 keep the names that
-    ''' _Closing writes to the file.
+    ''' Refresh repaints the gradient with the new colours. Color1 and Color2 keep the names of the
+    ''' last change.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()

@@ -27,7 +27,7 @@ Public Class RangoReciboAguinaldo2
     End Sub
 
     ''' <summary>
-    ''' Colour names are stored so Configuraciones can rebuild the colours from them.
+    ''' Colour names of the last change are kept.
     ''' Refresh repaints the gradient with the new colour at once.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged

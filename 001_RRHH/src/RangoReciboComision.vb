@@ -17,7 +17,7 @@ Public Class RangoReciboComision
     Dim tipo As Integer
 
     ''' <summary>
-    ''' Colours are kept by name so Configuraciones can rebuild them with Color.FromName. _Closing
+    ''' Colours are kept by name. _Closing
     ''' writes the pickers' current colours back.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged

@@ -30,7 +30,7 @@ Public Class RangoReciboPremios
         ' Repaints so the background shows the new colours at once.
         Me.Refresh()
         ' Color1 and Color2 are set only here. _Closing writes the pickers' current colours.
-        ' Configuraciones later passes the stored colour name to Color.FromName.
+        ' Configuraciones later passes the stored colour name to ColorGuardado.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub

@@ -27,7 +27,7 @@ Public Class RangoReciboSobre
     Private Sub ColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         ' Repaint so the background picks up the new colour.
         Me.Refresh()
-        ' Stored as names so Configuraciones can rebuild them with ColorDesdeNombre.
+        ' Stored as names.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub

@@ -24,8 +24,7 @@ Public Class RangoReciboSobreVacaciones
     Dim tipo As Integer
 
     ''' <summary>
-    ''' Refresh so the gradient repaints with the new colour. Color.Name is stored because
-    ''' Configuraciones restores it with ColorDesdeNombre.
+    ''' Refresh so the gradient repaints with the new colour. Color.Name is stored.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()

@@ -40,7 +40,7 @@ Public Class RangoVacacionesIXBEVO
     Private Sub ColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         ' Handles both color pickers.
         Me.Refresh()
-        ' Keeps the color names for _Closing, which writes them back to ElriVo.xml.
+        ' Keeps the color names of the last change.
         Color1 = TopLeftColor.Color.Name.ToString()
         Color2 = BottomRightColor.Color.Name.ToString()
     End Sub
@@ -125,8 +125,7 @@ Public Class RangoVacacionesIXBEVO
                     End If
                 End If
                 If itemNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    ' Color1 and Color2 are assigned only in ColorChanged. Whatever that handler
-                    ' last stored is what gets saved.
+                    ' The colours that the pickers show now are written.
                     itemNode.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If itemNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then

@@ -17,7 +17,7 @@ Public Class RegistroEmpleados
     Private dt As New DataTable("PATRONAL")
 
     ''' <summary>
-    ''' Color1 and Color2 hold the colour names that _Closing writes back to the settings file.
+    ''' Color1 and Color2 hold the colour names of the last change.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()

@@ -15,8 +15,7 @@ Public Class RegistroEmpleadosObrerosExcel
     Dim Tipo As Integer = 0
     ''' <summary>
     ''' Color.Name gives a known name such as "Red" when the colour has one. Configuraciones reads
-    ''' it back with ColorDesdeNombre. Color1 and Color2 are set only here, and _Closing writes them
-    ''' to the settings file.
+    ''' it back with ColorDesdeNombre. Color1 and Color2 are set only here.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()

@@ -23,8 +23,7 @@ Public Class RegistroEmpleadosyObrerosNuevo
     Private dt As New DataTable("PATRONAL")
     Private Sub ColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         Me.Refresh()
-        ' Colours are stored by Color.Name so that ColorDesdeNombre in Configuraciones can read them
-        ' back, for example "Ivory" or "DarkSeaGreen".
+        ' Colour names of the last change are kept, for example "Ivory" or "DarkSeaGreen".
         Color1 = Me.TopLeftColor.Color.Name.ToString
         Color2 = Me.BottomRightColor.Color.Name.ToString
     End Sub
@@ -114,8 +113,7 @@ Public Class RegistroEmpleadosyObrerosNuevo
                     End If
                 End If
                 If daConfiguracion.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    ' Writes the string last stored by ColorChanged, not the picker's current
-                    ' colour.
+                    ' The colours that the pickers show now are written.
                     daConfiguracion.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If daConfiguracion.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then

@@ -22,8 +22,7 @@ Public Class RegistroEmpresaExcel
 
 #Region " Efecto de colores en el fondo del Formulario "
     ''' <summary>
-    ''' Keeps the colour names in Color1 and Color2, which _Closing writes back to ElriVo.xml, and
-    ''' repaints the gradient.
+    ''' Keeps the colour names in Color1 and Color2 and repaints the gradient.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()

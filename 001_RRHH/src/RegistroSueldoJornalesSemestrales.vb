@@ -16,7 +16,7 @@ Public Class RegistroSueldoJornalesSemestrales
 
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Refresh()
-        ' The colour names are kept here because _Closing saves these fields, not the pickers.
+        ' The colour names are kept here. _Closing saves the pickers' colour names, and
         ' Configuraciones turns them back into colours with ColorDesdeNombre.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString

@@ -12,7 +12,7 @@ Public Class RegistroSueldosJornales
     Dim Color2 As String
 
     ''' <summary>
-    ''' Repaints the gradient and keeps the colour names so _Closing can write them back.
+    ''' Repaints the gradient and keeps the colour names of the last change.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         Refresh()

@@ -11,7 +11,7 @@ Public Class RegistroVacacionesAnuales
     Dim dt As New DataTable("PATRONAL")
 
     ''' <summary>
-    ''' Color1 and Color2 keep the colour names so _Closing can store them. Refresh repaints the
+    ''' Color1 and Color2 keep the colour names of the last change. Refresh repaints the
     ''' gradient with the new colours.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged

@@ -18,8 +18,7 @@ Public Class ResumenGeneral
     Dim SentEmpleado As New SentEmpleado.Empleado
     Dim dt As New DataTable("PATRONAL")
     ''' <summary>
-    ''' Repaints with the new colour and records both colour names, which _Closing writes back to
-    ''' ElriVo.xml.
+    ''' Repaints with the new colour and records both colour names.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Refresh()

@@ -14,8 +14,7 @@ Public Class ResumenPersonasOcupadas
 
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
-        ' Colour names are kept so that _Closing can store them and Configuraciones can restore
-        ' them with ColorDesdeNombre.
+        ' Colour names of the last change are kept.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
 

@@ -17,7 +17,7 @@ Public Class ResumenPersonasOcupadasExcel
 
         'Refresh form and save colors
         Me.Refresh()
-        ' Color1 and Color2 hold the colour names that _Closing writes back to ElriVo.xml.
+        ' Color1 and Color2 hold the colour names of the last change.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
 

@@ -23,8 +23,7 @@ Public Class ResumenPersonasOcupadas_Excell
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         ' When the color of one of the ColorPickers changes, repaint the form's background.
         Me.Refresh()
-        ' Color names are kept here so that _Closing can write them back to the configuration file
-        ' under the form's name plus "Color1" and "Color2".
+        ' Color names of the last change are kept here.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub

@@ -20,7 +20,7 @@ Partial Public Class SalariosMinimos
 
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
-        ' The colour names are kept for _Closing, which writes them back to the settings file.
+        ' The colour names of the last change are kept.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub
@@ -112,8 +112,7 @@ Partial Public Class SalariosMinimos
                     End If
                 End If
                 If CurrentNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    ' Color1 and Color2 are filled only in ColorChanged. Whatever they hold at
-                    ' closing is what gets written.
+                    ' The colours that the pickers show now are written.
                     CurrentNode.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If CurrentNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then

@@ -37,7 +37,7 @@ Public Class Sucursal
     ''' </summary>
     Dim tipo As Integer
     ''' <summary>
-    ''' Colour names recorded on each colour change and written back on close; they stay Nothing
+    ''' Colour names recorded on each colour change; they stay Nothing
     ''' until a ColorChanged event fires.
     ''' </summary>
     Dim Color1, Color2 As String
@@ -59,8 +59,7 @@ Public Class Sucursal
 #End Region
 
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
-        ' Repaints with the new gradient. The names are kept so _Closing can save them and
-        ' Configuraciones can restore them with ColorDesdeNombre.
+        ' Repaints with the new gradient. The names of the last change are kept.
         Me.Refresh()
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString

@@ -13,7 +13,7 @@ Public Class TipoAnalisis
     Dim Color2 As String
 
     ''' <summary>
-    ''' Repaints with the new colours and keeps their names for saving on close.
+    ''' Repaints with the new colours and keeps their names.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
@@ -91,8 +91,7 @@ Public Class TipoAnalisis
 
     ''' <summary>
     ''' Writes the window state and colour names back to ElriVo.xml. Only keys already in the file
-    ''' are updated; a missing key is never created. Color1 and Color2 hold the names last reported
-    ''' by ColorChanged.
+    ''' are updated; a missing key is never created. The pickers' current colours are written.
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' Primero buscar la ubicación de la Aplicación

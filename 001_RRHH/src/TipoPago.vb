@@ -25,8 +25,7 @@ Public Class TipoPago
 
 
     ''' <summary>
-    ''' Also runs on Resize. Color.Name is kept so Closing can write it out and Configuraciones can
-    ''' restore it with ColorDesdeNombre.
+    ''' Also runs on Resize. Color.Name is kept.
     ''' </summary>
     Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize, BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         Me.Refresh()
@@ -106,8 +105,8 @@ Public Class TipoPago
     End Sub
 
     ''' <summary>
-    ''' Only add entries that already exist are updated; missing keys are not created. color1 and
-    ''' color2 are the names last captured by ColorChanged.
+    ''' Only add entries that already exist are updated; missing keys are not created. The pickers'
+    ''' current colours are written.
     ''' </summary>
     Private Sub TipoPago_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         'Al cerra el Form coloca en el Archivo ElriVo.Xml el status de la Ventana Maximizada o Normal 

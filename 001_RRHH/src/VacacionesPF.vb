@@ -14,7 +14,7 @@ Public Class VacacionesPF
     Private dt As New DataTable("PATRONAL")
 
     ''' <summary>
-    ''' The colour names are kept for _Closing, which writes them back to ElriVo.xml.
+    ''' The colour names of the last change are kept.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         Me.Refresh()
@@ -40,7 +40,7 @@ Public Class VacacionesPF
     ''' <summary>
     ''' Reads ElriVo.xml beside the running assembly. Entries under configuration/Usuario are
     ''' matched by key: the form name holds "1" for maximized, and the name plus Color1 or Color2
-    ''' holds a colour name for FromName.
+    ''' holds a colour name for ColorDesdeNombre.
     ''' </summary>
     Private Sub Configuraciones()
         Dim assem As Reflection.Assembly

@@ -46,8 +46,7 @@ Public Class VariablePorDia
 #End Region
 
     ''' <summary>
-    ''' Refresh repaints the gradient with the new colour. The names are kept so they can be saved
-    ''' on close.
+    ''' Refresh repaints the gradient with the new colour. The names of the last change are kept.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
@@ -165,7 +164,7 @@ Public Class VariablePorDia
                     End If
                 End If
                 If tmpNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    ' Color1 and Color2 hold the colour names recorded by ColorChanged.
+                    ' The colours that the pickers show now are written.
                     tmpNode.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If tmpNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then

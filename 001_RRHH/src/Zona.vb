@@ -32,7 +32,7 @@ Public Class Zona
     End Sub
 
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
-        ' The names are kept so that _Closing can write them to the settings file.
+        ' The names of the last change are kept.
         Me.Refresh()
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString

@@ -24,7 +24,7 @@ Public Class copiaGeneracionProcesoCierreREIWIN
     End Sub
 
     ''' <summary>
-    ''' Storing the color names here lets _Closing write them back to the configuration file.
+    ''' Stores the color names of the last change.
     ''' Refresh repaints the gradient with the new color.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) _

@@ -21,8 +21,7 @@ Public Class Documentos
     'bordeventanas
     Private Sub ColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         Me.Refresh()
-        ' Colour names are kept so _Closing can store them and Configuraciones can restore them
-        ' with ColorDesdeNombre.
+        ' Colour names of the last change are kept.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub
@@ -98,7 +97,7 @@ Public Class Documentos
     End Sub
     ''' <summary>
     ''' Writes state and colours back only to add entries that already exist; no entry is created
-    ''' for a missing key. Color1 and Color2 hold whatever the last ColorChanged stored.
+    ''' for a missing key. The pickers' current colours are written.
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim ensamblado As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
