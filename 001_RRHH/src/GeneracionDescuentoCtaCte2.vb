@@ -548,9 +548,9 @@ Public Class GeneracionDescuentoCtaCte2
             Dim message = New frmMensaje()
             message.lblMensaje.Text = "Ya existe un movimiento generado en el período " & Fecha3.FechaCadena.Substring(3, 7) & vbNewLine &
                 "¿Desea generar este movimiento de todos modos?"
-            message.ShowDialog()
+            Dim respuesta As DialogResult = message.ShowDialog()
             message.Dispose()
-            If message.DialogResult <> DialogResult.Yes Then
+            If respuesta <> DialogResult.Yes Then
                 Exit Sub
             End If
         End If
