@@ -136,6 +136,8 @@ Public Class RegistroEmpleados
         TextBox2.Text = ""
         TextBox5.Text = ""
         TextBox6.Text = ""
+        TextBox5.Tag = ""
+        TextBox6.Tag = ""
         Label12.Text = ""
         Label13.Text = ""
 
@@ -235,6 +237,7 @@ Public Class RegistroEmpleados
             Else
                 TextBox2.Text = 2
             End If
+            e.Handled = True
         End If
 
         If tecla = 0 Then e.Handled = True
@@ -369,12 +372,12 @@ Public Class RegistroEmpleados
             TextBox1.Focus()
             Return False
         Else
-            f = CDate("01/01/" & Me.TextBox1.Text)
-            If Not IsDate(f) Then
+            If Not IsDate("01/01/" & Me.TextBox1.Text) Then
                 Mensaje("Año no válido...", Nothing)
                 TextBox1.Focus()
                 Return False
             Else
+                f = CDate("01/01/" & Me.TextBox1.Text)
                 ' A three-digit year is rejected even when it forms a date.
                 If TextBox1.Text.Trim.Length = 3 Then
                     Mensaje("Año no válido...", Nothing)
