@@ -224,6 +224,7 @@ Public Class RegistroEmpleadosyObrerosNuevo
                 TextBox2.Text = 1
             Else : TextBox2.Text = 2
             End If
+            e.Handled = True
         End If
         If KeyAscii = 0 Then e.Handled = True
     End Sub
@@ -328,9 +329,10 @@ Public Class RegistroEmpleadosyObrerosNuevo
             Mensaje(msg)
             TextBox1.Focus()
             Return False
-        Else : FImprimir = CDate("01/01/" & TextBox1.Text)
+        ElseIf IsDate("01/01/" & TextBox1.Text) Then
+            FImprimir = CDate("01/01/" & TextBox1.Text)
         End If
-        If Not IsDate(FImprimir) Then
+        If Not IsDate("01/01/" & TextBox1.Text) Then
             Dim msg As String = "Año no válido..."
             Mensaje(msg)
             TextBox1.Focus()
@@ -418,6 +420,7 @@ Public Class RegistroEmpleadosyObrerosNuevo
         Else
             Dim dsEx As New DataSet
             Dim semestre As Integer = 0
+            If TextBox2.Text <> "" Then semestre = CInt(TextBox2.Text)
             ' FlatComboBox1.Text is the displayed NUMPATRONAL, not the bound CODSUCURSAL, and is
             ' empty when the combo has no rows. CInt on the year relies on Validaciones having run
             ' first.
@@ -567,7 +570,7 @@ Public Class RegistroEmpleadosyObrerosNuevo
             oSheet.Cells(1, 11).Font.Size = 8
             oSheet.Range("K1", "K1").MergeCells = True
             oSheet.Range("K1", "K1").MergeCells = True
-            oSheet.Range("K6", "K1").WrapText = True
+            oSheet.Range("K1", "K1").WrapText = True
             oSheet.Range("K1", "K1").HorizontalAlignment = Excel.Constants.xlCenter
             oSheet.Range("K1", "K1").VerticalAlignment = Excel.Constants.xlCenter
             oSheet.Cells(1, 11).ColumnWidth = 15
@@ -694,8 +697,8 @@ Public Class RegistroEmpleadosyObrerosNuevo
             oSheet.Cells(Regis, 7) = dsEx.Tables("detalle").DefaultView(CantReg)("Campo23")
             oSheet.Cells(Regis, 7).Font.Name = "Calibri"
             oSheet.Cells(Regis, 7).Font.Size = 8
-            oSheet.Range("G" & Regis, "G" & Regis).NumberFormat = "aaaa-mm-dd"
-            CType(oSheet.Cells(Regis, 7), Excel.Range).EntireColumn.NumberFormat = "aaaa-mm-dd"
+            oSheet.Range("G" & Regis, "G" & Regis).NumberFormat = "yyyy-mm-dd"
+            CType(oSheet.Cells(Regis, 7), Excel.Range).EntireColumn.NumberFormat = "yyyy-mm-dd"
             oSheet.Cells(Regis, 8) = dsEx.Tables("detalle").DefaultView(CantReg)("Campo4")
             oSheet.Cells(Regis, 8).Font.Name = "Calibri"
             oSheet.Cells(Regis, 8).Font.Size = 8
@@ -704,8 +707,8 @@ Public Class RegistroEmpleadosyObrerosNuevo
             oSheet.Cells(Regis, 9).Font.Size = 8
             oSheet.Range("I" & Regis, "I9").WrapText = True
             oSheet.Range("I" & Regis, "I9").HorizontalAlignment = Excel.Constants.xlLeft
-            oSheet.Range("I" & Regis, "I" & Regis).NumberFormat = "aaaa-mm-dd"
-            CType(oSheet.Cells(Regis, 9), Excel.Range).EntireColumn.NumberFormat = "aaaa-mm-dd"
+            oSheet.Range("I" & Regis, "I" & Regis).NumberFormat = "@"
+            CType(oSheet.Cells(Regis, 9), Excel.Range).EntireColumn.NumberFormat = "@"
             oSheet.Cells(Regis, 10) = dsEx.Tables("detalle").DefaultView(CantReg)("Campo6")
             oSheet.Cells(Regis, 10).Font.Name = "Calibri"
             oSheet.Cells(Regis, 10).Font.Size = 8
@@ -721,8 +724,8 @@ Public Class RegistroEmpleadosyObrerosNuevo
             oSheet.Cells(Regis, 14) = dsEx.Tables("detalle").DefaultView(CantReg)("Campo15")
             oSheet.Cells(Regis, 14).Font.Name = "Calibri"
             oSheet.Cells(Regis, 14).Font.Size = 8
-            oSheet.Range("N" & Regis, "N" & Regis).NumberFormat = "aaaa-mm-dd"
-            CType(oSheet.Cells(Regis, 14), Excel.Range).EntireColumn.NumberFormat = "aaaa-mm-dd"
+            oSheet.Range("N" & Regis, "N" & Regis).NumberFormat = "yyyy-mm-dd"
+            CType(oSheet.Cells(Regis, 14), Excel.Range).EntireColumn.NumberFormat = "yyyy-mm-dd"
             oSheet.Cells(Regis, 15) = dsEx.Tables("detalle").DefaultView(CantReg)("Campo9")
             oSheet.Cells(Regis, 15).Font.Name = "Calibri"
             oSheet.Cells(Regis, 15).Font.Size = 8
@@ -737,8 +740,8 @@ Public Class RegistroEmpleadosyObrerosNuevo
             oSheet.Cells(Regis, 18).Font.Size = 8
             oSheet.Range("R" & Regis, "R18").WrapText = True
             oSheet.Range("R" & Regis, "R18").HorizontalAlignment = Excel.Constants.xlLeft
-            CType(oSheet.Cells(Regis, 18), Excel.Range).EntireColumn.NumberFormat = "aaaa-mm-dd"
-            CType(oSheet.Cells(Regis, 9), Excel.Range).EntireColumn.NumberFormat = "aaaa-mm-dd"
+            CType(oSheet.Cells(Regis, 18), Excel.Range).EntireColumn.NumberFormat = "yyyy-mm-dd"
+            CType(oSheet.Cells(Regis, 9), Excel.Range).EntireColumn.NumberFormat = "@"
             oSheet.Cells(Regis, 19) = dsEx.Tables("detalle").DefaultView(CantReg)("Campo14")
             oSheet.Cells(Regis, 19).Font.Name = "Calibri"
             oSheet.Cells(Regis, 19).Font.Size = 8
