@@ -515,6 +515,7 @@ Public Class RegistroEmpresaExcel
 
 
         ObjetoXLS = New Excel.Application
+        Try
 
         'Declaramos: Objeto para libro , objeto para las hojas
 
@@ -706,9 +707,14 @@ Public Class RegistroEmpresaExcel
         Hoja.Cells(17, 3) = dsEx.Tables("detalle").DefaultView(registro).Item("Campo13")
         Hoja.Cells(17, 3).Font.Name = "Arial"
         Hoja.Cells(17, 3).Font.Size = 8
+        Catch
+            ObjetoXLS.DisplayAlerts = False
+            ObjetoXLS.Quit()
+            Throw
+        End Try
 
-        ' Excel is shown and left running; this method never calls Quit, so closing it is left to
-        ' the user.
+        ' Excel is shown and left running; once the sheet is filled this method never calls Quit,
+        ' so closing it is left to the user.
         ObjetoXLS.Application.Visible = True
         Hoja.SaveAs(fileName)
 
