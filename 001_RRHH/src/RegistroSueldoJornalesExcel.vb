@@ -78,7 +78,7 @@ Partial Public Class RegistroSueldoJornalesExcel
 
         Select Case e.KeyCode
             Case Keys.Up
-                TextBox4.Focus()
+                TextBox5.Focus()
                 e.Handled = True
             Case Keys.Down
                 TextBox9.Focus()
@@ -193,12 +193,12 @@ Partial Public Class RegistroSueldoJornalesExcel
             TextBox1.Focus()
             Return False
         Else
-            fecha = "01/01/" & TextBox1.Text
-            If IsDate(fecha) = False Then
+            If IsDate("01/01/" & TextBox1.Text) = False Then
                 Mensaje("Año no válido...")
                 TextBox1.Focus()
                 Return False
             End If
+            fecha = "01/01/" & TextBox1.Text
             ' A three-digit year such as "999" can still form a date, so it is rejected
             ' separately; two- and four-digit years pass.
             If TextBox1.Text.Trim().Length = 3 Then
