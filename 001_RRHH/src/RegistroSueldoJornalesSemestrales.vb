@@ -240,7 +240,7 @@ Public Class RegistroSueldoJornalesSemestrales
             TextBox2.Focus()
         End If
 
-        If TeclaPresionada = Keys.Multiply Then
+        If TeclaPresionada = Asc("*"c) Then
             TextBox1.Text = Now.Year
             Principal.Mensaje("Año Actual", Nothing)
             ' Handled stops the key from also being typed after the year is filled in.
@@ -268,13 +268,14 @@ Public Class RegistroSueldoJornalesSemestrales
             TextBox9.Focus()
         End If
 
-        If TeclaPresionada = Keys.Multiply Then
+        If TeclaPresionada = Asc("*"c) Then
             ' January to June counts as semester 1 and July to December as semester 2.
             If Now.Month <= 6 Then
                 TextBox2.Text = 1
             Else
                 TextBox2.Text = 2
             End If
+            e.Handled = True
         End If
 
         If TeclaPresionada = 0 Then
@@ -292,7 +293,7 @@ Public Class RegistroSueldoJornalesSemestrales
             TextBox10.Focus()
         End If
 
-        If TeclaPresionada = Keys.Multiply Then
+        If TeclaPresionada = Asc("*"c) Then
             Buscar_Tabla("SUCURSAL", "DESSUCURSAL", "CODSUCURSAL", "NUMSUCURSAL", "Buscar Sucursal", "", "", "", "", "", "", "", "", "", "", "", "")
             If Val(Campo_clave_tablas) <> 0 Then
                 ' Tag keeps the internal branch key while Text shows the branch number; only this
@@ -325,7 +326,7 @@ Public Class RegistroSueldoJornalesSemestrales
             TextBox3.Focus()
         End If
 
-        If TeclaPresionada = Keys.Multiply Then
+        If TeclaPresionada = Asc("*"c) Then
             Buscar_Tabla("SUCURSAL", "DESSUCURSAL", "CODSUCURSAL", "NUMSUCURSAL", "Buscar Sucursal", "", "", "", "", "", "", "", "", "", "", "", "")
             If Val(Campo_clave_tablas) <> 0 Then
                 TextBox10.Tag = Campo_clave_tablas
@@ -350,10 +351,10 @@ Public Class RegistroSueldoJornalesSemestrales
         TeclaPresionada = Asc(e.KeyChar)
 
         If TeclaPresionada = Keys.Enter Then
-            FlatComboBox1.Focus()
+            TextBox4.Focus()
         End If
 
-        If TeclaPresionada = Keys.Multiply Then
+        If TeclaPresionada = Asc("*"c) Then
             Buscar_Tabla("EMPLEADO", "APELLIDO", "CODEMPLEADO", "NUMEMPLEADO", "Buscar Empleado", _
                                      "", "", "", "NOMBRE", "Nombre", "DOCUMENTOIDENTIDAD", "DNI", "NUMEROIPS", "Número IPS", "", "", _
                                      "")
@@ -385,7 +386,7 @@ Public Class RegistroSueldoJornalesSemestrales
             cmdMostrar.Focus()
         End If
 
-        If TeclaPresionada = Keys.Multiply Then
+        If TeclaPresionada = Asc("*"c) Then
             Buscar_Tabla("EMPLEADO", "APELLIDO", "CODEMPLEADO", "NUMEMPLEADO", "Buscar Empleado", _
                                      "", "", "", "NOMBRE", "Nombre", "DOCUMENTOIDENTIDAD", "DNI", "NUMEROIPS", "Número IPS", "", "", _
                                      "")
@@ -532,13 +533,13 @@ Public Class RegistroSueldoJornalesSemestrales
         End If
         ' "01/01/" reads as 1 January whichever order the culture puts day and month in, so only
         ' the year part can vary.
-        FechaInicio = CDate("01/01/" & TextBox1.Text)
-        If Not IsDate(FechaInicio) Then
+        If Not IsDate("01/01/" & TextBox1.Text) Then
             Mensaje("Año no válido...", Nothing)
             Me.TextBox1.Focus()
             Return False
         End If
-        If TextBox1.Text.Trim.Length = 3 Then
+        FechaInicio = CDate("01/01/" & TextBox1.Text)
+        If TextBox1.Text.Trim.Length <> 4 Then
             Mensaje("Año no válido...", Nothing)
             Me.TextBox1.Focus()
             Return False
@@ -601,8 +602,8 @@ Public Class RegistroSueldoJornalesSemestrales
         If Tipo = 0 Then
             reporte = New Reportes.InfSueldosyJornalesAnual
             ' The annual register takes the employer number as shown in the combo, not its
-            ' CODSUCURSAL value, and the starting branch from TextBox9.Tag, not the typed text.
-            reporte.SetDataSource(informe.InfRegistroSueldoJornalesSemestralesAnual(FlatComboBox1.Text.Trim, condiciones, SUELDO, IPS, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, DIASLABORALES, REPOSO, HORASEXTRAS30, AGUINALDOPROPORCIONAL, VACACIONESPROPORCIONALES, canDecimales, CInt(TextBox1.Text), Val(TextBox9.Tag), 1))
+            ' CODSUCURSAL value, and the starting branch as the CODSUCURSAL of the number shown in TextBox9.
+            reporte.SetDataSource(informe.InfRegistroSueldoJornalesSemestralesAnual(FlatComboBox1.Text.Trim, condiciones, SUELDO, IPS, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, DIASLABORALES, REPOSO, HORASEXTRAS30, AGUINALDOPROPORCIONAL, VACACIONESPROPORCIONALES, canDecimales, CInt(TextBox1.Text), Val(funcion.Descripcion_Tabla("CODSUCURSAL", "SUCURSAL", "NUMSUCURSAL", TextBox9.Text.Trim, EmpCodigo)), 1))
         Else
             ' The semester is required only for the half-yearly register, so it is checked here
             ' rather than in Validaciones.
