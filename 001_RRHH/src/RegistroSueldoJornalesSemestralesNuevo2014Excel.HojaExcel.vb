@@ -558,6 +558,10 @@ Partial Public Class RegistroSueldoJornalesSemestralesNuevo2014Excel
             xlHoja1.Cells(inicio, 20).Font.Name = "Arial"
             xlHoja1.Cells(inicio, 20).Font.Size = 8
 
+            xlHoja1.Cells(inicio, 21) = dsEx.Tables("detalle").DefaultView(fila)("Numero39")
+            xlHoja1.Cells(inicio, 21).Font.Name = "Arial"
+            xlHoja1.Cells(inicio, 21).Font.Size = 8
+            xlHoja1.Range("U" & inicio, "U" & inicio).NumberFormat = "###0"
             xlHoja1.Cells(inicio, 22) = dsEx.Tables("detalle").DefaultView(fila)("Numero40")
             xlHoja1.Cells(inicio, 22).Font.Name = "Arial"
             xlHoja1.Cells(inicio, 22).Font.Size = 8
