@@ -58,9 +58,9 @@ Partial Public Class RegistroSueldoJornalesSemestralesNuevo2014Excel
     Function Validaciones() As Boolean
         If TextBox1.Text.Trim.Length = 0 Then Mensaje("Especifique el Año...") : TextBox1.Focus() : Return False
 
-        ' The string is converted to a Date before the IsDate test, so an entry that cannot form a
-        ' date fails here rather than reaching the message below.
-        Dim valorfecha As Date = "01/01/" & TextBox1.Text
+        ' The string is passed to the IsDate test as text, so an entry that cannot form a
+        ' date reaches the message below.
+        Dim valorfecha As String = "01/01/" & TextBox1.Text
         If IsDate(valorfecha) = False Then Mensaje("Año no válido...") : TextBox1.Focus() : Return False
 
         ' A three-digit entry such as 201 still forms a valid date, so it is rejected separately.
@@ -119,7 +119,7 @@ Partial Public Class RegistroSueldoJornalesSemestralesNuevo2014Excel
 
     Private Sub infSueldosJornalesSemestrales()
         Ver = New VerInformes
-        If funcion.Descripcion_Tabla("DECIMALES", "MONEDA", "NUMMONEDA", MONEDA1, EmpCodigo) = 0 Then canDecimales = 0 Else canDecimales = 0
+        If funcion.Descripcion_Tabla("DECIMALES", "MONEDA", "NUMMONEDA", MONEDA1, EmpCodigo) = 0 Then canDecimales = 0 Else canDecimales = funcion.Descripcion_Tabla("DECIMALES", "MONEDA", "NUMMONEDA", MONEDA1, EmpCodigo)
         InformeExcel()
     End Sub
 
