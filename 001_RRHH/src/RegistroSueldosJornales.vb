@@ -160,6 +160,7 @@ Public Class RegistroSueldosJornales
         TextBox5.Text = ""
         TextBox6.Text = ""
         TextBox9.Text = ""
+        TextBox9.Tag = Nothing
         TextBox10.Text = ""
         Fecha1.ResetText()
         Fecha2.ResetText()
