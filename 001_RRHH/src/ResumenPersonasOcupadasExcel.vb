@@ -303,7 +303,7 @@ Public Class ResumenPersonasOcupadasExcel
         Select Case e.KeyCode
 
             Case Keys.Up
-                TextBox9.Focus()
+                TextBox3.Focus()
                 e.Handled = True
             Case Keys.Down
                 TextBox2.Focus()
@@ -378,7 +378,7 @@ Public Class ResumenPersonasOcupadasExcel
         End If
         ' Day and month are both 01, so the string parses the same under day-first and month-first
         ' date cultures.
-        Dim d1 As Date = CDate("01/01/" & TextBox1.Text)
+        Dim d1 As String = "01/01/" & TextBox1.Text
         If Not IsDate(d1) Then
             Mensaje("Año no válido...", Nothing)
             TextBox1.Focus()
