@@ -358,15 +358,15 @@ Public Class ResumenPersonasOcupadas_Excell
             TextBox1.Focus()
             Return False
         End If
-        Dim fecha As Date = "01/01/" & TextBox1.Text
+        Dim fecha As String = "01/01/" & TextBox1.Text
         If Not IsDate(fecha) Then
             Mensaje("Año no válido...")
             TextBox1.Focus()
             Return False
         End If
-        ' A three-digit year is refused even though it parses as a date. MaxLength already limits
-        ' the year to four digits.
-        If TextBox1.Text.Trim.Length = 3 Then
+        ' A year of fewer than four digits is refused even though it parses as a date. MaxLength
+        ' already limits the year to four digits.
+        If TextBox1.Text.Trim.Length < 4 Then
             Mensaje("Año no válido...")
             TextBox1.Focus()
             Return False
