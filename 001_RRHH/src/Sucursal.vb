@@ -212,16 +212,17 @@ Public Class Sucursal
         TextBox8.Text = ""
         RadioButton1.Checked = True
         RadioButton2.Checked = False
-        ' The combos are reloaded from the database on every clear. An error in any step, such as
-        ' SelectedIndex 0 on an empty list, is swallowed and skips the remaining loads.
+        ' The combos are reloaded from the database on every clear. An empty list is left with no
+        ' selection, and a load error is shown to the user.
         Try
             CargarZona()
-            FlatComboBox1.SelectedIndex = 0
+            If FlatComboBox1.Items.Count > 0 Then FlatComboBox1.SelectedIndex = 0
             CargarLocalidad()
-            FlatComboBox2.SelectedIndex = 0
+            If FlatComboBox2.Items.Count > 0 Then FlatComboBox2.SelectedIndex = 0
             CargarDistrito()
-            FlatComboBox3.SelectedIndex = 0
+            If FlatComboBox3.Items.Count > 0 Then FlatComboBox3.SelectedIndex = 0
         Catch ex As Exception
+            Mensaje(ex.Message)
 
         End Try
         
