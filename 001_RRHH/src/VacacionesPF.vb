@@ -227,7 +227,7 @@ Public Class VacacionesPF
                 TextBox4.Focus()
                 e.Handled = True
             Case Keys.Down
-                TextBox4.Focus()
+                TextBox3.Focus()
                 e.Handled = True
         End Select
     End Sub
@@ -275,7 +275,7 @@ Public Class VacacionesPF
             TextBox1.Focus()
             Return False
         Else
-            Dim xann As Date = CDate("01/01/" & TextBox1.Text)
+            Dim xann As String = "01/01/" & TextBox1.Text
             If IsDate(xann) = False Then
                 Mensaje("Año no válido...")
                 TextBox1.Focus()
