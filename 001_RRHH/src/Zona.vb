@@ -176,6 +176,7 @@ Public Class Zona
     Private Sub Limpiar()
         ' A Tag of 0 means no zone is loaded. Eliminar relies on this to do nothing.
         TextBox1.Tag = 0
+        TextBox3.Tag = 0
         TextBox1.Text = ""
         TextBox2.Text = ""
         TextBox3.Text = ""
@@ -339,6 +340,7 @@ Public Class Zona
         CargarDatos = True
         If cmdGrabar.Text = "&Grabar Mod." Then
             cmdGrabar.Text = "&Grabar"
+            If Val(TextBox1.Tag) <> 0 Then Call AsignarDataBindsBuscar(Val(TextBox1.Tag))
         Else
             Call Limpiar()
             VerificarDatos()
@@ -442,6 +444,7 @@ Public Class Zona
         dtDescripcion = SentZona.DsRecorrerDescripcion(parametro)
         TextBox1.DataBindings.Add(New Binding("Text", dtDescripcion, "NUMZONA"))
         TextBox2.DataBindings.Add(New Binding("Text", dtDescripcion, "DESZONA"))
+        TextBox3.DataBindings.Add(New Binding("Tag", dtDescripcion, "CODSUCURSAL"))
         TextBox3.DataBindings.Add(New Binding("Text", dtDescripcion, "NUMSUCURSAL"))
         Label6.DataBindings.Add(New Binding("Text", dtDescripcion, "DESSUCURSAL"))
 
