@@ -15,7 +15,7 @@ Public Class productosplanilla
     Private Archivos As OpenFileDialog
 
     Dim estadoDetalle As Integer
-    Dim linea As Integer
+    Dim linea As Integer = -1
     Dim newRow1 As DataRow
     Dim i As Integer
     Dim moneda As Long
@@ -93,7 +93,7 @@ Public Class productosplanilla
         Catch
         Finally
             If Not Brocha Is Nothing Then
-
+                Brocha.Dispose()
             End If
         End Try
     End Sub
@@ -315,7 +315,7 @@ Fallo:
                         '' cantidad de cliente_empleado = 1  circuito solo if
                         Cantidad = funcion.Validar_Tabla("CODEMPLEADO", "EMPLEADO", "NUMEMPLEADO", uno, CStr(EmpCodigo))
 
-                        If Cantidad > 1 And empleadosaliendo <> 0 And dos <> 0 Then
+                        If Cantidad <> 0 And empleadosaliendo <> 0 And dos <> 0 Then
 
 
                             Me.MakeDatasetDetalle()
@@ -470,6 +470,7 @@ Fallo:
 
         If directorio <> "" Then
 
+            Me.FlatComboBox1.Items.Clear()
             Dim hilo As New Threading.Thread(AddressOf LeerOtroT)
             hilo.Start()
             Do Until hilo.Join(50) 'para que el resto no se ejecute hasta q termine el hilo
@@ -541,6 +542,7 @@ Fallo:
                 uno = 0
             End If
         End If
+        If Val(coduno) = 0 Then Exit Sub
         Dim FechaSalida = funcion.Descripcion_Tabla("CONVERT(VARCHAR, ISNULL(FECHASALIDA, '" & fecha1 & "'), 103)", "EMPLEADO", "CODEMPLEADO", Val(coduno), EmpCodigo)
 
         If CDate(fecha1) > CDate(FechaSalida) Then
