@@ -38,7 +38,7 @@ Public Class CategoriaSalario
             ' The new key is MAX+1 over the whole table, across all companies, taken inside the
             ' transaction. An empty table gives 1, and a highest key of 41 gives 42.
             sql = "DECLARE @CODIGO AS NUMERIC(18) " & _
-                    "SET @CODIGO = (SELECT ISNULL(MAX(CODCATEGORIASALARIO), 0) + 1 FROM CATEGORIASALARIO) " & _
+                    "SET @CODIGO = (SELECT ISNULL(MAX(CODCATEGORIASALARIO), 0) + 1 FROM CATEGORIASALARIO WITH (UPDLOCK, HOLDLOCK)) " & _
                     "INSERT INTO CATEGORIASALARIO(CODCATEGORIASALARIO,CODUSUARIO,CODEMPRESA,NUMCATEGORIA,DESCATEGORIA,IMPORTE,FECGRA) " & _
                     "VALUES(@CODIGO, " & codUsuario & ", " & codEmpresa & ", @NUMCATEGORIA, @DESCATEGORIA," & SALARIO & " , GETDATE())"
 
@@ -210,6 +210,7 @@ Public Class CategoriaSalario
 
 
         Catch ex As Exception
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try
