@@ -619,10 +619,11 @@ ByVal ANTICIPOCOMISIONISTA As String _
               "ORDER BY CODCONFIG"
         Try
             da = New SqlDataAdapter(sql, sqlc)
-            ' Any error while filling is swallowed. A failure then returns a table with no rows,
-            ' the same as a company with no configurations.
+            ' Any error while filling reaches the caller after the connection is closed, so it is
+            ' not mistaken for a company with no configurations.
             da.Fill(dtCodigo)
         Catch ex As Exception
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -723,9 +724,10 @@ ByVal ANTICIPOCOMISIONISTA As String _
 
         Try
             da = New SqlDataAdapter(sql, sqlc)
-            ' A code with no row, or any error while filling, leaves the table empty.
+            ' A code with no row leaves the table empty. An error while filling reaches the caller.
             da.Fill(dtDescripcion)
         Catch ex As Exception
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try
