@@ -40,7 +40,7 @@ Public Class CategoriaSalarial
         Try
             sql = ""
             sql = "DECLARE @CODIGO AS NUMERIC(18) " & _
-                  "SET @CODIGO = (SELECT ISNULL(MAX(CODCATEGORIASA), 0) + 1 FROM CATEGORIASALARIAL) " & _
+                  "SET @CODIGO = (SELECT ISNULL(MAX(CODCATEGORIASA), 0) + 1 FROM CATEGORIASALARIAL WITH (UPDLOCK, HOLDLOCK)) " & _
                   "INSERT INTO CATEGORIASALARIAL(CODCATEGORIASA,CODUSUARIO,CODEMPRESA,NUMCATEGORIA,DESCATEGORIA,SALARIOMINIMO,FECGRA) " & _
                   "VALUES(@CODIGO, " & codUsuario & ", " & codEmpresa & ", @NUMCATEGORIA, @DESCATEGORIA," & SALARIO & " , GETDATE())"
 
@@ -214,6 +214,7 @@ Public Class CategoriaSalarial
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDescripcion)
         Catch ex As Exception
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try
