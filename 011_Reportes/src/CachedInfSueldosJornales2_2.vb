@@ -41,7 +41,7 @@ Public Class CachedInfSueldosJornales2_2
     End Property
 
     Public Overridable Function CreateReport() As CrystalDecisions.CrystalReports.Engine.ReportDocument Implements CrystalDecisions.ReportSource.ICachedReport.CreateReport
-        Dim rpt As New InfSueldosJornales2
+        Dim rpt As New InfSueldosJornales2_2
 
         ' The new report takes this component's site, so it sees the same container.
         rpt.Site = Me.Site
