@@ -20,9 +20,9 @@ Public Class InfSueldosJornales2_2
 
     Public Overrides Property ResourceName() As String
         Get
-            ' This class and InfSueldosJornales2 return the same resource names, so both load the
-            ' same embedded layout. The empty setter keeps the name fixed.
-            Return "InfSueldosJornales2.rpt"
+            ' This class loads its own embedded layout, named after the class. The empty setter
+            ' keeps the name fixed.
+            Return "InfSueldosJornales2_2.rpt"
         End Get
         Set
         End Set
@@ -40,7 +40,7 @@ Public Class InfSueldosJornales2_2
         Get
             ' Qualified with the Reportes namespace, so it must agree with the manifest name of
             ' the embedded file, or loading fails.
-            Return "Reportes.InfSueldosJornales2.rpt"
+            Return "Reportes.InfSueldosJornales2_2.rpt"
         End Get
         Set
         End Set
