@@ -23,7 +23,7 @@ Public Class tipoanalisis
 
     Public Function Insertar_Analisis(ByVal codigo As String, ByVal descripcion As String, ByVal codUsuario As Long, ByVal codEmpresa As Long) As Boolean
         ser.Abrir(sqlc)
-        myTrans = sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "ModificarTIPOANALISIS")
+        myTrans = sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "InsertarTIPOANALISIS")
         cmd.Connection = sqlc
         cmd.Transaction = myTrans
         Try
@@ -31,7 +31,7 @@ Public Class tipoanalisis
             ' The new key is the highest existing CODTIPOANALISIS plus one, read inside the
             ' transaction: with a maximum of 7 the row gets 8, and an empty table gives 1.
             sql = "DECLARE @CODIGO AS NUMERIC(18) " & _
-                    "SET @CODIGO = (SELECT ISNULL(MAX(CODTIPOANALISIS), 0) + 1 FROM TIPOANALISIS) " & _
+                    "SET @CODIGO = (SELECT ISNULL(MAX(CODTIPOANALISIS), 0) + 1 FROM TIPOANALISIS WITH (UPDLOCK, HOLDLOCK)) " & _
                     "INSERT INTO TIPOANALISIS(CODTIPOANALISIS, CODUSUARIO, CODEMPRESA, " & _
                     "NUMTIPOANALISIS, DESCRIPCION, FECGRA) " & _
                     "VALUES(@CODIGO, " & codUsuario & "," & codEmpresa & ", @NUMTIPOANALISIS, @DESCRIPCION, GETDATE())"
@@ -76,6 +76,8 @@ Public Class tipoanalisis
             cmd.Transaction = myTrans
         Catch ex As Exception
             MsgBox(ex.ToString)
+            ser.Cerrar(sqlc)
+            Return False
         End Try
         Try
             sql = ""
