@@ -25,7 +25,7 @@ Partial Public Class Funcion
         Try
             cmd = New SqlCommand(sql, cnn)
             cmd.Parameters.AddWithValue("@empresa", cod_empresa)
-            dr = cmd.ExecuteReader
+            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
             Return dr
         Finally
 
@@ -46,7 +46,7 @@ Partial Public Class Funcion
         Try
             cmd = New SqlCommand(sql, cnn)
             cmd.Parameters.AddWithValue("@empresa", codigo_empresa)
-            dr = cmd.ExecuteReader
+            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
             Return dr
 
         Finally
@@ -82,8 +82,11 @@ Partial Public Class Funcion
         sql = "select rtrim(numsucursal) + ' ' + rtrim(dessucursal) as Nombre, codsucursal as Codigo from sucursal where codsucursalpertenece is null and codempresa = '" & empresa & "' ORDER BY NOMBRE"
         da = New SqlDataAdapter(sql, cnn)
         ds = New DataSet
-        da.Fill(ds)
-        ser.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+        Finally
+            ser.Cerrar(cnn)
+        End Try
         Return ds
     End Function
 #End Region
@@ -143,6 +146,7 @@ Partial Public Class Funcion
                 ser.Cerrar(cnn)
             End Try
         Finally
+            ser.Cerrar(cnn)
 
         End Try
     End Function
@@ -364,7 +368,7 @@ Partial Public Class Funcion
             MsgBox(err)
 
         Finally
-
+            ser.Cerrar(cnn)
         End Try
         Descripcion_Tabla = 0
 
@@ -385,7 +389,7 @@ Partial Public Class Funcion
         End Select
         Try
             cmd = New SqlCommand(sql, cnn)
-            dr = cmd.ExecuteReader
+            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
             Return dr
 
 
