@@ -88,14 +88,15 @@ Partial Public Class Funcion
         cmd = New SqlCommand(sql, cnn)
         cmd.Parameters.AddWithValue("@valor", If(variable_ingresada, ""))
         cmd.Parameters.AddWithValue("@codempresa", If(codigo_empresa, ""))
-        dr = cmd.ExecuteReader()
+        dr = Nothing
         Try
+            dr = cmd.ExecuteReader()
             dr.Read()
             importe = dr("importe")
         Catch ex As Exception
             importe = 0
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             cnn.Close()
             ser.Cerrar(cnn)
         End Try
@@ -103,7 +104,7 @@ Partial Public Class Funcion
     End Function
 
     Public Function Ajuste(importe As Decimal, candecimales As Integer) As Object
-        If importe - Int(importe) = 0.5 Then 'Detecto si importe es .5 
+        If candecimales = 0 AndAlso importe - Int(importe) = 0.5 Then 'Detecto si importe es .5 
             importe += 0.01  'Al importe le sumo 1 centavo 
         End If
         importe = Math.Round(importe, candecimales)
@@ -154,6 +155,10 @@ Partial Public Class Funcion
             Return dtTipos
 
         Catch ex As Exception
+            MsgBox(ex.ToString)
+            Return dtTipos
+        Finally
+            ser.Cerrar(cnn)
         End Try
     End Function
 
@@ -175,6 +180,10 @@ Partial Public Class Funcion
             Return dtTipos
 
         Catch ex As Exception
+            MsgBox(ex.ToString)
+            Return dtTipos
+        Finally
+            ser.Cerrar(cnn)
         End Try
     End Function
 
@@ -237,6 +246,8 @@ Partial Public Class Funcion
         Catch ex As Exception
             MsgBox(ex.ToString)
             Exit Try
+        Finally
+            If ser IsNot Nothing Then ser.Cerrar(cnn)
         End Try
     End Function
 
@@ -368,6 +379,8 @@ Partial Public Class Funcion
                         'se le suma a CADENA los miles y millones
                     End If
                 End If
+            ElseIf vuelta = 3 And Val(miles_millones) <> 0 Then
+                Cadena = Cadena + "MILLONES "
             End If
         Next vuelta
 
@@ -471,6 +484,7 @@ Partial Public Class Funcion
             End Try
         Catch ex As Exception
             MsgBox(ex.ToString)
+            ser.Cerrar(cnn)
         End Try
         Return 0
     End Function
