@@ -49,6 +49,7 @@ Partial Public Class Funcion
 
         Catch ex As Exception
             MsgBox(ex.ToString)
+            ser.Cerrar(cnn)
         Finally
 
         End Try
@@ -67,7 +68,7 @@ Partial Public Class Funcion
                 " INNER JOIN  TIPOLIQUIDACION T ON E.CODLIQUIDACION = T.CODLIQUIDACION " & vbCrLf & _
                 " WHERE FECHADESDE = @fecha1 AND FECHAHASTA = @fecha2 AND CODBANCO = @codbanco " & vbCrLf & _
                 " AND TIPO = @tipo AND L.CODEMPRESA = @empcodigo " & codmovi & vbCrLf & _
-                " GROUP BY L.CODLIQUIDACION " & vbCrLf
+                " " & vbCrLf
             da = New SqlDataAdapter(sql, cnn)
             da.SelectCommand.Parameters.AddWithValue("@fecha1", If(fecha1, ""))
             da.SelectCommand.Parameters.AddWithValue("@fecha2", If(fecha2, ""))
@@ -78,6 +79,8 @@ Partial Public Class Funcion
             Return dt
         Catch ex As Exception
             MsgBox(ex.ToString)
+        Finally
+            ser.Cerrar(cnn)
         End Try
     End Function
     Public Function FunFechaServidor() As String
@@ -92,7 +95,7 @@ Partial Public Class Funcion
                 dr.Read()
                 Return dr("valor")
             Catch
-                Return 0
+                Throw
             Finally
                 dr.Close()
                 ser.Cerrar(cnn)
@@ -144,6 +147,8 @@ Partial Public Class Funcion
             Return dt
         Catch ex As Exception
             MsgBox(ex.ToString)
+        Finally
+            ser.Cerrar(cnn)
         End Try
     End Function
     Public Function ExecuteScalar(ByVal _consulta As String) As String
@@ -155,9 +160,11 @@ Partial Public Class Funcion
         Try
             cmd = New SqlCommand(sql, cnn)
             Try
-                Return cmd.ExecuteScalar
+                Dim valor As Object = cmd.ExecuteScalar
+                If valor Is Nothing OrElse IsDBNull(valor) Then Return Nothing
+                Return valor
             Catch ex As Exception
-                Return ""
+                Throw
             Finally
                 ser.Cerrar(cnn)
             End Try
@@ -214,7 +221,7 @@ Partial Public Class Funcion
         Dim drCabecera As DataRow = dtCabecera.Rows(0)
         For index As Integer = 0 To dtCabecera.Columns.Count - 1
             sb.Append(drCabecera(dtCabecera.Columns(index).ColumnName))
-            If index < dt.Columns.Count - 1 Then
+            If index < dtCabecera.Columns.Count - 1 Then
                 sb.Append(delimiter)
             End If
         Next
