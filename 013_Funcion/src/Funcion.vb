@@ -30,7 +30,7 @@ Partial Public Class Funcion
         cnn = New SqlConnection
         cnn = ser.Abrir
         Dim cmd As SqlCommand = cnn.CreateCommand()
-        textoHora = Date.Parse(Now, formato)
+        textoHora = Date.Parse(Now.ToString(formato), formato)
         strFecha = textoHora
         Dim tx As SqlClient.SqlTransaction = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "InsertarGlobal")
         cmd.Connection() = cnn
@@ -103,6 +103,7 @@ Partial Public Class Funcion
             End Try
         Catch ex As Exception
             MsgBox(ex.ToString)
+            ser.Cerrar(cnn)
         Finally
         End Try
         Return 0
@@ -129,6 +130,7 @@ Partial Public Class Funcion
             End Try
         Catch ex As Exception
             MsgBox(ex.ToString)
+            ser.Cerrar(cnn)
         Finally
         End Try
         Return 0
@@ -156,6 +158,7 @@ Partial Public Class Funcion
             End Try
         Catch ex As Exception
             MsgBox(ex.ToString)
+            ser.Cerrar(cnn)
         Finally
         End Try
         Return 0
@@ -182,6 +185,7 @@ Partial Public Class Funcion
             End Try
         Catch ex As Exception
             MsgBox(ex.ToString)
+            ser.Cerrar(cnn)
         Finally
         End Try
         Return 0
@@ -225,7 +229,6 @@ Partial Public Class Funcion
     Public Function MaximoMas1(ByVal nombre_campo As String, ByVal nombre_tabla As String, ByVal numcnn As SqlClient.SqlConnection) As Long
         Dim resultado As Long, valor_a_buscar As Long = 1
         ser = New BD.ABD
-        cnn = ser.Abrir
 
         sql = ""
         sql = "SELECT MAX(" & nombre_campo & ") AS maximo FROM " & nombre_tabla & ""
@@ -286,7 +289,7 @@ Partial Public Class Funcion
         Finally
             ser.Cerrar(cnn)
         End Try
-
+        Return " "
     End Function
     Public Function usuario(ByVal nombre_usuario As String, ByVal password As String, ByVal codigo_empresa As Long) As SqlDataReader
         ser = New BD.ABD
@@ -299,7 +302,7 @@ Partial Public Class Funcion
             cmd = New SqlCommand(sql, cnn)
             cmd.Parameters.AddWithValue("@nombre_usuario", If(nombre_usuario, ""))
             cmd.Parameters.AddWithValue("@password", If(password, ""))
-            dr = cmd.ExecuteReader
+            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
             Return dr
         Finally
         End Try
@@ -547,7 +550,7 @@ Partial Public Class Funcion
         End Select
         Try
             cmd = New SqlCommand(sql, cnn)
-            dr = cmd.ExecuteReader
+            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
             Return dr
         Finally
         End Try
@@ -564,7 +567,7 @@ Partial Public Class Funcion
         End Select
         Try
             cmd = New SqlCommand(sql, cnn)
-            dr = cmd.ExecuteReader()
+            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
             Return dr
         Finally
 
