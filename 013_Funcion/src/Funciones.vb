@@ -135,7 +135,7 @@ Partial Public Class Funcion
                 ser.Cerrar(cnn)
             End Try
         Finally
-
+            ser.Cerrar(cnn)
         End Try
 
     End Function
@@ -155,6 +155,7 @@ Partial Public Class Funcion
             cmd.Parameters.AddWithValue("@USUARIO", If(CStr(USUARIO), ""))
 
             If sistema = "" Then
+                Return 0
             Else
                 Try
                     dr = cmd.ExecuteReader
@@ -169,7 +170,7 @@ Partial Public Class Funcion
             End If
 
         Finally
-
+            ser.Cerrar(cnn)
         End Try
 
     End Function
@@ -381,7 +382,7 @@ Partial Public Class Funcion
 
             MsgBox(ex.Message)
         Finally
-
+            ser.Cerrar(cnn)
         End Try
 
     End Function
@@ -441,7 +442,7 @@ Partial Public Class Funcion
 
         Try
             cmd = New SqlClient.SqlCommand(sql, cnn)
-            dr = cmd.ExecuteReader
+            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
 
             Return dr
 
@@ -500,7 +501,7 @@ Partial Public Class Funcion
 
         Try
             cmd = New SqlClient.SqlCommand(sql, cnn)
-            dr = cmd.ExecuteReader
+            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
 
             Return dr
 
@@ -550,7 +551,7 @@ Partial Public Class Funcion
 
         Try
             cmd = New SqlClient.SqlCommand(sql, cnn)
-            dr = cmd.ExecuteReader
+            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
             Return dr
 
 
