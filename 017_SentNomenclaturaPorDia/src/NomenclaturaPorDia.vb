@@ -55,7 +55,7 @@ Public Class NomenclaturaPorDia
             ' this transaction. If the highest is 41, the new row gets 42. On an empty table it
             ' gets 1.
             sql = " DECLARE @CODIGO AS NUMERIC(18)   " & vbCrLf & _
-                  " SET @CODIGO = (SELECT ISNULL(MAX(CODNOMENCLATURADIA), 0) + 1 FROM NOMENCLATURAPORDIA)  " & vbCrLf & _
+                  " SET @CODIGO = (SELECT ISNULL(MAX(CODNOMENCLATURADIA), 0) + 1 FROM NOMENCLATURAPORDIA WITH (UPDLOCK, HOLDLOCK))  " & vbCrLf & _
                   " INSERT INTO NOMENCLATURAPORDIA(CODNOMENCLATURADIA, CODEMPLEADO, FECHADESDE, CODDEPARTAMENTO,  " & vbCrLf & _
                   " CODDIVISION,CODSUCURSAL,CODUSUARIO,CODEMPRESA, FECGRA,DESNOMENCLATURADIA) " & vbCrLf & _
                   "VALUES(@CODIGO, " & codigo & ", @FECHADESDE_NPD, " & vbCrLf & _
@@ -119,8 +119,12 @@ Public Class NomenclaturaPorDia
             cmd.Parameters.AddWithValue("@DESNOMENCLATURADIA_NPD", If(descripcion, ""))
             cmd.ExecuteNonQuery()
             cmd.Parameters.Clear()
+            cmd.CommandText = "SELECT CODEMPLEADO FROM NOMENCLATURAPORDIA WHERE CODNOMENCLATURADIA = @CODNOMENCLATURADIA_NPD"
+            cmd.Parameters.AddWithValue("@CODNOMENCLATURADIA_NPD", codigo)
+            Dim codEmpleado As String = Convert.ToString(cmd.ExecuteScalar())
+            cmd.Parameters.Clear()
             ' Same audit text as Insertar. Only the three flag arguments differ.
-            auditoria.InsertarTabla("NOMENCLATURAPORDIA", "EMPLEADO " & objFuncion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", CStr(codigo), codEmpresa) & " - Dias que se cargo una nomenclatura -", "Fecha = " & fechadesde & " fue el dia que se ingreso la nomencletura del empleado codigo" & codigo & " de la division codigo = " & CODDIVISION & " departamento codigo = " & coddepartamento & " de la sucursal codigo " & CODSUCURSAL & " guardado por el usuario codigo " & codUsuario, 0, 1, 0, codUsuario, codEmpresa, cmd, "", 0)
+            auditoria.InsertarTabla("NOMENCLATURAPORDIA", "EMPLEADO " & objFuncion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", codEmpleado, codEmpresa) & " - Dias que se cargo una nomenclatura -", "Fecha = " & fechadesde & " fue el dia que se ingreso la nomencletura del empleado codigo" & codigo & " de la division codigo = " & CODDIVISION & " departamento codigo = " & coddepartamento & " de la sucursal codigo " & CODSUCURSAL & " guardado por el usuario codigo " & codUsuario, 0, 1, 0, codUsuario, codEmpresa, cmd, "", 0)
             myTrans.Commit()
             Modificar = True
         Catch ex As Exception
