@@ -408,9 +408,9 @@ Partial Public Class Generacion
               " WHERE EXISTS (SELECT A.FECHADESDE, A.FECHAHASTA FROM AUTORIZACIONHSEXTRAS A) " & _
               " AND M.CODEMPLEADO = " & empleado & " " & _
               " AND (CONVERT(VARCHAR,M.HORAMARCACION,108) > " & _
-              " (SELECT CONVERT(VARCHAR,H.SALIDAPM,108) FROM HORARIO H WHERE H.CODEMPLEADO = " & empleado & ") " & _
+              " CONVERT(VARCHAR,H.SALIDAPM,108) " & _
               " OR CONVERT(VARCHAR,M.HORAMARCACION,108) < " & _
-              " (SELECT CONVERT(VARCHAR,H.ENTRADAAM,108) FROM HORARIO H WHERE H.CODEMPLEADO = " & empleado & ")) " & _
+              " CONVERT(VARCHAR,H.ENTRADAAM,108)) " & _
               "  AND (H.FECHADESDE BETWEEN  @FECHADESDE AND @FECHAHASTA OR ISNULL(H.FECHAHASTA,@FECHAHASTA) <= @FECHAHASTA) " & _
               " AND M.FECHAMARCACION BETWEEN  @FECHADESDE AND @FECHAHASTA " & _
               " ORDER BY CODEMPLEADO, FECHADESDE, DESDEHORA, ORDEN "
@@ -424,6 +424,7 @@ Partial Public Class Generacion
         Dim tiempodesde As DateTime
         Dim tiempohasta As DateTime
         Dim horasindividuales As Double
+        Dim horasventana As Double = 0
         Dim lasalud As Decimal = 0
         ' "00:00:00" marks a value that is not set. Time-only text converts to a DateTime on the
         ' same base date, so subtracting two of them gives just the time difference.
@@ -457,6 +458,7 @@ Partial Public Class Generacion
                     tiempodesde = TABLA.Rows(j)("DESDEHORA")
                     tiempohasta = TABLA.Rows(j)("HASTAHORA")
                     thora = tiempohasta.Subtract(tiempodesde)
+                    horasventana = 0
                 Else
 
                     ' FECHADESDE and fechahastax are dd/MM/yyyy text, so these are text
@@ -491,8 +493,9 @@ Partial Public Class Generacion
                                 ' clock-in. Example: a window of 18:00–20:00 and a clock at 19:30
                                 ' give 1.5 hours, valued at 1.5 × the hourly SALARIO.
                                 thora = tiempohastax.Subtract(tiempodesde)
-                                horasindividuales = thora.TotalHours
-                                horasextras = horasextras + thora.TotalHours
+                                horasindividuales = thora.TotalHours - horasventana
+                                horasventana = thora.TotalHours
+                                horasextras = horasextras + horasindividuales
                                 nhorasext = nhorasext + (horasindividuales * salario)
                             End If
 
@@ -515,6 +518,7 @@ Partial Public Class Generacion
                             End If
 
                             nhorasext = nhorasext + (horasindividuales * salario)
+                            i = 0
 
                         End If
 
