@@ -253,8 +253,8 @@ Partial Public Class Generacion
                             diaaux = dr.Item("HORAMARCACION")
                             Dim A As Date
                             A = dr.Item("SALIDAPM")
-                            cuentahoras = diaaux.Hour - A.Hour
-                            Adifminuto = diaaux.Minute - A.Minute
+                            cuentahoras = A.Hour - diaaux.Hour
+                            Adifminuto = A.Minute - diaaux.Minute
                             If cuentahoras >= 1 Then cuentahoras = cuentahoras * 60
                             If CuentaHoras <> 0 Or Adifminuto <> 0 Then
                                 VALOR += CuentaHoras + Adifminuto
@@ -298,7 +298,7 @@ Partial Public Class Generacion
                         End If
                         cuentahoras = 0
                         Adifminuto = 0
-                        contador = contador + 1
+                        contador = 2
                     End If
 
                 End If
@@ -396,7 +396,7 @@ nav:
             diasinicio = inicio.Substring(0, 2)
 
             For dias = CInt(diasinicio) To CInt(diascapias)
-                df = diadeinicio.AddDays(dias)
+                df = diadeinicio.AddDays(dias - CInt(diasinicio))
                 If df.DayOfWeek = DayOfWeek.Sunday Then
                     cantDias += 1
                 End If
