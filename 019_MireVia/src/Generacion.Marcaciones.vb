@@ -92,6 +92,7 @@ Partial Public Class Generacion
             ' Holds 06:00 on the default date; night time before the day shift ends here.
             Dim limitedia0630 As DateTime = "06:00:00"
             Dim horarioultimamarcacion As Integer
+            Dim cont As Integer = 0
             For indice = 0 To Tabla.Rows.Count - 1
                 ' This is the index of the last row, where the final day is closed and the
                 ' totals are converted.
@@ -100,7 +101,7 @@ Partial Public Class Generacion
                 nombre = Tabla.Rows(indice)("EMPLEADO")
                 salario = Tabla.Rows(indice)("SALARIO")
 
-                fecha = Tabla.Rows(indice)("FECHAMARCACION")
+                If indice = 0 Then fecha = Tabla.Rows(indice)("FECHAMARCACION")
                 horaslaboralestotal = Tabla.Rows(indice)("HORASDIARIAS")
                 horasexcedentes = Math.Truncate(horaslaboralestotal)
                 ' HORASDIARIAS holds hours before the point and minutes after it, not a
@@ -108,7 +109,6 @@ Partial Public Class Generacion
                 ' becomes 510.
                 minutosexcedentes = (horaslaboralestotal - horasexcedentes) * 100
                 diacompleto = (horasexcedentes * 60) + minutosexcedentes
-                Dim cont As Integer = 0
 
                 If fecha = Tabla.Rows(indice)("FECHAMARCACION") Then
                     ' The schedule row is the one whose FECHADESDE to FECHAHASTA range holds
@@ -384,7 +384,7 @@ Partial Public Class Generacion
                             End If
                             horastotales1 = sextamarcacion.Hour - salidalmuerzo.Hour
                             minutostotales1 = sextamarcacion.Minute - salidalmuerzo.Minute
-                            If horastotales1 > 1 Then
+                            If horastotales1 >= 1 Then
                                 horastotales1 = horastotales1 * 60
                             End If
 
