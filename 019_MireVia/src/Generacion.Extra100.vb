@@ -133,13 +133,13 @@ Partial Public Class Generacion
                 If fecha = tabla.Rows(i)("FECHAMARCACION") Then
 
                     tipo = tabla.Rows(i)("tipo")
-                    entradaam = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAAM,108),''", "HORARIO", " CAST('" & fecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & fecha & "' AS DATETIME)) " & _
+                    entradaam = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAAM,108),''", "HORARIO", " CAST('" & fecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & fecha & "' AS DATETIME)) " & _
                                               " AND CODEMPLEADO = " & codemp & " AND CODEMPRESA = " & codEmpresa & " --------", "MARTIN", 1))
-                    salidaam = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAAM,108),''", "HORARIO", " CAST('" & fecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & fecha & "' AS DATETIME)) " & _
+                    salidaam = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAAM,108),''", "HORARIO", " CAST('" & fecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & fecha & "' AS DATETIME)) " & _
                                               " AND CODEMPLEADO = " & codemp & " AND CODEMPRESA = " & codEmpresa & " --------", "MARTIN", 1))
-                    entradapm = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAPM,108),''", "HORARIO", " CAST('" & fecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & fecha & "' AS DATETIME)) " & _
+                    entradapm = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAPM,108),''", "HORARIO", " CAST('" & fecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & fecha & "' AS DATETIME)) " & _
                                               " AND CODEMPLEADO = " & codemp & " AND CODEMPRESA = " & codEmpresa & " --------", "MARTIN", 1))
-                    salidapm = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAPM,108),''", "HORARIO", " CAST('" & fecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & fecha & "' AS DATETIME)) " & _
+                    salidapm = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAPM,108),''", "HORARIO", " CAST('" & fecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & fecha & "' AS DATETIME)) " & _
                                              " AND CODEMPLEADO = " & codemp & " AND CODEMPRESA = " & codEmpresa & " --------", "MARTIN", 1))
                     cont = cont + 1
 
@@ -276,13 +276,13 @@ Partial Public Class Generacion
                     ' exit of a shift that crosses midnight. fecha is not advanced, so the
                     ' schedule is read for the day the shift began.
                     If tabla.Rows(i)("TIPO") = "O" Then
-                        entradaam = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAAM,108),''", "HORARIO", " CAST('" & fecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & fecha & "' AS DATETIME)) " & _
+                        entradaam = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAAM,108),''", "HORARIO", " CAST('" & fecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & fecha & "' AS DATETIME)) " & _
                                               " AND CODEMPLEADO = " & codemp & " AND CODEMPRESA = " & codEmpresa & " --------", "MARTIN", 1))
-                        salidaam = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAAM,108),''", "HORARIO", " CAST('" & fecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & fecha & "' AS DATETIME)) " & _
+                        salidaam = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAAM,108),''", "HORARIO", " CAST('" & fecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & fecha & "' AS DATETIME)) " & _
                                                   " AND CODEMPLEADO = " & codemp & " AND CODEMPRESA = " & codEmpresa & " --------", "MARTIN", 1))
-                        entradapm = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAPM,108),''", "HORARIO", " CAST('" & fecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & fecha & "' AS DATETIME)) " & _
+                        entradapm = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAPM,108),''", "HORARIO", " CAST('" & fecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & fecha & "' AS DATETIME)) " & _
                                               " AND CODEMPLEADO = " & codemp & " AND CODEMPRESA = " & codEmpresa & " --------", "MARTIN", 1))
-                        salidapm = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAPM,108),''", "HORARIO", " CAST('" & fecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & fecha & "' AS DATETIME)) " & _
+                        salidapm = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAPM,108),''", "HORARIO", " CAST('" & fecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & fecha & "' AS DATETIME)) " & _
                                              " AND CODEMPLEADO = " & codemp & " AND CODEMPRESA = " & codEmpresa & " --------", "MARTIN", 1))
                         cont = cont + 1
                         Select Case cont
@@ -321,9 +321,9 @@ Partial Public Class Generacion
 
                                 t_hora = tardem.Hour - manyana.Hour
                                 t_min = tardem.Minute - manyana.Minute
-                                ' The sign of the hour difference is dropped because an exit after
-                                ' midnight is earlier on the clock than the entry.
-                                If (t_hora < 0) Then t_hora = t_hora * (-1)
+                                ' A negative hour difference is wrapped by 24 hours because an exit
+                                ' after midnight is earlier on the clock than the entry.
+                                If (t_hora < 0) Then t_hora = t_hora + 24
                                 If (t_hora >= 1) Then t_hora = t_hora * 60
                                 If (t_hora <> 0) Or (t_min <> 0) Then
                                     minutos = minutos + t_hora + t_min
@@ -361,13 +361,13 @@ Partial Public Class Generacion
 
                         fecha = tabla.Rows(i)("FECHAMARCACION")
                         tipo = tabla.Rows(i)("TIPO")
-                        entradaam = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAAM,108),''", "HORARIO", " CAST('" & fecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & fecha & "' AS DATETIME)) " & _
+                        entradaam = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAAM,108),''", "HORARIO", " CAST('" & fecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & fecha & "' AS DATETIME)) " & _
                                              " AND CODEMPLEADO = " & codemp & " AND CODEMPRESA = " & codEmpresa & " --------", "MARTIN", 1))
-                        salidaam = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAAM,108),''", "HORARIO", " CAST('" & fecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & fecha & "' AS DATETIME)) " & _
+                        salidaam = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAAM,108),''", "HORARIO", " CAST('" & fecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & fecha & "' AS DATETIME)) " & _
                                                   " AND CODEMPLEADO = " & codemp & " AND CODEMPRESA = " & codEmpresa & " --------", "MARTIN", 1))
-                        entradapm = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAPM,108),''", "HORARIO", " CAST('" & fecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & fecha & "' AS DATETIME)) " & _
+                        entradapm = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAPM,108),''", "HORARIO", " CAST('" & fecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & fecha & "' AS DATETIME)) " & _
                                                  " AND CODEMPLEADO = " & codemp & " AND CODEMPRESA = " & codEmpresa & " --------", "MARTIN", 1))
-                        salidapm = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAPM,108),''", "HORARIO", " CAST('" & fecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & fecha & "' AS DATETIME)) " & _
+                        salidapm = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAPM,108),''", "HORARIO", " CAST('" & fecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & fecha & "' AS DATETIME)) " & _
                                                  " AND CODEMPLEADO = " & codemp & " AND CODEMPRESA = " & codEmpresa & " --------", "MARTIN", 1))
                         cont = cont + 1
                         Select Case cont
@@ -443,5 +443,12 @@ Partial Public Class Generacion
         End Try
         ' Reached only after an exception, so the caller gets "0", which has no "?" separator.
         Return 0
+    End Function
+
+    ' Schedule times are kept as "HH:mm:ss" text so they compare in order with the punch
+    ' times. A schedule time with no value is taken as "00:00:00".
+    Private Function HoraHorario(ByVal valor As String) As String
+        If valor = "" Then Return "00:00:00"
+        Return CDate(valor).ToString("HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
     End Function
 End Class
