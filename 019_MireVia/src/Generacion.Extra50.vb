@@ -103,7 +103,7 @@ Partial Public Class Generacion
                                                 " AND CODEMPLEADO = " & empleg1 & " AND CODEMPRESA = " & codEmpresa & _
                                                 " --------", "CALTAVEL", 1)
 
-                    auxHoraL1 = Convert.ToInt32(qh1)
+                    auxHoraL1 = Math.Truncate(qh1)
                     auxHoraA1 = (qh1 - auxHoraL1) * 100
                     hora48 = auxHoraL1 * 60 + auxHoraA1
                     tiempotrabajado = 0
@@ -552,8 +552,8 @@ Partial Public Class Generacion
                                 total50descontados = total50descontados + hab + dias50
 
                                 If tipo = "" Then
-                                    totalH = totalH - totalH
                                     restahora = restahora - totalH
+                                    totalH = totalH - totalH
                                 End If
                             Else
                                 If total >= (hora48 + 30) Then
@@ -573,7 +573,7 @@ Partial Public Class Generacion
                                                 " AND CODEMPLEADO = " & empleg1 & " AND CODEMPRESA = " & codEmpresa & _
                                                 " --------", "CALTAVEL", 1)
 
-                        auxHoraL1 = Convert.ToInt32(qh1)
+                        auxHoraL1 = Math.Truncate(qh1)
                         auxHoraA1 = (qh1 - auxHoraL1) * 100
                         hora48 = auxHoraL1 * 60 + auxHoraA1
 
@@ -652,6 +652,8 @@ Partial Public Class Generacion
 
                 If i = cont Then
                     'total marca
+                    t50descontadamin = 0
+                    t50restadosmin = 0
                     ' MINUTOS 30 DESCONTADOS --------------------------------------------
                     exadescontada = (total - (total Mod 60)) / 60
                     ext1 = total Mod 60
