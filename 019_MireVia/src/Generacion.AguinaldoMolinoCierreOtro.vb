@@ -47,7 +47,7 @@ Partial Public Class Generacion
             IMPORTE = CDec(dr("IMPORTE"))
             Return IMPORTE
         Catch ex As Exception
-            Return 0
+            Throw
         Finally
             ' cmd is shared by the class, so its parameters are cleared on every exit.
             dr.Close()
@@ -138,7 +138,7 @@ Partial Public Class Generacion
             IMPORTE = CDec(dr("IMPORTE"))
             Return IMPORTE
         Catch ex As Exception
-            Return 0
+            Throw
         Finally
             dr.Close()
             cmd.Parameters.Clear()
