@@ -58,17 +58,16 @@ Partial Public Class Generacion
 
             sqlInsertar = ""
             ' An employee is dropped when the SUMARESTA = 1 total minus the SUMARESTA = 0 total is
-            ' zero or less, so 500 against 500 is dropped. If either sum has no rows, the
-            ' difference is NULL and the employee is kept.
+            ' zero or less, so 500 against 500 is dropped. A sum with no rows counts as zero.
             sqlInsertar = " DECLARE @CODEMPLEADO NUMERIC(25), @CODCIERRE NUMERIC(25) " & _
                           " SET @CODCIERRE  = @VALORCIERRE " & _
                           " DECLARE CURSOR_CIERRE CURSOR STATIC FOR " & _
                           " SELECT P.CODEMPLEADO FROM PROCESOCIERRE P WHERE P.CODCIERRE =@CODCIERRE " & _
                           " GROUP BY P.CODEMPLEADO " & _
-                          " HAVING  ((SELECT SUM(PP.IMPORTEMOV) FROM PROCESOCIERRE PP " & _
+                          " HAVING  ((SELECT ISNULL(SUM(PP.IMPORTEMOV),0) FROM PROCESOCIERRE PP " & _
                           " WHERE PP.CODEMPLEADO = P.CODEMPLEADO " & _
                           " AND PP.CODCIERRE = @CODCIERRE AND PP.SUMARESTA = 1) " & _
-                          " - (SELECT SUM(PP.IMPORTEMOV) FROM PROCESOCIERRE PP " & _
+                          " - (SELECT ISNULL(SUM(PP.IMPORTEMOV),0) FROM PROCESOCIERRE PP " & _
                           " WHERE PP.CODEMPLEADO = P.CODEMPLEADO " & _
                           " AND PP.CODCIERRE = @CODCIERRE AND PP.SUMARESTA = 0)) <=0 " & _
                           " ORDER BY P.CODEMPLEADO " & _
