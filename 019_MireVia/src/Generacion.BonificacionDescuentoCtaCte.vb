@@ -85,6 +85,7 @@ Partial Public Class Generacion
             End If
         Catch ex As Exception
             MsgBox(ex.ToString)
+            Throw
         Finally
             If cmd IsNot Nothing Then cmd.Parameters.Clear()
             dr.Close()
@@ -172,6 +173,7 @@ Partial Public Class Generacion
             End If
         Catch ex As Exception
             MsgBox(ex.ToString)
+            Throw
         Finally
             If cmd IsNot Nothing Then cmd.Parameters.Clear()
             dr.Close()
@@ -201,7 +203,8 @@ Partial Public Class Generacion
             End If
         Catch ex As Exception
             MsgBox(ex.ToString)
-            dr.Close()
+        Finally
+            If dr IsNot Nothing Then dr.Close()
         End Try
         Return 0
     End Function
