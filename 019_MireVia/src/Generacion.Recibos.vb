@@ -144,7 +144,7 @@ Partial Public Class Generacion
                 End If
 
                 scodcomprobante = funcion.Descripcion_Tabla("ISNULL(CODCOMPROBANTE, 0)", "COBRANZAS", "CODCOMPROBANTE", COMPROBANTE, CODEMPRESA)
-                snumerocomp = funcion.Descripcion_Tabla("ISNULL(NUMCOMPROBANTE, '')", "COBRANZAS", "NUMCOMPROBANTE", NUMRECIBO, CODEMPRESA)
+                snumerocomp = funcion.Descripcion_Tabla("ISNULL(NUMCOMPROBANTE, '')", "COBRANZAS", "NUMCOMPROBANTE = " & CLng(NUMRECIBO) & " AND CODCOMPROBANTE", COMPROBANTE, CODEMPRESA)
 
                 If Not scodcomprobante = 0 And Not snumerocomp = 0 Then
                     resultado = "Verifique, el numero  " & NUMRECIBO & "  de los Numeros ya existe.."
@@ -203,7 +203,7 @@ Partial Public Class Generacion
 
                     If dtProceso.Rows(p)("IMPORTEAFECTADO") < dtProceso.Rows(p)("IMPORTETOTAL") Then
                         DIFERENCIA = dtProceso.Rows(p)("IMPORTETOTAL") - dtProceso.Rows(p)("IMPORTEAFECTADO")
-                    ElseIf dtProceso.Rows(p)("IMPORTEAFECTADO") = dtProceso.Rows(p)("IMPORTETOTAL") Then
+                    Else
                         DIFERENCIA = 0
                     End If
 
