@@ -5,8 +5,7 @@ Partial Public Class Generacion
 
     ''' <summary>
     ''' Copies each employee's branch from HISTORICOSUCURSAL into PROCESOCIERRE for closing
-    ''' CODCIERRE. Returns Nothing on success and after a successful rollback, and the error text
-    ''' only when Rollback itself throws while the transaction still has a connection.
+    ''' CODCIERRE. Returns Nothing on success and the error text on any failure.
     ''' </summary>
     Public Function ActualizarSucursal(ByVal FECHA1 As String, ByVal FECHA2 As String, ByVal CODCIERRE As String) As String
         dtProceso.Rows.Clear()
@@ -130,6 +129,7 @@ Partial Public Class Generacion
                     Return "Ha ocurrido un error! El proceso de Generación ha sido cancelado."
                 End If
             End Try
+            Return "Ha ocurrido un error! El proceso de Generación ha sido cancelado."
         Finally
             cmd.Parameters.Clear()
             ser.Cerrar(sqlc)
@@ -188,10 +188,10 @@ Partial Public Class Generacion
                         ' The remaining installment balance, for example total 1000 with 250
                         ' applied leaves 750.
                         CANTIDAD = dtProceso.Rows(p).Item("IMPORTETOTAL") - dtProceso.Rows(p).Item("IMPORTEAFECTADO")
-                    ElseIf dtProceso.Rows(p).Item("IMPORTEAFECTADO") = dtProceso.Rows(p).Item("IMPORTETOTAL") Then
+                    ElseIf dtProceso.Rows(p).Item("IMPORTEAFECTADO") >= dtProceso.Rows(p).Item("IMPORTETOTAL") Then
                         CANTIDAD = 0
                     End If
-                    pa1 = CStr(CANTIDAD)
+                    pa1 = CANTIDAD.ToString(System.Globalization.CultureInfo.InvariantCulture).Replace(".", ",")
                     ' Turns a comma-decimal string into a SQL literal, for example "1234,5"
                     ' becomes "1234.5".
                     pa1 = pa1.Replace(".", "")
