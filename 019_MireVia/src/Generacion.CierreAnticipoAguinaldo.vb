@@ -139,7 +139,7 @@ Partial Public Class Generacion
                 ' above.
                 sqlInsertar = sqlInsertar & "INSERT INTO PROCESOCIERRE(CODCIERRE, FECHADESDE, FECHAHASTA, FECHAIPS, CODLIQUIDACION, CODEMPLEADO, CODTIPOMOV, HORAMOV, IMPORTEMOV, CODMONEDA, COTIZACION1, " & _
                               " COTIZACION2, SALARIO, NETO, SUMARESTA, CODCATEGORIA, CODSUCURSAL, HORASLABORALES, CODEMPRESA, CODUSUARIO, FECGRA, CODTIPOSALARIO, TIPOCIERRE, CODPAGO)" & _
-                              " VALUES(@CODIGO, @FECHAINICIO, @FECHAFIN, '" & dtdatos.Rows(i).Item("FECHAIPS") & "', " & _
+                              " VALUES(@CODIGO, @FECHAINICIO, @FECHAFIN, '" & FormatoFechaIps(dtdatos.Rows(i).Item("FECHAIPS")) & "', " & _
                                " " & dtdatos.Rows(i).Item("CODLIQUIDACION") & ", " & dtdatos.Rows(i).Item("CODEMPLEADO") & ", " & dtdatos.Rows(i).Item("CODTIPOMOV") & ", " & _
                                   strHoras & ",  " & _
                                " " & strImporte & ", " & dtdatos.Rows(i).Item("CODMONEDA") & ", " & nc1 & ", " & nc2 & ", " & _
@@ -162,7 +162,7 @@ Partial Public Class Generacion
             MsgBox(ex.ToString)
             Try
                 ' Also undoes the DELETE, leaving the period's earlier records as they were.
-                myTrans.Rollback("ProcesarCierreAnticipo")
+                If myTrans IsNot Nothing Then myTrans.Rollback("ProcesarCierreAnticipo")
             Catch ex2 As Exception
                 If Not myTrans.Connection Is Nothing Then
                     Return "Ha ocurrido un error! El proceso de Generación ha sido cancelado."
@@ -290,7 +290,7 @@ Partial Public Class Generacion
                 ' above.
                 sqlInsertar = sqlInsertar & "INSERT INTO PROCESOCIERRE(CODCIERRE, FECHADESDE, FECHAHASTA, FECHAIPS, CODLIQUIDACION, CODEMPLEADO, CODTIPOMOV, HORAMOV, IMPORTEMOV, CODMONEDA, COTIZACION1, " & _
                               " COTIZACION2, SALARIO, NETO, SUMARESTA, CODCATEGORIA, CODSUCURSAL, HORASLABORALES, CODEMPRESA, CODUSUARIO, FECGRA, CODTIPOSALARIO, TIPOCIERRE, CODPAGO)" & _
-                              " VALUES(@CODIGO, @FECHAINICIO, @FECHAFIN, '" & dtdatos.Rows(i).Item("FECHAIPS") & "', " & _
+                              " VALUES(@CODIGO, @FECHAINICIO, @FECHAFIN, '" & FormatoFechaIps(dtdatos.Rows(i).Item("FECHAIPS")) & "', " & _
                                " " & dtdatos.Rows(i).Item("CODLIQUIDACION") & ", " & dtdatos.Rows(i).Item("CODEMPLEADO") & ", " & dtdatos.Rows(i).Item("CODTIPOMOV") & ", " & _
                                   strHoras & ",  " & _
                                " " & strImporte & ", " & dtdatos.Rows(i).Item("CODMONEDA") & ", " & nc1 & ", " & nc2 & ", " & _
@@ -310,7 +310,7 @@ Partial Public Class Generacion
         Catch ex As Exception
             MsgBox(ex.ToString)
             Try
-                myTrans.Rollback("ProcesarCierreAnticipo")
+                If myTrans IsNot Nothing Then myTrans.Rollback("ProcesarCierreAnticipo")
             Catch ex2 As Exception
                 If Not myTrans.Connection Is Nothing Then
                     Return "Ha ocurrido un error! El proceso de Generación ha sido cancelado."
@@ -323,6 +323,13 @@ Partial Public Class Generacion
             If cmd IsNot Nothing Then cmd.Parameters.Clear()
             ser.Cerrar(sqlc)
         End Try
+    End Function
+
+    Private Function FormatoFechaIps(ByVal valor As Object) As String
+        If TypeOf valor Is Date Then
+            Return DirectCast(valor, Date).ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
+        End If
+        Return valor.ToString()
     End Function
 
 End Class
