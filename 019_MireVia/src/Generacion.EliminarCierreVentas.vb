@@ -118,15 +118,16 @@ Partial Public Class Generacion
             End If
         Catch ex As Exception
             MsgBox(ex.ToString())
+            ' A check that could not be made counts as a clash, so the closing does not go on.
             Try
                 myTrans.Rollback("VerificarCierre")
             Catch ee As Exception
                 If Not (myTrans.Connection Is Nothing) Then
-                    Return ("Ha ocurrido un error! El proceso de Generación ha sido cancelado.")
+                    Return True
                 End If
             End Try
 
-            Return ("Ha ocurrido un error! El proceso de Generación ha sido cancelado.")
+            Return True
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -242,7 +243,7 @@ Partial Public Class Generacion
         Catch ex As Exception
             MsgBox(ex.ToString())
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
         End Try
         Return 0
     End Function
