@@ -232,6 +232,7 @@ Partial Public Class Generacion
 
         Catch ex As Exception
             MsgBox(ex.ToString)
+            Throw
         Finally
             Me.dr.Close()
             If Me.cmd IsNot Nothing Then Me.cmd.Parameters.Clear()
