@@ -51,11 +51,9 @@ Partial Public Class Generacion
         " FROM TIPOMOVIMIENTOSUELDO " + _
         " WHERE CODTIPOMOV = @CODTIPOMOV) " + _
         " SELECT ISNULL((CASE @TIPO " + _
-        " WHEN 0 THEN (SELECT ISNULL(IMPORTE, 0) FROM SALARIO S " + _
-        " WHERE S.CODEMPLEADO = @CODEMPLEADO " + _
-        " AND TIPOSALARIO = 1 " + _
-        " AND @FECHAMOV >= FECHAVIGENCIADESDE " + _
-        " AND @FECHAMOV <= ISNULL(FECHAVIGENCIAHASTA, @FECHAMOV)) " + _
+        " WHEN 0 THEN (SELECT ISNULL(IMPORTE, 0) FROM SALARIOSMINIMOS S " + _
+        " WHERE @FECHAMOV >= FECHADESDE " + _
+        " AND @FECHAMOV <= ISNULL(FECHAHASTA, @FECHAMOV)) " + _
         " WHEN 1 THEN (SELECT ISNULL(IMPORTE, 0) FROM SALARIO S " + _
         " WHERE S.CODEMPLEADO = @CODEMPLEADO " + _
         " AND TIPOSALARIO = 1 " + _
@@ -78,7 +76,7 @@ Partial Public Class Generacion
             dr.Read()
             Return dr("IMPORTE")
         Catch ex As Exception
-            Return 0
+            Throw
         Finally
             If dr IsNot Nothing Then dr.Close()
             cmd.Parameters.Clear()
@@ -111,7 +109,7 @@ Partial Public Class Generacion
         "HORARIO H", _
         "H.CODEMPLEADO = " + CStr(empleado) + " AND " + _
             " CAST('" + fecha + "' AS DATETIME) BETWEEN H.FECHADESDE AND ISNULL(H.FECHAHASTA, CAST( '" + fecha + "' AS DATETIME)) " + _
-            "AND ISNULL(H.FECHAHASTA, CAST( '" + fecha + "' AS DATETIME)) <= CAST( '" + fecha + "' AS DATETIME)" + _
+            "AND ISNULL(H.FECHAHASTA, CAST( '" + fecha + "' AS DATETIME)) >= CAST( '" + fecha + "' AS DATETIME)" + _
             " AND H.CODEMPRESA = " + CStr(codempresa) + _
             " --------" _
         , "MARCOS", 1)
@@ -163,8 +161,8 @@ Partial Public Class Generacion
         " SET @MENSUAL = " + CStr(mensual) + " " + _
         " SET @DESTAJO = " + CStr(destajo) + " " + _
         " SET @JORNAL = " + CStr(jornal) + " " + _
-        " SET @DIASHABILES = " + CStr(diashabiles) + " " + _
-        " SET @DIASLOCOS = " + CStr(diaslocos) + " " + _
+        " SET @DIASHABILES = " + diashabiles.ToString(System.Globalization.CultureInfo.InvariantCulture) + " " + _
+        " SET @DIASLOCOS = " + diaslocos.ToString(System.Globalization.CultureInfo.InvariantCulture) + " " + _
         " IF (@FECHAINGRESOIPS BETWEEN  @FECHAINICIO AND @FECHAMOV) AND @FECHAMOV <= @FECHASALIDA " + _
         " BEGIN " + _
         " SET @FECHAINICIO = @FECHAINGRESOIPS " + _
@@ -326,7 +324,7 @@ Partial Public Class Generacion
             dr.Read()
             Return dr("IMPORTE")
         Catch ex As Exception
-            Return 0
+            Throw
         Finally
             If dr IsNot Nothing Then dr.Close()
             cmd.Parameters.Clear()
@@ -394,7 +392,7 @@ Partial Public Class Generacion
             dr.Read()
             Return dr("IMPORTE")
         Catch ex As Exception
-            Return 0
+            Throw
         Finally
             If dr IsNot Nothing Then dr.Close()
             cmd.Parameters.Clear()
