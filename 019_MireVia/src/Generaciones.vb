@@ -263,9 +263,9 @@ Partial Public Class Generacion
                             MinPM_H = CDate(EPM_H).Minute - CDate(SAM_H).Minute
 
                             ' Descuento los Minutos que Exceden la Pausa del Horario
-                            If SalidaTrunca > MinPM_H And MinutosET > MinAM_H Then
-                                TotMinutos = TotMinutos - (SalidaTrunca - MinPM_H)
-                                TotalDia = TotalDia - (SalidaTrunca - MinPM_H)
+                            If (MinutosET * 60 + SalidaTrunca) > (MinAM_H * 60 + MinPM_H) Then
+                                TotMinutos = TotMinutos - ((MinutosET * 60 + SalidaTrunca) - (MinAM_H * 60 + MinPM_H))
+                                TotalDia = TotalDia - ((MinutosET * 60 + SalidaTrunca) - (MinAM_H * 60 + MinPM_H))
                             End If
 
                             ' Limpio Variables
@@ -539,13 +539,14 @@ Partial Public Class Generacion
                             horasferiado = HorasLaboralesDia * 60
                             minutosferiado = Minutos
                             TotalLunes = TotalLunes + horasferiado + minutosferiado
-                            MinutosPausaCena = MinutosPausaCena - MinutosPausaCena
                             TotalCena = TotalCena - MinutosPausaCena
+                            MinutosPausaCena = MinutosPausaCena - MinutosPausaCena
                         End If
 
                         ' Reseteo las Variables de Control y Minuteo
                         auxcontador = 0
                         TotMinutos = Nothing
+                        MinutosPausaCena = Nothing
 
                         fechamarcacion = dtMarcaciones.Rows(contador)("FECHAMARCACION")     ' Asigna el Nuevo dia
 
@@ -624,8 +625,8 @@ Partial Public Class Generacion
                         horasferiado = HorasLaboralesDia * 60
                         minutosferiado = Minutos
                         TotalLunes = TotalLunes + horasferiado + minutosferiado
-                        MinutosPausaCena = MinutosPausaCena - MinutosPausaCena
                         TotalCena = TotalCena - MinutosPausaCena
+                        MinutosPausaCena = MinutosPausaCena - MinutosPausaCena
                     End If
 
                     ' Dias del Periodo
