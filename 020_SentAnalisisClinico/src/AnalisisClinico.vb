@@ -37,7 +37,7 @@ Public Class AnalisisClinico
             ' 42, and an empty table gives 1.
             sql = "DECLARE @CODIGO AS NUMERIC(18) " & _
                   "SET @CODIGO = (SELECT ISNULL(MAX(CODANALISISCLINICO), 0) + 1 " & _
-                                 "FROM ANALISISCLINICO) " & _
+                                 "FROM ANALISISCLINICO WITH (UPDLOCK, HOLDLOCK)) " & _
                   "INSERT INTO ANALISISCLINICO" & _
                         "(CODANALISISCLINICO, CODUSUARIO, CODEMPRESA,CODTIPOANALISIS, FECHAANALISIS,FECGRA,CODEMPLEADO) " & _
                   "VALUES(@CODIGO, " & _
@@ -68,13 +68,12 @@ Public Class AnalisisClinico
             MsgBox(ex.ToString)
             Try
                 ' Whether or not the rollback succeeds, the function ends up returning False.
-                myTrans.Rollback("InsertarTIPOANALISIS")
+                myTrans.Rollback()
             Catch ex2 As Exception
                 If Not myTrans.Connection Is Nothing Then
                     Return (False)
                 End If
             End Try
-            MsgBox(ex.ToString)
             Return False
         Finally
             ' The connection is closed on every path, including after a commit.
@@ -118,7 +117,7 @@ Public Function CodigoEmpleado(ByVal empCodigo As Long, ByVal numempleado As Str
             End Try
 
         Finally
-
+            If cnn IsNot Nothing AndAlso cnn.State <> ConnectionState.Closed Then ser.Cerrar(cnn)
         End Try
 
     End Function
@@ -151,7 +150,7 @@ Public Function CodigoTipoAnalisis(ByVal empCodigo As Long, ByVal numempleado As
             End Try
 
         Finally
-
+            If cnn IsNot Nothing AndAlso cnn.State <> ConnectionState.Closed Then ser.Cerrar(cnn)
         End Try
 
     End Function
@@ -185,7 +184,7 @@ Public Function CodigoTipoAnalisis(ByVal empCodigo As Long, ByVal numempleado As
             End Try
 
         Finally
-
+            If cnn IsNot Nothing AndAlso cnn.State <> ConnectionState.Closed Then ser.Cerrar(cnn)
         End Try
 
     End Function
@@ -201,14 +200,16 @@ Public Function CodigoTipoAnalisis(ByVal empCodigo As Long, ByVal numempleado As
         Try
 
             ser.Abrir(sqlc)
-            ' If opening or starting the transaction fails, only a message is shown and the update
-            ' block still runs.
+            ' If opening or starting the transaction fails, a message is shown and the function
+            ' returns False.
             myTrans = sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "ModificarANALISISCLINICO")
             cmd.Connection = sqlc
             cmd.Transaction = myTrans
 
         Catch ex As Exception
             MsgBox(ex.ToString)
+            ser.Cerrar(sqlc)
+            Return False
         End Try
 
         Try
@@ -235,7 +236,7 @@ Public Function CodigoTipoAnalisis(ByVal empCodigo As Long, ByVal numempleado As
         Catch ex As Exception
 
             Try
-                myTrans.Rollback("ModificarTipoAnalisis")
+                myTrans.Rollback()
             Catch ex2 As Exception
                 If Not myTrans.Connection Is Nothing Then
                     Return False
@@ -349,6 +350,7 @@ Public Function CodigoTipoAnalisis(ByVal empCodigo As Long, ByVal numempleado As
             da.Fill(dtDescripcion)
 
         Catch ex As Exception
+            MsgBox(ex.ToString)
             
 
         Finally
@@ -381,6 +383,7 @@ Public Function CodigoTipoAnalisis(ByVal empCodigo As Long, ByVal numempleado As
             da.Fill(dtDescripcion)
 
         Catch ex As Exception
+            MsgBox(ex.ToString)
 
 
         Finally
@@ -414,6 +417,7 @@ Public Function CodigoTipoAnalisis(ByVal empCodigo As Long, ByVal numempleado As
             da.Fill(dtDescripcion)
 
         Catch ex As Exception
+            MsgBox(ex.ToString)
 
 
         Finally
