@@ -32,7 +32,7 @@ Public Class GrupoSanguineo
             ' The new key is MAX(CODGRUPOSAN) + 1 over the whole table, not per company, and an
             ' empty table starts at 1. For example, if the highest key is 7, the new row gets 8.
             sql = "DECLARE @CODIGO AS NUMERIC(18) " & _
-                  "SET @CODIGO = (SELECT ISNULL(MAX(CODGRUPOSAN), 0) + 1 FROM GRUPOSANGUINEO) " & _
+                  "SET @CODIGO = (SELECT ISNULL(MAX(CODGRUPOSAN), 0) + 1 FROM GRUPOSANGUINEO WITH (UPDLOCK, HOLDLOCK)) " & _
                   "INSERT INTO GRUPOSANGUINEO(CODGRUPOSAN, NUMGRUPOSAN, DESGRUPOSAN, " & _
                   "CODUSUARIO, CODEMPRESA, FECGRA) VALUES(@CODIGO, @NUMGRUPOSAN, " & _
                   "@DESGRUPOSAN, " & codUsuario & ", " & codEmpresa & ", GETDATE())"
@@ -167,6 +167,7 @@ Public Class GrupoSanguineo
             da = New SqlDataAdapter(cmd)
             da.Fill(dtCodigo)
         Catch ex As Exception
+            Throw
 
         Finally
             ser.Cerrar(sqlc)
@@ -190,6 +191,7 @@ Public Class GrupoSanguineo
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDescripcion)
         Catch ex As Exception
+            Throw
 
         Finally
             ser.Cerrar(sqlc)
