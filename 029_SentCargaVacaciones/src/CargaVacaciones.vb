@@ -93,7 +93,6 @@ Public Class CargaVacaciones
 
     Public Function CalculoPromedioVacaciones(ByVal codigoempresa As String, ByVal desdeFecha As String, ByVal codigo As String, ByVal vacaciones As String, ByVal sueldos As String, ByVal incluir As String)
         dtDescripcion.Rows.Clear()
-        ser.Abrir(sqlc)
         sql = ""
         Dim desde As Date
         Dim fechabase As String
@@ -127,7 +126,12 @@ Public Class CargaVacaciones
         ' MAX gives NULL when this employee number has no closing before desdeFecha in this
         ' company. ExecuteScalar then returns DBNull, fechabase is empty, and CDate on the next
         ' line throws outside any Try, so the exception reaches the caller.
-        fechabase = Convert.ToString(cmd.ExecuteScalar())
+        ser.Abrir(sqlc)
+        Try
+            fechabase = Convert.ToString(cmd.ExecuteScalar())
+        Finally
+            ser.Cerrar(sqlc)
+        End Try
         ' fechabase is dd/mm/yyyy text (style 103). CDate reads it with the current culture, so it
         ' parses as meant only where the day comes before the month.
         Dim fecha As Date = CDate(fechabase)
@@ -328,6 +332,7 @@ Public Class CargaVacaciones
                         " ORDER BY EMPLEADO " & vbCrLf
         End If
         Try
+            ser.Abrir(sqlc)
             cmd.Connection = sqlc
             cmd.CommandText = sql
             da = New SqlDataAdapter(cmd)
@@ -434,14 +439,14 @@ Public Class CargaVacaciones
 
                     sql = sql & "INSERT INTO  AUDITORIACARGAVACACION (CODAUDITORIA,CODCARGA,CODEMPLEADO,LINEA,CODEMPRESA,CODUSUARIO,FECHAVIGENCIADESDE," & vbCrLf & _
                     " FECHAVIGENCIAHASTA,TOTALDIA,MONTOPROMEDIOULTIMO6,	MONTOPORMES,MONTOTOTAL,	FECGRA, GENERACION,	INSERTAR, ELIMINAR) " & vbCrLf & _
-                    " VALUES(" & codAuditoria & "  ,@codigocarga" & q & ",  " & codigoempleado & "," & q + 1 & " , " & codEmpresa & ", " & codUsuario & " , " & vbCrLf & _
+                    " VALUES(" & codAuditoria & "  ," & codigoCarga & ",  " & codigoempleado & "," & q + 1 & " , " & codEmpresa & ", " & codUsuario & " , " & vbCrLf & _
                     "@desde" & q & ",  @hasta" & q & ",@dias" & q & ", @montoprom" & q & ", @montomes" & q & ", " & montoTotal & ",GETDATE(),0,1,NULL  )"
 
                     sentencias &= sql
 
                     ' total sums MONTOPORMES of the inserted rows only, e.g. 1500 and 2000 give
-                    ' 3500. MONTOTOTAL is inserted as 0 and set from total after the commit.
-                    total = total + montomes
+                    ' 3500. MONTOTOTAL is inserted as 0 and set from total before the commit.
+                    total = total + Decimal.Parse(montomes, System.Globalization.CultureInfo.InvariantCulture)
 
                 End If
 
@@ -452,10 +457,11 @@ Public Class CargaVacaciones
             cmd.CommandText = sentencias
             cmd.ExecuteNonQuery()
 
+            ' MONTOTOTAL is set inside the same transaction, before Commit.
+            cmd.CommandText = " UpDATE  CARGAVACACION SET MONTOTOTAL= " & total.ToString(System.Globalization.CultureInfo.InvariantCulture) & " WHERE CODCARGA=" & codigoCarga & "  "
+            cmd.ExecuteNonQuery()
+
             myTrans.Commit()
-            ' This runs after Commit through funcion, outside the transaction. If it throws, the
-            ' inserted rows keep MONTOTOTAL 0 and the method returns False.
-            funcion.ExecuteScalar(" UpDATE  CARGAVACACION SET MONTOTOTAL= " & total & " WHERE CODCARGA=" & codigoCarga & "  ")
 
             Return True
         Catch ex As Exception
