@@ -90,10 +90,10 @@ Public Class TraerReiwin
             cmd.Parameters.AddWithValue("@codtipomov", codtipomov)
             cmd.ExecuteNonQuery()
             cmd.Parameters.Clear()
-            myTrans.Commit()
-            ' The update is already committed here, so a failure while writing the audit row
-            ' cannot undo it; the catch block's rollback then fails and the method returns False.
+            ' The audit row is written inside the same transaction, so a failure there rolls back
+            ' the update in the catch block and the method returns False.
             auditoria.InsertarTabla("HORAIMPORTACION", "EMPLEADO " & sentFuncion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", codempleado, codEmpresa), " MODIFICACION HORAIMPORTACION ", 0, 1, 0, codUsuario, codEmpresa, cmd, "Desde = " & fechaDesde & " - Hasta = " & fechaHasta & " - HORA = " & horas, 0)
+            myTrans.Commit()
 
 
             Return True
@@ -161,14 +161,14 @@ Public Class TraerReiwin
             cmd.Parameters.AddWithValue("@fechaHasta", If(fechaHasta, ""))
             cmd.Parameters.AddWithValue("@codempleado", codempleado)
             cmd.Parameters.AddWithValue("@codtipomov", codtipomov)
-            ' CStr formats the date with the thread's current culture, and SQL Server must be able
-            ' to parse that text when comparing it with fecha.
-            cmd.Parameters.AddWithValue("@fechamovi", CStr(fechamovi))
+            ' The date is passed as a typed value, so comparing it with fecha does not depend on
+            ' any culture's text format.
+            cmd.Parameters.AddWithValue("@fechamovi", fechamovi)
             cmd.ExecuteNonQuery()
             cmd.Parameters.Clear()
-            myTrans.Commit()
             ' The audit text records the range and hours but not fechamovi.
             auditoria.InsertarTabla("HORAIMPORTACIONDIARIO", "EMPLEADO " & sentFuncion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", codempleado, codEmpresa), " MODIFICACION HORAIMPORTACIONDIARIO ", 0, 1, 0, codUsuario, codEmpresa, cmd, "Desde = " & fechaDesde & " - Hasta = " & fechaHasta & " - HORA = " & horas, 0)
+            myTrans.Commit()
 
 
             Return True
