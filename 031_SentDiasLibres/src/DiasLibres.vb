@@ -92,6 +92,10 @@ Public Class DiasLibres
         cmd.Transaction = myTrans
 
         Try
+            cmd.CommandText = "SELECT ISNULL(MAX(CODEMPLEADO), 0) FROM DIASLIBRES WHERE CODDIASLIBRES = @CODDIASLIBRES"
+            cmd.Parameters.Clear()
+            cmd.Parameters.AddWithValue("@CODDIASLIBRES", codigo)
+            Dim codEmpleado As Long = Convert.ToInt64(cmd.ExecuteScalar())
             sql = ""
             sql = "UPDATE DIASLIBRES "
 
@@ -105,7 +109,7 @@ Public Class DiasLibres
             cmd.ExecuteNonQuery()
             cmd.Parameters.Clear()
 
-            auditoria.InsertarTabla("DIASLIBRES", "EMPLEADO " & funcion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", codigo, codEmpresa) & " - Dias Libres -", "Fecha = " & fechadesde & " fue el dia libre del empleado codigo" & codigo & " de la division codigo = " & CODDIVISION & " departamento codigo = " & coddepartamento & " de la sucursal codigo " & CODSUCURSAL & " guardado por el usuario codigo " & codUsuario, 0, 1, 0, codUsuario, codEmpresa, cmd)
+            auditoria.InsertarTabla("DIASLIBRES", "EMPLEADO " & funcion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", codEmpleado, codEmpresa) & " - Dias Libres -", "Fecha = " & fechadesde & " fue el dia libre del empleado codigo" & codEmpleado & " de la division codigo = " & CODDIVISION & " departamento codigo = " & coddepartamento & " de la sucursal codigo " & CODSUCURSAL & " guardado por el usuario codigo " & codUsuario, 0, 1, 0, codUsuario, codEmpresa, cmd)
             myTrans.Commit()
             Return True
         Catch ex As Exception
