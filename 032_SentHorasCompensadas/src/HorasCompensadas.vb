@@ -43,7 +43,7 @@ Public Class HorasCompensadas
             ' is empty; for example, a maximum of 41 gives 42. It is computed in the same batch as
             ' the INSERT, inside the open transaction.
             sql = "DECLARE @CODIGO AS NUMERIC(18) " & _
-                  "SET @CODIGO = (SELECT ISNULL(MAX(CODHORACOMPENSADA), 0) + 1 FROM HORASCOMPENSADAS) " & _
+                  "SET @CODIGO = (SELECT ISNULL(MAX(CODHORACOMPENSADA), 0) + 1 FROM HORASCOMPENSADAS WITH (UPDLOCK, HOLDLOCK)) " & _
                   "INSERT INTO HORASCOMPENSADAS(CODHORACOMPENSADA, CODEMPLEADO, FECHA,CANTIDADHORA, CODDEPARTAMENTO, CODDIVISION,CODSUCURSAL,CODUSUARIO,CODEMPRESA, FECGRA) " & _
                   "VALUES(@CODIGO, " & codigo & ", " & _
                   "@FECHA, " & _
@@ -106,9 +106,13 @@ Public Class HorasCompensadas
             cmd.Parameters.AddWithValue("@CODSUCURSAL", CODSUCURSAL)
             cmd.ExecuteNonQuery()
             cmd.Parameters.Clear()
+            cmd.CommandText = "SELECT CODEMPLEADO FROM HORASCOMPENSADAS WHERE CODHORACOMPENSADA = @CODHORACOMPENSADA"
+            cmd.Parameters.AddWithValue("@CODHORACOMPENSADA", codigo)
+            Dim codEmpleado As Long = CLng(cmd.ExecuteScalar())
+            cmd.Parameters.Clear()
 
             '---------------------  auditoria ----------------------
-            auditoria.InsertarTabla("HORASCOMPENSADAS", "EMPLEADO " & funcion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", codigo, codEmpresa) & " - HOras Compensadas -", _
+            auditoria.InsertarTabla("HORASCOMPENSADAS", "EMPLEADO " & funcion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", codEmpleado, codEmpresa) & " - HOras Compensadas -", _
                                     "Fecha = " & fechadesde & " fue el dia compensado del empleado codigo" & codigo & " de la division codigo = " & CODDIVISION & " departamento codigo = " & coddepartamento & " de la sucursal codigo " & CODSUCURSAL & " guardado por el usuario codigo " & codUsuario, _
                                     0, 1, 0, codUsuario, codEmpresa, cmd, "", 0)
             '-------------------- fin de la auditoria ---------------------
