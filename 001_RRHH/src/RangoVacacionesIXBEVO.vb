@@ -319,7 +319,7 @@ Public Class RangoVacacionesIXBEVO
             Me.Fecha3.Focus()
         End If
         If key = 42 Then
-            mensaje(Fecha1.Mensaje, Nothing)
+            mensaje(Fecha4.Mensaje, Nothing)
         End If
     End Sub
     Private Sub Fecha3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Fecha3.KeyPress
@@ -328,7 +328,7 @@ Public Class RangoVacacionesIXBEVO
             Me.cmdbanco.Focus()
         End If
         If key = 42 Then
-            mensaje(Fecha2.Mensaje, Nothing)
+            mensaje(Fecha3.Mensaje, Nothing)
         End If
     End Sub
     '---------------Key Down--------------------
