@@ -369,7 +369,7 @@ Public Class RangoPagoVacacionesIXBEVO
             Fecha3.Focus()
         End If
         If KeyAscii = 42 Then
-            Call mensaje(Fecha1.Mensaje, Nothing)
+            Call mensaje(Fecha4.Mensaje, Nothing)
         End If
     End Sub
 
@@ -379,7 +379,7 @@ Public Class RangoPagoVacacionesIXBEVO
             cmdbanco.Focus()
         End If
         If KeyAscii = 42 Then
-            Call mensaje(Fecha2.Mensaje, Nothing)
+            Call mensaje(Fecha3.Mensaje, Nothing)
         End If
     End Sub
 
