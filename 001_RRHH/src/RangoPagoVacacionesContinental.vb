@@ -286,7 +286,7 @@ Public Class RangoPagoVacacionesContinental
             Fecha3.Focus()
         End If
         If ES = 42 Then
-            Call mensaje(Fecha1.Mensaje, Nothing)
+            Call mensaje(Fecha4.Mensaje, Nothing)
         End If
     End Sub
 
@@ -811,7 +811,7 @@ Public Class RangoPagoVacacionesContinental
             TextBox2.Focus()
         End If
         If ES = 42 Then
-            Call mensaje(Fecha1.Mensaje, Nothing)
+            Call mensaje(Fecha2.Mensaje, Nothing)
         End If
     End Sub
 
@@ -821,7 +821,7 @@ Public Class RangoPagoVacacionesContinental
             Me.cmdcontrol.Focus()
         End If
         If ES = 42 Then
-            Call mensaje(Fecha1.Mensaje, Nothing)
+            Call mensaje(Fecha3.Mensaje, Nothing)
         End If
     End Sub
 
