@@ -147,6 +147,7 @@ Public Class SolicitudDeVacaciones
     End Sub
 
     Private Sub Nuevo()
+        Me.TextBox2.Enabled = True
 
 
         DeshabilitarBotones()
@@ -166,11 +167,18 @@ Public Class SolicitudDeVacaciones
 
 
         Dim FechaPatronalEmpleado As Date = funcion.ExecuteScalar("SELECT ISNULL(FECHAINGRESOIPS,'') AS FECHAINGRESOIPS  FROM EMPLEADO WHERE CODEMPLEADO = " & TextBox2.Tag & " ")
+        If Me.cmdGrabar.Text = "&Grabar" AndAlso FechaPatronalEmpleado = New Date(1900, 1, 1) Then
+            MsgBox("Este empleado no tiene cargada la fecha de ingreso IPS")
+            Exit Sub
+        End If
         Dim FechaIPSEmpleado As Date = funcion.ExecuteScalar("SELECT ISNULL(FECHAINGRESO,'') AS FECHAINGRESO  FROM EMPLEADO WHERE CODEMPLEADO = " & TextBox2.Tag & " ")
 
         DateTime.TryParseExact(FechaPatronalEmpleado, "dd/MM/yyyy", CultureInfo.InvariantCulture, DateTimeStyles.None, ss)
 
         Dim Antiguedad As Integer = FechaPatronal.Year - FechaPatronalEmpleado.Year
+        If FechaPatronal < FechaPatronalEmpleado.AddYears(Antiguedad) Then
+            Antiguedad = Antiguedad - 1
+        End If
 
         If Antiguedad < 1 Then
             MsgBox("Este empleado aún no cumplió el periodo requerido")
@@ -223,7 +231,7 @@ Public Class SolicitudDeVacaciones
 
             Dim DiasRestantes As String = funcion.ExecuteScalar("SELECT diaspendientes FROM NOTIFICACIONVACACIONESDETALLE WHERE CODEMPLEADO = " & TextBox2.Tag & " AND PERIODO = '" & Replace(Me.TextBox3.Text, "'", "''") & "'")
 
-            If DiasRestantes.Equals("0") Then
+            If DiasRestantes Is Nothing OrElse DiasRestantes.Equals("0") Then
                 MsgBox("Al empleado " & Label6.Text & " ya NO le quedan días de vacaciones.")
                 Exit Sub
             ElseIf DiasRestantes < cantidaDiasLaborales Then
