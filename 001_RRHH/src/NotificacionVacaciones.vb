@@ -160,9 +160,12 @@ Public Class NotificacionVacaciones
                        Globalization.DateTimeStyles.None,
                        fechaIngresoDateTime)
 
-        ' Service length is a difference of calendar years taken from the IPS entry date, not full
-        ' anniversaries. For example, an entry in December 2020 counts as 1 year in January 2021.
+        ' Service length is counted in full years from the IPS entry date. For example, an entry in
+        ' December 2020 counts as 0 years in January 2021.
         Dim añosDesdeIngreso As Integer = fechaActual.Year - fechaIngresoIPS.Year
+        If fechaActual < fechaIngresoIPS.AddYears(añosDesdeIngreso) Then
+            añosDesdeIngreso = añosDesdeIngreso - 1
+        End If
         Dim Vacaciones As Integer
 
         ' These use Visual Basic's implicit conversion in the current culture, so each date is
