@@ -226,6 +226,41 @@ Public Class VacacionesTests
     End Sub
 
     <Fact>
+    Public Sub SolicitudAntesDeCumplirElAnioNoSeGraba()
+        Dim inicio As Date = InicioVacaciones(8)
+        Empleado(12101, "VACACIONES 12101", Today.AddYears(-1).AddDays(1), 3000000D)
+        Dim s As SolicitudDeVacaciones = Abrir(Of SolicitudDeVacaciones)("Vacaciones", "Solicitud de Vacaciones")
+        s.TextBox2.Tag = 12101
+        s.TextBox2.Text = "12101"
+        s.TextBox3.Text = (inicio.Year - 1) & "/" & inicio.Year
+        s.Fecha1.Text = inicio.ToString("dd/MM/yyyy")
+        s.Fecha2.Text = inicio.AddDays(6).ToString("dd/MM/yyyy")
+        s.Fecha3.Text = inicio.AddDays(7).ToString("dd/MM/yyyy")
+        Dim textos As List(Of String) = ConDialogos(Sub() s.cmdGrabar.PerformClick())
+        Assert.Contains(textos, Function(t) t.Contains("aún no cumplió el periodo requerido"))
+        Assert.Equal(0, CInt(Principal.funcion.ExecuteScalar("SELECT COUNT(*) FROM SOLICITUDVACACION WHERE CODEMPLEADO = 12101")))
+        s.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SolicitudSinNotificacionDelPeriodoNoSeGraba()
+        Dim inicio As Date = InicioVacaciones(9)
+        Empleado(12102, "VACACIONES 12102", Today.AddYears(-3), 3000000D)
+        Dim s As SolicitudDeVacaciones = Abrir(Of SolicitudDeVacaciones)("Vacaciones", "Solicitud de Vacaciones")
+        s.TextBox2.Tag = 12102
+        s.TextBox2.Text = "12102"
+        s.Label6.Text = "VACACIONES 12102"
+        s.TextBox3.Text = (inicio.Year - 1) & "/" & inicio.Year
+        s.Fecha1.Text = inicio.ToString("dd/MM/yyyy")
+        s.Fecha2.Text = inicio.AddDays(6).ToString("dd/MM/yyyy")
+        s.Fecha3.Text = inicio.AddDays(7).ToString("dd/MM/yyyy")
+        Dim textos As List(Of String) = ConDialogos(Sub() s.cmdGrabar.PerformClick())
+        Assert.Contains(textos, Function(t) t.Contains("ya NO le quedan días"))
+        Assert.Equal(0, CInt(Principal.funcion.ExecuteScalar("SELECT COUNT(*) FROM SOLICITUDVACACION WHERE CODEMPLEADO = 12102")))
+        s.Close()
+    End Sub
+
+    <Fact>
     Public Sub DiasPendientesSiguenLaEscalaDeVacaciones()
         EmpleadoConCierres(12005, Today.AddYears(-7).AddDays(-10), New Date(Today.Year + 5, 1, 1))
         Dim f As DíasPendientesVacaciones = Abrir(Of DíasPendientesVacaciones)("Vacaciones", "DíasPendientesVacaciones")
