@@ -413,9 +413,9 @@ Public Class RegistroVacacionesAnuales
             TextBox1.Focus()
             Return False
         Else
-            ' CDate reads "01/01/" plus the year using the current culture. Text it cannot read
-            ' throws here rather than returning False.
-            Dim fechaMes As Date = CDate("01/01/" & TextBox1.Text)
+            ' "01/01/" plus the year is checked as text in the current culture, so text that
+            ' cannot form a date gives the message.
+            Dim fechaMes As String = "01/01/" & TextBox1.Text
             If Not IsDate(fechaMes) Then
                 Mensaje("Año no válido...", Nothing)
                 TextBox1.Focus()
