@@ -405,16 +405,14 @@ Public Class RegistroEmpresaExcel
         Label21.Text = Label22.Text
     End Sub
     Public Function Validaciones() As Boolean
-        Dim Fecha As Date
         If TextBox1.Text.Trim.Length() = 0 Then
             Mensaje("Especifique el Año...")
             TextBox1.Focus()
             Return False
         End If
-        ' "01/01/" reads the same day in day-first and month-first cultures. CDate throws
-        ' InvalidCastException when the text cannot form a date.
-        Fecha = CDate("01/01/" + TextBox1.Text)
-        If Not IsDate(Fecha) Then
+        ' "01/01/" reads the same day in day-first and month-first cultures. Text that cannot form
+        ' a date gives the message.
+        If Not IsDate("01/01/" + TextBox1.Text) Then
             Mensaje("Año no válido...")
             TextBox1.Focus()
             Return False
