@@ -104,6 +104,31 @@ Public Class RegistrosTests
     End Sub
 
     <Fact>
+    Public Sub RegistroDeEmpleadosConAnhoCeroDiceQueNoEsValido()
+        Dim f As RegistroEmpleados = Abrir(Of RegistroEmpleados)("Registros e informes", "Registro de Empleados y Obreros")
+        f.TextBox1.Text = "0000"
+        f.cmdMostrar.PerformClick()
+        Assert.Equal("Año no válido...", MDI.lblMensaje.Text)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub RegistroDeEmpleadosNuevoDelPrimerSemestreDejaFueraALosQueEntranDespues()
+        Empleado(17151, "ENERO", #1/10/2033#, 3000000)
+        Empleado(17152, "AGOSTO", #8/1/2033#, 2800000)
+        Dim f As RegistroEmpleadosyObrerosNuevo = Abrir(Of RegistroEmpleadosyObrerosNuevo)("Registros e informes", "Registro de Empleados y Obreros - Excel")
+        f.TextBox1.Text = "2033"
+        f.TextBox2.Text = "1"
+        Dim ruta As String = NuevoArchivo("empleados")
+        GuardarComo(ruta)
+        f.cmdMostrar.PerformClick()
+        Dim h As ISheet = Hoja(ruta)
+        Assert.NotNull(Fila(h, 1, "17151"))
+        Assert.Null(Fila(h, 1, "17152"))
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub DatosDeLaEmpresaPidenLaSucursalYVanAlLibro()
         Ejecutar("UPDATE EMPRESA SET NOMCONTRIBUYENTE = 'EMPRESA PRUEBA SA', RUCCONTRIBUYENTE = '80012345-6' WHERE CODEMPRESA = 1")
         Ejecutar("INSERT INTO SUCURSAL(CODSUCURSAL, NUMSUCURSAL, DESSUCURSAL, CODEMPRESA, NUMPATRONAL, NUMPATRONALIPS, DIRECCION, TELEFONO) " &
