@@ -204,6 +204,7 @@ Public Class RegistroEmpleadosObrerosExcel
             Else
                 TextBox2.Text = 1
             End If
+            e.Handled = True
         End If
         If KeyAscii = 0 Then
             e.Handled = True
@@ -337,7 +338,7 @@ Public Class RegistroEmpleadosObrerosExcel
             TextBox1.Focus()
             Return False
         End If
-        Dim Fecha As Date = CDate("01/01/" + TextBox1.Text)
+        Dim Fecha As String = "01/01/" + TextBox1.Text
         If Not IsDate(Fecha) Then
             Mensaje("Año no válido...")
             TextBox1.Focus()
