@@ -276,7 +276,7 @@ Public Class ResumenGeneral
     ''' <summary>
     ''' Checks the year before a report or an export. An empty box is refused. The text is parsed as
     ''' "01/01/" plus the year; for example "2023" gives 01/01/2023, and day and month both being 01
-    ''' keeps the day/month order irrelevant. A three-character entry is refused explicitly, and
+    ''' keeps the day/month order irrelevant. An entry shorter than four characters is refused, and
     ''' MaxLength caps the entry at four characters.
     ''' </summary>
     Function Validaciones() As Boolean
@@ -287,14 +287,14 @@ Public Class ResumenGeneral
             TextBox1.Focus()
             Return False
         End If
-        Fecha = CDate("01/01/" + TextBox1.Text)
-        If Not IsDate(Fecha) Then
+        If Not IsDate("01/01/" + TextBox1.Text) Then
             Dim Titulo As String = "Año no válido..."
             Principal.Mensaje(Titulo)
             TextBox1.Focus()
             Return False
         End If
-        If TextBox1.Text.Trim.Length = 3 Then
+        Fecha = CDate("01/01/" + TextBox1.Text)
+        If TextBox1.Text.Trim.Length < 4 Then
             Dim Titulo As String = "Año no válido..."
             Principal.Mensaje(Titulo)
             TextBox1.Focus()
