@@ -387,9 +387,9 @@ Public Class ResumenPersonasOcupadas
                 Return False
             End If
             fecha = CDate("01/01/" & TextBox1.Text)
-            ' A three-digit year is rejected. One-, two- and four-digit entries pass whenever
-            ' IsDate accepts them, and they are then sent to the report through CInt as typed.
-            If TextBox1.Text.Trim.Length = 3 Then
+            ' Only a four-digit year is accepted, and it is then sent to the report through CInt
+            ' as typed.
+            If TextBox1.Text.Trim.Length <> 4 Then
                 Mensaje("Año no válido...")
                 TextBox1.Focus()
                 Return False
