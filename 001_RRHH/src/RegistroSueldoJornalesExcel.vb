@@ -199,9 +199,9 @@ Partial Public Class RegistroSueldoJornalesExcel
                 Return False
             End If
             fecha = "01/01/" & TextBox1.Text
-            ' A three-digit year such as "999" can still form a date, so it is rejected
-            ' separately; two- and four-digit years pass.
-            If TextBox1.Text.Trim().Length = 3 Then
+            ' A year of one to three digits such as "999" can still form a date, so it is
+            ' rejected separately; only four-digit years pass.
+            If TextBox1.Text.Trim().Length <> 4 Then
                 Mensaje("Año no válido...")
                 TextBox1.Focus()
                 Return False

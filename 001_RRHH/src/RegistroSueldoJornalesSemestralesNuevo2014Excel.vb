@@ -63,8 +63,8 @@ Partial Public Class RegistroSueldoJornalesSemestralesNuevo2014Excel
         Dim valorfecha As String = "01/01/" & TextBox1.Text
         If IsDate(valorfecha) = False Then Mensaje("Año no válido...") : TextBox1.Focus() : Return False
 
-        ' A three-digit entry such as 201 still forms a valid date, so it is rejected separately.
-        If TextBox1.Text.Trim.Length() = 3 Then Mensaje("Año no válido...") : TextBox1.Focus() : Return False
+        ' A shorter entry such as 201 still forms a valid date, so it is rejected separately.
+        If TextBox1.Text.Trim.Length() <> 4 Then Mensaje("Año no válido...") : TextBox1.Focus() : Return False
 
         If TextBox3.Text.Trim.Length() <> 0 And TextBox4.Text.Trim.Length() <> 0 Then
 

@@ -385,9 +385,9 @@ Public Class ResumenPersonasOcupadasExcel
             Validaciones = False
             Exit Function
         End If
-        ' A three-digit year such as "202" is rejected. MaxLength keeps the field at no more than
-        ' four characters.
-        If TextBox1.Text.Trim.Length = 3 Then
+        ' A year shorter than four digits such as "202" is rejected. MaxLength keeps the field at
+        ' no more than four characters.
+        If TextBox1.Text.Trim.Length <> 4 Then
             Mensaje("Año no válido...", Nothing)
             TextBox1.Focus()
             Validaciones = False
