@@ -192,6 +192,25 @@ Public Class RegistrosTests
     End Sub
 
     <Fact>
+    Public Sub RegistroDeSueldosYJornalesLimpiarQuitaLaSucursal()
+        EmpleadoSJ17(17095, "LIMPIO")
+        Cierre(17095, #4/1/2034#, 1, 240, 3000000)
+        Dim f As RegistroSueldosJornales = Abrir(Of RegistroSueldosJornales)("Registros e informes", "Registro de Sueldos y Jornales")
+        ' The branch CASA MATRIZ picked with the search, as it leaves the box; then Limpiar.
+        f.TextBox9.Text = "1"
+        f.TextBox9.Tag = 1
+        f.cmdLimpiar.PerformClick()
+        f.Fecha1.Text = "01/04/2034"
+        f.Fecha2.Text = "30/04/2034"
+        f.FlatComboBox1.Text = "SJ17"
+        f.TextBox5.Text = "17095"
+        f.TextBox6.Text = "17095"
+        f.cmdMostrar.PerformClick()
+        Assert.Equal(3000000D, CDec(Informe().Single(Function(r) r("NUMEMPLEADO") = "17095")("Numero10")))
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub SueldosYJornalesAnual()
         EmpleadoSJ17(17031, "ANUAL")
         EmpleadoSJ17(17032, "SEGUNDO")
@@ -246,6 +265,20 @@ Public Class RegistrosTests
         Assert.Equal("2033", linea.GetCell(1).ToString)
         Assert.Equal(2.0, linea.GetCell(4).NumericCellValue)
         Assert.Equal(1.0, linea.GetCell(5).NumericCellValue)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ResumenGeneralRechazaUnAnhoQueNoEsDeCuatroCifras()
+        Dim f As ResumenGeneral = Abrir(Of ResumenGeneral)("Registros e informes", "Resumen General")
+        MDI.lblMensaje.Text = ""
+        f.TextBox1.Text = "33"
+        f.cmdMostrar.PerformClick()
+        Assert.Equal("Año no válido...", MDI.lblMensaje.Text)
+        MDI.lblMensaje.Text = ""
+        f.TextBox1.Text = "0000"
+        f.cmdMostrar.PerformClick()
+        Assert.Equal("Año no válido...", MDI.lblMensaje.Text)
         f.Close()
     End Sub
 
@@ -348,6 +381,28 @@ Public Class RegistrosTests
         Assert.Equal(3000000.0, Fila(h, 1, "17061").GetCell(7).NumericCellValue)
         Assert.Equal(5.0, Fila(h, 1, "17062").GetCell(28).NumericCellValue)
         Assert.Equal(2090000.0, Fila(h, 1, "17062").GetCell(38).NumericCellValue)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SueldosYJornalesSemestralAlLibroConLasHorasDeSetiembre()
+        EmpleadoSJ17(17097, "SETIEMBRE")
+        Cierre(17097, #9/1/2035#, 1, 200, 2500000)
+        Dim f As RegistroSueldoJornalesSemestralesNuevo2014Excel = Abrir(Of RegistroSueldoJornalesSemestralesNuevo2014Excel)("Registros e informes", "Sueldos y Jornales - Semestral - Excel")
+        f.TextBox1.Text = "2035"
+        f.TextBox9.Text = "1703"
+        f.TextBox9.Tag = 17003
+        f.FlatComboBox1.Text = "SJ17"
+        f.TextBox2.Text = "2"
+        f.TextBox3.Text = "17097"
+        f.TextBox4.Text = "17097"
+        Dim ruta As String = NuevoArchivo("setiembre")
+        GuardarComo(ruta)
+        f.cmdMostrar.PerformClick()
+        Dim h As ISheet = Hoja(ruta)
+        Assert.Equal("H_SET", h.GetRow(0).GetCell(20).StringCellValue)
+        Assert.Equal(200.0, Fila(h, 1, "17097").GetCell(20).NumericCellValue)
+        Assert.Equal(2500000.0, Fila(h, 1, "17097").GetCell(21).NumericCellValue)
         f.Close()
     End Sub
 
