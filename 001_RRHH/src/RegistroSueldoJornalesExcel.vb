@@ -293,6 +293,7 @@ Partial Public Class RegistroSueldoJornalesExcel
 
     Private Sub infSueldosJornalesSemestrales()
         Ver = New VerInformes()
+        If funcion.Descripcion_Tabla("DECIMALES", "MONEDA", "NUMMONEDA", MONEDA1, EmpCodigo) = 0 Then canDecimales = 0 Else canDecimales = CANDECIMALESIMPORTE
         InformeExcel()
 
     End Sub
