@@ -306,7 +306,7 @@ Public Class TipoAnalisis
                 cmdGrabar.Text = ""
             Else
                 mensaje("El registro no se ha guardado", Nothing)
-                cmdGrabar.Text = ""
+                cmdGrabar.Text = "&Grabar"
                 ' On failure the method returns before the buttons are switched back, so edit mode
                 ' stays active.
                 Exit Sub
