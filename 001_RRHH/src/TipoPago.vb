@@ -335,7 +335,7 @@ Public Class TipoPago
             'Asigna Manualmente el Foco
             Dim controlsel As Control
             Dim Nombre As String
-            Dim num As String
+            Dim num As Integer
             Dim Padre As Control
 
             Nombre = Control.Name
