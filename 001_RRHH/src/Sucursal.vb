@@ -381,11 +381,11 @@ Public Class Sucursal
         TextBox1.ReadOnly = False
         HabilitarBotones()
         cmdNuevo.Focus()
-        ' After a cancelled modification the edited text stays on screen until the next navigation
-        ' rebinds from the reloaded list.
+        ' After a cancelled modification the record is shown again as it is stored.
         CargarDatos = True
         If cmdGrabar.Text = "&Grabar Mod." Then
             cmdGrabar.Text = "&Grabar"
+            If Val(TextBox1.Tag) <> 0 Then AsignarDataBindsBuscar(Val(TextBox1.Tag))
         Else
             Limpiar()
             VerificarDatos()
