@@ -343,10 +343,10 @@ Public Class TipoAnalisis
         HabilitarBotones()
         cmdNuevo.Focus()
         CargarDatos = True
-        ' After an update is cancelled, the fields keep the edited text. The next navigation
-        ' reloads them because CargarDatos is now set.
+        ' After an update is cancelled, the record is shown again as it is stored.
         If cmdGrabar.Text = "&Grabar Mod." Then
             cmdGrabar.Text = "&Grabar"
+            If Val(TextBox1.Tag) <> 0 Then AsignarDataBindsBuscar(Val(TextBox1.Tag))
         Else
             Limpiar()
             VerificarDatos()
