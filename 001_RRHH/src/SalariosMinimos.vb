@@ -383,6 +383,7 @@ Partial Public Class SalariosMinimos
         CargarDatos = True
         If cmdGrabar.Text = "&Grabar Mod." Then
             cmdGrabar.Text = "&Grabar"
+            If Val(Fecha1.Tag) <> 0 Then AsignarDataBindsBuscar(Val(Fecha1.Tag))
         Else
             Limpiar()
             VerificarDatos()
