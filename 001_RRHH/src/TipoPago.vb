@@ -534,6 +534,7 @@ Public Class TipoPago
 
         If cmdGrabar.Text = "&Grabar Mod." Then
             cmdGrabar.Text = "&Grabar"
+            If Val(TextBox1.Text) <> 0 Then AsignarDataBindsBuscar(Val(TextBox1.Text))
         Else
             Limpiar()
 
