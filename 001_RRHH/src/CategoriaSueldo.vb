@@ -373,10 +373,11 @@ Public Class CategoriaSueldo
         HabilitarBotones()
         cmdNuevo.Focus()
         CargarDatos = True
-        ' In modify mode the fields keep what is on screen. In new mode the form is cleared and
+        ' In modify mode the stored record is shown again. In new mode the form is cleared and
         ' the list reloaded.
         If cmdGrabar.Text = "&Grabar Mod." Then
             cmdGrabar.Text = "&Grabar"
+            If Val(TextBox1.Tag) <> 0 Then AsignarDataBindsBuscar(Val(TextBox1.Tag))
         Else
 
             Limpiar()
