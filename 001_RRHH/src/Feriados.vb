@@ -349,9 +349,10 @@ Public Class Feriados
         HabilitarBotones()
         cmdNuevo.Focus()
         CargarDatos = True
-        ' In update mode only the caption is restored; the fields are not reloaded.
+        ' In update mode the caption is restored and the stored record is shown again.
         If cmdGrabar.Text = "&Grabar Mod." Then
             cmdGrabar.Text = "&Grabar"
+            If Val(Fecha1.Tag) <> 0 Then Call AsignarDataBindsBuscar(Val(Fecha1.Tag))
         Else
             Limpiar()
             VerificarDatos()
