@@ -405,10 +405,11 @@ Public Class EscalaVacaciones
         Call HabilitarBotones()
         cmdNuevo.Focus()
         CargarDatos = True 'Esto hay q hacerlo para que muestre todo bien cuando se da en el boton grabar
-        ' In edit mode the edited values stay on screen until the next navigation reloads them
-        ' through CargarDatos. In new mode the fields are cleared and the list is reloaded.
+        ' In edit mode the stored record is shown again. In new mode the fields are cleared and
+        ' the list is reloaded.
         If cmdGrabar.Text = "&Grabar Mod." Then
             cmdGrabar.Text = "&Grabar"
+            If Val(NumericUpDown1.Tag) <> 0 Then Call AsignarDataBindsBuscar(Val(NumericUpDown1.Tag))
         Else
             Call Limpiar()
             Call VerificarDatos()
