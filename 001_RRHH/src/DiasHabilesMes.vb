@@ -364,6 +364,7 @@ Public Class DiasHabilesMes
 
         If cmdGrabar.Text = "&Grabar Mod." Then
             cmdGrabar.Text = "&Grabar"
+            If NumericUpDown1.Value <> 0 Then AsignarDataBindsBuscar(NumericUpDown1.Value, NumericUpDown2.Value)
         Else
             Limpiar()
             VerificarDatos()
