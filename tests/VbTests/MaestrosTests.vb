@@ -111,6 +111,28 @@ Public Class MaestrosTests
     End Sub
 
     <Fact>
+    Public Sub ZonaModificadaYCanceladaNoGuardaLoQueSeEscribio()
+        Dim f As Zona = Abrir(Of Zona)("Maestros", "Zona")
+        f.cmdNuevo.PerformClick()
+        f.TextBox1.Text = "Z24"
+        f.TextBox2.Text = "ZONA VEINTICUATRO"
+        f.TextBox3.Tag = 1
+        f.cmdGrabar.PerformClick()
+        Buscar("ZONA VEINTICUATRO")
+        f.cmdBuscar.PerformClick()
+        f.cmdModificar.PerformClick()
+        f.TextBox2.Text = "ZONA SIN GUARDAR"
+        f.cmdCancelar.PerformClick()
+        Assert.Equal("ZONA VEINTICUATRO", f.TextBox2.Text)
+        f.cmdModificar.PerformClick()
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro Modificado", MDI.lblMensaje.Text)
+        Assert.Equal("ZONA VEINTICUATRO", CStr(Ejecutar("SELECT RTRIM(DESZONA) FROM ZONA WHERE NUMZONA = 'Z24'")))
+        f.Close()
+        Ejecutar("DELETE FROM ZONA WHERE NUMZONA = 'Z24'")
+    End Sub
+
+    <Fact>
     Public Sub SucursalEligeLaZonaGuardadaEnZonaYLaMuestraAlVolver()
         Dim z As Zona = Abrir(Of Zona)("Maestros", "Zona")
         z.cmdNuevo.PerformClick()
