@@ -131,6 +131,18 @@ Public Class LegajosTests
     End Sub
 
     <Fact>
+    Public Sub NomenclaturaPorDiaModificadaSeAuditaConElDocumentoDeSuEmpleado()
+        Empleado(9022, "NOMENCLA MOD", #1/2/2024#, 3000000)
+        Dim horario As New SentNomenclaturaPorDia.NomenclaturaPorDia
+        Assert.True(horario.Insertar(9022, "11/03/2024", 1, 1, "1", 1, 1, "VAC"))
+        Dim fila As Long = CLng(Ejecutar("SELECT CODNOMENCLATURADIA FROM NOMENCLATURAPORDIA WHERE CODEMPLEADO = 9022"))
+        ' As the screen does, the row is modified by its own key, not by the employee's code.
+        Assert.True(horario.Modificar(fila, "12/03/2024", 1, 1, "1", 1, 1, "PER"))
+        Assert.StartsWith("EMPLEADO 9022 ", CStr(Ejecutar("SELECT NUMCODIGO FROM AUDITORIATABLAS WHERE TABLA = 'NOMENCLATURAPORDIA' AND MODIFICAR = 1 AND DESCRIPCION LIKE '%12/03/2024%'")))
+        Ejecutar("DELETE FROM NOMENCLATURAPORDIA WHERE CODEMPLEADO = 9022")
+    End Sub
+
+    <Fact>
     Public Sub ActualizaSalarioPasaLosEmpleadosAlTipoNuevo()
         Ejecutar("INSERT INTO TIPOSALARIO(CODTIPOSALARIO, NUMTIPOSALARIO, DESTIPOSALARIO, IMPORTE, CODEMPRESA) VALUES (9001, 'T9A', 'TIPO NUEVE A', 1000000, 1)")
         Ejecutar("INSERT INTO TIPOSALARIO(CODTIPOSALARIO, NUMTIPOSALARIO, DESTIPOSALARIO, IMPORTE, CODEMPRESA) VALUES (9002, 'T9B', 'TIPO NUEVE B', 2500000, 1)")
