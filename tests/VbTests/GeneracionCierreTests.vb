@@ -89,6 +89,25 @@ Public Class GeneracionCierreTests
     End Sub
 
     <Fact>
+    Public Sub ElSalarioDelQueEntraAlIpsEnElMesSeCuentaDesdeEsaFecha()
+        PrepararEmpleados()
+        ' In since 01/01/2022, in IPS since 16/09/2022: September pays its last 15 days.
+        Empleado(11010, "CARLA", New Date(2022, 1, 1), 3000000D)
+        Ejecutar("UPDATE EMPLEADO SET CODDEPARTAMENTO = 11, CODDIVISION = 11, FECHAINGRESOIPS = '16/09/2022' WHERE CODEMPLEADO = 11010")
+        Dim f As GeneracionProcesoCierre = Abrir(Of GeneracionProcesoCierre)("Generación", "Proceso Cierre")
+        f.Fecha1.Text = "01/09/2022"
+        f.Fecha2.Text = "30/09/2022"
+        f.TextBox3.Text = "11010"
+        f.TextBox4.Text = "11010"
+        Responder(DialogResult.Yes)
+        f.cmdprocesar.Focus()
+        f.cmdprocesar.PerformClick()
+        Assert.Equal("El Proceso de Generación ha terminado", MDI.lblMensaje.Text)
+        f.Close()
+        Assert.Equal(1500000D, CDec(Ejecutar("SELECT IMPORTEMOV FROM PROCESOCIERRE WHERE CODEMPLEADO = 11010 AND CODTIPOMOV = @p0 AND FECHADESDE = '01/09/2022'", SUELDO)))
+    End Sub
+
+    <Fact>
     Public Sub SinFechaOSinEmpleadosDaSuMensaje()
         PrepararEmpleados()
         Dim f As GeneracionProcesoCierre = Abrir(Of GeneracionProcesoCierre)("Generación", "Proceso Cierre")
