@@ -225,18 +225,17 @@ Partial Public Class Generacion
 
             ' Cursor over employees in this closing whose SUMARESTA = 1 total minus SUMARESTA = 0
             ' total is below zero; all their rows in the closing are deleted. For example, 1,000
-            ' minus 1,200 gives -200 and the employee is removed. If an employee has no rows of
-            ' one kind, that SUM is NULL, the difference is NULL and the employee is kept.
+            ' minus 1,200 gives -200 and the employee is removed. A sum with no rows counts as zero.
             sqlInsertar = " DECLARE @CODEMPLEADO NUMERIC(25), @CODCIERRE NUMERIC(25) " & _
 " SET @CODCIERRE  = " & valor & " " & _
 " DECLARE CURSOR_CIERRE CURSOR STATIC FOR " & _
 " SELECT P.CODEMPLEADO FROM PROCESOCIERRE P WHERE P.CODCIERRE =@CODCIERRE " & _
 " GROUP BY P.CODEMPLEADO " & _
 " HAVING " & _
-" ((SELECT SUM(PP.IMPORTEMOV) FROM PROCESOCIERRE PP " & _
+" ((SELECT ISNULL(SUM(PP.IMPORTEMOV),0) FROM PROCESOCIERRE PP " & _
 " WHERE PP.CODEMPLEADO = P.CODEMPLEADO " & _
 " AND PP.CODCIERRE = @CODCIERRE AND PP.SUMARESTA = 1) " & _
-" - (SELECT SUM(PP.IMPORTEMOV) FROM PROCESOCIERRE PP " & _
+" - (SELECT ISNULL(SUM(PP.IMPORTEMOV),0) FROM PROCESOCIERRE PP " & _
 " WHERE PP.CODEMPLEADO = P.CODEMPLEADO " & _
 " AND PP.CODCIERRE = @CODCIERRE AND PP.SUMARESTA = 0)) <0 " & _
 " ORDER BY P.CODEMPLEADO " & _
