@@ -50,7 +50,7 @@ Partial Public Class Generacion
             Throw
         Finally
             ' cmd is shared by the class, so its parameters are cleared on every exit.
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             cmd.Parameters.Clear()
 
 
@@ -140,7 +140,7 @@ Partial Public Class Generacion
         Catch ex As Exception
             Throw
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             cmd.Parameters.Clear()
 
 
