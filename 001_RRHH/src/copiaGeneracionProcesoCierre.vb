@@ -146,6 +146,7 @@ Public Class copiaGeneracionProcesoCierre
 
     End Sub
     Private Sub MonedaPredeterminada()
+        monedaOk = False
         Try
             Dim TablaM As New DataTable                           'TABLA    ' CAMPOS A CARGAR   ' DESCRIPCION     'WHERE'  'CONDICION' ORDER
             TablaM = funcion.Predeterminado("CODMONEDA", "NUMMONEDA", "DESMONEDA", "MONEDA", EmpCodigo, "PRIORIDAD").Tables("Table")
@@ -153,12 +154,15 @@ Public Class copiaGeneracionProcesoCierre
                 'SI EL DATATABLE TIENE FILAS ENTONCES SELECCIONA
                 codmoneda = TablaM.Rows(0)("CODMONEDA")
                 Call DecimalMoneda()
+                monedaOk = True
                 Call MonedaCotizacion()
             Else
                 'MENSAJE DE ERROR SI LA CONSULTA NO TRAJO RESULTADOS
                 Call mensaje("No existe una moneda predeterminada", Nothing)
             End If
         Catch err As Exception
+            monedaOk = False
+            Call mensaje(err.Message, Nothing)
         Finally
 
         End Try
@@ -184,6 +188,8 @@ Public Class copiaGeneracionProcesoCierre
                 Call mensaje("No existe una cotización cargada para la fecha " & Fecha1.Text & "", Nothing)
             End If
         Catch ex As Exception
+            monedaOk = False
+            Call mensaje(ex.Message, Nothing)
         Finally
             TablaM2.Dispose()
         End Try
@@ -193,12 +199,15 @@ Public Class copiaGeneracionProcesoCierre
     Dim codmoneda As Long
     Dim cotizacion1 As String
     Dim cotizacion2 As String
+    Dim monedaOk As Boolean
     Private Sub cmdprocesar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdprocesar.Click
         Dim CanDRealesMes As String
         Dim f1 As DateTime
+        If validaciones() = False Then Exit Sub
         f1 = Fecha2.FechaCadena
 
         Call MonedaPredeterminada()
+        If Not monedaOk Then Exit Sub
 
         CanDRealesMes = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = MONTH('" + Fecha2.FechaCadena + "') AND ANUAL", CStr(f1.Year), EmpCodigo)
         If CanDRealesMes = "" Or CanDRealesMes = "0" Then
