@@ -10,6 +10,7 @@ Public Class copiaGeneracionProcesoCierreREIWIN
     Dim codmoneda As Long
     Dim cotizacion1 As String
     Dim cotizacion2 As String
+    Dim monedaOk As Boolean
     Dim color1, color2 As String
     Dim condiciones, condi, condi2, condi3, condicionAfectada As String
 
@@ -28,7 +29,7 @@ Public Class copiaGeneracionProcesoCierreREIWIN
     ''' Refresh repaints the gradient with the new color.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) _
-  Handles BottomRightColor.ColorChanged
+  Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
 
         Me.Refresh()
         color1 = TopLeftColor.Color.Name.ToString
@@ -188,12 +189,13 @@ Public Class copiaGeneracionProcesoCierreREIWIN
     End Sub
 
     ''' <summary>
-    ''' Loads the default currency, then its decimals and rates. Any exception is swallowed, so
-    ''' codmoneda, canDecimales and the rates keep their previous values, or their defaults on the
-    ''' first run.
+    ''' Loads the default currency, then its decimals and rates. Any exception is shown and clears
+    ''' monedaOk, so cmdprocesar_Click does not go on with codmoneda, canDecimales and the rates at
+    ''' their previous values.
     ''' </summary>
     Private Sub MonedaPredeterminada()
 
+        monedaOk = True
         Try
             Dim dtMonedap As New DataTable
             dtMonedap = funcion.Predeterminado("CODMONEDA", "NUMMONEDA", "DESMONEDA", "MONEDA", EmpCodigo, "PRIORIDAD").Tables("Table")
@@ -204,8 +206,9 @@ Public Class copiaGeneracionProcesoCierreREIWIN
             Else
                 mensaje("No existe una moneda predeterminada")
             End If
-        Catch
-
+        Catch ex As Exception
+            monedaOk = False
+            mensaje(ex.Message)
         Finally
         End Try
 
@@ -235,9 +238,10 @@ Public Class copiaGeneracionProcesoCierreREIWIN
             If dtCotizacion.Rows.Count <> 0 Then
                 cotizacion1 = CDec(dtCotizacion.Rows(0).Item("COTIZACION1VENTA"))
                 cotizacion2 = CDec(dtCotizacion.Rows(0).Item("COTIZACION2VENTA"))
-            Else : mensaje("No existe una cotización cargada para la fecha " & Me.Fecha1.Text & "")
+            Else : mensaje("No existe una cotización cargada para la fecha " & Me.Fecha2.Text & "")
             End If
         Catch ex As Exception
+            Throw
         Finally
             dtCotizacion.Dispose()
 
@@ -251,6 +255,7 @@ Public Class copiaGeneracionProcesoCierreREIWIN
         ' The currency, decimals and rates are loaded before validation, and the rate lookup uses
         ' Fecha2 as it stands at that moment.
         MonedaPredeterminada()
+        If Not monedaOk Then Exit Sub
 
         If validaciones() Then
             ArmarCondicion()
@@ -730,16 +735,19 @@ Public Class copiaGeneracionProcesoCierreREIWIN
     ''' loop.
     ''' </summary>
     Private Sub CheckBox5_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox5.CheckedChanged
+        If Not Me.CheckBox5.Checked Then Exit Sub
         Me.CheckBox1.Checked = False
         Me.CheckBox2.Checked = False
     End Sub
 
     Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox1.CheckedChanged
+        If Not Me.CheckBox1.Checked Then Exit Sub
         Me.CheckBox2.Checked = False
         Me.CheckBox5.Checked = False
     End Sub
 
     Private Sub CheckBox2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox2.CheckedChanged
+        If Not Me.CheckBox2.Checked Then Exit Sub
         Me.CheckBox1.Checked = False
         Me.CheckBox5.Checked = False
     End Sub
