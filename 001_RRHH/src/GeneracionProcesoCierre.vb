@@ -14,7 +14,7 @@ Public Class GeneracionProcesoCierre
     Dim condiciones As String
     Dim condi As String
 
-    Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles BottomRightColor.ColorChanged
+    Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Refresh()
         color1 = Me.TopLeftColor.Color.Name.ToString
         color2 = Me.BottomRightColor.Color.Name.ToString
@@ -180,7 +180,7 @@ Public Class GeneracionProcesoCierre
                 cotizacion1 = CDec(dt.Rows(0).Item("COTIZACION1VENTA"))
                 cotizacion2 = CDec(dt.Rows(0).Item("COTIZACION2VENTA"))
             Else
-                Mensaje("No existe una cotización cargada para la fecha " & Me.Fecha1.Text)
+                Mensaje("No existe una cotización cargada para la fecha " & Me.Fecha2.Text)
             End If
         Catch ex As Exception
             Throw

@@ -15,7 +15,7 @@ Public Class copiaGeneracionProcesoCierre
 
 #Region " COLOR "
     Dim color1, color2 As String
-    Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BottomRightColor.ColorChanged
+    Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         'CODIGO DE EVENTO NECESARIO PARA EL COLORPICKER
         Me.Refresh()
         Me.color1 = Me.TopLeftColor.Color.Name.ToString
@@ -185,7 +185,7 @@ Public Class copiaGeneracionProcesoCierre
                 cotizacion1 = CDec(TablaM2.Rows(0)("COTIZACION1VENTA"))
                 cotizacion2 = CDec(TablaM2.Rows(0)("COTIZACION2VENTA"))
             Else
-                Call mensaje("No existe una cotización cargada para la fecha " & Fecha1.Text & "", Nothing)
+                Call mensaje("No existe una cotización cargada para la fecha " & Fecha2.Text & "", Nothing)
             End If
         Catch ex As Exception
             monedaOk = False
