@@ -218,6 +218,21 @@ Public Class PagosSueldoTests
     End Sub
 
     <Fact>
+    Public Sub ElComplementoDejaFueraAlQueSoloTieneUnDescuento()
+        Ingresar()
+        Empleados(#2/1/2014#, "NROCUENTA", 15191, "002-23-7770191-01", 2000000D, 15192, "003-23-7770192-01", 2000000D)
+        Cerrar(#2/1/2014#)
+        ' After the closing, an advance for one and extra hours for the other.
+        Movimiento(15191, ANTICIPO, #2/20/2014#, 15191, 150000D)
+        Movimiento(15192, HORASEXTRASNORMALES, #2/20/2014#, 15192, 200000D)
+        Complementar(#2/1/2014#)
+        Dim filas As String = "SELECT COUNT(*) FROM PROCESOCIERRE WHERE CODEMPLEADO = @p0 AND TIPOCIERRE = 4 AND FECHADESDE = '01/02/2014'"
+        ' The complement would pay him -150.000: he is left out of it.
+        Assert.Equal(0, CInt(Ejecutar(filas, 15191)))
+        Assert.Equal(1, CInt(Ejecutar(filas, 15192)))
+    End Sub
+
+    <Fact>
     Public Sub ComplementoItauDaElArchivoTransferYLaPlanillaConElMismoTotal()
         Ingresar()
         P.Banco(15005, "ITAU", "3001500")
