@@ -16,6 +16,11 @@ Public Class FuncionTests
     End Sub
 
     <Fact>
+    Public Sub AjusteConDosDecimalesNoSumaUnCentavoAlMedio()
+        Assert.Equal(1234.5D, f.Ajuste(1234.5D, 2))
+    End Sub
+
+    <Fact>
     Public Sub TextomesDaElNombreDelMes()
         Assert.Equal("Setiembre", f.textomes(9))
     End Sub
