@@ -21,6 +21,11 @@ Public Class FuncionTests
     End Sub
 
     <Fact>
+    Public Sub NumeroaLetrasNombraLosMillonesAunqueSuGrupoSeaCero()
+        Assert.Equal("UN MIL MILLONES DOSCIENTOS CINCUENTA MIL ", Funcion.Funcion.NumeroaLetras(1000250000D))
+    End Sub
+
+    <Fact>
     Public Sub TextomesDaElNombreDelMes()
         Assert.Equal("Setiembre", f.textomes(9))
     End Sub
