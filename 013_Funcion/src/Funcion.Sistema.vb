@@ -101,6 +101,7 @@ Partial Public Class Funcion
                 ser.Cerrar(cnn)
             End Try
         Finally
+            ser.Cerrar(cnn)
 
         End Try
     End Function
@@ -201,6 +202,7 @@ Partial Public Class Funcion
             End Try
 
         Finally
+            ser.Cerrar(cnn)
 
         End Try
     End Function

@@ -209,6 +209,7 @@ Partial Public Class Funcion
                 ser.Cerrar(cnn)
             End Try
         Finally
+            ser.Cerrar(cnn)
 
         End Try
 
@@ -235,6 +236,7 @@ Partial Public Class Funcion
                 ser.Cerrar(cnn)
             End Try
         Finally
+            ser.Cerrar(cnn)
 
         End Try
 
@@ -261,6 +263,7 @@ Partial Public Class Funcion
                 ser.Cerrar(cnn)
             End Try
         Finally
+            ser.Cerrar(cnn)
 
         End Try
 
@@ -431,6 +434,7 @@ Partial Public Class Funcion
             MsgBox(err)
 
         Finally
+            ser.Cerrar(cnn)
 
         End Try
         Descripcion_Decimal = 0
@@ -462,6 +466,7 @@ Partial Public Class Funcion
                 ser.Cerrar(cnn)
             End Try
         Finally
+            ser.Cerrar(cnn)
 
         End Try
     End Function
@@ -544,6 +549,7 @@ Partial Public Class Funcion
                 ser.Cerrar(cnn)
             End Try
         Finally
+            ser.Cerrar(cnn)
 
         End Try
     End Function

@@ -210,6 +210,7 @@ Partial Public Class Funcion
                 ser.Cerrar(cnn)
             End Try
         Finally
+            ser.Cerrar(cnn)
         End Try
     End Function
 
@@ -328,6 +329,7 @@ Partial Public Class Funcion
                 ser.Cerrar(cnn)
             End Try
         Finally
+            ser.Cerrar(cnn)
         End Try
     End Function
 
@@ -352,6 +354,7 @@ Partial Public Class Funcion
                 ser.Cerrar(cnn)
             End Try
         Finally
+            ser.Cerrar(cnn)
         End Try
     End Function
 
@@ -374,6 +377,7 @@ Partial Public Class Funcion
                 ser.Cerrar(cnn)
             End Try
         Finally
+            ser.Cerrar(cnn)
         End Try
 
     End Function
@@ -397,6 +401,7 @@ Partial Public Class Funcion
                 ser.Cerrar(cnn)
             End Try
         Finally
+            ser.Cerrar(cnn)
         End Try
 
     End Function
@@ -420,6 +425,7 @@ Partial Public Class Funcion
                 ser.Cerrar(cnn)
             End Try
         Finally
+            ser.Cerrar(cnn)
         End Try
     End Function
     Public Function ColorRed(ByVal objeto As String) As Integer

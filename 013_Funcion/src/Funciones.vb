@@ -213,6 +213,7 @@ Partial Public Class Funcion
                 ser.Cerrar(cnn)
             End Try
         Finally
+            ser.Cerrar(cnn)
         End Try
     End Function
 
@@ -248,6 +249,7 @@ Partial Public Class Funcion
             End Try
 
         Finally
+            ser.Cerrar(cnn)
 
         End Try
 
