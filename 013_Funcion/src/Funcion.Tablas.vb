@@ -106,8 +106,11 @@ Partial Public Class Funcion
                 "AND " & Nombre_Campo_Prioridad & " = 1"
         da = New SqlDataAdapter(sql, cnn)
         ds = New DataSet
-        da.Fill(ds)
-        cnn.Close()
+        Try
+            da.Fill(ds)
+        Finally
+            cnn.Close()
+        End Try
         Return ds
     End Function
 
@@ -179,9 +182,12 @@ Partial Public Class Funcion
         da = New SqlDataAdapter(sql, cnn)
         da.SelectCommand.Parameters.AddWithValue("@valor", If(variable_buscada, String.Empty))
         ds = New DataSet
-        da.Fill(ds)
-        ser.Cerrar(cnn)
-        ser.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+        Finally
+            ser.Cerrar(cnn)
+            ser.Cerrar(cnn)
+        End Try
         Return ds
     End Function
 #End Region
@@ -280,9 +286,12 @@ Partial Public Class Funcion
 
         da = New SqlDataAdapter(sql, cnn)
         ds = New DataSet
-        da.Fill(ds)
-        ser.Cerrar(cnn)
-        ser.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+        Finally
+            ser.Cerrar(cnn)
+            ser.Cerrar(cnn)
+        End Try
         Return ds
 
     End Function
@@ -331,9 +340,12 @@ Partial Public Class Funcion
         da = New SqlDataAdapter(sql, cnn)
         da.SelectCommand.Parameters.AddWithValue("@pfecha", If(fecha, String.Empty))
         ds = New DataSet
-        da.Fill(ds)
-        ser.Cerrar(cnn)
-        ser.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+        Finally
+            ser.Cerrar(cnn)
+            ser.Cerrar(cnn)
+        End Try
         Return ds
 
     End Function
