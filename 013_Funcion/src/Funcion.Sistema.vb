@@ -129,7 +129,7 @@ Partial Public Class Funcion
             cmd = New SqlCommand(sql, cnn)
             cmd.Parameters.AddWithValue("@nombre_usuario", If(nombre_usuario, ""))
             cmd.Parameters.AddWithValue("@password", If(password, ""))
-            dr = cmd.ExecuteReader
+            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
             Return dr
         Finally
 
