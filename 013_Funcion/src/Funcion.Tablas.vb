@@ -301,7 +301,7 @@ Partial Public Class Funcion
         cnn = New SqlConnection
         cnn = ser.Abrir
         If fecha = "no hay" Then
-            b = System.DateTime.Parse(Now, formato)
+            b = System.DateTime.Parse(Now.ToString(formato), formato)
             strFecha = b
             fecha = strFecha
         End If

@@ -61,7 +61,7 @@ Partial Public Class Funcion
         cnn = ser.Abrir
 
         Dim cmd As SqlClient.SqlCommand = cnn.CreateCommand
-        b = Date.Parse(Now, formato)
+        b = Date.Parse(Now.ToString(formato), formato)
         strFecha = b
 
         Dim SqlTran As SqlClient.SqlTransaction = cnn.BeginTransaction(IsolationLevel.ReadCommitted, "UpdateModulo")
