@@ -228,7 +228,7 @@ Partial Public Class Generacion
 
                     If dtProceso.Rows(p)("IMPORTEAFECTADO") < dtProceso.Rows(p)("IMPORTETOTAL") Then
                         DIFERENCIA = dtProceso.Rows(p)("IMPORTETOTAL") - dtProceso.Rows(p)("IMPORTEAFECTADO")
-                    ElseIf dtProceso.Rows(p)("IMPORTEAFECTADO") = dtProceso.Rows(p)("IMPORTETOTAL") Then
+                    Else
                         DIFERENCIA = 0
                     End If
 
