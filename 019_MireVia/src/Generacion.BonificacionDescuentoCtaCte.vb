@@ -34,7 +34,7 @@ Partial Public Class Generacion
  " SET @CANDECIMALES = " & canDecimales & " " & _
  " SET @HORASLABORALES = @PHORASLABORALES " & _
  " SET @DIASLABORALES = @PDIASLABORALES " & _
- " SET @DIASHABILES = " & DIASHABILES & " " & _
+ " SET @DIASHABILES = " & DIASHABILES.ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & _
  " SET @FECHAINICIO = '01/' + CAST(MONTH(@PFECHA) AS VARCHAR(2)) + '/' + CAST(YEAR(@PFECHA) AS VARCHAR (4)) " & _
  " SET @FECHAMOV = CAST(@PFECHA AS DATETIME) " & _
  " IF MONTH(@PFECHA) = 1 OR MONTH(@PFECHA) = 3 OR MONTH(@PFECHA) = 5 " & _
