@@ -112,22 +112,22 @@ Partial Public Class Generacion
                 If fech1 = dt.Rows(i)("FECHAMARCACION") Then
                     tipo = dt.Rows(i)("TIPO")
                     '-------------------------------------------------------
-                    horaE1 = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAAM,108),''", "HORARIO", _
+                    horaE1 = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAAM,108),''", "HORARIO", _
                                                 " CAST('" & fech1 & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, " & _
                                                 "CAST( '" & fech1 & "' AS DATETIME)) " & _
                                                 " AND CODEMPLEADO = " & empleg1 & " AND CODEMPRESA = " & codEmpresa & _
                                                 " --------", "CALTAVEL", 1))
-                    salidaau1 = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAAM,108),''", "HORARIO", _
+                    salidaau1 = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAAM,108),''", "HORARIO", _
                                                 " CAST('" & fech1 & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, " & _
                                                 "CAST( '" & fech1 & "' AS DATETIME)) " & _
                                                 " AND CODEMPLEADO = " & empleg1 & " AND CODEMPRESA = " & codEmpresa & _
                                                 " --------", "CALTAVEL", 1))
-                    horaE2 = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAPM,108),''", "HORARIO", _
+                    horaE2 = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAPM,108),''", "HORARIO", _
                                                 " CAST('" & fech1 & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, " & _
                                                 "CAST( '" & fech1 & "' AS DATETIME)) " & _
                                                " AND CODEMPLEADO = " & empleg1 & " AND CODEMPRESA = " & codEmpresa & _
                                                " --------", "CALTAVEL", 1))
-                    salidaau = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAPM,108),''", "HORARIO", _
+                    salidaau = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAPM,108),''", "HORARIO", _
                                                " CAST('" & fech1 & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, " & _
                                                "CAST( '" & fech1 & "' AS DATETIME)) " & _
                                               " AND CODEMPLEADO = " & empleg1 & " AND CODEMPRESA = " & codEmpresa & _
@@ -404,22 +404,22 @@ Partial Public Class Generacion
                 Else
                     'siguiente dia
                     If dt.Rows(i)("TIPO") = "O" Then
-                        horaE1 = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAAM,108),''", "HORARIO", _
+                        horaE1 = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAAM,108),''", "HORARIO", _
                                                 " CAST('" & fech1 & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, " & _
                                                 "CAST( '" & fech1 & "' AS DATETIME)) " & _
                                                 " AND CODEMPLEADO = " & empleg1 & " AND CODEMPRESA = " & codEmpresa & _
                                                 " --------", "CALTAVEL", 1))
-                        salidaau1 = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAAM,108),''", "HORARIO", _
+                        salidaau1 = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAAM,108),''", "HORARIO", _
                                                 " CAST('" & fech1 & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, " & _
                                                 "CAST( '" & fech1 & "' AS DATETIME)) " & _
                                                 " AND CODEMPLEADO = " & empleg1 & " AND CODEMPRESA = " & codEmpresa & _
                                                 " --------", "CALTAVEL", 1))
-                        horaE2 = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAPM,108),''", "HORARIO", _
+                        horaE2 = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAPM,108),''", "HORARIO", _
                                                 " CAST('" & fech1 & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, " & _
                                                 "CAST( '" & fech1 & "' AS DATETIME)) " & _
                                                " AND CODEMPLEADO = " & empleg1 & " AND CODEMPRESA = " & codEmpresa & _
                                                " --------", "CALTAVEL", 1))
-                        salidaau = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAPM,108),''", "HORARIO", _
+                        salidaau = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAPM,108),''", "HORARIO", _
                                                " CAST('" & fech1 & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, " & _
                                                "CAST( '" & fech1 & "' AS DATETIME)) " & _
                                               " AND CODEMPLEADO = " & empleg1 & " AND CODEMPRESA = " & codEmpresa & _
@@ -579,22 +579,22 @@ Partial Public Class Generacion
 
                         tipo = dt.Rows(i)("TIPO")
                         '-------------------------------------------------------
-                        horaE1 = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAAM,108),''", "HORARIO", _
+                        horaE1 = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAAM,108),''", "HORARIO", _
                                                 " CAST('" & fech1 & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, " & _
                                                 "CAST( '" & fech1 & "' AS DATETIME)) " & _
                                                 " AND CODEMPLEADO = " & empleg1 & " AND CODEMPRESA = " & codEmpresa & _
                                                 " --------", "CALTAVEL", 1))
-                        salidaau1 = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAAM,108),''", "HORARIO", _
+                        salidaau1 = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAAM,108),''", "HORARIO", _
                                                 " CAST('" & fech1 & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, " & _
                                                 "CAST( '" & fech1 & "' AS DATETIME)) " & _
                                                 " AND CODEMPLEADO = " & empleg1 & " AND CODEMPRESA = " & codEmpresa & _
                                                 " --------", "CALTAVEL", 1))
-                        horaE2 = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAPM,108),''", "HORARIO", _
+                        horaE2 = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAPM,108),''", "HORARIO", _
                                                 " CAST('" & fech1 & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, " & _
                                                 "CAST( '" & fech1 & "' AS DATETIME)) " & _
                                                " AND CODEMPLEADO = " & empleg1 & " AND CODEMPRESA = " & codEmpresa & _
                                                " --------", "CALTAVEL", 1))
-                        salidaau = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAPM,108),''", "HORARIO", _
+                        salidaau = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAPM,108),''", "HORARIO", _
                                                " CAST('" & fech1 & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, " & _
                                                "CAST( '" & fech1 & "' AS DATETIME)) " & _
                                               " AND CODEMPLEADO = " & empleg1 & " AND CODEMPRESA = " & codEmpresa & _
