@@ -126,13 +126,13 @@ Partial Public Class Generacion
 
                 If cFecha = dt.Rows(i).Item("FECHAMARCACION") Then
                     tipo = dt.Rows(i).Item("TIPO")
-                    entradaAM = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAAM,108),''", "HORARIO", " CAST('" & cFecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & cFecha & "' AS DATETIME)) " & _
+                    entradaAM = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAAM,108),''", "HORARIO", " CAST('" & cFecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & cFecha & "' AS DATETIME)) " & _
                                                          " AND CODEMPLEADO = " & cLegajo & " AND CODEMPRESA = " & codEmpresa & " --------", "FULANO", 1))
-                    salidaAM = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAAM,108),''", "HORARIO", " CAST('" & cFecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & cFecha & "' AS DATETIME)) " & _
+                    salidaAM = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAAM,108),''", "HORARIO", " CAST('" & cFecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & cFecha & "' AS DATETIME)) " & _
                                                         " AND CODEMPLEADO = " & cLegajo & " AND CODEMPRESA = " & codEmpresa & " --------", "FULANO", 1))
-                    entradaPM = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAPM,108),''", "HORARIO", " CAST('" & cFecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & cFecha & "' AS DATETIME)) " & _
+                    entradaPM = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAPM,108),''", "HORARIO", " CAST('" & cFecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & cFecha & "' AS DATETIME)) " & _
                                                         " AND CODEMPLEADO = " & cLegajo & " AND CODEMPRESA = " & codEmpresa & " --------", "FULANO", 1))
-                    salidapm = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAPM,108),''", "HORARIO", " CAST('" & cFecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & cFecha & "' AS DATETIME)) " & _
+                    salidapm = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAPM,108),''", "HORARIO", " CAST('" & cFecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & cFecha & "' AS DATETIME)) " & _
                                                         " AND CODEMPLEADO = " & cLegajo & " AND CODEMPRESA = " & codEmpresa & " --------", "FULANO", 1))
 
 
@@ -290,13 +290,13 @@ Partial Public Class Generacion
                     ' used. contador is not reset either, so the count carries on from the
                     ' previous day.
                     If dt.Rows(i).Item("TIPO") = "O" Then
-                        entradaAM = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAAM,108),''", "HORARIO", " CAST('" & cFecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & cFecha & "' AS DATETIME)) " & _
+                        entradaAM = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAAM,108),''", "HORARIO", " CAST('" & cFecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & cFecha & "' AS DATETIME)) " & _
                                                    " AND CODEMPLEADO = " & cLegajo & " AND CODEMPRESA = " & codEmpresa & " --------", "FULANO", 1))
-                        salidaAM = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAAM,108),''", "HORARIO", " CAST('" & cFecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & cFecha & "' AS DATETIME)) " & _
+                        salidaAM = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAAM,108),''", "HORARIO", " CAST('" & cFecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & cFecha & "' AS DATETIME)) " & _
                                                   " AND CODEMPLEADO = " & cLegajo & " AND CODEMPRESA = " & codEmpresa & " --------", "FULANO", 1))
-                        entradaPM = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAPM,108),''", "HORARIO", " CAST('" & cFecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & cFecha & "' AS DATETIME)) " & _
+                        entradaPM = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAPM,108),''", "HORARIO", " CAST('" & cFecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & cFecha & "' AS DATETIME)) " & _
                                                   " AND CODEMPLEADO = " & cLegajo & " AND CODEMPRESA = " & codEmpresa & " --------", "FULANO", 1))
-                        salidapm = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAPM,108),''", "HORARIO", " CAST('" & cFecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & cFecha & "' AS DATETIME)) " & _
+                        salidapm = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAPM,108),''", "HORARIO", " CAST('" & cFecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & cFecha & "' AS DATETIME)) " & _
                                                   " AND CODEMPLEADO = " & cLegajo & " AND CODEMPRESA = " & codEmpresa & " --------", "FULANO", 1))
                         contador = contador + 1
 
@@ -380,13 +380,13 @@ Partial Public Class Generacion
                         TotalMinutos = (HorasTotales - TotalHoras) * 100
                         TotalTerminoLaboral = (TotalHoras * 60) + TotalMinutos
                         tipo = dt.Rows(i).Item("TIPO")
-                        entradaAM = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAAM,108),''", "HORARIO", " CAST('" & cFecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & cFecha & "' AS DATETIME)) " & _
+                        entradaAM = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAAM,108),''", "HORARIO", " CAST('" & cFecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & cFecha & "' AS DATETIME)) " & _
                                                      " AND CODEMPLEADO = " & cLegajo & " AND CODEMPRESA = " & codEmpresa & " --------", "FULANO", 1))
-                        salidaAM = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAAM,108),''", "HORARIO", " CAST('" & cFecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & cFecha & "' AS DATETIME)) " & _
+                        salidaAM = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAAM,108),''", "HORARIO", " CAST('" & cFecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & cFecha & "' AS DATETIME)) " & _
                                                     " AND CODEMPLEADO = " & cLegajo & " AND CODEMPRESA = " & codEmpresa & " --------", "FULANO", 1))
-                        entradaPM = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAPM,108),''", "HORARIO", " CAST('" & cFecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & cFecha & "' AS DATETIME)) " & _
+                        entradaPM = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,ENTRADAPM,108),''", "HORARIO", " CAST('" & cFecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & cFecha & "' AS DATETIME)) " & _
                                                     " AND CODEMPLEADO = " & cLegajo & " AND CODEMPRESA = " & codEmpresa & " --------", "FULANO", 1))
-                        salidapm = CDate(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAPM,108),''", "HORARIO", " CAST('" & cFecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & cFecha & "' AS DATETIME)) " & _
+                        salidapm = HoraHorario(funcion.Descripcion_Tabla("'') AS NADA, ISNULL(CONVERT(VARCHAR,SALIDAPM,108),''", "HORARIO", " CAST('" & cFecha & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, CAST( '" & cFecha & "' AS DATETIME)) " & _
                                                     " AND CODEMPLEADO = " & cLegajo & " AND CODEMPRESA = " & codEmpresa & " --------", "FULANO", 1))
 
                         contador = contador + 1
