@@ -240,18 +240,17 @@ Partial Public Class Generacion
                             horastotales = primeramarcacion.Hour - segundamarcacion.Hour
 
 
-                            ' The gap between the second and third marks is compared with the
-                            ' scheduled break from salidaam to entradapm. Only when both its
-                            ' hours and its minutes exceed the break's is the minute excess
-                            ' taken off the day and the period. With a 12:00 to 13:00 break,
-                            ' marks at 12:00 and 14:20 take off 20 minutes.
+                            ' The gap between the second and third marks is compared in minutes
+                            ' with the scheduled break from salidaam to entradapm, and the excess
+                            ' is taken off the day and the period. With a 12:00 to 13:00 break,
+                            ' marks at 12:00 and 14:20 take off 80 minutes.
                             horasdescontar = CDate(entradapm).Hour - CDate(salidaam).Hour
                             minutosdescontar = CDate(entradapm).Minute - CDate(salidaam).Minute
 
 
-                            If minutostotales > minutosdescontar And horastotales > horasdescontar Then
-                                totalhorasy = totalhorasy - (minutostotales - minutosdescontar)
-                                totalminutosy = totalminutosy - (minutostotales - minutosdescontar)
+                            If (horastotales * 60 + minutostotales) > (horasdescontar * 60 + minutosdescontar) Then
+                                totalhorasy = totalhorasy - ((horastotales * 60 + minutostotales) - (horasdescontar * 60 + minutosdescontar))
+                                totalminutosy = totalminutosy - ((horastotales * 60 + minutostotales) - (horasdescontar * 60 + minutosdescontar))
                             End If
 
                             minutostotales = 0
