@@ -203,15 +203,14 @@ Partial Public Class Generacion
                             manyana = tabla.Rows(i)("HORAMARCACION")
                             t_min = manyana.Minute - tardem.Minute
                             t_hora = manyana.Hour - tardem.Hour
-                            ' The scheduled break runs from salidaam to entradapm. Only the
-                            ' minutes beyond it are deducted, and only when both the hour and
-                            ' minute parts of the actual break exceed the schedule. For example,
-                            ' 12:00-13:00 scheduled and 12:00-14:20 taken subtracts 20.
+                            ' The scheduled break runs from salidaam to entradapm. The minutes
+                            ' of the actual break beyond it are deducted. For example,
+                            ' 12:00-13:00 scheduled and 12:00-14:20 taken subtracts 80.
                             t_min2 = CDate(entradapm).Minute - CDate(salidaam).Minute
                             t_hora2 = CDate(entradapm).Hour - CDate(salidaam).Hour
-                            If (t_min > t_min2) And (t_hora > t_hora2) Then
-                                minutos = minutos - (t_min - t_min2)
-                                detalle = detalle - (t_min - t_min2)
+                            If (t_hora * 60 + t_min) > (t_hora2 * 60 + t_min2) Then
+                                minutos = minutos - ((t_hora * 60 + t_min) - (t_hora2 * 60 + t_min2))
+                                detalle = detalle - ((t_hora * 60 + t_min) - (t_hora2 * 60 + t_min2))
                             End If
 
                             t_min = Nothing
