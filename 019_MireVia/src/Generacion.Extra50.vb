@@ -275,9 +275,9 @@ Partial Public Class Generacion
 
                             auxHoraL2 = CDate(horaE2).Hour - CDate(salidaau1).Hour
                             auxHoraA2 = CDate(horaE2).Minute - CDate(salidaau1).Minute
-                            If diferenciaM > auxHoraA2 And diferenciaH > auxHoraL2 Then
-                                total = total - (diferenciaM - auxHoraA2)
-                                faltantes = faltantes - (diferenciaM - auxHoraA2)
+                            If (diferenciaH * 60 + diferenciaM) > (auxHoraL2 * 60 + auxHoraA2) Then
+                                total = total - ((diferenciaH * 60 + diferenciaM) - (auxHoraL2 * 60 + auxHoraA2))
+                                faltantes = faltantes - ((diferenciaH * 60 + diferenciaM) - (auxHoraL2 * 60 + auxHoraA2))
                             End If
                             diferenciaM = 0
                             auxHoraA2 = 0
