@@ -198,9 +198,9 @@ Partial Public Class Generacion
                             TotalHoras1 = 0
                             TotalMinutos1 = 0
                         ' Compares the break actually taken (dT2Hora to dT1Hora) with the
-                        ' scheduled break (salidaAM to entradaPM). Only the minute excess is taken
-                        ' back. Example: scheduled 12:00-13:00 and taken 12:00-14:20 gives 2 > 1
-                        ' and 20 > 0, so 20 minutes are subtracted.
+                        ' scheduled break (salidaAM to entradaPM), in minutes, and takes back the
+                        ' excess. Example: scheduled 12:00-13:00 and taken 12:00-14:20 gives 140 >
+                        ' 60, so 80 minutes are subtracted.
                         Case 3
                             dT1Hora = dt.Rows(i).Item("HORAMARCACION")
                             TotalMinutos1 = dT1Hora.Minute - dT2Hora.Minute
@@ -208,9 +208,9 @@ Partial Public Class Generacion
                             TotalHoras2 = CDate(entradaPM).Hour - CDate(salidaAM).Hour
                             TotalMinutos2 = CDate(entradaPM).Minute - CDate(salidaAM).Minute
 
-                            If TotalMinutos1 > TotalMinutos2 And TotalHoras1 > TotalHoras2 Then
-                                TotalResiduos = TotalResiduos - (TotalMinutos1 - TotalMinutos2)
-                                TotalLibre = TotalLibre - (TotalMinutos1 - TotalMinutos2)
+                            If (TotalHoras1 * 60 + TotalMinutos1) > (TotalHoras2 * 60 + TotalMinutos2) Then
+                                TotalResiduos = TotalResiduos - ((TotalHoras1 * 60 + TotalMinutos1) - (TotalHoras2 * 60 + TotalMinutos2))
+                                TotalLibre = TotalLibre - ((TotalHoras1 * 60 + TotalMinutos1) - (TotalHoras2 * 60 + TotalMinutos2))
                             End If
 
                             TotalMinutos1 = 0
