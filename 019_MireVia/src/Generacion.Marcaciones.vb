@@ -418,8 +418,8 @@ Partial Public Class Generacion
                             totalhorasextras = totalhorasextras + totalhorasextrasymultiplo + totalhorasextrasyresto
                         End If
 
-                        totalhorasexplusy = totalhorasexplusy - totalhorasexplusy
                         totalminutosexplusy = totalminutosexplusy - totalhorasexplusy
+                        totalhorasexplusy = totalhorasexplusy - totalhorasexplusy
 
                     Else
                         ' Weekday overtime is the time worked beyond HORASDIARIAS, read as
@@ -438,6 +438,7 @@ Partial Public Class Generacion
                     ' that day's first mark.
                     cont = 0
                     totalhorasy = 0
+                    totalhorasexplusy = 0
 
                     horaslaboralestotal = Tabla.Rows(indice)("HORASDIARIAS")
                     fecha = Tabla.Rows(indice)("FECHAMARCACION")
