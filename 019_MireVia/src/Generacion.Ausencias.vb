@@ -348,10 +348,10 @@ Partial Public Class Generacion
 
                                 TotalHoras1 = dT2Hora.Hour - dT1Hora.Hour
                                 TotalMinutos1 = dT2Hora.Minute - dT1Hora.Minute
-                                ' The sign of the hour difference is dropped, so an exit whose
-                                ' hour is earlier than the entry's still adds time.
+                                ' A negative hour difference is wrapped by 24 hours, because an
+                                ' exit after midnight is earlier on the clock than the entry.
                                 If TotalHoras1 < 0 Then
-                                    TotalHoras1 = TotalHoras1 * -1
+                                    TotalHoras1 = TotalHoras1 + 24
                                 End If
                                 If TotalHoras1 >= 1 Then
                                     TotalHoras1 = TotalHoras1 * 60
