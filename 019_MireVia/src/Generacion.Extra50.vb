@@ -491,7 +491,7 @@ Partial Public Class Generacion
                                 diferenciaM = tm1.Minute - tm.Minute
 
                                 If diferenciaH < 0 Then
-                                    diferenciaH = diferenciaH * -1
+                                    diferenciaH = diferenciaH + 24
                                 End If
                                 If diferenciaH >= 1 Then
                                     diferenciaH = diferenciaH * 60
