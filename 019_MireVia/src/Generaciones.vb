@@ -480,7 +480,7 @@ Partial Public Class Generacion
                                 MinutosET = HET.Hour - ET.Hour
                                 SalidaTrunca = HET.Minute - ET.Minute
 
-                                If MinutosET < 0 Then MinutosET = MinutosET * -1
+                                If MinutosET < 0 Then MinutosET = MinutosET + 24
                                 If MinutosET >= 1 Then MinutosET = MinutosET * 60
 
                                 ' Agrego los Minutos y Horas a los Totales
