@@ -241,7 +241,7 @@ Partial Public Class Generacion
             Return dr("IMPORTE")
         Catch ex As Exception
             MsgBox(ex.ToString)
-            Return 0
+            Throw
         Finally
             If dr IsNot Nothing Then dr.Close()
             cmd.Parameters.Clear()
