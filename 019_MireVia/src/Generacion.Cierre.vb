@@ -199,7 +199,7 @@ Partial Public Class Generacion
                   " /* HORAS DEL MES*/ " & vbCrLf & _
                   " @DIASHABILES * ISNULL((SELECT H.HORASLABORALES FROM HORARIO H WHERE E.CODEMPLEADO = H.CODEMPLEADO " & vbCrLf & _
                   " AND CAST( @FECHAHASTA AS DATETIME) BETWEEN H.FECHADESDE AND ISNULL(H.FECHAHASTA, CAST( @FECHAHASTA AS DATETIME)) " & vbCrLf & _
-                  " AND ISNULL(H.FECHAHASTA, CAST(@FECHAHASTA AS DATETIME)) <= CAST( @FECHAHASTA AS DATETIME) AND H.CODEMPRESA = 1) ,0) AS HORAS1, " & vbCrLf & _
+                  " AND ISNULL(H.FECHAHASTA, CAST(@FECHAHASTA AS DATETIME)) >= CAST( @FECHAHASTA AS DATETIME) AND H.CODEMPRESA = 1) ,0) AS HORAS1, " & vbCrLf & _
                  " /* HORAS DEL MES*/ " & vbCrLf & _
                   " 0 AS HORAS2, " & vbCrLf & _
                   " 0 AS CODMONEDA, " & vbCrLf & _
@@ -209,7 +209,7 @@ Partial Public Class Generacion
                   " 0 AS DESCUENTOS, " & vbCrLf & _
                   " ISNULL((SELECT H.HORASLABORALES FROM HORARIO H WHERE E.CODEMPLEADO = H.CODEMPLEADO " & vbCrLf & _
                   " AND CAST( @FECHAHASTA AS DATETIME) BETWEEN H.FECHADESDE AND ISNULL(H.FECHAHASTA, CAST( @FECHAHASTA AS DATETIME)) " & vbCrLf & _
-                  " AND ISNULL(H.FECHAHASTA, CAST(@FECHAHASTA AS DATETIME)) <= CAST( @FECHAHASTA AS DATETIME) AND H.CODEMPRESA = " & empcodigo & ") ,0) AS HORASTRABAJO, " & vbCrLf & _
+                  " AND ISNULL(H.FECHAHASTA, CAST(@FECHAHASTA AS DATETIME)) >= CAST( @FECHAHASTA AS DATETIME) AND H.CODEMPRESA = " & empcodigo & ") ,0) AS HORASTRABAJO, " & vbCrLf & _
                  " /*0 AS TOTALDESCUENTO, " & vbCrLf & _
                  " 0 AS TOTALINGRESO, */ " & vbCrLf & _
               " 1 AS SUMARESTA, " & vbCrLf & _
@@ -316,7 +316,7 @@ Partial Public Class Generacion
                   " ELSE 0 END AS DESCUENTOS, " & vbCrLf & _
                   " ISNULL((SELECT H.HORASLABORALES FROM HORARIO H WHERE E.CODEMPLEADO = H.CODEMPLEADO " & vbCrLf & _
                   " AND CAST( @FECHAHASTA AS DATETIME) BETWEEN H.FECHADESDE AND ISNULL(H.FECHAHASTA, CAST( @FECHAHASTA AS DATETIME)) " & vbCrLf & _
-                  " AND ISNULL(H.FECHAHASTA, CAST(@FECHAHASTA AS DATETIME)) <= CAST( @FECHAHASTA AS DATETIME) AND H.CODEMPRESA = " & empcodigo & ") ,0) AS HORASTRABAJO, " & vbCrLf & _
+                  " AND ISNULL(H.FECHAHASTA, CAST(@FECHAHASTA AS DATETIME)) >= CAST( @FECHAHASTA AS DATETIME) AND H.CODEMPRESA = " & empcodigo & ") ,0) AS HORASTRABAJO, " & vbCrLf & _
                   " ISNULL(MAX(T.SUMARESTA),0) AS SUMARESTA, " & vbCrLf & _
                   " 1 AS ORDEN " & vbCrLf & _
                   " FROM EMPLEADO E " & vbCrLf & _
