@@ -115,6 +115,43 @@ Public Class LegajosTests
     End Sub
 
     <Fact>
+    Public Sub DiaLibreModificadoSeAuditaConSuEmpleado()
+        Empleado(9020, "DIALIBREMOD", #1/2/2024#, 3000000)
+        Dim f As Horario1 = Abrir(Of Horario1)("Legajos", "Dias Libres")
+        f.TextBox1.Text = "9020"
+        f.TextBox1.Tag = 9020
+        f.Fecha1.Text = "11/03/2024"
+        Clic(f.volcar2)
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        ' The saved line picked again, as a click on the grid does, and moved to another day.
+        f.Fecha1.Tag = Ejecutar("SELECT CODDIASLIBRES FROM DIASLIBRES WHERE CODEMPLEADO = 9020")
+        f.Fecha1.Text = "12/03/2024"
+        Clic(f.volcar2)
+        Assert.Equal("Registro Modificado", MDI.lblMensaje.Text)
+        Assert.Equal("EMPLEADO 9020 - Dias Libres -", CStr(Ejecutar("SELECT NUMCODIGO FROM AUDITORIATABLAS WHERE TABLA = 'DIASLIBRES' AND MODIFICAR = 1 AND DESCRIPCION LIKE 'Fecha = 12/03/2024%'")))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub HorasCompensadasModificadasSeAuditanConSuEmpleado()
+        Empleado(9021, "COMPENSAMOD", #1/2/2024#, 3000000)
+        Dim f As HorasCompensadas = Abrir(Of HorasCompensadas)("Legajos", "Horas Compensadas")
+        f.TextBox1.Text = "9021"
+        f.TextBox1.Tag = 9021
+        f.Fecha1.Text = "13/03/2024"
+        f.TextBox27.Text = "01:00"
+        Clic(f.volcar2)
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        f.Fecha1.Tag = Ejecutar("SELECT CODHORACOMPENSADA FROM HORASCOMPENSADAS WHERE CODEMPLEADO = 9021")
+        f.Fecha1.Text = "14/03/2024"
+        f.TextBox27.Text = "01:30"
+        Clic(f.volcar2)
+        Assert.Equal("Registro Modificado", MDI.lblMensaje.Text)
+        Assert.Equal("EMPLEADO 9021 - HOras Compensadas -", CStr(Ejecutar("SELECT NUMCODIGO FROM AUDITORIATABLAS WHERE TABLA = 'HORASCOMPENSADAS' AND MODIFICAR = 1 AND DESCRIPCION LIKE 'Fecha = 14/03/2024%'")))
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub NomenclaturaPorDiaPideLaNomenclaturaYSeGuarda()
         Empleado(9005, "NOMENCLA", #1/2/2024#, 3000000)
         Dim f As VariablePorDia = Abrir(Of VariablePorDia)("Legajos", "Asignación de Nomenclaturas por Día")
