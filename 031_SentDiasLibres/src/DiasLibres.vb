@@ -44,7 +44,7 @@ Public Class DiasLibres
             ' The new CODDIASLIBRES is computed as MAX + 1 inside the same statement as the
             ' INSERT: with 41 as the highest existing code the row gets 42, and an empty table
             ' yields 1.
-            sql = "DECLARE @CODIGO AS NUMERIC(18) SET @CODIGO = (SELECT ISNULL(MAX(CODDIASLIBRES), 0) + 1 FROM DIASLIBRES) INSERT INTO DIASLIBRES" & _
+            sql = "DECLARE @CODIGO AS NUMERIC(18) SET @CODIGO = (SELECT ISNULL(MAX(CODDIASLIBRES), 0) + 1 FROM DIASLIBRES WITH (UPDLOCK, HOLDLOCK)) INSERT INTO DIASLIBRES" & _
                   "(CODDIASLIBRES, CODEMPLEADO, FECHADESDE, CODDEPARTAMENTO, CODDIVISION,CODSUCURSAL,CODUSUARIO,CODEMPRESA, FECGRA) VALUES" & _
                   "(@CODIGO, " & codigo & ", " & _
                     "@FECHADESDE, " & _
