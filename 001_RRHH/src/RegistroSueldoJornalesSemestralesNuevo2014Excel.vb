@@ -119,7 +119,7 @@ Partial Public Class RegistroSueldoJornalesSemestralesNuevo2014Excel
 
     Private Sub infSueldosJornalesSemestrales()
         Ver = New VerInformes
-        If funcion.Descripcion_Tabla("DECIMALES", "MONEDA", "NUMMONEDA", MONEDA1, EmpCodigo) = 0 Then canDecimales = 0 Else canDecimales = funcion.Descripcion_Tabla("DECIMALES", "MONEDA", "NUMMONEDA", MONEDA1, EmpCodigo)
+        If funcion.Descripcion_Tabla("DECIMALES", "MONEDA", "NUMMONEDA", MONEDA1, EmpCodigo) = 0 Then canDecimales = 0 Else canDecimales = CANDECIMALESIMPORTE
         InformeExcel()
     End Sub
 
