@@ -54,11 +54,11 @@ Public Class ActualizaSalario
     ''' colour names, e.g. "ActualizaSalarioColor1" = "Ivory".
     ''' </summary>
     Private Sub Configuraciones()
-        Dim directorio As Reflection.Assembly
+        Dim ensamblado As Reflection.Assembly
         Dim archivo As IO.FileInfo
         Dim ArchivoConfig As Xml.XmlDocument
-        directorio = Reflection.Assembly.GetExecutingAssembly
-        archivo = New IO.FileInfo(IO.Path.GetDirectoryName(directorio.Location) & "\ElriVo.xml")
+        ensamblado = Reflection.Assembly.GetExecutingAssembly
+        archivo = New IO.FileInfo(IO.Path.GetDirectoryName(ensamblado.Location) & "\ElriVo.xml")
         ArchivoConfig = New Xml.XmlDocument
         ArchivoConfig.Load(archivo.FullName)
 
@@ -87,11 +87,11 @@ Public Class ActualizaSalario
     ''' keys are never created, so the file must already hold them.
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim directorio As Reflection.Assembly
+        Dim ensamblado As Reflection.Assembly
         Dim archivo As IO.FileInfo
         Dim ArchivoConfig As Xml.XmlDocument
-        directorio = Reflection.Assembly.GetExecutingAssembly
-        archivo = New IO.FileInfo(IO.Path.GetDirectoryName(directorio.Location) & "\ElriVo.xml")
+        ensamblado = Reflection.Assembly.GetExecutingAssembly
+        archivo = New IO.FileInfo(IO.Path.GetDirectoryName(ensamblado.Location) & "\ElriVo.xml")
         ArchivoConfig = New Xml.XmlDocument
         ArchivoConfig.Load(archivo.FullName)
 
