@@ -84,7 +84,6 @@ Public Class ActualizaSucursal
         Dim UnArchivo As XmlDocument
 
         strRutaArchivoCompleto = ar.Location
-        strRutaUbicacion = strRutaArchivoCompleto
 
         strRutaUbicacion = System.IO.Path.GetDirectoryName(strRutaArchivoCompleto)
         ficConfiguracion = New IO.FileInfo(strRutaUbicacion & "\ElriVo.xml")
@@ -124,7 +123,6 @@ Public Class ActualizaSucursal
         Dim UnArchivo As XmlDocument
 
         strRutaArchivoCompleto = ar.Location
-        strRutaUbicacion = strRutaArchivoCompleto
 
         strRutaUbicacion = System.IO.Path.GetDirectoryName(strRutaArchivoCompleto)
         ficConfiguracion = New IO.FileInfo(strRutaUbicacion & "\ElriVo.xml")
