@@ -62,8 +62,7 @@ Public Class AnalisisClinico
         Dim CurrentAssembly As System.Reflection.Assembly = _
        System.Reflection.Assembly.GetExecutingAssembly()
         Dim strFName As String = CurrentAssembly.Location
-        Dim strPath As String = strFName
-        strPath = System.IO.Path.GetDirectoryName(strFName)
+        Dim strPath As String = System.IO.Path.GetDirectoryName(strFName)
         ' Settings come from ElriVo.xml in the assembly's folder. The file must have
         ' configuration/Usuario with "add" nodes carrying key and value attributes, or loading and
         ' lookups throw.
@@ -108,8 +107,7 @@ Public Class AnalisisClinico
 
         Dim CurrentAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim strFName As String = CurrentAssembly.Location
-        Dim strPath As String = strFName
-        strPath = System.IO.Path.GetDirectoryName(strFName)
+        Dim strPath As String = System.IO.Path.GetDirectoryName(strFName)
         Dim fi As New IO.FileInfo(strPath & "\ElriVo.xml")
         Dim DocXML As New Xml.XmlDocument
         DocXML.XmlResolver = Nothing
