@@ -69,7 +69,6 @@ Partial Public Class AnticipoSalario
         Dim oAssem As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim strFullPathAndName As String = oAssem.Location
         Dim strPathOnly As String
-        strPathOnly = strFullPathAndName
         strPathOnly = System.IO.Path.GetDirectoryName(strFullPathAndName)
 
         Dim oFileInfo As New System.IO.FileInfo(strPathOnly & "\ElriVo.xml")
@@ -103,7 +102,6 @@ Partial Public Class AnticipoSalario
         Dim oAssem As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim strFullPathAndName As String = oAssem.Location
         Dim strPathOnly As String
-        strPathOnly = strFullPathAndName
         strPathOnly = System.IO.Path.GetDirectoryName(strFullPathAndName)
 
         Dim oFileInfo As New System.IO.FileInfo(strPathOnly & "\ElriVo.xml")
