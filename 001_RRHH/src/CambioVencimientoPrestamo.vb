@@ -64,7 +64,6 @@ Public Class CambioVencimientoPrestamo
         Dim Mensamblado, RutaAlternativa As String
         Aensamblado = System.Reflection.Assembly.GetExecutingAssembly
         Mensamblado = Aensamblado.Location
-        RutaAlternativa = Mensamblado
         RutaAlternativa = System.IO.Path.GetDirectoryName(Mensamblado)
         'cargar el archivo
         Dim fi As New System.IO.FileInfo(RutaAlternativa & "\ElriVo.xml")
@@ -107,7 +106,6 @@ Public Class CambioVencimientoPrestamo
         Dim Mensamblado, RutaAlternativa As String
         Aensamblado = System.Reflection.Assembly.GetExecutingAssembly
         Mensamblado = Aensamblado.Location
-        RutaAlternativa = Mensamblado
         RutaAlternativa = System.IO.Path.GetDirectoryName(Mensamblado)
         'cargar el archivo
         Dim fi As New System.IO.FileInfo(RutaAlternativa & "\ElriVo.xml")
