@@ -69,8 +69,7 @@ Public Class CategoriaSueldo
     Private Sub Configuraciones()
         Dim Ensamblado As [Assembly] = [Assembly].GetExecutingAssembly()
         Dim rutaCompleta As String = Ensamblado.Location
-        Dim rutaRelativa As String = rutaCompleta
-        rutaRelativa = System.IO.Path.GetDirectoryName(rutaCompleta)
+        Dim rutaRelativa As String = System.IO.Path.GetDirectoryName(rutaCompleta)
         Dim archivo As New System.IO.FileInfo(rutaRelativa & "\ElriVo.xml")
         Dim documentoXml As New System.Xml.XmlDocument()
         ' No external resources referenced by the document are fetched while loading.
@@ -118,8 +117,7 @@ Public Class CategoriaSueldo
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim Ensamblado As [Assembly] = [Assembly].GetExecutingAssembly()
         Dim rutaCompleta As String = Ensamblado.Location
-        Dim rutaRelativa As String = rutaCompleta
-        rutaRelativa = System.IO.Path.GetDirectoryName(rutaCompleta)
+        Dim rutaRelativa As String = System.IO.Path.GetDirectoryName(rutaCompleta)
         Dim archivo As New System.IO.FileInfo(rutaRelativa & "\ElriVo.xml")
         Dim documentoXml As New System.Xml.XmlDocument()
         documentoXml.XmlResolver = Nothing
