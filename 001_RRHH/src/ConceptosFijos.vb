@@ -76,7 +76,6 @@ Public Class ConceptosFijos
         ' Asignamos valores
         Ensamblado = System.Reflection.Assembly.GetExecutingAssembly
         Aplicacion = Ensamblado.Location
-        NombreApp = Aplicacion
         NombreApp = System.IO.Path.GetDirectoryName(Aplicacion)
         Dim archivo As New System.IO.FileInfo(NombreApp & "\ElriVo.xml")
 
@@ -114,7 +113,6 @@ Public Class ConceptosFijos
         ' Asignamos valores
         Ensamblado = System.Reflection.Assembly.GetExecutingAssembly
         Aplicacion = Ensamblado.Location
-        NombreApp = Aplicacion
         NombreApp = System.IO.Path.GetDirectoryName(Aplicacion)
         Dim archivo As New System.IO.FileInfo(NombreApp & "\ElriVo.xml")
 
