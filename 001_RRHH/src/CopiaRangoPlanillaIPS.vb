@@ -74,7 +74,6 @@ Public Class CopiaRangoPlanillaIPS
         Dim Cadena1, rutaAyudante As String
 
         Cadena1 = Ayudante.Location
-        rutaAyudante = Cadena1
         rutaAyudante = System.IO.Path.GetDirectoryName(Cadena1)
 
         Dim informacion As New System.IO.FileInfo(rutaAyudante + "\ElriVo.xml")
@@ -117,7 +116,6 @@ Public Class CopiaRangoPlanillaIPS
         Dim Cadena1, rutaAyudante As String
 
         Cadena1 = Ayudante.Location
-        rutaAyudante = Cadena1
         rutaAyudante = System.IO.Path.GetDirectoryName(Cadena1)
 
         Dim informacion As New System.IO.FileInfo(rutaAyudante + "\ElriVo.xml")
