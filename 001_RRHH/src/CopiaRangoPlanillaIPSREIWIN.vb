@@ -69,8 +69,7 @@ Public Class CopiaRangoPlanillaIPSREIWIN
         Dim NewXmlnode As Xml.XmlNode
         Dim Asem As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim strAssemblyLocation As String = Asem.Location
-        Dim strCurrentDirectory As String = strAssemblyLocation
-        strCurrentDirectory = System.IO.Path.GetDirectoryName(strAssemblyLocation)
+        Dim strCurrentDirectory As String = System.IO.Path.GetDirectoryName(strAssemblyLocation)
         Dim archAsem As New IO.FileInfo(strCurrentDirectory & "\ElriVo.xml")
         Dim NewProcessXmlDocument As New Xml.XmlDocument()
         NewProcessXmlDocument.Load(archAsem.FullName)
@@ -103,8 +102,7 @@ Public Class CopiaRangoPlanillaIPSREIWIN
         Dim NewXmlnode As Xml.XmlNode
         Dim Asem As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim strAssemblyLocation As String = Asem.Location
-        Dim strCurrentDirectory As String = strAssemblyLocation
-        strCurrentDirectory = System.IO.Path.GetDirectoryName(strAssemblyLocation)
+        Dim strCurrentDirectory As String = System.IO.Path.GetDirectoryName(strAssemblyLocation)
         Dim archAsem As New IO.FileInfo(strCurrentDirectory & "\ElriVo.xml")
 
         Dim NewProcessXmlDocument As New Xml.XmlDocument()
