@@ -52,8 +52,7 @@ Public Class CuotaSocial
     Dim Ruta As String
     Ensamblado = System.Reflection.Assembly.GetExecutingAssembly()
     Ruta = Ensamblado.Location
-    Dim Directorio As String = Ruta
-    Directorio = IO.Path.GetDirectoryName(Ruta)
+    Dim Directorio As String = IO.Path.GetDirectoryName(Ruta)
     ArchivoConfiguracion = New IO.FileInfo(Directorio & "\ElriVo.xml")
     Documento.Load(ArchivoConfiguracion.FullName)
     For Each Nodo In Documento("configuration")("Usuario")
@@ -88,8 +87,7 @@ Public Class CuotaSocial
     Dim Ruta As String
     Ensamblado = System.Reflection.Assembly.GetExecutingAssembly()
     Ruta = Ensamblado.Location
-    Dim Directorio As String = Ruta
-    Directorio = IO.Path.GetDirectoryName(Ruta)
+    Dim Directorio As String = IO.Path.GetDirectoryName(Ruta)
     ArchivoConfiguracion = New IO.FileInfo(Directorio & "\ElriVo.xml")
     Documento.Load(ArchivoConfiguracion.FullName)
     For Each Nodo In Documento("configuration")("Usuario")
