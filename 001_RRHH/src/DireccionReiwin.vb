@@ -280,8 +280,7 @@ Public Class DireccionReiwin
         Dim objReader As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
 
         Dim strPathApp2 As String = objReader.Location
-        Dim sPath As String = strPathApp2
-        sPath = System.IO.Path.GetDirectoryName(strPathApp2)
+        Dim sPath As String = System.IO.Path.GetDirectoryName(strPathApp2)
 
         ' The settings file is always read from the folder of the executing assembly.
         Dim customSettingsFile As New System.IO.FileInfo(sPath + "\ElriVo.xml")
@@ -316,8 +315,7 @@ Public Class DireccionReiwin
         Dim objReader As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
 
         Dim strPathApp2 As String = objReader.Location
-        Dim sPath As String = strPathApp2
-        sPath = System.IO.Path.GetDirectoryName(strPathApp2)
+        Dim sPath As String = System.IO.Path.GetDirectoryName(strPathApp2)
 
         Dim customSettingsFile As New System.IO.FileInfo(sPath + "\ElriVo.xml")
 
@@ -357,8 +355,7 @@ Public Class DireccionReiwin
         Dim objReader As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
 
         Dim strPathApp2 As String = objReader.Location
-        Dim sPath As String = strPathApp2
-        sPath = System.IO.Path.GetDirectoryName(strPathApp2)
+        Dim sPath As String = System.IO.Path.GetDirectoryName(strPathApp2)
 
         Dim customSettingsFile As New System.IO.FileInfo(sPath + "\ElriVo.xml")
 
@@ -401,8 +398,7 @@ Public Class DireccionReiwin
         Dim objReader As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
 
         Dim strPathApp2 As String = objReader.Location
-        Dim sPath As String = strPathApp2
-        sPath = System.IO.Path.GetDirectoryName(strPathApp2)
+        Dim sPath As String = System.IO.Path.GetDirectoryName(strPathApp2)
 
         Dim customSettingsFile As New System.IO.FileInfo(sPath + "\ElriVo.xml")
 
@@ -447,8 +443,7 @@ Public Class DireccionReiwin
                     Dim objReader As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
 
                     Dim strPathApp2 As String = objReader.Location
-                    Dim sPath As String = strPathApp2
-                    sPath = System.IO.Path.GetDirectoryName(strPathApp2)
+                    Dim sPath As String = System.IO.Path.GetDirectoryName(strPathApp2)
 
                     Dim customSettingsFile As New System.IO.FileInfo(sPath + "\ElriVo.xml")
 
