@@ -92,8 +92,7 @@ Public Class EscalaVacaciones
         ''Carga configuraciones de los Usuarios
         Dim assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim path = assembly.Location
-        Dim foldername = path
-        foldername = System.IO.Path.GetDirectoryName(path)
+        Dim foldername = System.IO.Path.GetDirectoryName(path)
         Dim file As System.IO.FileInfo = New System.IO.FileInfo(foldername & "\ElriVo.xml")
         Dim xml As System.Xml.XmlDocument = New System.Xml.XmlDocument
         xml.Load(file.FullName)
@@ -127,8 +126,7 @@ Public Class EscalaVacaciones
         ''Guardamos las configuraciones de los usuarios
         Dim assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim path = assembly.Location
-        Dim foldername = path
-        foldername = System.IO.Path.GetDirectoryName(path)
+        Dim foldername = System.IO.Path.GetDirectoryName(path)
         Dim file As System.IO.FileInfo = New System.IO.FileInfo(foldername & "\ElriVo.xml")
         Dim xml As System.Xml.XmlDocument = New System.Xml.XmlDocument
         xml.Load(file.FullName)
