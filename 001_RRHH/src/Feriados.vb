@@ -70,8 +70,7 @@ Public Class Feriados
     Private Sub Configuraciones()
         Dim asm As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
         Dim directorio As String = asm.Location
-        Dim strDirectorio As String = directorio
-        strDirectorio = System.IO.Path.GetDirectoryName(directorio)
+        Dim strDirectorio As String = System.IO.Path.GetDirectoryName(directorio)
         Dim archivo As New IO.FileInfo(strDirectorio + "\ElriVo.xml")
         Dim xmlDoc As New System.Xml.XmlDocument
 
@@ -108,8 +107,7 @@ Public Class Feriados
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim asm As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
         Dim directorio As String = asm.Location
-        Dim strDirectorio As String = directorio
-        strDirectorio = System.IO.Path.GetDirectoryName(directorio)
+        Dim strDirectorio As String = System.IO.Path.GetDirectoryName(directorio)
         Dim archivo As New IO.FileInfo(strDirectorio + "\ElriVo.xml")
         Dim xmlDoc As New System.Xml.XmlDocument
 
