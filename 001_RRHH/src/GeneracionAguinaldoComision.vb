@@ -59,8 +59,7 @@ Public Class GeneracionAguinaldoComision
         Dim AssemblyObject As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
         Dim fiArchivo As IO.FileInfo
         Dim strPath As String = AssemblyObject.Location
-        Dim strPath2 As String = strPath
-        strPath2 = IO.Path.GetDirectoryName(strPath)
+        Dim strPath2 As String = IO.Path.GetDirectoryName(strPath)
         fiArchivo = New IO.FileInfo(strPath2 & "\ElriVo.xml")
         Dim osXMLdocument As XmlDocument = New XmlDocument
         osXMLdocument.Load(fiArchivo.FullName)
@@ -92,8 +91,7 @@ Public Class GeneracionAguinaldoComision
         Dim AssemblyObject As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
         Dim fiArchivo As IO.FileInfo
         Dim strPath As String = AssemblyObject.Location
-        Dim strPath2 As String = strPath
-        strPath2 = IO.Path.GetDirectoryName(strPath)
+        Dim strPath2 As String = IO.Path.GetDirectoryName(strPath)
         fiArchivo = New IO.FileInfo(strPath2 & "\ElriVo.xml")
         Dim osXMLdocument As XmlDocument = New XmlDocument
         osXMLdocument.Load(fiArchivo.FullName)
