@@ -64,7 +64,6 @@ Public Class GeneracionCtaCteProveedores
         DirectorioActual = [Assembly].GetExecutingAssembly
         PathAplicacion = DirectorioActual.Location
 
-        sPath = PathAplicacion
         sPath = System.IO.Path.GetDirectoryName(PathAplicacion)
 
         'Obtiene la Configuracion del Formularios
@@ -100,7 +99,6 @@ Public Class GeneracionCtaCteProveedores
         DirectorioActual = [Assembly].GetExecutingAssembly
         PathAplicacion = DirectorioActual.Location
 
-        sPath = PathAplicacion
         sPath = System.IO.Path.GetDirectoryName(PathAplicacion)
 
         'Obtiene la Configuracion del Formularios
