@@ -69,8 +69,7 @@ Public Class GeneracionDescuentoCtaCte2
 
         Dim ArchivoGlobal As Assembly = Assembly.GetExecutingAssembly()
         Dim rutaGlobal As String = ArchivoGlobal.Location
-        Dim dirName2 As String = rutaGlobal
-        dirName2 = Path.GetDirectoryName(rutaGlobal)
+        Dim dirName2 As String = Path.GetDirectoryName(rutaGlobal)
         Dim fileinfosAppSettings As New FileInfo(dirName2 & "\ElriVo.xml")
         Dim xmlAppSettings As New XmlDocument()
         xmlAppSettings.Load(fileinfosAppSettings.FullName)
@@ -105,8 +104,7 @@ Public Class GeneracionDescuentoCtaCte2
 
         Dim ArchivoGlobal As Assembly = Assembly.GetExecutingAssembly()
         Dim rutaGlobal As String = ArchivoGlobal.Location
-        Dim dirName2 As String = rutaGlobal
-        dirName2 = Path.GetDirectoryName(rutaGlobal)
+        Dim dirName2 As String = Path.GetDirectoryName(rutaGlobal)
         Dim fileinfosAppSettings As New FileInfo(dirName2 & "\ElriVo.xml")
         Dim xmlAppSettings As New XmlDocument()
         xmlAppSettings.Load(fileinfosAppSettings.FullName)
