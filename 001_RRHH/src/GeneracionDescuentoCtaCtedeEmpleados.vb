@@ -79,9 +79,8 @@ Public Class GeneracionDescuentoCtaCtedeEmpleados
 
         obj = System.Reflection.Assembly.GetExecutingAssembly
         file = obj.Location
-        Dim directorio As String = file
 
-        directorio = System.IO.Path.GetDirectoryName(file)
+        Dim directorio As String = System.IO.Path.GetDirectoryName(file)
         ' The file must exist next to the assembly. Load throws otherwise, and that happens inside
         ' the form's Load.
         Archivo = New System.IO.FileInfo(directorio & "\ElriVo.xml")
@@ -133,9 +132,8 @@ Public Class GeneracionDescuentoCtaCtedeEmpleados
 
         obj = System.Reflection.Assembly.GetExecutingAssembly
         file = obj.Location
-        Dim directorio As String = file
 
-        directorio = System.IO.Path.GetDirectoryName(file)
+        Dim directorio As String = System.IO.Path.GetDirectoryName(file)
         Archivo = New System.IO.FileInfo(directorio & "\ElriVo.xml")
         ArchivoElriVo = New System.Xml.XmlDocument
         ArchivoElriVo.XmlResolver = Nothing
