@@ -65,8 +65,7 @@ Public Class GeneracionMovimientosFijos
 
         Dim archivo As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
         Dim rutaCompleta As String = archivo.Location
-        Dim path As String = rutaCompleta
-        path = IO.Path.GetDirectoryName(rutaCompleta)
+        Dim path As String = IO.Path.GetDirectoryName(rutaCompleta)
         Dim informacionArchivo As FileInfo = New FileInfo(path + "\ElriVo.xml")
         Dim documento As XmlDocument = New XmlDocument
         documento.XmlResolver = Nothing
@@ -112,8 +111,7 @@ Public Class GeneracionMovimientosFijos
 
         Dim archivo As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
         Dim rutaCompleta As String = archivo.Location
-        Dim path As String = rutaCompleta
-        path = IO.Path.GetDirectoryName(rutaCompleta)
+        Dim path As String = IO.Path.GetDirectoryName(rutaCompleta)
         Dim informacionArchivo As FileInfo = New FileInfo(path + "\ElriVo.xml")
         Dim documento As XmlDocument = New XmlDocument
         documento.XmlResolver = Nothing
