@@ -64,8 +64,7 @@ Public Class GeneracionMovimientosFijos1
       Ensamblado = _
        System.Reflection.Assembly.GetExecutingAssembly()
       Dim Ensamdato As String = Ensamblado.Location
-      Dim Dato As String = Ensamdato
-      Dato = Path.GetDirectoryName(Ensamdato)
+      Dim Dato As String = Path.GetDirectoryName(Ensamdato)
       ' Settings live in ElriVo.xml beside the executing assembly, as add key/value nodes under
       ' configuration/Usuario. The key equal to the form name holds "1" for maximized; the keys
       ' with "Color1" and "Color2" appended hold colour names.
@@ -102,8 +101,7 @@ Public Class GeneracionMovimientosFijos1
       Ensamblado = _
        System.Reflection.Assembly.GetExecutingAssembly()
       Dim Ensamdato As String = Ensamblado.Location
-      Dim Dato As String = Ensamdato
-      Dato = Path.GetDirectoryName(Ensamdato)
+      Dim Dato As String = Path.GetDirectoryName(Ensamdato)
       Dim fileConfig As FileInfo = New FileInfo(Dato & "\ElriVo.xml")
       Dim doc As System.Xml.XmlDocument = New XmlDocument
       doc.Load(fileConfig.FullName)
