@@ -57,8 +57,7 @@ Public Class GeneracionMovimientosFijos2
     Private Sub Configuraciones()
         Dim a As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim exeName As String = a.Location
-        Dim dir As String = exeName
-        dir = Path.GetDirectoryName(exeName)
+        Dim dir As String = Path.GetDirectoryName(exeName)
         Dim file As New System.IO.FileInfo(dir & "\ElriVo.xml")
         Dim doc As New System.Xml.XmlDocument
         doc.Load(file.FullName)
@@ -94,8 +93,7 @@ Public Class GeneracionMovimientosFijos2
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Dim a As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim exeName As String = a.Location
-        Dim dir As String = exeName
-        dir = Path.GetDirectoryName(exeName)
+        Dim dir As String = Path.GetDirectoryName(exeName)
         Dim file As New System.IO.FileInfo(dir & "\ElriVo.xml")
         Dim doc As New System.Xml.XmlDocument
         doc.Load(file.FullName)
