@@ -75,8 +75,7 @@ Public Class GeneracionMovimientosFijosVital
         'Obtengo el nombre de mi aplicación
         Dim sa As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim PathAplicacion As String = sa.Location
-        Dim PathTrabajo As String = PathAplicacion
-        PathTrabajo = System.IO.Path.GetDirectoryName(PathAplicacion)
+        Dim PathTrabajo As String = System.IO.Path.GetDirectoryName(PathAplicacion)
         Dim ConfigFile As New System.IO.FileInfo(PathTrabajo & "\ElriVo.xml")
         Dim Doc As New Xml.XmlDocument
         Doc.Load(ConfigFile.FullName)
@@ -105,8 +104,7 @@ Public Class GeneracionMovimientosFijosVital
         'Obtengo el nombre de mi aplicación
         Dim sa As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim PathAplicacion As String = sa.Location
-        Dim PathTrabajo As String = PathAplicacion
-        PathTrabajo = System.IO.Path.GetDirectoryName(PathAplicacion)
+        Dim PathTrabajo As String = System.IO.Path.GetDirectoryName(PathAplicacion)
 
         'Change to the directory that contains the application binaries.
         Dim ConfigFile As New System.IO.FileInfo(PathTrabajo & "\ElriVo.xml")
