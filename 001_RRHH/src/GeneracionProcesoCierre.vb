@@ -41,7 +41,6 @@ Public Class GeneracionProcesoCierre
 
         _asm = System.Reflection.Assembly.GetExecutingAssembly
         _AsmPath = _asm.Location()
-        _Tmp = _AsmPath
         _Tmp = System.IO.Path.GetDirectoryName(_AsmPath)
         _DirInfo = New IO.FileInfo(_Tmp & "\ElriVo.xml")
 
@@ -76,7 +75,6 @@ Public Class GeneracionProcesoCierre
 
         _asm = System.Reflection.Assembly.GetExecutingAssembly
         _AsmPath = _asm.Location()
-        _Tmp = _AsmPath
         _Tmp = System.IO.Path.GetDirectoryName(_AsmPath)
         _DirInfo = New IO.FileInfo(_Tmp & "\ElriVo.xml")
 
