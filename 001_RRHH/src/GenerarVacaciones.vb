@@ -63,8 +63,7 @@ Public Class GenerarVacaciones
 
         Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim s As String = myAssembly.Location
-        Dim directorio As String = s
-        directorio = System.IO.Path.GetDirectoryName(s)
+        Dim directorio As String = System.IO.Path.GetDirectoryName(s)
 
         Dim configFile As New System.IO.FileInfo(directorio + "\ElriVo.xml")
         Dim config As New System.Xml.XmlDocument
@@ -99,8 +98,7 @@ Public Class GenerarVacaciones
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim s As String = myAssembly.Location
-        Dim directorio As String = s
-        directorio = System.IO.Path.GetDirectoryName(s)
+        Dim directorio As String = System.IO.Path.GetDirectoryName(s)
 
         Dim configFile As New System.IO.FileInfo(directorio + "\ElriVo.xml")
 
