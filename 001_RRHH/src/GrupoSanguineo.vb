@@ -56,7 +56,6 @@ Public Class GrupoSanguineo
         xmlconfigname = Asm.Location
 
         Dim str As String
-        str = xmlconfigname
         str = System.IO.Path.GetDirectoryName(xmlconfigname)
 
 
@@ -107,7 +106,6 @@ Public Class GrupoSanguineo
         xmlconfigname = Asm.Location
 
         Dim str As String
-        str = xmlconfigname
         str = System.IO.Path.GetDirectoryName(xmlconfigname)
 
         xmlconfigDir = New System.IO.FileInfo(str + "\ElriVo.xml")
