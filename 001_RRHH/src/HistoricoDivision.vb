@@ -78,7 +78,6 @@ Public Class HistoricoDivision
         Dim Elemento As Xml.XmlNode
         ensamblador = Reflection.Assembly.GetExecutingAssembly()
         Localizacion = ensamblador.Location
-        Directorio = Localizacion
         Directorio = System.IO.Path.GetDirectoryName(Localizacion)
         infoPrograma = New FileInfo(Directorio & "\" & "ElriVo.xml")
         Config.Load(infoPrograma.FullName)
@@ -104,7 +103,6 @@ Public Class HistoricoDivision
         Dim Elemento As Xml.XmlNode
         ensamblador = Reflection.Assembly.GetExecutingAssembly()
         Localizacion = ensamblador.Location
-        Directorio = Localizacion
         Directorio = System.IO.Path.GetDirectoryName(Localizacion)
         infoPrograma = New FileInfo(Directorio & "\" & "ElriVo.xml")
         Config.Load(infoPrograma.FullName)
