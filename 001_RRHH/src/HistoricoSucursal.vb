@@ -74,8 +74,7 @@ Public Class HistoricoSucursal
     Private Sub Configuraciones()
         Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim sPath As String = myAssembly.Location
-        Dim ExeName As String = sPath
-        ExeName = Path.GetDirectoryName(sPath)
+        Dim ExeName As String = Path.GetDirectoryName(sPath)
         Dim Fichero As New FileInfo(ExeName & "\ElriVo.xml")
 
         Dim xmlCfg As New XmlDocument()
@@ -100,8 +99,7 @@ Public Class HistoricoSucursal
     Private Sub _Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles MyBase.Closing
         Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim sPath As String = myAssembly.Location
-        Dim ExeName As String = sPath
-        ExeName = Path.GetDirectoryName(sPath)
+        Dim ExeName As String = Path.GetDirectoryName(sPath)
         Dim Fichero As New FileInfo(ExeName & "\ElriVo.xml")
 
         Dim xmlCfg As New XmlDocument()
