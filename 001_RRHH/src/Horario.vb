@@ -57,8 +57,7 @@ Public Class Horario
     Private Sub Configuraciones()
         Dim objeto As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim RutaDll As String = objeto.Location
-        Dim folder As String = RutaDll
-        folder = System.IO.Path.GetDirectoryName(RutaDll)
+        Dim folder As String = System.IO.Path.GetDirectoryName(RutaDll)
         Dim file As New System.IO.FileInfo(folder & "\" & "ElriVo.xml")
         Dim xDoc As New System.Xml.XmlDocument
         xDoc.Load(file.FullName)
@@ -87,8 +86,7 @@ Public Class Horario
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim objeto As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim RutaDll As String = objeto.Location
-        Dim folder As String = RutaDll
-        folder = System.IO.Path.GetDirectoryName(RutaDll)
+        Dim folder As String = System.IO.Path.GetDirectoryName(RutaDll)
         Dim file As New System.IO.FileInfo(folder & "\" & "ElriVo.xml")
         Dim xDoc As New System.Xml.XmlDocument
         xDoc.Load(file.FullName)
