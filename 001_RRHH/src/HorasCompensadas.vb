@@ -94,8 +94,7 @@ Public Class HorasCompensadas
     Private Sub Configuraciones()
         Dim asem As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim ruta As String = asem.Location
-        Dim ruta1 As String = ruta
-        ruta1 = System.IO.Path.GetDirectoryName(ruta)
+        Dim ruta1 As String = System.IO.Path.GetDirectoryName(ruta)
         Dim f As New IO.FileInfo(ruta1 & "\ElriVo.xml")
         Dim xmld As System.Xml.XmlDocument = New System.Xml.XmlDocument()
         ' With no resolver, external references in the file are not fetched while loading.
@@ -129,8 +128,7 @@ Public Class HorasCompensadas
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim asem As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim ruta As String = asem.Location
-        Dim ruta1 As String = ruta
-        ruta1 = System.IO.Path.GetDirectoryName(ruta)
+        Dim ruta1 As String = System.IO.Path.GetDirectoryName(ruta)
         Dim f As New IO.FileInfo(ruta1 & "\ElriVo.xml")
         Dim xmld As System.Xml.XmlDocument = New System.Xml.XmlDocument()
         xmld.XmlResolver = Nothing
