@@ -52,8 +52,7 @@ Public Class ImportarMovimientos
         'Recupero los valores predeterminados de cores y tamaño del formulario
         Dim assem As [Assembly] = [Assembly].GetExecutingAssembly
         Dim AsmName = assem.Location
-        Dim Ruta = AsmName
-        Ruta = System.IO.Path.GetDirectoryName(AsmName)
+        Dim Ruta = System.IO.Path.GetDirectoryName(AsmName)
         Dim archivo As New System.IO.FileInfo(Ruta & "\ElriVo.xml")
         Dim xmldoc As New Xml.XmlDocument
 
@@ -81,8 +80,7 @@ Public Class ImportarMovimientos
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Dim assem As [Assembly] = [Assembly].GetExecutingAssembly
         Dim AsmName = assem.Location
-        Dim Ruta = AsmName
-        Ruta = System.IO.Path.GetDirectoryName(AsmName)
+        Dim Ruta = System.IO.Path.GetDirectoryName(AsmName)
         Dim archivo As New System.IO.FileInfo(Ruta & "\ElriVo.xml")
         Dim xmldoc As New Xml.XmlDocument
 
