@@ -54,8 +54,7 @@ Public Class InformeCierre
 
         Dim path = Ass.Location
 
-        Dim asd = path
-        asd = System.IO.Path.GetDirectoryName(path)
+        Dim asd = System.IO.Path.GetDirectoryName(path)
 
         miInfo = New IO.FileInfo(asd & "\" & "ElriVo.xml")
         Dim cargar As New Xml.XmlDocument
@@ -111,8 +110,7 @@ Public Class InformeCierre
         Ass = Reflection.Assembly.GetExecutingAssembly
         Dim path = Ass.Location
 
-        Dim asd = path
-        asd = System.IO.Path.GetDirectoryName(path)
+        Dim asd = System.IO.Path.GetDirectoryName(path)
 
         miInfo = New System.IO.FileInfo(asd & "\" & "ElriVo.xml")
 
