@@ -48,8 +48,7 @@ Public Class DiasHabilesMes
         Dim objXmlDocument As New System.Xml.XmlDocument 'Objeto que representa un documento XML
         Dim asmCurrentAssem As [Assembly] = [Assembly].GetExecutingAssembly() 'Buscar en ensamblado actual
         Dim strAssemblyLocation As String = asmCurrentAssem.Location 'Obtener la localización del ensamblado actual
-        Dim Directorio As String = strAssemblyLocation 'Declarar una variable que almacenará el Directorio del Archivo XML
-        Directorio = IO.Path.GetDirectoryName(strAssemblyLocation) 'Almacenar la ruta donde se encuentra el ejecutable dentro de nuestra variable Directorio
+        Dim Directorio As String = IO.Path.GetDirectoryName(strAssemblyLocation) 'Almacenar la ruta donde se encuentra el ejecutable dentro de nuestra variable Directorio
         Dim objFileInfo As New System.IO.FileInfo(Directorio + "\ElriVo.xml") 'Ruta de búsqueda del archivo
         objXmlDocument.Load(objFileInfo.FullName) 'Cargar el archivo
         For Each objXmlNode As System.Xml.XmlNode In objXmlDocument.Item("configuration").Item("Usuario")
@@ -78,8 +77,7 @@ Public Class DiasHabilesMes
         Dim objXmlDocument As New System.Xml.XmlDocument 'Objeto que representa un documento XML
         Dim asmCurrentAssem As [Assembly] = [Assembly].GetExecutingAssembly() 'Buscar en ensamblado actual
         Dim strAssemblyLocation As String = asmCurrentAssem.Location 'Obtener la localización del ensamblado actual
-        Dim Directorio As String = strAssemblyLocation 'Declarar una variable que almacenará el Directorio del Archivo XML
-        Directorio = IO.Path.GetDirectoryName(strAssemblyLocation) 'Almacenar la ruta donde se encuentra el ejecutable dentro de nuestra variable Directorio
+        Dim Directorio As String = IO.Path.GetDirectoryName(strAssemblyLocation) 'Almacenar la ruta donde se encuentra el ejecutable dentro de nuestra variable Directorio
         Dim objFileInfo As New System.IO.FileInfo(Directorio + "\ElriVo.xml") 'Ruta de búsqueda del archivo
         objXmlDocument.Load(objFileInfo.FullName) 'Cargar el archivo
         For Each objXmlNode As System.Xml.XmlNode In objXmlDocument.Item("configuration").Item("Usuario")
