@@ -66,16 +66,16 @@ Public Class CategoriaSalario
     ''' caught, so a missing file or a missing configuration/Usuario node makes Load fail.
     ''' </summary>
     Private Sub Configuraciones()
-        Dim I As Reflection.Assembly
+        Dim ensamblado As Reflection.Assembly
         Dim Fi As FileInfo
         Dim Dc As XmlDocument
         Dim Nombre As XmlNode
-        Dim Temp As String
+        Dim directorio As String
 
-        I = System.Reflection.Assembly.GetExecutingAssembly
-        Temp = I.Location
-        Temp = System.IO.Path.GetDirectoryName(Temp)
-        Fi = New FileInfo(Temp & "\ElriVo.xml")
+        ensamblado = System.Reflection.Assembly.GetExecutingAssembly
+        directorio = ensamblado.Location
+        directorio = System.IO.Path.GetDirectoryName(directorio)
+        Fi = New FileInfo(directorio & "\ElriVo.xml")
         Dc = New XmlDocument
         ' Stops the document from resolving external DTDs or entities while it loads.
         Dc.XmlResolver = Nothing
@@ -108,16 +108,16 @@ Public Class CategoriaSalario
     ''' are updated, so if a key is missing, that setting is not saved.
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim I As Reflection.Assembly
+        Dim ensamblado As Reflection.Assembly
         Dim Fi As FileInfo
         Dim Dc As XmlDocument
         Dim Nombre As XmlNode
-        Dim Temp As String
+        Dim directorio As String
 
-        I = System.Reflection.Assembly.GetExecutingAssembly
-        Temp = I.Location
-        Temp = System.IO.Path.GetDirectoryName(Temp)
-        Fi = New FileInfo(Temp & "\ElriVo.xml")
+        ensamblado = System.Reflection.Assembly.GetExecutingAssembly
+        directorio = ensamblado.Location
+        directorio = System.IO.Path.GetDirectoryName(directorio)
+        Fi = New FileInfo(directorio & "\ElriVo.xml")
         Dc = New XmlDocument
         Dc.XmlResolver = Nothing
         Dc.Load(Fi.FullName)
