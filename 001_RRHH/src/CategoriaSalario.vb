@@ -73,8 +73,7 @@ Public Class CategoriaSalario
         Dim directorio As String
 
         ensamblado = System.Reflection.Assembly.GetExecutingAssembly
-        directorio = ensamblado.Location
-        directorio = System.IO.Path.GetDirectoryName(directorio)
+        directorio = System.IO.Path.GetDirectoryName(ensamblado.Location)
         Fi = New FileInfo(directorio & "\ElriVo.xml")
         Dc = New XmlDocument
         ' Stops the document from resolving external DTDs or entities while it loads.
@@ -115,8 +114,7 @@ Public Class CategoriaSalario
         Dim directorio As String
 
         ensamblado = System.Reflection.Assembly.GetExecutingAssembly
-        directorio = ensamblado.Location
-        directorio = System.IO.Path.GetDirectoryName(directorio)
+        directorio = System.IO.Path.GetDirectoryName(ensamblado.Location)
         Fi = New FileInfo(directorio & "\ElriVo.xml")
         Dc = New XmlDocument
         Dc.XmlResolver = Nothing
