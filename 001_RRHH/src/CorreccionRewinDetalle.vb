@@ -69,8 +69,7 @@ Partial Public Class CorreccionRewinDetalle
         Dim xmlNode As XmlNode
         Dim DirApp As String
         Dim a As [Assembly] = [Assembly].GetExecutingAssembly()
-        DirApp = a.Location
-        DirApp = System.IO.Path.GetDirectoryName(DirApp)
+        DirApp = System.IO.Path.GetDirectoryName(a.Location)
         ' The settings file must sit next to the executing assembly, and XmlDocument.Load throws
         ' if it is missing.
         XmlFile = New FileInfo(DirApp + "\ElriVo.xml")
@@ -102,8 +101,7 @@ Partial Public Class CorreccionRewinDetalle
         Dim xmlNode As XmlNode
         Dim DirApp As String
         Dim a As [Assembly] = [Assembly].GetExecutingAssembly()
-        DirApp = a.Location
-        DirApp = System.IO.Path.GetDirectoryName(DirApp)
+        DirApp = System.IO.Path.GetDirectoryName(a.Location)
         XmlFile = New FileInfo(DirApp + "\ElriVo.xml")
         Dim doc As New XmlDocument
         doc.Load(XmlFile.FullName)
