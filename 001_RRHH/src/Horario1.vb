@@ -64,8 +64,8 @@ Public Class Horario1
     ''' form changes every key.
     ''' </summary>
     Private Sub Configuraciones()
-        Dim nombreEnsamblado As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
-        Dim rutaConfig As String = nombreEnsamblado.Location
+        Dim ensamblado As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
+        Dim rutaConfig As String = ensamblado.Location
         rutaConfig = System.IO.Path.GetDirectoryName(rutaConfig)
         Dim f As New System.IO.FileInfo(rutaConfig & "\ElriVo.xml")
         Dim doc As New System.Xml.XmlDocument
@@ -93,8 +93,8 @@ Public Class Horario1
     ''' and none are created, so a key absent from the file is never saved.
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim nombreEnsamblado As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
-        Dim rutaConfig As String = nombreEnsamblado.Location
+        Dim ensamblado As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
+        Dim rutaConfig As String = ensamblado.Location
         rutaConfig = System.IO.Path.GetDirectoryName(rutaConfig)
         Dim f As New System.IO.FileInfo(rutaConfig & "\ElriVo.xml")
         Dim doc As New System.Xml.XmlDocument
