@@ -65,8 +65,7 @@ Public Class Horario1
     ''' </summary>
     Private Sub Configuraciones()
         Dim ensamblado As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
-        Dim rutaConfig As String = ensamblado.Location
-        rutaConfig = System.IO.Path.GetDirectoryName(rutaConfig)
+        Dim rutaConfig As String = System.IO.Path.GetDirectoryName(ensamblado.Location)
         Dim f As New System.IO.FileInfo(rutaConfig & "\ElriVo.xml")
         Dim doc As New System.Xml.XmlDocument
         doc.Load(f.FullName)
@@ -94,8 +93,7 @@ Public Class Horario1
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim ensamblado As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
-        Dim rutaConfig As String = ensamblado.Location
-        rutaConfig = System.IO.Path.GetDirectoryName(rutaConfig)
+        Dim rutaConfig As String = System.IO.Path.GetDirectoryName(ensamblado.Location)
         Dim f As New System.IO.FileInfo(rutaConfig & "\ElriVo.xml")
         Dim doc As New System.Xml.XmlDocument
         doc.Load(f.FullName)
