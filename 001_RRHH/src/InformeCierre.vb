@@ -54,9 +54,9 @@ Public Class InformeCierre
 
         Dim path = Ass.Location
 
-        Dim asd = System.IO.Path.GetDirectoryName(path)
+        Dim directorio = System.IO.Path.GetDirectoryName(path)
 
-        miInfo = New IO.FileInfo(asd & "\" & "ElriVo.xml")
+        miInfo = New IO.FileInfo(directorio & "\" & "ElriVo.xml")
         Dim cargar As New Xml.XmlDocument
         ' With no resolver, no external DTD or entity is fetched while loading.
         cargar.XmlResolver = Nothing
@@ -110,9 +110,9 @@ Public Class InformeCierre
         Ass = Reflection.Assembly.GetExecutingAssembly
         Dim path = Ass.Location
 
-        Dim asd = System.IO.Path.GetDirectoryName(path)
+        Dim directorio = System.IO.Path.GetDirectoryName(path)
 
-        miInfo = New System.IO.FileInfo(asd & "\" & "ElriVo.xml")
+        miInfo = New System.IO.FileInfo(directorio & "\" & "ElriVo.xml")
 
         Dim cargar As New Xml.XmlDocument()
         cargar.XmlResolver = Nothing
