@@ -37,12 +37,12 @@ Public Class GeneracionProcesoCierre
         Dim _asm As System.Reflection.Assembly
         Dim _AsmPath As String
         Dim _DirInfo As IO.FileInfo
-        Dim _Tmp As String
+        Dim _Directorio As String
 
         _asm = System.Reflection.Assembly.GetExecutingAssembly
         _AsmPath = _asm.Location()
-        _Tmp = System.IO.Path.GetDirectoryName(_AsmPath)
-        _DirInfo = New IO.FileInfo(_Tmp & "\ElriVo.xml")
+        _Directorio = System.IO.Path.GetDirectoryName(_AsmPath)
+        _DirInfo = New IO.FileInfo(_Directorio & "\ElriVo.xml")
 
         Dim Doc As New XmlDocument
         Doc.Load(_DirInfo.FullName)
@@ -71,12 +71,12 @@ Public Class GeneracionProcesoCierre
         Dim _asm As System.Reflection.Assembly
         Dim _AsmPath As String
         Dim _DirInfo As IO.FileInfo
-        Dim _Tmp As String
+        Dim _Directorio As String
 
         _asm = System.Reflection.Assembly.GetExecutingAssembly
         _AsmPath = _asm.Location()
-        _Tmp = System.IO.Path.GetDirectoryName(_AsmPath)
-        _DirInfo = New IO.FileInfo(_Tmp & "\ElriVo.xml")
+        _Directorio = System.IO.Path.GetDirectoryName(_AsmPath)
+        _DirInfo = New IO.FileInfo(_Directorio & "\ElriVo.xml")
 
         Dim Doc As New XmlDocument
         Doc.Load(_DirInfo.FullName)
