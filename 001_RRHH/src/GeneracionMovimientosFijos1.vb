@@ -63,12 +63,12 @@ Public Class GeneracionMovimientosFijos1
       Dim Ensamblado As Assembly
       Ensamblado = _
        System.Reflection.Assembly.GetExecutingAssembly()
-      Dim Ensamdato As String = Ensamblado.Location
-      Dim Dato As String = Path.GetDirectoryName(Ensamdato)
+      Dim rutaEnsamblado As String = Ensamblado.Location
+      Dim directorio As String = Path.GetDirectoryName(rutaEnsamblado)
       ' Settings live in ElriVo.xml beside the executing assembly, as add key/value nodes under
       ' configuration/Usuario. The key equal to the form name holds "1" for maximized; the keys
       ' with "Color1" and "Color2" appended hold colour names.
-      Dim fileConfig As FileInfo = New FileInfo(Dato & "\ElriVo.xml")
+      Dim fileConfig As FileInfo = New FileInfo(directorio & "\ElriVo.xml")
       Dim doc As System.Xml.XmlDocument = New XmlDocument
       doc.Load(fileConfig.FullName)
 
@@ -100,9 +100,9 @@ Public Class GeneracionMovimientosFijos1
       Dim Ensamblado As Assembly
       Ensamblado = _
        System.Reflection.Assembly.GetExecutingAssembly()
-      Dim Ensamdato As String = Ensamblado.Location
-      Dim Dato As String = Path.GetDirectoryName(Ensamdato)
-      Dim fileConfig As FileInfo = New FileInfo(Dato & "\ElriVo.xml")
+      Dim rutaEnsamblado As String = Ensamblado.Location
+      Dim directorio As String = Path.GetDirectoryName(rutaEnsamblado)
+      Dim fileConfig As FileInfo = New FileInfo(directorio & "\ElriVo.xml")
       Dim doc As System.Xml.XmlDocument = New XmlDocument
       doc.Load(fileConfig.FullName)
 
