@@ -74,8 +74,8 @@ Public Class HistoricoSucursal
     Private Sub Configuraciones()
         Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim sPath As String = myAssembly.Location
-        Dim ExeName As String = Path.GetDirectoryName(sPath)
-        Dim Fichero As New FileInfo(ExeName & "\ElriVo.xml")
+        Dim directorio As String = Path.GetDirectoryName(sPath)
+        Dim Fichero As New FileInfo(directorio & "\ElriVo.xml")
 
         Dim xmlCfg As New XmlDocument()
         xmlCfg.Load(Fichero.FullName)
@@ -99,8 +99,8 @@ Public Class HistoricoSucursal
     Private Sub _Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles MyBase.Closing
         Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim sPath As String = myAssembly.Location
-        Dim ExeName As String = Path.GetDirectoryName(sPath)
-        Dim Fichero As New FileInfo(ExeName & "\ElriVo.xml")
+        Dim directorio As String = Path.GetDirectoryName(sPath)
+        Dim Fichero As New FileInfo(directorio & "\ElriVo.xml")
 
         Dim xmlCfg As New XmlDocument()
         xmlCfg.Load(Fichero.FullName)
