@@ -72,12 +72,12 @@ Public Class ConceptosFijos
         Dim settings As Xml.XmlNode
         Dim Ensamblado As System.Reflection.Assembly
         Dim Aplicacion As String
-        Dim NombreApp As String
+        Dim directorio As String
         ' Asignamos valores
         Ensamblado = System.Reflection.Assembly.GetExecutingAssembly
         Aplicacion = Ensamblado.Location
-        NombreApp = System.IO.Path.GetDirectoryName(Aplicacion)
-        Dim archivo As New System.IO.FileInfo(NombreApp & "\ElriVo.xml")
+        directorio = System.IO.Path.GetDirectoryName(Aplicacion)
+        Dim archivo As New System.IO.FileInfo(directorio & "\ElriVo.xml")
 
         ' Creamos el documento y cargamos el archivo
         Dim documento As New Xml.XmlDocument
@@ -109,12 +109,12 @@ Public Class ConceptosFijos
         Dim settings As Xml.XmlNode
         Dim Ensamblado As System.Reflection.Assembly
         Dim Aplicacion As String
-        Dim NombreApp As String
+        Dim directorio As String
         ' Asignamos valores
         Ensamblado = System.Reflection.Assembly.GetExecutingAssembly
         Aplicacion = Ensamblado.Location
-        NombreApp = System.IO.Path.GetDirectoryName(Aplicacion)
-        Dim archivo As New System.IO.FileInfo(NombreApp & "\ElriVo.xml")
+        directorio = System.IO.Path.GetDirectoryName(Aplicacion)
+        Dim archivo As New System.IO.FileInfo(directorio & "\ElriVo.xml")
 
 
         ' Creamos el documento y cargamos el archivo
