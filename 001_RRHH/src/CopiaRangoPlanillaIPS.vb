@@ -70,13 +70,13 @@ Public Class CopiaRangoPlanillaIPS
 
     Private Sub Configuraciones()
 
-        Dim Ayudante As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-        Dim Cadena1, rutaAyudante As String
+        Dim ensamblado As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
+        Dim rutaEnsamblado, directorio As String
 
-        Cadena1 = Ayudante.Location
-        rutaAyudante = System.IO.Path.GetDirectoryName(Cadena1)
+        rutaEnsamblado = ensamblado.Location
+        directorio = System.IO.Path.GetDirectoryName(rutaEnsamblado)
 
-        Dim informacion As New System.IO.FileInfo(rutaAyudante + "\ElriVo.xml")
+        Dim informacion As New System.IO.FileInfo(directorio + "\ElriVo.xml")
         Dim documento As New System.Xml.XmlDocument
         Dim n As System.Xml.XmlNode
 
@@ -112,13 +112,13 @@ Public Class CopiaRangoPlanillaIPS
 
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
-        Dim Ayudante As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-        Dim Cadena1, rutaAyudante As String
+        Dim ensamblado As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
+        Dim rutaEnsamblado, directorio As String
 
-        Cadena1 = Ayudante.Location
-        rutaAyudante = System.IO.Path.GetDirectoryName(Cadena1)
+        rutaEnsamblado = ensamblado.Location
+        directorio = System.IO.Path.GetDirectoryName(rutaEnsamblado)
 
-        Dim informacion As New System.IO.FileInfo(rutaAyudante + "\ElriVo.xml")
+        Dim informacion As New System.IO.FileInfo(directorio + "\ElriVo.xml")
         Dim documento As New System.Xml.XmlDocument
         Dim n As System.Xml.XmlNode
 
