@@ -60,13 +60,13 @@ Public Class CambioVencimientoPrestamo
     ''' </summary>
     Private Sub Configuraciones()
 
-        Dim Aensamblado As System.Reflection.Assembly
-        Dim Mensamblado, RutaAlternativa As String
-        Aensamblado = System.Reflection.Assembly.GetExecutingAssembly
-        Mensamblado = Aensamblado.Location
-        RutaAlternativa = System.IO.Path.GetDirectoryName(Mensamblado)
+        Dim ensamblado As System.Reflection.Assembly
+        Dim rutaEnsamblado, directorio As String
+        ensamblado = System.Reflection.Assembly.GetExecutingAssembly
+        rutaEnsamblado = ensamblado.Location
+        directorio = System.IO.Path.GetDirectoryName(rutaEnsamblado)
         'cargar el archivo
-        Dim fi As New System.IO.FileInfo(RutaAlternativa & "\ElriVo.xml")
+        Dim fi As New System.IO.FileInfo(directorio & "\ElriVo.xml")
         Dim xmlDoc As XmlDocument = New XmlDocument
         ' No external entities or DTDs are fetched while loading.
         xmlDoc.XmlResolver = Nothing
@@ -102,13 +102,13 @@ Public Class CambioVencimientoPrestamo
     ''' Only existing add entries are updated; keys missing from the file are never created.
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim Aensamblado As System.Reflection.Assembly
-        Dim Mensamblado, RutaAlternativa As String
-        Aensamblado = System.Reflection.Assembly.GetExecutingAssembly
-        Mensamblado = Aensamblado.Location
-        RutaAlternativa = System.IO.Path.GetDirectoryName(Mensamblado)
+        Dim ensamblado As System.Reflection.Assembly
+        Dim rutaEnsamblado, directorio As String
+        ensamblado = System.Reflection.Assembly.GetExecutingAssembly
+        rutaEnsamblado = ensamblado.Location
+        directorio = System.IO.Path.GetDirectoryName(rutaEnsamblado)
         'cargar el archivo
-        Dim fi As New System.IO.FileInfo(RutaAlternativa & "\ElriVo.xml")
+        Dim fi As New System.IO.FileInfo(directorio & "\ElriVo.xml")
         Dim xmlDoc As XmlDocument = New XmlDocument
         xmlDoc.XmlResolver = Nothing
 
