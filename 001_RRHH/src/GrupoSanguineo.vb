@@ -51,17 +51,17 @@ Public Class GrupoSanguineo
         Asm = System.Reflection.Assembly.GetExecutingAssembly
 
         Dim xmlconfigDir As System.IO.FileInfo
-        Dim xmlconfigname As String
+        Dim rutaEnsamblado As String
 
-        xmlconfigname = Asm.Location
+        rutaEnsamblado = Asm.Location
 
-        Dim str As String
-        str = System.IO.Path.GetDirectoryName(xmlconfigname)
+        Dim directorio As String
+        directorio = System.IO.Path.GetDirectoryName(rutaEnsamblado)
 
 
         ' The settings file sits in the folder of the running assembly. XmlDocument.Load throws if
         ' it is missing, and the form then fails to load or close.
-        xmlconfigDir = New System.IO.FileInfo(str + "\ElriVo.xml")
+        xmlconfigDir = New System.IO.FileInfo(directorio + "\ElriVo.xml")
 
         Dim xmlDoc As New XmlDocument
         xmlDoc.XmlResolver = Nothing
@@ -101,14 +101,14 @@ Public Class GrupoSanguineo
         Asm = System.Reflection.Assembly.GetExecutingAssembly
 
         Dim xmlconfigDir As System.IO.FileInfo
-        Dim xmlconfigname As String
+        Dim rutaEnsamblado As String
 
-        xmlconfigname = Asm.Location
+        rutaEnsamblado = Asm.Location
 
-        Dim str As String
-        str = System.IO.Path.GetDirectoryName(xmlconfigname)
+        Dim directorio As String
+        directorio = System.IO.Path.GetDirectoryName(rutaEnsamblado)
 
-        xmlconfigDir = New System.IO.FileInfo(str + "\ElriVo.xml")
+        xmlconfigDir = New System.IO.FileInfo(directorio + "\ElriVo.xml")
 
         Dim xmlDoc As New XmlDocument
         xmlDoc.XmlResolver = Nothing
