@@ -277,9 +277,9 @@ Public Class DireccionReiwin
     ''' the file, configuration/Usuario, or a node's key attribute is missing.
     ''' </summary>
     Private Sub Madre_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim objReader As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
+        Dim ensamblado As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
 
-        Dim strPathApp2 As String = objReader.Location
+        Dim strPathApp2 As String = ensamblado.Location
         Dim sPath As String = System.IO.Path.GetDirectoryName(strPathApp2)
 
         ' The settings file is always read from the folder of the executing assembly.
@@ -312,9 +312,9 @@ Public Class DireccionReiwin
     End Sub
 
     Public Sub Configuraciones()
-        Dim objReader As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
+        Dim ensamblado As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
 
-        Dim strPathApp2 As String = objReader.Location
+        Dim strPathApp2 As String = ensamblado.Location
         Dim sPath As String = System.IO.Path.GetDirectoryName(strPathApp2)
 
         Dim customSettingsFile As New System.IO.FileInfo(sPath + "\ElriVo.xml")
@@ -352,9 +352,9 @@ Public Class DireccionReiwin
     End Function
 
     Private Sub cmdCambiar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim objReader As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
+        Dim ensamblado As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
 
-        Dim strPathApp2 As String = objReader.Location
+        Dim strPathApp2 As String = ensamblado.Location
         Dim sPath As String = System.IO.Path.GetDirectoryName(strPathApp2)
 
         Dim customSettingsFile As New System.IO.FileInfo(sPath + "\ElriVo.xml")
@@ -395,9 +395,9 @@ Public Class DireccionReiwin
     Private Function TraerDireccion() As String
         Dim Direccion As String = Nothing
         Dim Fecha As String = Nothing
-        Dim objReader As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
+        Dim ensamblado As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
 
-        Dim strPathApp2 As String = objReader.Location
+        Dim strPathApp2 As String = ensamblado.Location
         Dim sPath As String = System.IO.Path.GetDirectoryName(strPathApp2)
 
         Dim customSettingsFile As New System.IO.FileInfo(sPath + "\ElriVo.xml")
@@ -440,9 +440,9 @@ Public Class DireccionReiwin
                 ' throws.
                 Principal.REIWIN = Direccion
                 Try
-                    Dim objReader As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
+                    Dim ensamblado As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
 
-                    Dim strPathApp2 As String = objReader.Location
+                    Dim strPathApp2 As String = ensamblado.Location
                     Dim sPath As String = System.IO.Path.GetDirectoryName(strPathApp2)
 
                     Dim customSettingsFile As New System.IO.FileInfo(sPath + "\ElriVo.xml")
