@@ -56,13 +56,13 @@ Public Class GeneracionCtaCteProveedores
     End Sub
 
     Private Sub Configuraciones()
-        Dim DirectorioActual As Assembly
+        Dim ensamblado As Assembly
         Dim PathAplicacion As String
         Dim sPath As String
 
         'Obtiene el Directorio de la Aplicacion
-        DirectorioActual = [Assembly].GetExecutingAssembly
-        PathAplicacion = DirectorioActual.Location
+        ensamblado = [Assembly].GetExecutingAssembly
+        PathAplicacion = ensamblado.Location
 
         sPath = System.IO.Path.GetDirectoryName(PathAplicacion)
 
@@ -92,12 +92,12 @@ Public Class GeneracionCtaCteProveedores
     End Sub
 
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim DirectorioActual As Assembly
+        Dim ensamblado As Assembly
         Dim PathAplicacion, sPath As String
 
         'Obtiene el Directorio de la Aplicacion
-        DirectorioActual = [Assembly].GetExecutingAssembly
-        PathAplicacion = DirectorioActual.Location
+        ensamblado = [Assembly].GetExecutingAssembly
+        PathAplicacion = ensamblado.Location
 
         sPath = System.IO.Path.GetDirectoryName(PathAplicacion)
 
