@@ -503,24 +503,24 @@ Public Class AnalisisClinico
 
     Private Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress
         Dim pres As parametros
-        Dim anyVar As Short
-        anyVar = Asc(e.KeyChar)
+        Dim KeyAscii As Short
+        KeyAscii = Asc(e.KeyChar)
         ' Any character missing from Principal.StringCadena becomes 0 and is swallowed. Enter (13)
         ' and "*" (42) are also tested after this filter, so they only move focus or open the
         ' lookup if StringCadena contains them.
-        If InStr(Principal.StringCadena, Chr(anyVar)) = 0 Then
-            anyVar = 0
+        If InStr(Principal.StringCadena, Chr(KeyAscii)) = 0 Then
+            KeyAscii = 0
         End If
 
         'Enter (intro)
-        If anyVar = 13 Then
+        If KeyAscii = 13 Then
 
             TextBox2.Focus()
         End If
 
 
         'asterisco
-        If anyVar = 42 Then
+        If KeyAscii = 42 Then
 
             Dim f As New BuscarCodigo
             ' The Principal.*Bus fields tell BuscarCodigo which table and columns to list. They
@@ -546,10 +546,10 @@ Public Class AnalisisClinico
                 End If
                 ' Marks the "*" as handled, so it is not typed into the box after a successful
                 ' lookup.
-                anyVar = 0
+                KeyAscii = 0
             End If
         End If
-        If anyVar = 0 Then
+        If KeyAscii = 0 Then
             e.Handled = True
         End If
 
@@ -558,17 +558,17 @@ Public Class AnalisisClinico
 
     Private Sub TextBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox2.KeyPress
         Dim pres As parametros
-        Dim anyVar As Short
-        anyVar = Asc(e.KeyChar)
-        If InStr(Principal.StringCadena, Chr(anyVar)) = 0 Then
-            anyVar = 0
+        Dim KeyAscii As Short
+        KeyAscii = Asc(e.KeyChar)
+        If InStr(Principal.StringCadena, Chr(KeyAscii)) = 0 Then
+            KeyAscii = 0
         End If
 
-        If anyVar = 13 Then
+        If KeyAscii = 13 Then
             Fecha1.Focus()
         End If
         'asterisco
-        If anyVar = 42 Then
+        If KeyAscii = 42 Then
 
             Dim f As New BuscarCodigo
             Principal.CodigoBus = "CODTIPOANALISIS"
@@ -592,11 +592,11 @@ Public Class AnalisisClinico
 
 
                 End If
-                anyVar = 0
+                KeyAscii = 0
             End If
 
         End If
-        If anyVar = 0 Then
+        If KeyAscii = 0 Then
             e.Handled = True
         End If
     End Sub
@@ -651,18 +651,18 @@ Public Class AnalisisClinico
     End Sub
 
     Private Sub TextBox3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox3.KeyPress
-        Dim anyVar As Short
+        Dim KeyAscii As Short
 
-        anyVar = Asc(e.KeyChar)
-        If InStr(Principal.StringCadena, Chr(anyVar)) = 0 Then
-            anyVar = 0
+        KeyAscii = Asc(e.KeyChar)
+        If InStr(Principal.StringCadena, Chr(KeyAscii)) = 0 Then
+            KeyAscii = 0
         End If
 
         'Enter (intro)
-        If anyVar = 13 Then
+        If KeyAscii = 13 Then
             TextBox2.Focus()
         End If
-        If anyVar = 0 Then
+        If KeyAscii = 0 Then
             e.Handled = True
         End If
 
@@ -678,24 +678,24 @@ Public Class AnalisisClinico
 
     Private Sub Fecha1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Fecha1.KeyPress
 
-        Dim anyVar As Short
+        Dim KeyAscii As Short
 
-        anyVar = Asc(e.KeyChar)
-        If InStr(Principal.StringCadena, Chr(anyVar)) = 0 Then
-            anyVar = 0
+        KeyAscii = Asc(e.KeyChar)
+        If InStr(Principal.StringCadena, Chr(KeyAscii)) = 0 Then
+            KeyAscii = 0
         End If
 
         'Enter (intro)
-        If anyVar = 13 Then
+        If KeyAscii = 13 Then
             cmdGrabar.Focus()
         End If
 
         'asterisco
-        If anyVar = 42 Then
+        If KeyAscii = 42 Then
             ' "*" in the date box shows the control's Mensaje instead of opening a lookup.
             mensaje(Fecha1.Mensaje)
         End If
-        If anyVar = 0 Then
+        If KeyAscii = 0 Then
             e.Handled = True
         End If
 
