@@ -441,12 +441,11 @@ Public Class HorasCompensadas
 
                 If Buscar_cod.DialogResult = DialogResult.OK Then
 
-                    ' This f1 is local and hides the calendar flag of the same name.
-                    Dim f1 As parametros = Buscar_cod.ResultadoBusqueda
+                    Dim resultado As parametros = Buscar_cod.ResultadoBusqueda
 
-                    TextBox1.Tag = f1.CodBuscar
-                    TextBox1.Text = funcion.Descripcion_Tabla("NUMEMPLEADO", "EMPLEADO", "CODEMPLEADO", f1.CodBuscar, EmpCodigo)
-                    Label2.Text = funcion.Descripcion_Tabla("LTRIM(APELLIDO +' '+ NOMBRE)", "EMPLEADO", "CODEMPLEADO", f1.CodBuscar, EmpCodigo)
+                    TextBox1.Tag = resultado.CodBuscar
+                    TextBox1.Text = funcion.Descripcion_Tabla("NUMEMPLEADO", "EMPLEADO", "CODEMPLEADO", resultado.CodBuscar, EmpCodigo)
+                    Label2.Text = funcion.Descripcion_Tabla("LTRIM(APELLIDO +' '+ NOMBRE)", "EMPLEADO", "CODEMPLEADO", resultado.CodBuscar, EmpCodigo)
 
                     coddivision = funcion.Descripcion_Tabla("CODDIVISION", "EMPLEADO", "CODEMPLEADO", TextBox1.Tag, EmpCodigo)
                     coddepartamento = funcion.Descripcion_Tabla("CODDEPARTAMENTO", "EMPLEADO", "CODEMPLEADO", TextBox1.Tag, EmpCodigo)
