@@ -216,8 +216,8 @@ Public Class DireccionReiwin
 
         'Metodo para fijar el font a todos los controles 
         Dim oTemp As Control
-        Dim Fshadow1 As Funcion.Funcion
-        Fshadow1 = New Funcion.Funcion()
+        Dim funciones As Funcion.Funcion
+        funciones = New Funcion.Funcion()
         Dim tamano1 As Single
         Dim tamano2 As Single
         Dim tamano3 As Single
@@ -233,19 +233,19 @@ Public Class DireccionReiwin
             AddHandler oTemp.KeyPress, AddressOf Salir
             If oTemp.GetType.Name = "TextBox" Or oTemp.GetType.Name = "RadioButton" Or oTemp.GetType.Name = "TxtConta" Or oTemp.GetType.Name = "ComboBox" Then
                 oTemp.Font = New System.Drawing.Font("Microsoft Sans Serif", tamano1, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-                oTemp.ForeColor = Color.FromArgb((Fshadow1.ColorRed(Principal.CONCOLOR1)), (Fshadow1.ColorGreen(Principal.CONCOLOR1)), (Fshadow1.ColorBlue(Principal.CONCOLOR1)))
+                oTemp.ForeColor = Color.FromArgb((funciones.ColorRed(Principal.CONCOLOR1)), (funciones.ColorGreen(Principal.CONCOLOR1)), (funciones.ColorBlue(Principal.CONCOLOR1)))
             End If
             If oTemp.GetType.Name = "Label" Or oTemp.GetType.Name = "GroupBox" Then
                 oTemp.Font = New System.Drawing.Font("Microsoft Sans Serif", tamano2, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-                oTemp.ForeColor = Color.FromArgb((Fshadow1.ColorRed(Principal.CONCOLOR2)), (Fshadow1.ColorGreen(Principal.CONCOLOR2)), (Fshadow1.ColorBlue(Principal.CONCOLOR2)))
+                oTemp.ForeColor = Color.FromArgb((funciones.ColorRed(Principal.CONCOLOR2)), (funciones.ColorGreen(Principal.CONCOLOR2)), (funciones.ColorBlue(Principal.CONCOLOR2)))
             End If
             If oTemp.GetType.Name = "CheckBox" Then
                 oTemp.Font = New System.Drawing.Font("Microsoft Sans Serif", tamano4, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-                oTemp.ForeColor = Color.FromArgb((Fshadow1.ColorRed(Principal.CONCOLOR4)), (Fshadow1.ColorGreen(Principal.CONCOLOR4)), (Fshadow1.ColorBlue(Principal.CONCOLOR4)))
+                oTemp.ForeColor = Color.FromArgb((funciones.ColorRed(Principal.CONCOLOR4)), (funciones.ColorGreen(Principal.CONCOLOR4)), (funciones.ColorBlue(Principal.CONCOLOR4)))
             End If
             If oTemp.GetType.Name = "Button" Then
                 oTemp.Font = New System.Drawing.Font("Microsoft Sans Serif", tamano3, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-                oTemp.ForeColor = Color.FromArgb((Fshadow1.ColorRed(Principal.CONCOLOR3)), (Fshadow1.ColorGreen(Principal.CONCOLOR3)), (Fshadow1.ColorBlue(Principal.CONCOLOR3)))
+                oTemp.ForeColor = Color.FromArgb((funciones.ColorRed(Principal.CONCOLOR3)), (funciones.ColorGreen(Principal.CONCOLOR3)), (funciones.ColorBlue(Principal.CONCOLOR3)))
 
             End If
         Next
