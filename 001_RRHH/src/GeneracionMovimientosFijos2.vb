@@ -274,13 +274,13 @@ Public Class GeneracionMovimientosFijos2
             If Sel = 1 Then
                 ' Employees with an exit date (E.FECHASALIDA not null) are always excluded,
                 ' whatever range was typed.
-                Dim Mdygeneracion As String = sentGenerar.OTROSCONCEPTOSFIJOS(Sel, Fecha1.Text, Fecha2.Text, UsuCodigo, EmpCodigo, codmoneda, cotizacion1, cotizacion2, condicion & " AND E.FECHASALIDA IS NULL ", 0, 0, canDecimales, condicion2, MDI.ProgressBar1)
-                Mensaje(Mdygeneracion)
+                Dim resultado As String = sentGenerar.OTROSCONCEPTOSFIJOS(Sel, Fecha1.Text, Fecha2.Text, UsuCodigo, EmpCodigo, codmoneda, cotizacion1, cotizacion2, condicion & " AND E.FECHASALIDA IS NULL ", 0, 0, canDecimales, condicion2, MDI.ProgressBar1)
+                Mensaje(resultado)
             Else
 
-                Dim Mdygeneracion As String = sentGenerar.OTROSCONCEPTOSFIJOS(Sel, Fecha1.Text, Fecha2.Text, UsuCodigo, EmpCodigo, codmoneda, cotizacion1, cotizacion2, condicion & " AND E.FECHASALIDA IS NULL ", 0, 0, canDecimales, condicion2, MDI.ProgressBar1)
+                Dim resultado As String = sentGenerar.OTROSCONCEPTOSFIJOS(Sel, Fecha1.Text, Fecha2.Text, UsuCodigo, EmpCodigo, codmoneda, cotizacion1, cotizacion2, condicion & " AND E.FECHASALIDA IS NULL ", 0, 0, canDecimales, condicion2, MDI.ProgressBar1)
 
-                Mensaje(Mdygeneracion)
+                Mensaje(resultado)
             End If
 
         End If
