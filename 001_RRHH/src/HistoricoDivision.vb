@@ -240,12 +240,12 @@ Public Class HistoricoDivision
         '~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~
     End Sub
     Private Sub cmdReporte_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles cmdReporte.MouseDown
-        Dim Variable As String
+        Dim respuesta As String
         If e.Button = MouseButtons.Right Then
-            Variable = InputBox("Ingrese el tipo de reporte" + vbCrLf + _
+            respuesta = InputBox("Ingrese el tipo de reporte" + vbCrLf + _
                               "1 De todos los Empleados" + vbCrLf + _
                               "2 Sólo de este Empleado")
-            If Variable = 2 Then
+            If respuesta = 2 Then
                 ' Typing 2 limits the report to the employee in TextBox1.Tag; any other number
                 ' reports all employees.
                 tipo = 1
