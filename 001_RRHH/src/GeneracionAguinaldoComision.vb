@@ -810,11 +810,11 @@ Public Class GeneracionAguinaldoComision
     ''' </summary>
     Private Sub cmdgenerar_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdgenerar.MouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            Dim optasal As String
-            optasal = InputBox("Ingrese el tipo de reporte" + vbNewLine + _
+            Dim respuesta As String
+            respuesta = InputBox("Ingrese el tipo de reporte" + vbNewLine + _
                                 "1 De todos los Empleados con IPS" + vbNewLine + _
                                 "2 De todos los Empleados", , )
-            If optasal = "2" Then
+            If respuesta = "2" Then
                 tipo = 1
             Else
                 tipo = 0
