@@ -63,22 +63,22 @@ Public Class GeneracionAguinaldoComision
         fiArchivo = New IO.FileInfo(strPath2 & "\ElriVo.xml")
         Dim osXMLdocument As XmlDocument = New XmlDocument
         osXMLdocument.Load(fiArchivo.FullName)
-        Dim xaAttributosPath As XmlNode
-        For Each xaAttributosPath In osXMLdocument("configuration")("Usuario")
+        Dim nodo As XmlNode
+        For Each nodo In osXMLdocument("configuration")("Usuario")
             'Obtener el valor
-            If xaAttributosPath.Name = "add" Then
-                If xaAttributosPath.Attributes.GetNamedItem("key").Value = Me.Name.ToString Then
-                    If xaAttributosPath.Attributes.GetNamedItem("value").Value = "1" Then
+            If nodo.Name = "add" Then
+                If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString Then
+                    If nodo.Attributes.GetNamedItem("value").Value = "1" Then
                         Me.WindowState = FormWindowState.Maximized
                     Else
                         Me.WindowState = FormWindowState.Normal
                     End If
                 End If
-                If xaAttributosPath.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    TopLeftColor.Color = ColorDesdeNombre(xaAttributosPath.Attributes.GetNamedItem("value").Value.ToString)
+                If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
+                    TopLeftColor.Color = ColorDesdeNombre(nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
-                If xaAttributosPath.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    BottomRightColor.Color = ColorDesdeNombre(xaAttributosPath.Attributes.GetNamedItem("value").Value.ToString)
+                If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
+                    BottomRightColor.Color = ColorDesdeNombre(nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
@@ -95,21 +95,21 @@ Public Class GeneracionAguinaldoComision
         fiArchivo = New IO.FileInfo(strPath2 & "\ElriVo.xml")
         Dim osXMLdocument As XmlDocument = New XmlDocument
         osXMLdocument.Load(fiArchivo.FullName)
-        Dim xaAttributosPath As XmlNode
-        For Each xaAttributosPath In osXMLdocument("configuration")("Usuario")
-            If xaAttributosPath.Name = "add" Then
-                If xaAttributosPath.Attributes.GetNamedItem("key").Value = Me.Name.ToString Then
+        Dim nodo As XmlNode
+        For Each nodo In osXMLdocument("configuration")("Usuario")
+            If nodo.Name = "add" Then
+                If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString Then
                     If Me.WindowState = FormWindowState.Maximized Then
-                        xaAttributosPath.Attributes.GetNamedItem("value").Value = "1"
+                        nodo.Attributes.GetNamedItem("value").Value = "1"
                     Else
-                        xaAttributosPath.Attributes.GetNamedItem("value").Value = "0"
+                        nodo.Attributes.GetNamedItem("value").Value = "0"
                     End If
                 End If
-                If xaAttributosPath.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    xaAttributosPath.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
+                If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
+                    nodo.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
-                If xaAttributosPath.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    xaAttributosPath.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
+                If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
+                    nodo.Attributes.GetNamedItem("value").Value = Me.BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
