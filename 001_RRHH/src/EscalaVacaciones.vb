@@ -157,9 +157,9 @@ Public Class EscalaVacaciones
 #Region " Declaraciones Generales "
 
     Private Sub Salir(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        Dim a As Short
-        a = Asc(e.KeyChar)
-        If a = Windows.Forms.Keys.Escape Then
+        Dim KeyAscii As Short
+        KeyAscii = Asc(e.KeyChar)
+        If KeyAscii = Windows.Forms.Keys.Escape Then
             Me.Close()
         End If
     End Sub
@@ -537,44 +537,44 @@ Public Class EscalaVacaciones
     End Sub
 
     Private Sub NumericUpDown1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles NumericUpDown1.KeyPress
-        Dim a As Short
-        a = Asc(e.KeyChar)
+        Dim KeyAscii As Short
+        KeyAscii = Asc(e.KeyChar)
         ' StringCadena is the set of accepted characters. Any key not in it is swallowed. Enter
         ' moves focus to the next field only if StringCadena contains it.
-        If InStr(StringCadena, Chr(a)) = 0 Then
-            a = 0
+        If InStr(StringCadena, Chr(KeyAscii)) = 0 Then
+            KeyAscii = 0
         Else
-            If a = 13 Then
+            If KeyAscii = 13 Then
                 NumericUpDown2.Focus()
             End If
         End If
 
-        If a = 0 Then
+        If KeyAscii = 0 Then
             e.Handled = True
         End If
     End Sub
     Private Sub NumericUpDown2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles NumericUpDown2.KeyPress
-        Dim a As Short
-        a = Asc(e.KeyChar)
-        If InStr(StringCadena, Chr(a)) = 0 Then
-            a = 0
+        Dim KeyAscii As Short
+        KeyAscii = Asc(e.KeyChar)
+        If InStr(StringCadena, Chr(KeyAscii)) = 0 Then
+            KeyAscii = 0
         Else
-            If a = 13 Then
+            If KeyAscii = 13 Then
                 NumericUpDown3.Focus()
             End If
         End If
 
-        If a = 0 Then
+        If KeyAscii = 0 Then
             e.Handled = True
         End If
     End Sub
     Private Sub NumericUpDown3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles NumericUpDown3.KeyPress
-        Dim a As Short
-        a = Asc(e.KeyChar)
-        If InStr(StringCadena, Chr(a)) = 0 Then
-            a = 0
+        Dim KeyAscii As Short
+        KeyAscii = Asc(e.KeyChar)
+        If InStr(StringCadena, Chr(KeyAscii)) = 0 Then
+            KeyAscii = 0
         Else
-            If a = 13 Then
+            If KeyAscii = 13 Then
                 ' After the last field, Enter goes to Grabar while editing, or to Nuevo while
                 ' browsing.
                 If cmdGrabar.Enabled = True Then
@@ -585,7 +585,7 @@ Public Class EscalaVacaciones
             End If
         End If
 
-        If a = 0 Then
+        If KeyAscii = 0 Then
             e.Handled = True
         End If
     End Sub
