@@ -737,7 +737,7 @@ Public Class CargaVacaciones
             Exit Sub
         End If
         If Fecha3.FechaCadena <> "" And Fecha2.FechaCadena <> "" Then
-            If CType(Fecha2.FechaDate, Date) < Fecha1.FechaDate Then
+            If Fecha2.FechaDate < Fecha1.FechaDate Then
                 mensaje("La fecha debe ser mayor")
                 Fecha2.Focus()
                 Exit Sub
@@ -1133,8 +1133,8 @@ Public Class CargaVacaciones
                 ' Only one calculation per calendar year is allowed. Any grid row whose start year
                 ' matches the chosen date blocks a new one.
                 If Year(dtSalarios.Rows(i - 1).Item("FechaVigenciaDesde")) = Year(Fecha3.Text) Then
-                    mensaje("Ya existe calaculo de Vacación para el/la Empleado/a: " & CStr(TextBox1.Text) & " " & _
-                    CStr(Label2.Text) & "   para el año " & CStr(Year(Fecha3.Text)) & " ")
+                    mensaje("Ya existe calaculo de Vacación para el/la Empleado/a: " & TextBox1.Text & " " & _
+                    Label2.Text & "   para el año " & CStr(Year(Fecha3.Text)) & " ")
                     Exit Sub
                 End If
             Next
