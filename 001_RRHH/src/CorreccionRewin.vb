@@ -928,7 +928,7 @@ Public Class CorreccionRewin
         Try
 
             dg = CType(sender, DataGrid)
-            hti = CType(dg.HitTest(e.X, e.Y), DataGrid.HitTestInfo)
+            hti = dg.HitTest(e.X, e.Y)
 
             ' The previous row index is kept. A click outside the rows gives a hit-test row that
             ' CargarLine cannot read, and Linea is then restored in Catch.
