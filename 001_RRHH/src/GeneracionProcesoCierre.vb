@@ -514,7 +514,7 @@ Public Class GeneracionProcesoCierre
                 End If
 
                 If MsgBox("Esta Seguro que desea Continuar con la Reversión?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Proceso Cierre") = MsgBoxResult.Yes Then
-                    resultado = CStr(sentgenerar.Eliminarprocesocierre(Me.Fecha1.FechaCadena, Me.Fecha2.FechaCadena, Me.condiciones, Principal.EmpCodigo, CLng(proceso)))
+                    resultado = CStr(sentgenerar.Eliminarprocesocierre(Me.Fecha1.FechaCadena, Me.Fecha2.FechaCadena, Me.condiciones, Principal.EmpCodigo, proceso))
                     Mensaje(resultado)
                     Call limpiar()
                 End If
