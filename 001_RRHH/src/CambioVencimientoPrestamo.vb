@@ -190,7 +190,7 @@ Public Class CambioVencimientoPrestamo
         If funcion.Descripcion_Tabla("DECIMALES", "MONEDA", "CODMONEDA", CStr(CanDecimalesMoneda), EmpCodigo) = "0" Then
             canDecimales = 0
         Else
-            canDecimales = CInt(CANDECIMALESIMPORTE)
+            canDecimales = CANDECIMALESIMPORTE
         End If
         TxtMoneda7.TxtMonedaDecimales = CStr(canDecimales)
         TxtMoneda8.TxtMonedaDecimales = CStr(canDecimales)
