@@ -215,7 +215,7 @@ Public Class CategoriaSalario
 
         ' When the currency has no decimals, amounts use 0 decimals; otherwise they use
         ' CANDECIMALESIMPORTE. Buscar uses the same count to format amounts.
-        If CType(funcion.Descripcion_Tabla("DECIMALES", "MONEDA", "NUMMONEDA", MONEDA1, EmpCodigo), Double) = 0 Then canDecimales = 0 Else canDecimales = CInt(CANDECIMALESIMPORTE)
+        If CType(funcion.Descripcion_Tabla("DECIMALES", "MONEDA", "NUMMONEDA", MONEDA1, EmpCodigo), Double) = 0 Then canDecimales = 0 Else canDecimales = CANDECIMALESIMPORTE
         Me.TxtMoneda1.TxtMonedaDecimales = CStr(canDecimales)
         cmdNuevo.Text = "&Nuevo"
         cmdModificar.Text = "&Modificar"
