@@ -840,7 +840,7 @@ Public Class GeneracionDescuentoCtaCtedeEmpleados
         If CDbl(funcion.Descripcion_Tabla("DECIMALES", "MONEDA", "CODMONEDA", CStr(Val(TextBox8.Tag)), EmpCodigo)) = 0 Then
             canDecimales = 0
         Else
-            canDecimales = CInt(CANDECIMALESIMPORTE)
+            canDecimales = CANDECIMALESIMPORTE
         End If
     End Sub
 #End Region
