@@ -843,7 +843,7 @@ Public Class GenerarVacacionesAnticipadas
         If funcion.Descripcion_Tabla("DECIMALES", "MONEDA", "CODMONEDA", Val(TextBox8.Tag), EmpCodigo) = 0 Then
             Me.canDecimales = 0
         Else
-            Me.canDecimales = CInt(CANDECIMALESIMPORTE)
+            Me.canDecimales = CANDECIMALESIMPORTE
         End If
     End Sub
     Private Sub Fecha3_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Fecha3.TextChanged
