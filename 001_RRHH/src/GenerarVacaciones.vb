@@ -191,7 +191,7 @@ Public Class GenerarVacaciones
     End Sub
     Private Sub Texto()
 
-        sentGenerar.SUELDO = CType(CUOTA, Long)
+        sentGenerar.SUELDO = CUOTA
         Label5.Text = "Desde Empleado*"
         Label7.Text = "Hasta Empleado*"
         Label9.Text = "Fecha Movimiento Desde"
