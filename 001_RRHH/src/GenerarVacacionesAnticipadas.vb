@@ -188,7 +188,7 @@ Public Class GenerarVacacionesAnticipadas
         End If
     End Sub
     Private Sub Texto()
-        sentGenerar.SUELDO = CType(CUOTA, Long)
+        sentGenerar.SUELDO = CUOTA
 
         Label5.Text = "Desde Empleado*"
         Label7.Text = "Hasta Empleado*"
