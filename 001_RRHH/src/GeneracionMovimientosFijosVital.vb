@@ -611,10 +611,9 @@ Public Class GeneracionMovimientosFijosVital
         ' The 15th of Fecha2's month and year is built from its date value. AndAlso skips the
         ' comparison for month-end.
         If FlatComboBox3.SelectedItem = "Quincena" AndAlso Fecha2.FechaDate > New Date(Fecha2.FechaDate.Year, Fecha2.FechaDate.Month, 15) Then
-            ' Style 36 is Yes/No with a question icon. A result of 7 means No, which stops the run
-            ' and returns focus to the period.
+            ' No stops the run and returns focus to the period.
             If (MsgBox("Selecciono el periodo Quincena, la Fecha hasta es mayor al 15 del Mes " & vbCrLf & _
-                      " ¿Esta Seguro que desea Continuar con el Proceso?", 36, "Generación Movimientos")) = 7 Then
+                      " ¿Esta Seguro que desea Continuar con el Proceso?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Generación Movimientos")) = MsgBoxResult.No Then
                 FlatComboBox3.Focus()
                 Return False
 
