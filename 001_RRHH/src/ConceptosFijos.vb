@@ -768,13 +768,11 @@ Public Class ConceptosFijos
             Mensaje("Ingrese la Fecha Desde para este empleado")
             Fecha2.Focus()
         Else
-            ' This local tipo shadows the field that selects the report mode, so saving never
-            ' changes the report mode.
-            Dim tipo As Integer = 0
+            Dim tipoPeriodo As Integer = 0
             If Me.RadioButton1.Checked Then
-                tipo = 0
+                tipoPeriodo = 0
             Else
-                tipo = 1
+                tipoPeriodo = 1
             End If
             ' A Fecha2.Tag of 0 means the line is not stored yet, so it is inserted. Otherwise the
             ' record with that code is modified.
@@ -782,7 +780,7 @@ Public Class ConceptosFijos
                 If sentConceptosFijos.Insertar(TextBox1.Tag, TextBox4.Tag, _
                                                 Fecha2.FechaCadena, Fecha3.FechaCadena, _
                                                 TxtMoneda3.TxtMonedaBase, TextBox6.Text, _
-                                                FlatCheckBox1.Checked, tipo, _
+                                                FlatCheckBox1.Checked, tipoPeriodo, _
                                                 UsuCodigo, EmpCodigo) = True Then
                     Mensaje("Registro guardado correctamente")
                 Else
@@ -791,7 +789,7 @@ Public Class ConceptosFijos
                     Exit Sub
                 End If
             Else
-                If sentConceptosFijos.Modificar(Val(TextBox1.Tag), Val(Fecha2.Tag), Val(TextBox4.Tag), Fecha2.FechaCadena, Fecha3.FechaCadena, TxtMoneda3.TxtMonedaBase, TextBox6.Text, FlatCheckBox1.Checked, tipo, UsuCodigo, EmpCodigo) = True Then
+                If sentConceptosFijos.Modificar(Val(TextBox1.Tag), Val(Fecha2.Tag), Val(TextBox4.Tag), Fecha2.FechaCadena, Fecha3.FechaCadena, TxtMoneda3.TxtMonedaBase, TextBox6.Text, FlatCheckBox1.Checked, tipoPeriodo, UsuCodigo, EmpCodigo) = True Then
                     Mensaje("Registro Modificado")
                 Else
                     Mensaje("Registro No se Modifico")
