@@ -529,39 +529,39 @@ Public Class ConceptosFijos
 
     'carga de detalle 
     Private Sub CargarDetalle()
-        ' This local table shadows the field. It holds the rows read from the server, while
-        ' Me.dtDetalle is the grid table rebuilt from them.
-        Dim dtDetalle As New DataTable
-        dtDetalle = sentConceptosFijos.DsRecorrerConceptosFijos(Val(TextBox1.Tag))
+        ' dtConceptos holds the rows read from the server, while Me.dtDetalle is the grid table
+        ' rebuilt from them.
+        Dim dtConceptos As New DataTable
+        dtConceptos = sentConceptosFijos.DsRecorrerConceptosFijos(Val(TextBox1.Tag))
         AgregarNuevosConcepto()
         ' Mono's grid loses its rows when its table is refilled while bound (a single line then
         ' cannot be picked) and fails when the focus leaves it unbound: it is detached while the
         ' table is refilled (once emptied, which also drops its selection of lines that may no
         ' longer exist), and takes no focus while it has no lines.
-        dgDetalle.Enabled = dtDetalle.Rows.Count <> 0
+        dgDetalle.Enabled = dtConceptos.Rows.Count <> 0
         'limpiar 
         Me.dtDetalle.Rows.Clear()
         dgDetalle.DataSource = Nothing
         Try
-            For x = 0 To dtDetalle.Rows.Count - 1
+            For x = 0 To dtConceptos.Rows.Count - 1
                 ' Fecha2.Tag carries the record code of the line in the fields. 0 means a new
                 ' line, and AgregarDetalle relies on that to choose between insert and modify.
-                Fecha2.Tag = dtDetalle.Rows(x).Item("CODIGO")
+                Fecha2.Tag = dtConceptos.Rows(x).Item("CODIGO")
 
-                TextBox4.Tag = dtDetalle.Rows(x).Item("CODEMPLEADO")
-                TextBox4.Text = dtDetalle.Rows(x).Item("NUMEMPLEADO")
-                Label3.Text = dtDetalle.Rows(x).Item("EMPLEADO")
+                TextBox4.Tag = dtConceptos.Rows(x).Item("CODEMPLEADO")
+                TextBox4.Text = dtConceptos.Rows(x).Item("NUMEMPLEADO")
+                Label3.Text = dtConceptos.Rows(x).Item("EMPLEADO")
 
-                TxtMoneda3.TextoSQL(CDec(dtDetalle.Rows(x).Item("IMPORTE")))
+                TxtMoneda3.TextoSQL(CDec(dtConceptos.Rows(x).Item("IMPORTE")))
 
-                Fecha2.Text = dtDetalle.Rows(x).Item("FECHADESDE")
-                Fecha3.Text = dtDetalle.Rows(x).Item("FECHAHASTA")
-                TextBox6.Text = dtDetalle.Rows(x).Item("OBSERVACION")
+                Fecha2.Text = dtConceptos.Rows(x).Item("FECHADESDE")
+                Fecha3.Text = dtConceptos.Rows(x).Item("FECHAHASTA")
+                TextBox6.Text = dtConceptos.Rows(x).Item("OBSERVACION")
 
                 ' TIPOCONCEPTO is the active flag. The grid shows it as PREDETERMINADO, and Total
                 ' counts only rows where it is True.
-                FlatCheckBox1.Checked = dtDetalle.Rows(x).Item("TIPOCONCEPTO")
-                If dtDetalle.Rows(x).Item("TIPO") = 0 Then
+                FlatCheckBox1.Checked = dtConceptos.Rows(x).Item("TIPOCONCEPTO")
+                If dtConceptos.Rows(x).Item("TIPO") = 0 Then
                     RadioButton1.Checked = True
                     RadioButton2.Checked = False
                 Else
@@ -580,7 +580,7 @@ Public Class ConceptosFijos
         Catch ex As Exception
             MsgBox(ex.ToString)
         Finally
-            dtDetalle.Dispose()
+            dtConceptos.Dispose()
             Me.MakeStyleDetalle()
             ' With rows present, the grid binds and the current cell moves to the last line. With
             ' none, the grid is unbound so no empty styled table shows.
