@@ -211,9 +211,7 @@ Public Class GeneracionMovimientosFijos2
         Return valor.Replace("'", "''")
     End Function
     Private Sub cmdGenerar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdGenerar.Click
-        ' This local hides the field of the same name, so the reset in Limpiar never reaches the
-        ' filter built here.
-        Dim condicion As String = ""
+        Dim condicionEmpleados As String = ""
         Dim condicion2 As String = ""
         Dim excepciones = ""
         ' Reloads cotizacion1 and cotizacion2 for Fecha1's date before they are normalised. If no
@@ -237,21 +235,21 @@ Public Class GeneracionMovimientosFijos2
         ' bound, both empty adds no filter. Every fragment starts with "AND" because it is
         ' appended to a WHERE clause built elsewhere.
         If TextBox3.Text.Length <> 0 And TextBox4.Text.Length <> 0 Then
-            condicion = condicion & "AND E.NUMEMPLEADO >= '" & SqlTexto(TextBox3.Text) & "' AND E.NUMEMPLEADO <= '" & SqlTexto(TextBox4.Text) & "' "
+            condicionEmpleados = condicionEmpleados & "AND E.NUMEMPLEADO >= '" & SqlTexto(TextBox3.Text) & "' AND E.NUMEMPLEADO <= '" & SqlTexto(TextBox4.Text) & "' "
             excepciones = excepciones + "AND E.NUMEMPLEADO >= '" & SqlTexto(TextBox3.Text) & "' AND E.NUMEMPLEADO <= '" & SqlTexto(TextBox4.Text) & "' "
         End If
         If TextBox3.Text.Length <> 0 And TextBox4.Text.Length = 0 Then
-            condicion = condicion & "AND E.NUMEMPLEADO >= '" & SqlTexto(TextBox3.Text) & "'"
+            condicionEmpleados = condicionEmpleados & "AND E.NUMEMPLEADO >= '" & SqlTexto(TextBox3.Text) & "'"
             excepciones = excepciones + "AND E.NUMEMPLEADO >= '" & SqlTexto(TextBox3.Text) & "'"
         End If
         If TextBox3.Text.Length = 0 And TextBox4.Text.Length <> 0 Then
-            condicion = condicion & "AND E.NUMEMPLEADO <= '" & SqlTexto(TextBox4.Text) & "' "
+            condicionEmpleados = condicionEmpleados & "AND E.NUMEMPLEADO <= '" & SqlTexto(TextBox4.Text) & "' "
             excepciones = excepciones + "AND E.NUMEMPLEADO <= '" & SqlTexto(TextBox4.Text) & "' "
         End If
 
         ' One branch only: the same value is used for both bounds.
         If TextBox5.Text.Length <> 0 Then
-            condicion = condicion & "AND SS.NUMSUCURSAL >= '" & SqlTexto(TextBox5.Text) & "' AND SS.NUMSUCURSAL <= '" & SqlTexto(TextBox5.Text) & "' "
+            condicionEmpleados = condicionEmpleados & "AND SS.NUMSUCURSAL >= '" & SqlTexto(TextBox5.Text) & "' AND SS.NUMSUCURSAL <= '" & SqlTexto(TextBox5.Text) & "' "
         End If
 
         If TextBox1.Text.Length <> 0 And TextBox2.Text.Length <> 0 Then
@@ -274,11 +272,11 @@ Public Class GeneracionMovimientosFijos2
             If Sel = 1 Then
                 ' Employees with an exit date (E.FECHASALIDA not null) are always excluded,
                 ' whatever range was typed.
-                Dim resultado As String = sentGenerar.OTROSCONCEPTOSFIJOS(Sel, Fecha1.Text, Fecha2.Text, UsuCodigo, EmpCodigo, codmoneda, cotizacion1, cotizacion2, condicion & " AND E.FECHASALIDA IS NULL ", 0, 0, canDecimales, condicion2, MDI.ProgressBar1)
+                Dim resultado As String = sentGenerar.OTROSCONCEPTOSFIJOS(Sel, Fecha1.Text, Fecha2.Text, UsuCodigo, EmpCodigo, codmoneda, cotizacion1, cotizacion2, condicionEmpleados & " AND E.FECHASALIDA IS NULL ", 0, 0, canDecimales, condicion2, MDI.ProgressBar1)
                 Mensaje(resultado)
             Else
 
-                Dim resultado As String = sentGenerar.OTROSCONCEPTOSFIJOS(Sel, Fecha1.Text, Fecha2.Text, UsuCodigo, EmpCodigo, codmoneda, cotizacion1, cotizacion2, condicion & " AND E.FECHASALIDA IS NULL ", 0, 0, canDecimales, condicion2, MDI.ProgressBar1)
+                Dim resultado As String = sentGenerar.OTROSCONCEPTOSFIJOS(Sel, Fecha1.Text, Fecha2.Text, UsuCodigo, EmpCodigo, codmoneda, cotizacion1, cotizacion2, condicionEmpleados & " AND E.FECHASALIDA IS NULL ", 0, 0, canDecimales, condicion2, MDI.ProgressBar1)
 
                 Mensaje(resultado)
             End If
