@@ -656,7 +656,7 @@ Public Class InformeLiquidacionSueldoTesoreria
         If Principal.funcion.Descripcion_Tabla("DECIMALES", "MONEDA", "NUMMONEDA", Principal.MONEDA1, Principal.EmpCodigo) = 0 Then
             canDecimales = 0
         Else
-            canDecimales = CType(Principal.CANDECIMALESIMPORTE, Integer)
+            canDecimales = Principal.CANDECIMALESIMPORTE
         End If
     End Sub
 
