@@ -669,7 +669,7 @@ Public Class PAGOSALARIOITAUPRUEBA
         If CDbl(funcion.Descripcion_Tabla("DECIMALES", "MONEDA", "NUMMONEDA", MONEDA1, EmpCodigo)) = 0 Then
             canDecimales = 0                            'Carga la cantidad de decimales en la variable
         Else
-            canDecimales = CType(CANDECIMALESIMPORTE, Integer)
+            canDecimales = CANDECIMALESIMPORTE
         End If
     End Sub
 
