@@ -814,7 +814,7 @@ Public Class PlanillaPremiosAdelantos
 
         Else
 
-            canDecimales = CInt(CANDECIMALESIMPORTE)
+            canDecimales = CANDECIMALESIMPORTE
 
 
         End If
