@@ -287,7 +287,7 @@ Partial Public Class Prestamo
         If funcion.Descripcion_Tabla("DECIMALES", "MONEDA", "CODMONEDA", CStr(Val(TextBox7.Tag)), EmpCodigo) = "0" Then
             canDecimales = 0
         Else
-            canDecimales = CInt(CANDECIMALESIMPORTE)
+            canDecimales = CANDECIMALESIMPORTE
         End If
         For Each importe As TxtMoneda.TxtMoneda In New TxtMoneda.TxtMoneda() {TxtMoneda1, TxtMoneda2, TxtMoneda6, TxtMoneda8, TxtMoneda9, TxtMoneda12, TxtMoneda14, TxtMoneda15}
             importe.TxtMonedaDecimales = canDecimales
