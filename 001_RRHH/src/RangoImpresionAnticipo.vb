@@ -670,7 +670,7 @@ Public Class RangoImpresionAnticipo
 		If funcion.Descripcion_Tabla("DECIMALES", "MONEDA", "NUMMONEDA", MONEDA1, EmpCodigo) = 0 Then
 			canDecimales = 0
 		Else
-			canDecimales = CInt(CANDECIMALESIMPORTE)
+			canDecimales = CANDECIMALESIMPORTE
 		End If
 	End Sub
 
