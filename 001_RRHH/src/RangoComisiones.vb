@@ -681,7 +681,7 @@ Public Class RangoComisiones
         If CDbl(funcion.Descripcion_Tabla("DECIMALES", "MONEDA", "NUMMONEDA", MONEDA1, EmpCodigo)) = 0 Then
             canDecimales = 0
         Else
-            canDecimales = CInt(CANDECIMALESIMPORTE)
+            canDecimales = CANDECIMALESIMPORTE
         End If
     End Sub
     ''' <summary>
@@ -716,7 +716,7 @@ Public Class RangoComisiones
             HORASEXTRASNORMALES, _
             HORASEXTRASNOCTURNAS, _
             BONIFICACIONFAMILIAR, _
-            CType(CUOTA, Int64), _
+            CUOTA, _
             AGUINALDO, _
             IPS, ANTICIPO, _
             INDEMNIZACION, PREAVISO, _
