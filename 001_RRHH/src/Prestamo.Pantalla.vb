@@ -316,7 +316,7 @@ Partial Public Class Prestamo
     End Sub
     Private Sub cmdEliminar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdEliminar.Click
         If Val(TextBox1.Tag) <> 0 Then
-            If MsgBox("¿Está seguro de eliminar este préstamo?", 36, "Eliminar") = MsgBoxResult.Yes Then
+            If MsgBox("¿Está seguro de eliminar este préstamo?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Eliminar") = MsgBoxResult.Yes Then
                 If SentPrestamo.Eliminar(Val(TextBox1.Tag), TextBox1.Text, UsuCodigo, EmpCodigo) Then
                     Limpiar()
                     CargarDatos = True
