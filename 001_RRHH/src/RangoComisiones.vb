@@ -398,7 +398,7 @@ Public Class RangoComisiones
                 "", "", "")
                 If CDbl(Campo_clave_tablas) <> 0 Then
                     TextBox3.Tag = Campo_clave_tablas
-                    TextBox3.Text = CStr(Campo_clave_tablas)
+                    TextBox3.Text = Campo_clave_tablas
                     ' The label shows trimmed surname and first name joined by one space, looked
                     ' up by the chosen employee key.
                     Label6.Text = funcion.Descripcion_Tabla("RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)", "EMPLEADO", "CODEMPLEADO", CStr(Val(Campo_clave_tablas)), EmpCodigo)
@@ -423,7 +423,7 @@ Public Class RangoComisiones
                 "", "", "")
                 If CDbl(Campo_clave_tablas) <> 0 Then
                     TextBox4.Tag = Campo_clave_tablas
-                    TextBox4.Text = CStr(Campo_clave_tablas)
+                    TextBox4.Text = Campo_clave_tablas
                     Label8.Text = funcion.Descripcion_Tabla("RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)", "EMPLEADO", "CODEMPLEADO", CStr(Val(Campo_clave_tablas)), EmpCodigo)
                 End If
                 KeyAscii = 0
