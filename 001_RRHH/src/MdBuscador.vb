@@ -28,7 +28,7 @@ Module MdBuscador
         Optional ByVal opCampo4$ = "", _
         Optional ByVal opCampo4Text$ = "", _
         Optional ByVal PrimerasPalabras$ = "")
-        Dim u As New BuscadoresGrilla
+        Dim buscar As New BuscadoresGrilla
 
 
         ' Reset before the dialog opens so a cancelled search leaves every field as "0" (the
@@ -48,38 +48,38 @@ Module MdBuscador
         Principal.DescripcionBus = nombre_campo_descripcion
         Principal.NombretablaBus = nombre_tabla
 
-        u.Titulo_Buscador = Titulo_Buscador
-        u.sentencia_where = sentencia_where
-        u.group_by = group_by
-        u.having = having
-        u.opCampo1 = opCampo1
-        u.opCampo2 = opCampo2
-        u.opCampo3 = opCampo3
-        u.opCampo4 = opCampo4
-        u.opCampo1Text = opCampo1Text
-        u.opCampo2Text = opCampo2Text
-        u.opCampo3Text = opCampo3Text
-        u.opCampo4Text = opCampo4Text
-        u.PrimerasPalabras = PrimerasPalabras
+        buscar.Titulo_Buscador = Titulo_Buscador
+        buscar.sentencia_where = sentencia_where
+        buscar.group_by = group_by
+        buscar.having = having
+        buscar.opCampo1 = opCampo1
+        buscar.opCampo2 = opCampo2
+        buscar.opCampo3 = opCampo3
+        buscar.opCampo4 = opCampo4
+        buscar.opCampo1Text = opCampo1Text
+        buscar.opCampo2Text = opCampo2Text
+        buscar.opCampo3Text = opCampo3Text
+        buscar.opCampo4Text = opCampo4Text
+        buscar.PrimerasPalabras = PrimerasPalabras
 
-        u.ShowDialog()
+        buscar.ShowDialog()
 
-        If u.DialogResult = DialogResult.OK Then
-            Dim c As parametros = u.ResultadoBusqueda
+        If buscar.DialogResult = DialogResult.OK Then
+            Dim param As parametros = buscar.ResultadoBusqueda
 
-            Campo_clave_tablas = c.CodigoBuscar
-            Campo_numero_tablas = c.NumeroBuscar
-            Campo_descripcion_tablas = c.DescripcionBuscar
+            Campo_clave_tablas = param.CodigoBuscar
+            Campo_numero_tablas = param.NumeroBuscar
+            Campo_descripcion_tablas = param.DescripcionBuscar
 
-            Campo1_clave = c.Campo1
-            Campo2_clave = c.Campo2
-            Campo3_clave = c.Campo3
-            Campo4_clave = c.Campo4
+            Campo1_clave = param.Campo1
+            Campo2_clave = param.Campo2
+            Campo3_clave = param.Campo3
+            Campo4_clave = param.Campo4
 
         End If
 
         ' ShowDialog does not dispose the form when it closes, so it is released here.
-        u.Dispose()
+        buscar.Dispose()
     End Sub
 
 End Module
