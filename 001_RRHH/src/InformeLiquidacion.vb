@@ -63,8 +63,7 @@ Partial Class InformeLiquidacion
 
         asm = System.Reflection.Assembly.GetExecutingAssembly
         Dim direct As String = asm.Location
-        Dim stringdir As String = direct
-        stringdir = System.IO.Path.GetDirectoryName(direct)
+        Dim stringdir As String = System.IO.Path.GetDirectoryName(direct)
         info = New FileInfo(stringdir & "\ElriVo.xml")
         Dim doc As New XmlDocument
         doc.Load(info.FullName)
@@ -101,8 +100,7 @@ Partial Class InformeLiquidacion
 
         asm = System.Reflection.Assembly.GetExecutingAssembly
         Dim direct As String = asm.Location
-        Dim stringdir As String = direct
-        stringdir = System.IO.Path.GetDirectoryName(direct)
+        Dim stringdir As String = System.IO.Path.GetDirectoryName(direct)
         info = New FileInfo(stringdir & "\ElriVo.xml")
         Dim doc As New XmlDocument
         doc.Load(info.FullName)
