@@ -36,8 +36,7 @@ Public Class InterfazMarcacionReloj
     Private Sub Configuraciones()
         Dim objAsm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim strLocation As String = objAsm.Location
-        Dim strDirectorio As String = strLocation
-        strDirectorio = System.IO.Path.GetDirectoryName(strLocation)
+        Dim strDirectorio As String = System.IO.Path.GetDirectoryName(strLocation)
         Dim fname As New FileInfo(strDirectorio & "\ElriVo.xml")
         Dim xmlDoc As New XmlDocument
         ' With no resolver, no external DTDs or entities are fetched while loading.
@@ -74,8 +73,7 @@ Public Class InterfazMarcacionReloj
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim objAsm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim strLocation As String = objAsm.Location
-        Dim strDirectorio As String = strLocation
-        strDirectorio = System.IO.Path.GetDirectoryName(strLocation)
+        Dim strDirectorio As String = System.IO.Path.GetDirectoryName(strLocation)
         Dim fname As New FileInfo(strDirectorio & "\ElriVo.xml")
         Dim xmlDoc As New XmlDocument
         xmlDoc.XmlResolver = Nothing
