@@ -64,7 +64,6 @@ Public Class Legajo
         Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim sLocation As String = myAssembly.Location
         Dim Path As String
-        Path = sLocation
         Path = System.IO.Path.GetDirectoryName(sLocation)
         ' The settings file sits next to the executable and must exist, or Load throws and the
         ' form fails to open. Every "add" node under configuration/Usuario needs both key and
@@ -96,7 +95,6 @@ Public Class Legajo
         Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim sLocation As String = myAssembly.Location
         Dim Path As String
-        Path = sLocation
         Path = System.IO.Path.GetDirectoryName(sLocation)
         Dim fi As New FileInfo(Path & "\ElriVo.xml")
         Dim doc As New XmlDocument
