@@ -41,7 +41,6 @@ Partial Public Class LiquidacionFinal
         Dim _Directorio As String
         CurrentAssembly = System.Reflection.Assembly.GetExecutingAssembly
         CurrentPath = CurrentAssembly.Location
-        _Directorio = CurrentPath
         _Directorio = System.IO.Path.GetDirectoryName(CurrentPath)
         CurrentFile = _Directorio + "\ElriVo.xml"
         Dim ArchivoConfig As New System.IO.FileInfo(CurrentFile)
@@ -83,7 +82,6 @@ Partial Public Class LiquidacionFinal
         Dim _Directorio As String
         CurrentAssembly = System.Reflection.Assembly.GetExecutingAssembly
         CurrentPath = CurrentAssembly.Location
-        _Directorio = CurrentPath
         _Directorio = System.IO.Path.GetDirectoryName(CurrentPath)
         CurrentFile = _Directorio + "\ElriVo.xml"
         Dim ArchivoConfig As New System.IO.FileInfo(CurrentFile)
