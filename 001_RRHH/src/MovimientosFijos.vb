@@ -74,7 +74,6 @@ Partial Class MovimientosFijos
         MyAssembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim s As String
         Dim AssemblyPath As String = MyAssembly.Location
-        s = AssemblyPath
         s = System.IO.Path.GetDirectoryName(AssemblyPath)
         ' The settings file must sit beside the executable; doc.Load raises an error if it is
         ' missing. External entity resolution is turned off before loading.
@@ -110,7 +109,6 @@ Partial Class MovimientosFijos
         MyAssembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim s As String
         Dim AssemblyPath As String = MyAssembly.Location
-        s = AssemblyPath
         s = System.IO.Path.GetDirectoryName(AssemblyPath)
         Dim fic As New System.IO.FileInfo(s + "\ElriVo.xml")
         Dim doc As New System.Xml.XmlDocument
