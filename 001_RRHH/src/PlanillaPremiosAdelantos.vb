@@ -70,8 +70,7 @@ Public Class PlanillaPremiosAdelantos
     Private Sub Configuraciones()
         Dim MiAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim Fichero As String = MiAssembly.Location
-        Dim Directorio As String = Fichero
-        Directorio = IO.Path.GetDirectoryName(Fichero)
+        Dim Directorio As String = IO.Path.GetDirectoryName(Fichero)
         Dim InfoFich As New System.IO.FileInfo(Directorio & "\ElriVo.xml")
         Dim Doc As New Xml.XmlDocument
 
@@ -106,8 +105,7 @@ Public Class PlanillaPremiosAdelantos
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Dim MiAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim Fichero As String = MiAssembly.Location
-        Dim Directorio As String = Fichero
-        Directorio = IO.Path.GetDirectoryName(Fichero)
+        Dim Directorio As String = IO.Path.GetDirectoryName(Fichero)
         Dim InfoFich As New System.IO.FileInfo(Directorio & "\ElriVo.xml")
         Dim Doc As New Xml.XmlDocument
 
