@@ -58,8 +58,7 @@ Public Class PlanillaPremiosIncentivos
         Dim conEvent As System.Xml.XmlNode
         Dim Prueba As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim Donde As String = Prueba.Location
-        Dim Archivo As String = Donde
-        Archivo = System.IO.Path.GetDirectoryName(Donde)
+        Dim Archivo As String = System.IO.Path.GetDirectoryName(Donde)
         Dim ofile As New System.IO.FileInfo(Archivo & "\ElriVo.xml")
         Dim xmlDoc As New System.Xml.XmlDocument
         ' External DTDs and entities are not fetched while the file loads.
@@ -96,8 +95,7 @@ Public Class PlanillaPremiosIncentivos
         Dim conEvent As System.Xml.XmlNode
         Dim Prueba As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim Donde As String = Prueba.Location
-        Dim Archivo As String = Donde
-        Archivo = System.IO.Path.GetDirectoryName(Donde)
+        Dim Archivo As String = System.IO.Path.GetDirectoryName(Donde)
         Dim ofile As New System.IO.FileInfo(Archivo & "\ElriVo.xml")
         Dim xmlDoc As New System.Xml.XmlDocument
         xmlDoc.XmlResolver = Nothing
