@@ -69,7 +69,6 @@ Public Class RangoCargaSueldoFinal
         Dim _ensamblado As [Assembly] = [Assembly].GetExecutingAssembly() 'Obtenemos el ensamblado de esta clase
         Dim _ubicacionEnsamblado As String = _ensamblado.Location 'la ubicación del achivo que contiene el ensamblado
         Dim _ubicacionAplicacion As String
-        _ubicacionAplicacion = _ubicacionEnsamblado
         _ubicacionAplicacion = Path.GetDirectoryName(_ubicacionEnsamblado)
         Dim _archivoConfig As FileInfo = New FileInfo(_ubicacionAplicacion & "\ElriVo.xml")
         Dim _Configuracion As XmlDocument = New XmlDocument() 'El documento que utilizaremos para leer el archivo de configuracion
@@ -107,7 +106,6 @@ Public Class RangoCargaSueldoFinal
         '_ubicacionEnsamblado sería: C:\...\prueba_Configuracion.exe
         'el directorio en el que se encuentra almacenado el ensamblado.
         Dim _ubicacionAplicacion As String 'En nuestro caso C:\...\Prueba_Configuracion
-        _ubicacionAplicacion = _ubicacionEnsamblado
         _ubicacionAplicacion = Path.GetDirectoryName(_ubicacionEnsamblado)
         Dim _archivoConfig As FileInfo = New FileInfo(_ubicacionAplicacion & "\ElriVo.xml")
         Dim _Configuracion As XmlDocument = New XmlDocument() 'El documento que utilizaremos para leer el archivo de configuracion
