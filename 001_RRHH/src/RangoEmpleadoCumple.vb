@@ -77,8 +77,7 @@ Public Class RangoEmpleadoCumple
     Private Sub Configuraciones()
         Dim Ensambl As [Assembly] = System.Reflection.Assembly.GetExecutingAssembly()
         Dim Nombre As String = Ensambl.Location
-        Dim Path As String = Nombre
-        Path = System.IO.Path.GetDirectoryName(Nombre)
+        Dim Path As String = System.IO.Path.GetDirectoryName(Nombre)
         Dim archivoXml As New System.IO.FileInfo(Path + "\ElriVo.xml")
         Dim objXml As New XmlDocument
 
@@ -120,8 +119,7 @@ Public Class RangoEmpleadoCumple
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Dim Ensambl As [Assembly] = System.Reflection.Assembly.GetExecutingAssembly()
         Dim Nombre As String = Ensambl.Location
-        Dim Path As String = Nombre
-        Path = System.IO.Path.GetDirectoryName(Nombre)
+        Dim Path As String = System.IO.Path.GetDirectoryName(Nombre)
         Dim archivoXml As New System.IO.FileInfo(Path + "\ElriVo.xml")
         Dim objXml As New XmlDocument
 
