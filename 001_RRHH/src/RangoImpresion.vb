@@ -66,8 +66,7 @@ Public Class RangoImpresion
     Private Sub Configuraciones()
         Dim Configuracion As Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim RutaDirConfigura As String = Configuracion.Location
-        Dim DirectorioExe As String = RutaDirConfigura
-        DirectorioExe = System.IO.Path.GetDirectoryName(RutaDirConfigura)
+        Dim DirectorioExe As String = System.IO.Path.GetDirectoryName(RutaDirConfigura)
         Dim objConfig As New FileInfo(DirectorioExe & "\" & "ElriVo.xml")
         Dim docXML As XmlDocument = New XmlDocument()
         ' With no resolver, Load does not fetch external DTDs or entities referenced by the file.
@@ -103,8 +102,7 @@ Public Class RangoImpresion
         'Aqui se guarda la configuracion
         Dim Configuracion As Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim RutaDirConfigura As String = Configuracion.Location
-        Dim DirectorioExe As String = RutaDirConfigura
-        DirectorioExe = System.IO.Path.GetDirectoryName(RutaDirConfigura)
+        Dim DirectorioExe As String = System.IO.Path.GetDirectoryName(RutaDirConfigura)
         Dim objConfig As New FileInfo(DirectorioExe & "\" & "ElriVo.xml")
         Dim docXML As XmlDocument = New XmlDocument()
         docXML.XmlResolver = Nothing
