@@ -71,8 +71,7 @@ Public Class RangoLiquidacionComision
         Dim nuevaInstancia2 As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
         Dim ruta2 As String = nuevaInstancia2.Location
 
-        Dim directorio2 As String = ruta2
-        directorio2 = System.IO.Path.GetDirectoryName(ruta2)
+        Dim directorio2 As String = System.IO.Path.GetDirectoryName(ruta2)
         '''direccion del archivo xml me.name indica el nombre del formulario
         Dim archivo2 As New System.IO.FileInfo(directorio2 & "\ElriVo.xml")
         Dim documento2 As New System.Xml.XmlDocument()
@@ -108,9 +107,8 @@ Public Class RangoLiquidacionComision
         Dim nuevaInstancia2 As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
         Dim ruta2 As String = nuevaInstancia2.Location
 
-        Dim directorio2 As String = ruta2
+        Dim directorio2 As String = System.IO.Path.GetDirectoryName(ruta2)
         '''direccion del archivo xml me.name indica el nombre del formulario
-        directorio2 = System.IO.Path.GetDirectoryName(ruta2)
         Dim archivo2 As New System.IO.FileInfo(directorio2 & "\ElriVo.xml")
         Dim documento2 As New System.Xml.XmlDocument()
         'carga del decumnto
