@@ -63,8 +63,7 @@ Public Class RangoLiquidacionSalarios
     Private Sub Configuraciones()
         Dim executingAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim exePath As String = executingAssembly.Location
-        Dim dirExe As String = exePath
-        dirExe = System.IO.Path.GetDirectoryName(exePath)
+        Dim dirExe As String = System.IO.Path.GetDirectoryName(exePath)
 
         Dim xmlFile As IO.FileInfo
         xmlFile = New IO.FileInfo(dirExe & "\ElriVo.xml")
@@ -96,8 +95,7 @@ Public Class RangoLiquidacionSalarios
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim executingAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim exePath As String = executingAssembly.Location
-        Dim dirExe As String = exePath
-        dirExe = System.IO.Path.GetDirectoryName(exePath)
+        Dim dirExe As String = System.IO.Path.GetDirectoryName(exePath)
 
         Dim xmlFile As IO.FileInfo
         xmlFile = New IO.FileInfo(dirExe & "\ElriVo.xml")
