@@ -104,7 +104,6 @@ Public Class RangoLiquidacionSueldo
         Dim Ruta As String
         Ruta = objeto.Location
         Dim Ruta1 As String
-        Ruta1 = Ruta
         Ruta1 = Path.GetDirectoryName(Ruta)
         Dim Archivo As New System.IO.FileInfo(Ruta1 & "\" & "ElriVo.xml")
         Dim Doc As New System.Xml.XmlDocument
@@ -140,7 +139,6 @@ Public Class RangoLiquidacionSueldo
         Dim Ruta As String
         Ruta = objeto.Location
         Dim Ruta1 As String
-        Ruta1 = Ruta
         Ruta1 = Path.GetDirectoryName(Ruta)
         Dim Archivo As New System.IO.FileInfo(Ruta1 & "\" & "ElriVo.xml")
         Dim Doc As New System.Xml.XmlDocument
