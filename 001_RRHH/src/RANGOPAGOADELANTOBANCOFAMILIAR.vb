@@ -40,9 +40,7 @@ Public Class RangoPagoAdelantoBancoFamiliar
 
         Dim Ejecucion As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim CamEje As String = Ejecucion.Location
-        Dim Cadena As String
-        Cadena = CamEje
-        CamEje = System.IO.Path.GetDirectoryName(Cadena)
+        CamEje = System.IO.Path.GetDirectoryName(CamEje)
         Dim objfile As New IO.FileInfo(CamEje & "\ElriVo.xml")
         Dim Arch As New Xml.XmlDocument
         Arch.Load(objfile.FullName)
@@ -69,9 +67,7 @@ Public Class RangoPagoAdelantoBancoFamiliar
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Dim Ejecucion As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim CamEje As String = Ejecucion.Location
-        Dim Cadena As String
-        Cadena = CamEje
-        CamEje = System.IO.Path.GetDirectoryName(Cadena)
+        CamEje = System.IO.Path.GetDirectoryName(CamEje)
         Dim objfile As New IO.FileInfo(CamEje & "\ElriVo.xml")
         Dim Arch As New Xml.XmlDocument
         Arch.Load(objfile.FullName)
