@@ -173,8 +173,8 @@ Public Class LiquidacionFormaPago
 
         Dim currAsm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim strPath As String = currAsm.Location
-        Dim strTemp As String = System.IO.Path.GetDirectoryName(strPath)
-        Dim DocumentoDeConfiguracion As New System.IO.FileInfo(strTemp & "\ElriVo.xml")
+        Dim strDirectorio As String = System.IO.Path.GetDirectoryName(strPath)
+        Dim DocumentoDeConfiguracion As New System.IO.FileInfo(strDirectorio & "\ElriVo.xml")
         'Leer el documento 
         Dim m_xmld As System.Xml.XmlDocument
         Dim nodo As System.Xml.XmlNode
@@ -201,8 +201,8 @@ Public Class LiquidacionFormaPago
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Dim currAsm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim strPath As String = currAsm.Location
-        Dim strTemp As String = System.IO.Path.GetDirectoryName(strPath)
-        Dim DocumentoDeConfiguracion As New System.IO.FileInfo(strTemp & "\ElriVo.xml")
+        Dim strDirectorio As String = System.IO.Path.GetDirectoryName(strPath)
+        Dim DocumentoDeConfiguracion As New System.IO.FileInfo(strDirectorio & "\ElriVo.xml")
         'Leer el documento 
         Dim m_xmld As System.Xml.XmlDocument
         Dim nodo As System.Xml.XmlNode
