@@ -56,10 +56,10 @@ Public Class PlanillaPremiosIncentivos
     ''' </summary>
     Private Sub Configuraciones()
         Dim conEvent As System.Xml.XmlNode
-        Dim Prueba As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
-        Dim Donde As String = Prueba.Location
-        Dim Archivo As String = System.IO.Path.GetDirectoryName(Donde)
-        Dim ofile As New System.IO.FileInfo(Archivo & "\ElriVo.xml")
+        Dim ensamblado As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
+        Dim Donde As String = ensamblado.Location
+        Dim directorio As String = System.IO.Path.GetDirectoryName(Donde)
+        Dim ofile As New System.IO.FileInfo(directorio & "\ElriVo.xml")
         Dim xmlDoc As New System.Xml.XmlDocument
         ' External DTDs and entities are not fetched while the file loads.
         xmlDoc.XmlResolver = Nothing
@@ -93,10 +93,10 @@ Public Class PlanillaPremiosIncentivos
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim conEvent As System.Xml.XmlNode
-        Dim Prueba As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
-        Dim Donde As String = Prueba.Location
-        Dim Archivo As String = System.IO.Path.GetDirectoryName(Donde)
-        Dim ofile As New System.IO.FileInfo(Archivo & "\ElriVo.xml")
+        Dim ensamblado As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
+        Dim Donde As String = ensamblado.Location
+        Dim directorio As String = System.IO.Path.GetDirectoryName(Donde)
+        Dim ofile As New System.IO.FileInfo(directorio & "\ElriVo.xml")
         Dim xmlDoc As New System.Xml.XmlDocument
         xmlDoc.XmlResolver = Nothing
         xmlDoc.Load(ofile.FullName)
