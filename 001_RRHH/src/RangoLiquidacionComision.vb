@@ -68,8 +68,8 @@ Public Class RangoLiquidacionComision
     ''' value leaves it normal.
     ''' </summary>
     Private Sub Configuraciones()
-        Dim nuevaInstancia2 As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
-        Dim ruta2 As String = nuevaInstancia2.Location
+        Dim ensamblado As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
+        Dim ruta2 As String = ensamblado.Location
 
         Dim directorio2 As String = System.IO.Path.GetDirectoryName(ruta2)
         '''direccion del archivo xml me.name indica el nombre del formulario
@@ -104,8 +104,8 @@ Public Class RangoLiquidacionComision
     ''' form with no keys in the file persists nothing. The file is saved on every close.
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim nuevaInstancia2 As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
-        Dim ruta2 As String = nuevaInstancia2.Location
+        Dim ensamblado As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
+        Dim ruta2 As String = ensamblado.Location
 
         Dim directorio2 As String = System.IO.Path.GetDirectoryName(ruta2)
         '''direccion del archivo xml me.name indica el nombre del formulario
