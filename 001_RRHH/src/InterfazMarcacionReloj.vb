@@ -189,9 +189,9 @@ Public Class InterfazMarcacionReloj
             MakeStyleMarcacion()
             If dtMarcacion.Rows.Count <> 0 Then
                 dgMarcacion.DataSource = dtMarcacion
-                Dim tmp As Integer = dtMarcacion.Rows.Count - 1
+                Dim ultimaFila As Integer = dtMarcacion.Rows.Count - 1
                 ' The cursor is placed on the last row, column 0.
-                Dim x As New DataGridCell(tmp, 0)
+                Dim x As New DataGridCell(ultimaFila, 0)
                 dgMarcacion.CurrentCell = x
             Else
                 dgMarcacion.TableStyles.Clear()
@@ -273,18 +273,18 @@ Public Class InterfazMarcacionReloj
         dgMarcacion.TableStyles.Add(TableStyle)
     End Sub
     Private Sub dgMarcacion_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles dgMarcacion.MouseUp
-        Dim tmp As Integer
+        Dim lineaAnterior As Integer
         Try
             Dim hti As DataGrid.HitTestInfo
             Dim dg As DataGrid = CType(sender, DataGrid)
             hti = dg.HitTest(e.X, e.Y)
             ' The previous line is kept so it can be restored if the hit test or Select throws.
-            tmp = linea
+            lineaAnterior = linea
             linea = hti.Row
             dgMarcacion.Select(hti.Row)
             estadoDetalle = 2
         Catch ex As Exception
-            linea = tmp
+            linea = lineaAnterior
         Finally
         End Try
     End Sub
