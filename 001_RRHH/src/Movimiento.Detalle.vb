@@ -527,13 +527,13 @@ Partial Public Class Movimiento
         Try
             Dim dg As DataGrid
             dg = CType(sender, DataGrid)
-            Dim ma As DataGrid.HitTestInfo
-            ma = dg.HitTest(e.X, e.Y)
+            Dim hti As DataGrid.HitTestInfo
+            hti = dg.HitTest(e.X, e.Y)
             oldLinea = linea
             ' HitTest outside a row, or a failure while loading, lands in Catch, which restores
             ' the previous line.
-            linea = ma.Row
-            dgDetalle.Select(ma.Row)
+            linea = hti.Row
+            dgDetalle.Select(hti.Row)
             estadoDetalle = 2
             CargarLineaDetalle()
         Catch ex As Exception
@@ -554,11 +554,11 @@ Partial Public Class Movimiento
         Try
             Dim dg As DataGrid
             dg = CType(sender, DataGrid)
-            Dim ma As DataGrid.HitTestInfo
-            ma = dg.HitTest(e.X, e.Y)
+            Dim hti As DataGrid.HitTestInfo
+            hti = dg.HitTest(e.X, e.Y)
             oldlineapanel = lineapanel
-            lineapanel = ma.Row
-            dgpanel.Select(ma.Row)
+            lineapanel = hti.Row
+            dgpanel.Select(hti.Row)
             estadopanel = 2
             CargarLineaPanel()
         Catch ex As Exception
@@ -580,11 +580,11 @@ Partial Public Class Movimiento
         Try
             Dim dg As DataGrid
             dg = CType(sender, DataGrid)
-            Dim ma As DataGrid.HitTestInfo
-            ma = dg.HitTest(e.X, e.Y)
+            Dim hti As DataGrid.HitTestInfo
+            hti = dg.HitTest(e.X, e.Y)
             oldlineaprestamo = lineaprestamo
-            lineaprestamo = ma.Row
-            dgprestamo.Select(ma.Row)
+            lineaprestamo = hti.Row
+            dgprestamo.Select(hti.Row)
             estadoprestamo = 2
             CargarLineaPrestamo()
         Catch ex As Exception
