@@ -112,10 +112,10 @@ Partial Public Class Prestamo
                 dgformas.DataSource = dtFormaPago
                 'Seteo la parte de la grilla con componentes Data SEt
 
-                Dim xy As Integer
-                xy = dtFormaPago.Rows.Count - 1
+                Dim ultimaFila As Integer
+                ultimaFila = dtFormaPago.Rows.Count - 1
                 Dim ActivarCelda As DataGridCell
-                ActivarCelda = New DataGridCell(xy, 0)
+                ActivarCelda = New DataGridCell(ultimaFila, 0)
                 ' Mono's grid takes no current line before it has a window, which it gets only
                 ' when the payment panel is first shown (opening a loan with payments failed).
                 If dgformas.IsHandleCreated Then dgformas.CurrentCell = ActivarCelda
@@ -494,10 +494,10 @@ Partial Public Class Prestamo
             dgformas.DataSource = dtFormaPago
             'Seteo la parte de la grilla con componentes Data SEt
 
-            Dim xy As Integer
-            xy = dtFormaPago.Rows.Count - 1
+            Dim ultimaFila As Integer
+            ultimaFila = dtFormaPago.Rows.Count - 1
             Dim ActivarCelda As DataGridCell
-            ActivarCelda = New DataGridCell(xy, 0)
+            ActivarCelda = New DataGridCell(ultimaFila, 0)
             dgformas.CurrentCell = ActivarCelda
         Else
             dgformas.TableStyles.Clear()
