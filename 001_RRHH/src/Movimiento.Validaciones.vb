@@ -109,12 +109,12 @@ Partial Public Class Movimiento
                 End If
             End If
 
-            Dim con As Long
-            con = funcion.Validar_Tabla("CODMONEDA", "MONEDA", "NUMMONEDA", MONEDA1, EmpCodigo)
-            If con <> Val(TextBox3.Tag) Then
+            Dim codMonedaBase As Long
+            codMonedaBase = funcion.Validar_Tabla("CODMONEDA", "MONEDA", "NUMMONEDA", MONEDA1, EmpCodigo)
+            If codMonedaBase <> Val(TextBox3.Tag) Then
                 Dim dt As New DataTable
                 Try
-                    dt = funcion.Moneda_Cotizacion(EmpCodigo, con, Fecha1.FechaCadena).Tables("Table")
+                    dt = funcion.Moneda_Cotizacion(EmpCodigo, codMonedaBase, Fecha1.FechaCadena).Tables("Table")
                     If dt.Rows.Count <> 0 Then
                         decCotizRef = dt.Rows(0)("COTIZACION1VENTA")
                     Else
