@@ -162,8 +162,7 @@ Partial Public Class Movimiento
                 Else
                     TxtMoneda3.TextoSQL(0)
                 End If
-                Dim imoentrada, porcentajeent As Decimal
-                imoentrada = 0
+                Dim porcentajeent As Decimal
                 porcentajeent = 0
                 Select Case (Val(TextBox2.Tag))
 
