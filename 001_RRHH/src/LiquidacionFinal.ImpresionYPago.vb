@@ -19,7 +19,6 @@ Partial Public Class LiquidacionFinal
         Dim d As New DataTable
         Dim hast As String
 
-        hast = Fecha4.Text
         d.Rows.Clear()
         If IsDate(Fecha4.Text) Then
             ' The first of the month of the date, e.g. "15/03/2024" gives "01/03/2024" (an empty
@@ -56,9 +55,7 @@ Partial Public Class LiquidacionFinal
                 newRow1 = dtDetalle.NewRow()
                 newRow1.Item("LIN") = i
                 dtDetalle.Rows.Add(newRow1)
-                Dim tmp As String
 
-                tmp = d.Rows(f)("CODMOVI")
                 dtDetalle.Rows(i - 1)("CODMOVI") = d.Rows(f)("CODMOVI")
                 dtDetalle.Rows(i - 1)("CODIGO") = d.Rows(f)("CODTIPOMOV")
                 dtDetalle.Rows(i - 1)("NUMERO") = d.Rows(f)("NUMMOVIMIENTO")
