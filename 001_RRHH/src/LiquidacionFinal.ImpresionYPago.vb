@@ -16,15 +16,15 @@ Partial Public Class LiquidacionFinal
     ''' </summary>
     Private Sub CargarMovimiento()
 
-        Dim d As New DataTable
-        Dim hast As String
+        Dim movimientos As New DataTable
+        Dim desde As String
 
-        d.Rows.Clear()
+        movimientos.Rows.Clear()
         If IsDate(Fecha4.Text) Then
             ' The first of the month of the date, e.g. "15/03/2024" gives "01/03/2024" (an empty
             ' date, as when the employee box is left empty, has no month).
-            hast = "01/" + Fecha4.Text.Substring(3, 7)
-            d = c.CargarMovimientos(EmpCodigo, Val(Me.TextBox1.Tag), hast, Fecha4.Text)
+            desde = "01/" + Fecha4.Text.Substring(3, 7)
+            movimientos = c.CargarMovimientos(EmpCodigo, Val(Me.TextBox1.Tag), desde, Fecha4.Text)
 
             If dtDetalle.Rows.Count > 0 Then
 
@@ -47,7 +47,7 @@ Partial Public Class LiquidacionFinal
                 Next
 
             End If
-            For f As Integer = 0 To d.Rows.Count - 1
+            For f As Integer = 0 To movimientos.Rows.Count - 1
 
                 ' The new row is assumed to land last in Rows, so index i - 1 addresses it and Lin
                 ' continues after the kept lines.
@@ -56,10 +56,10 @@ Partial Public Class LiquidacionFinal
                 newRow1.Item("LIN") = i
                 dtDetalle.Rows.Add(newRow1)
 
-                dtDetalle.Rows(i - 1)("CODMOVI") = d.Rows(f)("CODMOVI")
-                dtDetalle.Rows(i - 1)("CODIGO") = d.Rows(f)("CODTIPOMOV")
-                dtDetalle.Rows(i - 1)("NUMERO") = d.Rows(f)("NUMMOVIMIENTO")
-                dtDetalle.Rows(i - 1)("DESCRIPCION") = d.Rows(f)("DESTIPOMOV")
+                dtDetalle.Rows(i - 1)("CODMOVI") = movimientos.Rows(f)("CODMOVI")
+                dtDetalle.Rows(i - 1)("CODIGO") = movimientos.Rows(f)("CODTIPOMOV")
+                dtDetalle.Rows(i - 1)("NUMERO") = movimientos.Rows(f)("NUMMOVIMIENTO")
+                dtDetalle.Rows(i - 1)("DESCRIPCION") = movimientos.Rows(f)("DESTIPOMOV")
                 dtDetalle.Rows(i - 1)("FECHADESDE") = ""
                 dtDetalle.Rows(i - 1)("FECHAHASTA") = ""
                 dtDetalle.Rows(i - 1)("DIAS") = 0
@@ -67,10 +67,10 @@ Partial Public Class LiquidacionFinal
                 dtDetalle.Rows(i - 1)("IMPONIBLE") = 0
                 ' IMPORTE goes through TxtMoneda5 and TextoSQL before it is stored. The box is
                 ' cleared after each row so no value carries over.
-                TxtMoneda5.Text = d.Rows(f)("IMPORTE")
+                TxtMoneda5.Text = movimientos.Rows(f)("IMPORTE")
                 TxtMoneda5.TextoSQL(TxtMoneda5.Text)
                 ' A SUMARESTA of 0 puts the amount in RESTA. Any other value puts it in SUMA.
-                If d.Rows(f)("SUMARESTA") = 0 Then
+                If movimientos.Rows(f)("SUMARESTA") = 0 Then
                     dtDetalle.Rows(i - 1)("SUMA") = 0
                     dtDetalle.Rows(i - 1)("RESTA") = TxtMoneda5.Text
                 Else
@@ -145,14 +145,14 @@ Partial Public Class LiquidacionFinal
     End Sub
     Private Sub cmdforma_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdforma.Click
         Dim foPago As New LiquidacionFormaPago
-        Dim Si, Hasta As String
+        Dim Desde, Hasta As String
         Dim CodPago As Long
         Dim Tipo As Integer
 
 
         ' These are the month's first and last day taken from Fecha4. For example, "15/02/2024"
         ' gives "01/02/2024" and "29/02/2024".
-        Si = "01" + Fecha4.Text.Substring(2, 8)
+        Desde = "01" + Fecha4.Text.Substring(2, 8)
         Hasta = DateTime.DaysInMonth(Year(CDate(Fecha4.Text)), Month(CDate(Fecha4.Text))) & Fecha4.Text.Substring(2, 8)
 
         Tipo = 7
@@ -175,7 +175,7 @@ Partial Public Class LiquidacionFinal
         foPago.importeTotal = TxtMoneda6.Text
         foPago.Label75.Text = TxtMoneda6.Text
         foPago.Fecha1.Text = Fecha2.FechaCadena
-        foPago.desde = Si
+        foPago.desde = Desde
         foPago.Hasta = Hasta
         foPago.CodEmpleado = Val(TextBox1.Tag)
 
