@@ -168,7 +168,7 @@ Partial Public Class LiquidacionFinal
             ' The previous table's rows are cleared before dtCodigo is replaced with the fresh
             ' list.
             dtCodigo.Rows.Clear()
-            dtCodigo = c.DsRecorrerCodigo(Principal.EmpCodigo)
+            dtCodigo = SentLiquidacion.DsRecorrerCodigo(Principal.EmpCodigo)
             AsignarDataBinds()
             CargarDatos = False
         End If
@@ -449,7 +449,7 @@ Partial Public Class LiquidacionFinal
 
             ' New records go straight to Insertar. Only the update branch checks closures and
             ' integration.
-            If c.Insertar(Val(TextBox1.Tag), Fecha1.FechaCadena, Fecha4.FechaCadena, Fecha5.FechaCadena, TextBox8.Text, TxtMoneda8.TxtMonedaBase, Label37.Text, TextBox16.Text, TextBox15.Text, TextBox17.Text, TextBox4.Text, TextBox2.Text, Val(TextBox3.Tag), TxtMoneda1.TxtMonedaBase, TxtMoneda2.TxtMonedaBase, TxtMoneda6.TxtMonedaBase, dtDetalle, dtEliminar, Principal.UsuCodigo, Principal.EmpCodigo, SUELDO) = True Then
+            If SentLiquidacion.Insertar(Val(TextBox1.Tag), Fecha1.FechaCadena, Fecha4.FechaCadena, Fecha5.FechaCadena, TextBox8.Text, TxtMoneda8.TxtMonedaBase, Label37.Text, TextBox16.Text, TextBox15.Text, TextBox17.Text, TextBox4.Text, TextBox2.Text, Val(TextBox3.Tag), TxtMoneda1.TxtMonedaBase, TxtMoneda2.TxtMonedaBase, TxtMoneda6.TxtMonedaBase, dtDetalle, dtEliminar, Principal.UsuCodigo, Principal.EmpCodigo, SUELDO) = True Then
                 Mensaje("Registro guardado correctamente", WinPopup1)
             Else
                 Mensaje("El registro no se ha guardado", WinPopup1)
@@ -484,7 +484,7 @@ Partial Public Class LiquidacionFinal
             End If
 
 
-            If c.Modificar(Val(TextBox6.Tag), Val(TextBox1.Tag), Fecha1.FechaCadena, Fecha4.FechaCadena, Fecha5.FechaCadena, TextBox8.Text, TxtMoneda8.TxtMonedaBase, Label37.Text, TextBox16.Text, TextBox15.Text, TextBox17.Text, TextBox4.Text, TextBox2.Text, Val(TextBox3.Tag), TxtMoneda1.TxtMonedaBase, TxtMoneda2.TxtMonedaBase, TxtMoneda6.TxtMonedaBase, dtDetalle, dtEliminar, Principal.UsuCodigo, Principal.EmpCodigo, SUELDO) = True Then
+            If SentLiquidacion.Modificar(Val(TextBox6.Tag), Val(TextBox1.Tag), Fecha1.FechaCadena, Fecha4.FechaCadena, Fecha5.FechaCadena, TextBox8.Text, TxtMoneda8.TxtMonedaBase, Label37.Text, TextBox16.Text, TextBox15.Text, TextBox17.Text, TextBox4.Text, TextBox2.Text, Val(TextBox3.Tag), TxtMoneda1.TxtMonedaBase, TxtMoneda2.TxtMonedaBase, TxtMoneda6.TxtMonedaBase, dtDetalle, dtEliminar, Principal.UsuCodigo, Principal.EmpCodigo, SUELDO) = True Then
                 Mensaje("Registro Modificado", WinPopup1)
             Else
                 Mensaje("Registro No se Modifico", WinPopup1)
@@ -568,7 +568,7 @@ Partial Public Class LiquidacionFinal
         If MsgBox("¿Está seguro de eliminar este registro? ", MsgBoxStyle.Information + MsgBoxStyle.YesNo, "Liquidación Final") = MsgBoxResult.Yes Then
 
 
-            If c.Eliminar(Val(TextBox6.Tag), Val(TextBox1.Tag), Fecha5.FechaCadena, TxtMoneda6.TxtMonedaBase, CStr(Val(TextBox3.Tag)), TxtMoneda1.TxtMonedaBase, TxtMoneda2.TxtMonedaBase, dtDetalle, Principal.UsuCodigo, Principal.EmpCodigo) = True Then
+            If SentLiquidacion.Eliminar(Val(TextBox6.Tag), Val(TextBox1.Tag), Fecha5.FechaCadena, TxtMoneda6.TxtMonedaBase, CStr(Val(TextBox3.Tag)), TxtMoneda1.TxtMonedaBase, TxtMoneda2.TxtMonedaBase, dtDetalle, Principal.UsuCodigo, Principal.EmpCodigo) = True Then
                 Call Limpiar()
                 CargarDatos = True
                 VerificarDatos()

@@ -24,7 +24,7 @@ Partial Public Class LiquidacionFinal
             ' The first of the month of the date, e.g. "15/03/2024" gives "01/03/2024" (an empty
             ' date, as when the employee box is left empty, has no month).
             desde = "01/" + Fecha4.Text.Substring(3, 7)
-            movimientos = c.CargarMovimientos(EmpCodigo, Val(Me.TextBox1.Tag), desde, Fecha4.Text)
+            movimientos = SentLiquidacion.CargarMovimientos(EmpCodigo, Val(Me.TextBox1.Tag), desde, Fecha4.Text)
 
             If dtDetalle.Rows.Count > 0 Then
 

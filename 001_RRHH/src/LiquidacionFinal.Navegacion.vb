@@ -110,7 +110,7 @@ Partial Public Class LiquidacionFinal
         dtDescripcion.Rows.Clear()
         ' The settlement code comes from TextBox6.Tag, bound to the current dtCodigo row just
         ' above, so that binding must stay before this call.
-        dtDescripcion = c.DsRecorrerMovimiento(Val(TextBox6.Tag))
+        dtDescripcion = SentLiquidacion.DsRecorrerMovimiento(Val(TextBox6.Tag))
         TextBox1.DataBindings.Add(New Binding("Tag", dtDescripcion, "CODEMPLEADO"))
         TextBox1.DataBindings.Add(New Binding("Text", dtDescripcion, "NUMEMPLEADO"))
         Label2.DataBindings.Add(New Binding("Text", dtDescripcion, "EMPLEADO"))
@@ -161,7 +161,7 @@ Partial Public Class LiquidacionFinal
     Private Sub AsignarDataBindsBuscar()
         LimpiarDatabinds()
         dtDescripcion.Rows.Clear()
-        dtDescripcion = c.DsRecorrerMovimiento(Val(TextBox6.Tag))
+        dtDescripcion = SentLiquidacion.DsRecorrerMovimiento(Val(TextBox6.Tag))
         TextBox1.DataBindings.Add(New Binding("Tag", dtDescripcion, "CODEMPLEADO"))
         TextBox1.DataBindings.Add(New Binding("Text", dtDescripcion, "NUMEMPLEADO"))
         Label2.DataBindings.Add(New Binding("Text", dtDescripcion, "EMPLEADO"))

@@ -136,7 +136,7 @@ Partial Public Class LiquidacionFinal
     End Sub
     Private Sub CargarDetalle()
         Dim dtDatos As New DataTable
-        dtDatos = c.DsRecorrerDetalle(Val(TextBox6.Tag))
+        dtDatos = SentLiquidacion.DsRecorrerDetalle(Val(TextBox6.Tag))
         AgregarNuevoDetalle()
         dtDetalle.Rows.Clear()
         Try
@@ -273,7 +273,7 @@ Partial Public Class LiquidacionFinal
             dtDetalle.Rows(linea).Item("RESTA") = TxtMoneda7.Text
             ' CODMOVI is looked up for the month of Fecha4, from its day 01 to Fecha4 itself. The
             ' same dd/MM/yyyy length rule applies.
-            dtDetalle.Rows(linea).Item("CODMOVI") = c.RetornaCodMovimiento(EmpCodigo, Val(Me.TextBox1.Tag), "01/" & Me.Fecha4.Text.Substring(3, 7), Me.Fecha4.Text, Val(Me.TextBox7.Tag))
+            dtDetalle.Rows(linea).Item("CODMOVI") = SentLiquidacion.RetornaCodMovimiento(EmpCodigo, Val(Me.TextBox1.Tag), "01/" & Me.Fecha4.Text.Substring(3, 7), Me.Fecha4.Text, Val(Me.TextBox7.Tag))
             linea = 0 : estadoDetalle = 0
         Else
             'agregando nuevo registro
@@ -291,7 +291,7 @@ Partial Public Class LiquidacionFinal
             dtDetalle.Rows(i - 1).Item("IMPONIBLE") = TxtMoneda11.Text
             dtDetalle.Rows(i - 1).Item("SUMA") = TxtMoneda5.Text
             dtDetalle.Rows(i - 1).Item("RESTA") = TxtMoneda7.Text
-            dtDetalle.Rows(i - 1).Item("CODMOVI") = c.RetornaCodMovimiento(EmpCodigo, Val(Me.TextBox1.Tag), "01/" & Me.Fecha4.Text.Substring(3, 7), Me.Fecha4.Text, Val(Me.TextBox7.Tag))
+            dtDetalle.Rows(i - 1).Item("CODMOVI") = SentLiquidacion.RetornaCodMovimiento(EmpCodigo, Val(Me.TextBox1.Tag), "01/" & Me.Fecha4.Text.Substring(3, 7), Me.Fecha4.Text, Val(Me.TextBox7.Tag))
         End If
     End Sub
     Private Sub MakeStyleDetalle()

@@ -10,7 +10,7 @@ Partial Public Class LiquidacionFinal
     ''' Field initializers like these run before the constructor body, so these objects exist before
     ''' InitializeComponent runs.
     ''' </summary>
-    Private c As New SentLiquidacionFinal.LiquidacionFinal
+    Private SentLiquidacion As New SentLiquidacionFinal.LiquidacionFinal
     Private SentMovimiento As New SentMovimiento.Movimiento
     Private SentGenerar As New MireVia.Generacion
     Dim CargarDatos As Boolean = True
