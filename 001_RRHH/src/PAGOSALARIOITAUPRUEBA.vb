@@ -80,9 +80,9 @@ Public Class PAGOSALARIOITAUPRUEBA
         ' Settings live in ElriVo.xml beside the executing assembly, as add elements under
         ' configuration/Usuario. The file and that element must exist, otherwise Load or the loop
         ' throws.
-        Dim Persona As Reflection.Assembly
-        Persona = System.Reflection.Assembly.GetExecutingAssembly
-        Dim Archivo As System.IO.FileInfo = New System.IO.FileInfo(System.IO.Path.GetDirectoryName(Persona.Location) & "\ElriVo.xml")
+        Dim ensamblado As Reflection.Assembly
+        ensamblado = System.Reflection.Assembly.GetExecutingAssembly
+        Dim Archivo As System.IO.FileInfo = New System.IO.FileInfo(System.IO.Path.GetDirectoryName(ensamblado.Location) & "\ElriVo.xml")
         Dim xmlDoc As New Xml.XmlDocument
         ' With no resolver, Load fetches no external DTD or entity that the file references.
         xmlDoc.XmlResolver = Nothing
@@ -115,9 +115,9 @@ Public Class PAGOSALARIOITAUPRUEBA
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' Only rewrites add entries that already exist. A missing key is never created, so the
         ' file must already hold the three keys for this form.
-        Dim Persona As Reflection.Assembly
-        Persona = System.Reflection.Assembly.GetExecutingAssembly
-        Dim Archivo As System.IO.FileInfo = New System.IO.FileInfo(System.IO.Path.GetDirectoryName(Persona.Location) & "\ElriVo.xml")
+        Dim ensamblado As Reflection.Assembly
+        ensamblado = System.Reflection.Assembly.GetExecutingAssembly
+        Dim Archivo As System.IO.FileInfo = New System.IO.FileInfo(System.IO.Path.GetDirectoryName(ensamblado.Location) & "\ElriVo.xml")
         Dim xmlDoc As New Xml.XmlDocument
         xmlDoc.XmlResolver = Nothing
         xmlDoc.Load(Archivo.FullName)
