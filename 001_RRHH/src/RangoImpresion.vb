@@ -64,9 +64,9 @@ Public Class RangoImpresion
     ''' attributes, or GetNamedItem returns Nothing and this throws.
     ''' </summary>
     Private Sub Configuraciones()
-        Dim Configuracion As Assembly = System.Reflection.Assembly.GetExecutingAssembly
-        Dim RutaDirConfigura As String = Configuracion.Location
-        Dim DirectorioExe As String = System.IO.Path.GetDirectoryName(RutaDirConfigura)
+        Dim ensamblado As Assembly = System.Reflection.Assembly.GetExecutingAssembly
+        Dim rutaEnsamblado As String = ensamblado.Location
+        Dim DirectorioExe As String = System.IO.Path.GetDirectoryName(rutaEnsamblado)
         Dim objConfig As New FileInfo(DirectorioExe & "\" & "ElriVo.xml")
         Dim docXML As XmlDocument = New XmlDocument()
         ' With no resolver, Load does not fetch external DTDs or entities referenced by the file.
@@ -100,9 +100,9 @@ Public Class RangoImpresion
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         'Aqui se guarda la configuracion
-        Dim Configuracion As Assembly = System.Reflection.Assembly.GetExecutingAssembly
-        Dim RutaDirConfigura As String = Configuracion.Location
-        Dim DirectorioExe As String = System.IO.Path.GetDirectoryName(RutaDirConfigura)
+        Dim ensamblado As Assembly = System.Reflection.Assembly.GetExecutingAssembly
+        Dim rutaEnsamblado As String = ensamblado.Location
+        Dim DirectorioExe As String = System.IO.Path.GetDirectoryName(rutaEnsamblado)
         Dim objConfig As New FileInfo(DirectorioExe & "\" & "ElriVo.xml")
         Dim docXML As XmlDocument = New XmlDocument()
         docXML.XmlResolver = Nothing
