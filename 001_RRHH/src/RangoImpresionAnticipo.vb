@@ -71,8 +71,8 @@ Public Class RangoImpresionAnticipo
 	''' either element is missing, this throws and the rest of the Load handler does not run.
 	''' </summary>
 	Private Sub Configuraciones()
-		Dim Directorio As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-		Dim camino As String = Directorio.Location
+		Dim ensamblado As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
+		Dim camino As String = ensamblado.Location
 		Dim info As New System.IO.FileInfo(System.IO.Path.GetDirectoryName(camino) + "\" + "ElriVo.xml")
 		Dim xmlDoc As New System.Xml.XmlDocument
 		' With no resolver, Load does not fetch external DTDs or entities named in the file.
@@ -118,8 +118,8 @@ Public Class RangoImpresionAnticipo
 	''' keys are not added.
 	''' </summary>
 	Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-		Dim Directorio As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-		Dim camino As String = Directorio.Location
+		Dim ensamblado As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
+		Dim camino As String = ensamblado.Location
 		Dim info As New System.IO.FileInfo(System.IO.Path.GetDirectoryName(camino) + "\" + "ElriVo.xml")
 		Dim xmlDoc As New System.Xml.XmlDocument
 		xmlDoc.XmlResolver = Nothing
