@@ -99,10 +99,10 @@ Public Class RangoLiquidacionSueldo
     ''' "Color2" give the gradient colours by name. Doc.Load throws if the file is missing.
     ''' </summary>
     Private Sub Configuraciones()
-        Dim objeto As [Assembly]
-        objeto = [Assembly].GetExecutingAssembly
+        Dim ensamblado As [Assembly]
+        ensamblado = [Assembly].GetExecutingAssembly
         Dim Ruta As String
-        Ruta = objeto.Location
+        Ruta = ensamblado.Location
         Dim Ruta1 As String
         Ruta1 = Path.GetDirectoryName(Ruta)
         Dim Archivo As New System.IO.FileInfo(Ruta1 & "\" & "ElriVo.xml")
@@ -134,10 +134,10 @@ Public Class RangoLiquidacionSueldo
     ''' under configuration/Usuario are updated; no new entries are added.
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim objeto As [Assembly]
-        objeto = [Assembly].GetExecutingAssembly
+        Dim ensamblado As [Assembly]
+        ensamblado = [Assembly].GetExecutingAssembly
         Dim Ruta As String
-        Ruta = objeto.Location
+        Ruta = ensamblado.Location
         Dim Ruta1 As String
         Ruta1 = Path.GetDirectoryName(Ruta)
         Dim Archivo As New System.IO.FileInfo(Ruta1 & "\" & "ElriVo.xml")
