@@ -78,7 +78,7 @@ Public Class NUEVOGeneracionAguinaldo
         Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim AsmPath As String = asm.Location
 
-        Dim appPath As String = AsmPath
+        Dim appPath As String
         Dim miConfiguracion As System.IO.FileInfo
 
         appPath = System.IO.Path.GetDirectoryName(AsmPath)
@@ -130,7 +130,7 @@ Public Class NUEVOGeneracionAguinaldo
         Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim AsmPath As String = asm.Location
 
-        Dim appPath As String = AsmPath
+        Dim appPath As String
         Dim miConfiguracion As System.IO.FileInfo
 
         appPath = System.IO.Path.GetDirectoryName(AsmPath)
