@@ -55,7 +55,7 @@ Public Class PlanillaPremiosIncentivos
     ''' missing file or missing elements raise an exception out of Load.
     ''' </summary>
     Private Sub Configuraciones()
-        Dim conEvent As System.Xml.XmlNode
+        Dim nodo As System.Xml.XmlNode
         Dim ensamblado As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim Donde As String = ensamblado.Location
         Dim directorio As String = System.IO.Path.GetDirectoryName(Donde)
@@ -65,22 +65,22 @@ Public Class PlanillaPremiosIncentivos
         xmlDoc.XmlResolver = Nothing
         xmlDoc.Load(ofile.FullName)
 
-        For Each conEvent In xmlDoc("configuration")("Usuario")
+        For Each nodo In xmlDoc("configuration")("Usuario")
             'Cargar configuraciones de los controles
-            If conEvent.Name = "add" Then
-                If conEvent.Attributes().GetNamedItem("key").Value = Me.Name.ToString Then
+            If nodo.Name = "add" Then
+                If nodo.Attributes().GetNamedItem("key").Value = Me.Name.ToString Then
                     ' Only "1" maximizes; any other value gives the normal state.
-                    If conEvent.Attributes().GetNamedItem("value").Value = "1" Then
+                    If nodo.Attributes().GetNamedItem("value").Value = "1" Then
                         Me.WindowState = FormWindowState.Maximized
                     Else
                         Me.WindowState = FormWindowState.Normal
                     End If
                 End If
-                If conEvent.Attributes().GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    Me.TopLeftColor.Color = ColorDesdeNombre(conEvent.Attributes().GetNamedItem("value").Value.ToString)
+                If nodo.Attributes().GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
+                    Me.TopLeftColor.Color = ColorDesdeNombre(nodo.Attributes().GetNamedItem("value").Value.ToString)
                 End If
-                If conEvent.Attributes().GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = ColorDesdeNombre(conEvent.Attributes().GetNamedItem("value").Value.ToString)
+                If nodo.Attributes().GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
+                    Me.BottomRightColor.Color = ColorDesdeNombre(nodo.Attributes().GetNamedItem("value").Value.ToString)
                 End If
 
             End If
@@ -92,7 +92,7 @@ Public Class PlanillaPremiosIncentivos
     ''' rewrites the whole file.
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim conEvent As System.Xml.XmlNode
+        Dim nodo As System.Xml.XmlNode
         Dim ensamblado As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim Donde As String = ensamblado.Location
         Dim directorio As String = System.IO.Path.GetDirectoryName(Donde)
@@ -100,20 +100,20 @@ Public Class PlanillaPremiosIncentivos
         Dim xmlDoc As New System.Xml.XmlDocument
         xmlDoc.XmlResolver = Nothing
         xmlDoc.Load(ofile.FullName)
-        For Each conEvent In xmlDoc("configuration")("Usuario")
-            If conEvent.Name = "add" Then
-                If conEvent.Attributes().GetNamedItem("key").Value = Me.Name.ToString Then
+        For Each nodo In xmlDoc("configuration")("Usuario")
+            If nodo.Name = "add" Then
+                If nodo.Attributes().GetNamedItem("key").Value = Me.Name.ToString Then
                     If Me.WindowState = FormWindowState.Maximized Then
-                        conEvent.Attributes().GetNamedItem("value").Value = "1"
+                        nodo.Attributes().GetNamedItem("value").Value = "1"
                     Else
-                        conEvent.Attributes().GetNamedItem("value").Value = "0"
+                        nodo.Attributes().GetNamedItem("value").Value = "0"
                     End If
                 End If
-                If conEvent.Attributes().GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    conEvent.Attributes().GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
+                If nodo.Attributes().GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
+                    nodo.Attributes().GetNamedItem("value").Value = TopLeftColor.Color.Name.ToString
                 End If
-                If conEvent.Attributes().GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    conEvent.Attributes().GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
+                If nodo.Attributes().GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
+                    nodo.Attributes().GetNamedItem("value").Value = BottomRightColor.Color.Name.ToString
                 End If
             End If
         Next
