@@ -58,16 +58,16 @@ Public Class InformeLiquidacionSueldoTesoreria
 
     Private Sub Configuraciones()
         Dim a As [Assembly]
-        Dim i As FileInfo
+        Dim archivo As FileInfo
         Dim x As XmlNode
         Dim s As String
         'Obtiene los valores del archivo de configuraciones
         a = Assembly.GetExecutingAssembly
         s = a.Location
         s = Path.GetDirectoryName(s)
-        i = New System.IO.FileInfo(s & "\ElriVo.xml")
+        archivo = New System.IO.FileInfo(s & "\ElriVo.xml")
         Dim conf As XmlDocument = New XmlDocument
-        conf.Load(i.FullName)
+        conf.Load(archivo.FullName)
         For Each x In conf.Item("configuration").Item("Usuario")
             If x.Name = "add" Then
                 If x.Attributes.GetNamedItem("key").Value = Me.Name.ToString Then
@@ -89,15 +89,15 @@ Public Class InformeLiquidacionSueldoTesoreria
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         'Guarda los valores en el archivo de configuracion
         Dim a As [Assembly]
-        Dim i As FileInfo
+        Dim archivo As FileInfo
         Dim x As XmlNode
         Dim s As String
         a = Assembly.GetExecutingAssembly
         s = a.Location
         s = Path.GetDirectoryName(s)
-        i = New System.IO.FileInfo(s & "\ElriVo.xml")
+        archivo = New System.IO.FileInfo(s & "\ElriVo.xml")
         Dim conf As XmlDocument = New XmlDocument
-        conf.Load(i.FullName)
+        conf.Load(archivo.FullName)
         For Each x In conf.Item("configuration").Item("Usuario")
             If x.Name = "add" Then
                 If x.Attributes.GetNamedItem("key").Value = Me.Name.ToString Then
@@ -115,7 +115,7 @@ Public Class InformeLiquidacionSueldoTesoreria
                 End If
             End If
         Next
-        conf.Save(i.FullName)
+        conf.Save(archivo.FullName)
     End Sub
     Private Sub Salir(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
