@@ -554,19 +554,19 @@ Public Class Legajo
     End Sub
 
     Private Sub dgLegajo_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles dgLegajo.MouseUp
-        Dim l As Integer
+        Dim lineaAnterior As Integer
         Try
             Dim grilla As DataGrid = DirectCast(sender, DataGrid)
             ' HitTest gives Row -1 outside the data rows, such as on the caption or empty area.
             ' The call that fails then lands in Catch, which restores the previous linea.
             Dim dgHTI As DataGrid.HitTestInfo = grilla.HitTest(e.X, e.Y)
-            l = linea
+            lineaAnterior = linea
             linea = dgHTI.Row
             dgLegajo.Select(dgHTI.Row)
             estadoDetalle = 2
             CargarLineaLegajo()
         Catch ex As Exception
-            linea = l
+            linea = lineaAnterior
         Finally
             TextBox2.Focus()
         End Try
