@@ -213,16 +213,16 @@ Partial Class InformeLiquidacion
     ''' chosen last.
     ''' </summary>
     Private Sub cmdGenerar_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdGenerar.MouseDown
-        Dim mString As String
+        Dim respuesta As String
         If e.Button = System.Windows.Forms.MouseButtons.Right Then
-            mString = InputBox("Ingrese el tipo de reporte" & vbCrLf _
+            respuesta = InputBox("Ingrese el tipo de reporte" & vbCrLf _
                              & "1 De todos los Empleados con IPS" & vbCrLf _
                              & "2 De todos los Empleados" & vbCrLf _
                              & "3 De los Honorarios Administrativos")
             ' The typed text is read as a number: "1" gives tipo 0, "2" gives tipo 1, and any
             ' other answer, including blank or Cancel, gives tipo 2. Without a right click, tipo
             ' keeps its Integer default of 0.
-            Select Case Val(mString)
+            Select Case Val(respuesta)
                 Case 2
                     tipo = 1
                 Case 1
