@@ -229,14 +229,14 @@ Public Class RangoImpresionAnticipo
     ''' </summary>
     Private Sub cmdGenerar_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdGenerar.MouseDown
 
-        Dim clave As String
+        Dim respuesta As String
         If e.Button = MouseButtons.Right Then
 
-            clave = InputBox("Ingrese el tipo de reporte" & vbCrLf & _
+            respuesta = InputBox("Ingrese el tipo de reporte" & vbCrLf & _
                              "1 De todos los Empleados con IPS" & vbCrLf & _
                              "2 De todos los Empleados")
 
-            If clave = "2" Then
+            If respuesta = "2" Then
                 tipo = 1
             Else
                 tipo = 0
