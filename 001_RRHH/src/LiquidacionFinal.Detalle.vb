@@ -145,7 +145,7 @@ resto:
 
                 ' The row is removed only after its values are copied into dtEliminar. Its pick is
                 ' undone first: Mono's grid keeps a selected row across the new binding, and with
-                ' one line fewer the next click on the grid failed (index out of range).
+                ' one line fewer the next click on the grid would fail (index out of range).
                 dgDetalle.UnSelect(li)
                 dtDetalle.Rows(li).Delete()
             Catch E As Exception
