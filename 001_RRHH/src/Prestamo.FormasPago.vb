@@ -117,7 +117,7 @@ Partial Public Class Prestamo
                 Dim ActivarCelda As DataGridCell
                 ActivarCelda = New DataGridCell(ultimaFila, 0)
                 ' Mono's grid takes no current line before it has a window, which it gets only
-                ' when the payment panel is first shown (opening a loan with payments failed).
+                ' when the payment panel is first shown (else opening a loan with payments fails).
                 If dgformas.IsHandleCreated Then dgformas.CurrentCell = ActivarCelda
             Else
                 dgformas.TableStyles.Clear()
