@@ -122,7 +122,7 @@ Public Class RangoCargaSueldoFinal
                 End If
                 'CODIGO PARA PINTAR EL FONDO DEL FORMULARIO'
                 If (n.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1") Then
-                    ' The colours that the pickers show now are written.
+                    ' The colours that the pickers show when the form closes are written.
                     n.Attributes.GetNamedItem("value").Value = Me.TopLeftColor.Color.Name.ToString
                 End If
                 If (n.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2") Then
