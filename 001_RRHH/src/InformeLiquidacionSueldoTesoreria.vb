@@ -568,9 +568,9 @@ Public Class InformeLiquidacionSueldoTesoreria
             Fecha1.Focus()
             Return False
         End If
-        Dim resta1 As Date
-        resta1 = CDate(CStr(System.DateTime.DaysInMonth(CDate(Fecha1.FechaCadena).Year, CDate(Fecha1.FechaCadena).Month)) & "/" & CDate(Fecha1.FechaCadena).Month.ToString & "/" & CDate(Fecha1.FechaCadena).Year.ToString)
-        If resta1.ToShortDateString <> Fecha2.FechaCadena Then
+        Dim ultimoDia As Date
+        ultimoDia = CDate(CStr(System.DateTime.DaysInMonth(CDate(Fecha1.FechaCadena).Year, CDate(Fecha1.FechaCadena).Month)) & "/" & CDate(Fecha1.FechaCadena).Month.ToString & "/" & CDate(Fecha1.FechaCadena).Year.ToString)
+        If ultimoDia.ToShortDateString <> Fecha2.FechaCadena Then
             Principal.Mensaje("La fecha hasta debe ser el ultimo dia del mes", Nothing)
             Fecha2.ResetText()
             Fecha2.Focus()
