@@ -24,7 +24,7 @@ Partial Public Class LiquidacionFinal
             TxtMoneda4.Text = TxtMoneda9.Text
             Select Case Val(Me.TextBox7.Tag)
                 Case Principal.SUELDO
-                    Dim sdesde As String = Fecha4.Text
+                    Dim sdesde As String
                     ' Fecha4 must hold dd/MM/yyyy text of at least 10 characters. Characters 3 to
                     ' 9 are MM/yyyy, so day 15 of a month becomes day 01 of that same month.
                     ' Shorter text throws here.
