@@ -378,7 +378,6 @@ Public Class Legajo
 
     Private Sub CargarLegajo()
         Dim dt As DataTable
-        dt = New DataTable
         dt = sentLegajo.DsRecorrerLegajo(Val(TextBox1.Tag))
         Dim i As Integer
         AgregarNuevoLegajo()
