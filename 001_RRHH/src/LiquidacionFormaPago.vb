@@ -262,9 +262,7 @@ Public Class LiquidacionFormaPago
         Label1.Text = "Nº Cheque"
         cmdAceptar.Text = "&Aceptar"
 
-        Dim fon As New System.Drawing.FontStyle
-        fon = Nothing
-        fon = System.Drawing.FontStyle.Bold Or System.Drawing.FontStyle.Underline
+        Dim fon As System.Drawing.FontStyle = System.Drawing.FontStyle.Bold Or System.Drawing.FontStyle.Underline
         Label78.Font = New Font("Microsoft Sans Serif", 20, FontStyle.Bold)
         Label77.Font = New Font("Microsoft Sans Serif", 20, fon)
         Label76.Font = New Font("Microsoft Sans Serif", 20, FontStyle.Bold)
