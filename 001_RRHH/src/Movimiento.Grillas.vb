@@ -293,7 +293,6 @@ Partial Public Class Movimiento
         columTableStyleDetalle.AllowSorting = True
 
         Dim myTextColumNumero As New DataGridTextBoxColumn()
-        myTextColumNumero = New DataGridTextBoxColumn()
         myTextColumNumero.MappingName = "NUMEMPLEADO"
         myTextColumNumero.HeaderText = "EMPLEADO"
         myTextColumNumero.Width = 100
