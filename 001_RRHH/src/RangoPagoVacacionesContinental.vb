@@ -293,12 +293,11 @@ Public Class RangoPagoVacacionesContinental
     Private Sub Fecha1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Fecha1.KeyDown
 
         Select Case e.KeyCode
-            ' 40 is Down arrow and 38 is Up arrow. Each KeyDown handler moves focus to the next or
-            ' previous field.
-            Case 40
+            ' Each KeyDown handler moves focus to the next or previous field.
+            Case Keys.Down
                 Fecha2.Focus()
                 e.Handled = True
-            Case 38
+            Case Keys.Up
                 Fecha3.Focus()
                 e.Handled = True
         End Select
@@ -308,10 +307,10 @@ Public Class RangoPagoVacacionesContinental
     Private Sub Texbox2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox2.KeyDown
 
         Select Case e.KeyCode
-            Case 40
+            Case Keys.Down
                 TextBox3.Focus()
                 e.Handled = True
-            Case 38
+            Case Keys.Up
                 Fecha2.Focus()
                 e.Handled = True
         End Select
@@ -321,10 +320,10 @@ Public Class RangoPagoVacacionesContinental
     Private Sub Texbox1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox1.KeyDown
 
         Select Case e.KeyCode
-            Case 40
+            Case Keys.Down
                 TextBox10.Focus()
                 e.Handled = True
-            Case 38
+            Case Keys.Up
                 TextBox3.Focus()
                 e.Handled = True
         End Select
@@ -334,10 +333,10 @@ Public Class RangoPagoVacacionesContinental
     Private Sub Texbox10_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox10.KeyDown
 
         Select Case e.KeyCode
-            Case 40
+            Case Keys.Down
                 Fecha4.Focus()
                 e.Handled = True
-            Case 38
+            Case Keys.Up
                 TextBox1.Focus()
                 e.Handled = True
         End Select
@@ -346,10 +345,10 @@ Public Class RangoPagoVacacionesContinental
 
     Private Sub Fecha4_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Fecha4.KeyDown
         Select Case e.KeyCode
-            Case 40
+            Case Keys.Down
                 Fecha3.Focus()
                 e.Handled = True
-            Case 38
+            Case Keys.Up
                 TextBox10.Focus()
                 e.Handled = True
         End Select
@@ -358,10 +357,10 @@ Public Class RangoPagoVacacionesContinental
     Private Sub Fecha3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Fecha3.KeyDown
 
         Select Case e.KeyCode
-            Case 40
+            Case Keys.Down
                 cmdcontrol.Focus()
                 e.Handled = True
-            Case 38
+            Case Keys.Up
                 Fecha4.Focus()
                 e.Handled = True
         End Select
@@ -371,9 +370,9 @@ Public Class RangoPagoVacacionesContinental
     Private Sub Textbox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
 
         Select Case e.KeyCode
-            Case 40
+            Case Keys.Down
                 e.Handled = True
-            Case 38
+            Case Keys.Up
                 Fecha3.Focus()
                 e.Handled = True
         End Select
@@ -383,9 +382,9 @@ Public Class RangoPagoVacacionesContinental
     Private Sub Textbox4_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
 
         Select Case e.KeyCode
-            Case 40
+            Case Keys.Down
                 e.Handled = True
-            Case 38
+            Case Keys.Up
                 e.Handled = True
         End Select
 
@@ -394,9 +393,9 @@ Public Class RangoPagoVacacionesContinental
     Private Sub Textbox5_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
 
         Select Case e.KeyCode
-            Case 40
+            Case Keys.Down
                 e.Handled = True
-            Case 38
+            Case Keys.Up
                 e.Handled = True
         End Select
 
@@ -405,9 +404,9 @@ Public Class RangoPagoVacacionesContinental
     Private Sub Textbox6_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
 
         Select Case e.KeyCode
-            Case 40
+            Case Keys.Down
                 e.Handled = True
-            Case 38
+            Case Keys.Up
                 e.Handled = True
         End Select
 
@@ -416,9 +415,9 @@ Public Class RangoPagoVacacionesContinental
     Private Sub Textbox7_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
 
         Select Case e.KeyCode
-            Case 40
+            Case Keys.Down
                 e.Handled = True
-            Case 38
+            Case Keys.Up
                 e.Handled = True
         End Select
 
@@ -427,10 +426,10 @@ Public Class RangoPagoVacacionesContinental
     Private Sub Textbox8_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
 
         Select Case e.KeyCode
-            Case 40
+            Case Keys.Down
                 Fecha1.Focus()
                 e.Handled = True
-            Case 38
+            Case Keys.Up
                 e.Handled = True
         End Select
 
@@ -741,10 +740,10 @@ Public Class RangoPagoVacacionesContinental
 
     Private Sub TextBox3_KeyDown1(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
         Select Case e.KeyCode
-            Case 40
+            Case Keys.Down
                 TextBox1.Focus()
                 e.Handled = True
-            Case 38
+            Case Keys.Up
                 TextBox2.Focus()
                 e.Handled = True
         End Select
@@ -796,10 +795,10 @@ Public Class RangoPagoVacacionesContinental
 
     Private Sub Fecha2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Fecha2.KeyDown
         Select Case e.KeyCode
-            Case 38
+            Case Keys.Up
                 Fecha1.Focus()
                 e.Handled = True
-            Case 40
+            Case Keys.Down
                 TextBox10.Focus()
                 e.Handled = True
         End Select
