@@ -342,7 +342,7 @@ Public Class RangoPagoAdelantoSUDAMERIS
     End Sub
 
     Private Sub Fecha1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Fecha1.KeyDown
-        Select Case CType(e.KeyCode, System.Windows.Forms.Keys)
+        Select Case e.KeyCode
             Case System.Windows.Forms.Keys.Up
                 Fecha3.Focus()
                 e.Handled = True
@@ -353,7 +353,7 @@ Public Class RangoPagoAdelantoSUDAMERIS
     End Sub
 
     Private Sub Texbox2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox2.KeyDown
-        Select Case CType(e.KeyCode, System.Windows.Forms.Keys)
+        Select Case e.KeyCode
             Case System.Windows.Forms.Keys.Up
                 TextBox9.Focus()
                 e.Handled = True
@@ -364,7 +364,7 @@ Public Class RangoPagoAdelantoSUDAMERIS
     End Sub
 
     Private Sub Texbox1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox1.KeyDown
-        Select Case CType(e.KeyCode, System.Windows.Forms.Keys)
+        Select Case e.KeyCode
             Case System.Windows.Forms.Keys.Up
                 TextBox2.Focus()
                 e.Handled = True
@@ -375,7 +375,7 @@ Public Class RangoPagoAdelantoSUDAMERIS
     End Sub
 
     Private Sub Texbox10_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox10.KeyDown
-        Select Case CType(e.KeyCode, System.Windows.Forms.Keys)
+        Select Case e.KeyCode
             Case System.Windows.Forms.Keys.Up
                 TextBox1.Focus()
                 e.Handled = True
@@ -386,7 +386,7 @@ Public Class RangoPagoAdelantoSUDAMERIS
     End Sub
 
     Private Sub Fecha4_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Fecha4.KeyDown
-        Select Case CType(e.KeyCode, System.Windows.Forms.Keys)
+        Select Case e.KeyCode
             Case System.Windows.Forms.Keys.Up
                 TextBox10.Focus()
                 e.Handled = True
@@ -397,7 +397,7 @@ Public Class RangoPagoAdelantoSUDAMERIS
     End Sub
 
     Private Sub Fecha3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Fecha3.KeyDown
-        Select Case CType(e.KeyCode, System.Windows.Forms.Keys)
+        Select Case e.KeyCode
             Case System.Windows.Forms.Keys.Up
                 Fecha4.Focus()
                 e.Handled = True
@@ -409,7 +409,7 @@ Public Class RangoPagoAdelantoSUDAMERIS
     End Sub
 
     Private Sub Textbox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
-        Select Case CType(e.KeyCode, System.Windows.Forms.Keys)
+        Select Case e.KeyCode
             Case System.Windows.Forms.Keys.Up
                 Fuente()
                 DateTimePicker1.Focus()
@@ -421,7 +421,7 @@ Public Class RangoPagoAdelantoSUDAMERIS
     End Sub
 
     Private Sub Textbox4_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox4.KeyDown
-        Select Case CType(e.KeyCode, System.Windows.Forms.Keys)
+        Select Case e.KeyCode
             Case System.Windows.Forms.Keys.Up
                 TextBox3.Focus()
                 e.Handled = True
@@ -432,7 +432,7 @@ Public Class RangoPagoAdelantoSUDAMERIS
     End Sub
 
     Private Sub Textbox5_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox5.KeyDown
-        Select Case CType(e.KeyCode, System.Windows.Forms.Keys)
+        Select Case e.KeyCode
             Case System.Windows.Forms.Keys.Up
                 TextBox4.Focus()
                 e.Handled = True
@@ -443,7 +443,7 @@ Public Class RangoPagoAdelantoSUDAMERIS
     End Sub
 
     Private Sub Textbox6_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox6.KeyDown
-        Select Case CType(e.KeyCode, System.Windows.Forms.Keys)
+        Select Case e.KeyCode
             Case System.Windows.Forms.Keys.Up
                 TextBox5.Focus()
                 e.Handled = True
@@ -454,7 +454,7 @@ Public Class RangoPagoAdelantoSUDAMERIS
     End Sub
 
     Private Sub Textbox7_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox7.KeyDown
-        Select Case CType(e.KeyCode, System.Windows.Forms.Keys)
+        Select Case e.KeyCode
             Case System.Windows.Forms.Keys.Up
                 TextBox6.Focus()
                 e.Handled = True
@@ -465,7 +465,7 @@ Public Class RangoPagoAdelantoSUDAMERIS
     End Sub
 
     Private Sub Textbox8_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox8.KeyDown
-        Select Case CType(e.KeyCode, System.Windows.Forms.Keys)
+        Select Case e.KeyCode
             Case System.Windows.Forms.Keys.Up
                 TextBox7.Focus()
                 e.Handled = True
@@ -873,7 +873,7 @@ Public Class RangoPagoAdelantoSUDAMERIS
     End Sub
 
     Private Sub DateTimePicker1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DateTimePicker1.KeyDown
-        Select Case CType(e.KeyCode, System.Windows.Forms.Keys)
+        Select Case e.KeyCode
             Case System.Windows.Forms.Keys.Up
                 Fecha3.Focus()
                 e.Handled = True
@@ -900,7 +900,7 @@ Public Class RangoPagoAdelantoSUDAMERIS
     End Sub
 
     Private Sub TextBox9_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox9.KeyDown
-        Select Case CType(e.KeyCode, System.Windows.Forms.Keys)
+        Select Case e.KeyCode
             Case System.Windows.Forms.Keys.Up
                 Fecha1.Focus()
                 e.Handled = True
