@@ -66,10 +66,10 @@ Public Class RangoPagoAdelantoSUDAMERIS
                     End If
                 End If
                 If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    Me.TopLeftColor.Color = ColorDesdeNombre(CType(node.Attributes.GetNamedItem("value").Value.ToString, String))
+                    Me.TopLeftColor.Color = ColorDesdeNombre(node.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = ColorDesdeNombre(CType(node.Attributes.GetNamedItem("value").Value.ToString, String))
+                    Me.BottomRightColor.Color = ColorDesdeNombre(node.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
