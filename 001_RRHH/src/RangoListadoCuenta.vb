@@ -80,8 +80,7 @@ Public Class RangoListadoCuenta
         ' makes Load throw, and nothing here catches it.
         Dim assem As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
         Dim _AssemInfo As String = assem.Location
-        Dim AssemInfo As String = _AssemInfo
-        AssemInfo = System.IO.Path.GetDirectoryName(_AssemInfo)
+        Dim AssemInfo As String = System.IO.Path.GetDirectoryName(_AssemInfo)
         Dim seguridad As New System.IO.FileInfo((AssemInfo + "\ElriVo.xml"))
         Dim GuardarInfo As New Xml.XmlDocument
         GuardarInfo.Load(seguridad.FullName)
@@ -119,8 +118,7 @@ Public Class RangoListadoCuenta
         ' created, so that setting is not remembered.
         Dim assem As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
         Dim _AssemInfo As String = assem.Location
-        Dim AssemInfo As String = _AssemInfo
-        AssemInfo = System.IO.Path.GetDirectoryName(_AssemInfo)
+        Dim AssemInfo As String = System.IO.Path.GetDirectoryName(_AssemInfo)
         Dim seguridad As New System.IO.FileInfo((AssemInfo + "\ElriVo.xml"))
         Dim GuardarInfo As New Xml.XmlDocument
         GuardarInfo.Load(seguridad.FullName)
