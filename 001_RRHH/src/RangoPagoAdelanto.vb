@@ -53,9 +53,7 @@ Public Class RangoPagoAdelanto
 
         Dim mAssembly As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
         Dim mModulename As String = mAssembly.Location
-        Dim RutaArchivoXML As String = mModulename
-
-        RutaArchivoXML = IO.Path.GetDirectoryName(mModulename)
+        Dim RutaArchivoXML As String = IO.Path.GetDirectoryName(mModulename)
 
         Dim mArchivoXML As New IO.FileInfo(RutaArchivoXML & "\ElriVo.xml")
         Dim mDocumento As New Xml.XmlDocument
@@ -94,9 +92,7 @@ Public Class RangoPagoAdelanto
 
         Dim mAssembly As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
         Dim mModulename As String = mAssembly.Location
-        Dim RutaArchivoXML As String = mModulename
-
-        RutaArchivoXML = IO.Path.GetDirectoryName(mModulename)
+        Dim RutaArchivoXML As String = IO.Path.GetDirectoryName(mModulename)
 
         Dim mArchivoXML As New IO.FileInfo(RutaArchivoXML & "\ElriVo.xml")
         Dim mDocumento As New Xml.XmlDocument
