@@ -59,9 +59,7 @@ Public Class RangoPagoAdelantoITAU
         Dim oAsm As [Assembly] = [Assembly].GetExecutingAssembly
 
         Dim Archivo As String = oAsm.Location
-        Dim direc As String = Archivo
-
-        direc = System.IO.Path.GetDirectoryName(Archivo)
+        Dim direc As String = System.IO.Path.GetDirectoryName(Archivo)
 
         Dim Fic As New FileInfo(direc & "\ElriVo.xml")
 
@@ -107,9 +105,7 @@ Public Class RangoPagoAdelantoITAU
         Dim oAsm As [Assembly] = [Assembly].GetExecutingAssembly
 
         Dim Archivo As String = oAsm.Location
-        Dim direc As String = Archivo
-
-        direc = System.IO.Path.GetDirectoryName(Archivo)
+        Dim direc As String = System.IO.Path.GetDirectoryName(Archivo)
 
         Dim Fic As New FileInfo(direc & "\ElriVo.xml")
 
