@@ -46,8 +46,7 @@ Public Class RangoPagoAdelantoSUDAMERIS
 
         Dim assembly As assembly = assembly.GetExecutingAssembly()
         Dim strAssemblyFileName As [String] = assembly.Location
-        Dim temp As [String] = strAssemblyFileName
-        temp = System.IO.Path.GetDirectoryName(strAssemblyFileName)
+        Dim temp As [String] = System.IO.Path.GetDirectoryName(strAssemblyFileName)
 
         Dim file1 As New FileInfo(temp & "\ElriVo.xml")
 
@@ -80,8 +79,7 @@ Public Class RangoPagoAdelantoSUDAMERIS
 
         Dim assembly As assembly = assembly.GetExecutingAssembly()
         Dim strAssemblyFileName As [String] = assembly.Location
-        Dim temp As [String] = strAssemblyFileName
-        temp = System.IO.Path.GetDirectoryName(strAssemblyFileName)
+        Dim temp As [String] = System.IO.Path.GetDirectoryName(strAssemblyFileName)
 
         Dim file1 As New FileInfo(temp & "\ElriVo.xml")
 
