@@ -55,8 +55,7 @@ Partial Public Class RangoPagoAdelanto_
     Private Sub Configuraciones()
         Dim myAssembly As Assembly = Assembly.GetExecutingAssembly()
         Dim myFile As String = myAssembly.Location
-        Dim appDir As String = myFile
-        appDir = Path.GetDirectoryName(myFile)
+        Dim appDir As String = Path.GetDirectoryName(myFile)
         Dim configSettings As New FileInfo(appDir & "\ElriVo.xml")
         Dim objXML As New XmlDocument
         objXML.Load(configSettings.FullName)
@@ -83,8 +82,7 @@ Partial Public Class RangoPagoAdelanto_
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim myAssembly As Assembly = Assembly.GetExecutingAssembly()
         Dim myFile As String = myAssembly.Location
-        Dim appDir As String = myFile
-        appDir = Path.GetDirectoryName(myFile)
+        Dim appDir As String = Path.GetDirectoryName(myFile)
         Dim configSettings As New FileInfo(appDir & "\ElriVo.xml")
         Dim objXML As New XmlDocument
         objXML.Load(configSettings.FullName)
