@@ -51,7 +51,6 @@ Public Class RangoPagoAguinaldo
         Dim _Resultado As String = _EXE.Location
 
         Dim s As String
-        s = _Resultado
         s = Path.GetDirectoryName(_Resultado)
 
         'Lee archivo de Configuraciones
@@ -91,7 +90,6 @@ Public Class RangoPagoAguinaldo
         Dim _Resultado As String = _EXE.Location
 
         Dim s As String
-        s = _Resultado
         s = Path.GetDirectoryName(_Resultado)
 
         'Lee archivo de Configuraciones
