@@ -65,7 +65,6 @@ Public Class RangoPagoAguinaldoCOPIA
         ruta = ensamblado.Location
 
         Dim p As String
-        p = ruta
         p = System.IO.Path.GetDirectoryName(ruta)
         Dim fi As New System.IO.FileInfo(p + "\ElriVo.xml")
         Dim xmlDoc As New System.Xml.XmlDocument()
@@ -104,7 +103,6 @@ Public Class RangoPagoAguinaldoCOPIA
         ruta = ensamblado.Location
 
         Dim p As String
-        p = ruta
         p = System.IO.Path.GetDirectoryName(ruta)
         Dim fi As New System.IO.FileInfo(p + "\ElriVo.xml")
         Dim xmlDoc As New System.Xml.XmlDocument()
