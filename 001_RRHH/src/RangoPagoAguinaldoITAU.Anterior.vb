@@ -38,8 +38,7 @@ Public Class RangoPagoAguinaldoITAU
     Private Sub Configuraciones()
         Dim Fichero As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim Directorio As String = Fichero.Location
-        Dim Variable As String = Directorio
-        Variable = System.IO.Path.GetDirectoryName(Directorio)
+        Dim Variable As String = System.IO.Path.GetDirectoryName(Directorio)
         Dim DocXML As New System.IO.FileInfo(Variable & "\ElriVo.xml")
         Dim doc As New System.Xml.XmlDocument
         doc.Load(DocXML.FullName)
@@ -66,8 +65,7 @@ Public Class RangoPagoAguinaldoITAU
         'Cargo el archivo .xml, el cual se encuentra en el mismo directorio que la Aplicacion
         Dim Fichero As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim Directorio As String = Fichero.Location
-        Dim Variable As String = Directorio
-        Variable = System.IO.Path.GetDirectoryName(Directorio)
+        Dim Variable As String = System.IO.Path.GetDirectoryName(Directorio)
         Dim DocXML As New System.IO.FileInfo(Variable & "\ElriVo.xml")
         Dim doc As New System.Xml.XmlDocument
         doc.Load(DocXML.FullName)
