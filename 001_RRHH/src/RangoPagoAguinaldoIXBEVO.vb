@@ -42,7 +42,6 @@ Public Class RangoPagoAguinaldoIXBEVO
         Dir = System.Reflection.Assembly.GetExecutingAssembly
         NameFile = Dir.Location
         Dim asd As String
-        asd = NameFile
         asd = System.IO.Path.GetDirectoryName(NameFile.ToString)
         FileXML = New System.IO.FileInfo(asd & "\ElriVo.xml")
 
@@ -78,7 +77,6 @@ Public Class RangoPagoAguinaldoIXBEVO
         Dir = System.Reflection.Assembly.GetExecutingAssembly
         NameFile = Dir.Location
         Dim asd As String
-        asd = NameFile
         asd = System.IO.Path.GetDirectoryName(NameFile.ToString)
         FileXML = New System.IO.FileInfo(asd & "\ElriVo.xml")
 
