@@ -62,8 +62,7 @@ Public Class RangoPagoAguinaldoSudameris
         'Leo el archivo de configuracion
         Dim test As FileInfo
         Dim ruta As String = entry.Location
-        Dim carpeta As String = ruta
-        carpeta = Path.GetDirectoryName(ruta)
+        Dim carpeta As String = Path.GetDirectoryName(ruta)
         Dim objDocument As XmlDocument
         Dim objnode As XmlNode
         test = New FileInfo(carpeta + "\ElriVo.xml")
@@ -97,8 +96,7 @@ Public Class RangoPagoAguinaldoSudameris
         Dim entry As Assembly = Assembly.GetExecutingAssembly()
         Dim test As FileInfo
         Dim ruta As String = entry.Location
-        Dim carpeta As String = ruta
-        carpeta = Path.GetDirectoryName(ruta)
+        Dim carpeta As String = Path.GetDirectoryName(ruta)
         Dim objDocument As XmlDocument
         Dim objnode As XmlNode
         test = New FileInfo(carpeta + "\ElriVo.xml")
