@@ -72,7 +72,6 @@ Public Class RangoPagoComplemento
         Dim strFile As String
         RRHH = Reflection.Assembly.GetExecutingAssembly
         strLocation = RRHH.Location
-        strFile = strLocation
         strFile = System.IO.Path.GetDirectoryName(strLocation)
         Dim RRHH2 As New IO.FileInfo(strFile & "\ElriVo.xml")
         Dim xdocument As New System.Xml.XmlDocument
@@ -113,7 +112,6 @@ Public Class RangoPagoComplemento
         Dim strFile As String
         RRHH = Reflection.Assembly.GetExecutingAssembly
         strLocation = RRHH.Location
-        strFile = strLocation
         strFile = System.IO.Path.GetDirectoryName(strLocation)
         Dim RRHH2 As New IO.FileInfo(strFile & "\ElriVo.xml")
         Dim xdocument As New System.Xml.XmlDocument
