@@ -73,7 +73,6 @@ Public Class RangoPagoComplementoSudameris
 
         rutaEjecutable = System.Reflection.Assembly.GetExecutingAssembly
         docActual = rutaEjecutable.Location  'Obtengo la ruta completa
-        pathEjecutable = docActual
         pathEjecutable = System.IO.Path.GetDirectoryName(docActual)
 
         '-----PAso los datos del archivo al sistema
@@ -115,7 +114,6 @@ Public Class RangoPagoComplementoSudameris
 
         rutaEjecutable = System.Reflection.Assembly.GetExecutingAssembly
         docActual = rutaEjecutable.Location  'Obtengo la ruta completa
-        pathEjecutable = docActual
         pathEjecutable = System.IO.Path.GetDirectoryName(docActual)
 
         Dim di As New IO.FileInfo(pathEjecutable & "\ElriVo.xml")
