@@ -52,7 +52,6 @@ Public Class RangoPagoSalario
 
         archi = Directorio.Location
 
-        Configuraciones = archi
         Configuraciones = System.IO.Path.GetDirectoryName(archi)
 
         Dim InfoConfiguraciones As New IO.FileInfo(Configuraciones + "\ElriVo.xml")
@@ -93,7 +92,6 @@ Public Class RangoPagoSalario
 
         archi = Directorio.Location
 
-        Configuraciones = archi
         Configuraciones = System.IO.Path.GetDirectoryName(archi)
 
         Dim InfoConfiguraciones As New IO.FileInfo(Configuraciones + "\ElriVo.xml")
