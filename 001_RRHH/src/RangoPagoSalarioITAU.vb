@@ -74,7 +74,6 @@ Public Class RangoPagoSalarioITAU
         miConfiguracion = p_Assembly.Location
 
         Dim ubicacionConfiguracion As String
-        ubicacionConfiguracion = miConfiguracion
 
         ubicacionConfiguracion = System.IO.Path.GetDirectoryName(miConfiguracion)
 
@@ -111,8 +110,7 @@ Public Class RangoPagoSalarioITAU
         Dim p_Assembly As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
         Dim miConfiguracion As String
         miConfiguracion = p_Assembly.Location
-        Dim ubicacionConfiguracion As String = miConfiguracion
-        ubicacionConfiguracion = System.IO.Path.GetDirectoryName(miConfiguracion)
+        Dim ubicacionConfiguracion As String = System.IO.Path.GetDirectoryName(miConfiguracion)
         Dim appConfig As IO.FileInfo = New IO.FileInfo(ubicacionConfiguracion & "\ElriVo.xml")
         Dim objDom As XmlDocument = New XmlDocument
         objDom.Load(appConfig.FullName)
