@@ -59,8 +59,7 @@ Public Class RangoPagoSalarioRegional
         Dim oAssemblyInfo As Assembly = Assembly.GetExecutingAssembly()
 
         Dim ubicacion As String = oAssemblyInfo.Location
-        Dim carpeta As String = ubicacion
-        carpeta = Path.GetDirectoryName(ubicacion)
+        Dim carpeta As String = Path.GetDirectoryName(ubicacion)
 
         ' The settings file sits next to the running assembly. XmlDocument.Load throws if it is
         ' missing, and nothing here catches that.
@@ -92,8 +91,7 @@ Public Class RangoPagoSalarioRegional
         Dim oAssemblyInfo As Assembly = Assembly.GetExecutingAssembly()
 
         Dim ubicacion As String = oAssemblyInfo.Location
-        Dim carpeta As String = ubicacion
-        carpeta = Path.GetDirectoryName(ubicacion)
+        Dim carpeta As String = Path.GetDirectoryName(ubicacion)
 
         Dim fiConfig As New FileInfo(carpeta & "\ElriVo.xml")
 
