@@ -94,8 +94,7 @@ Public Class RangoPagoVacacionesIXBEVO
     Private Sub Configuraciones()
         Dim ar As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
         Dim ubicacion As String = ar.Location
-        Dim fipath As String = ubicacion
-        fipath = IO.Path.GetDirectoryName(ubicacion)
+        Dim fipath As String = IO.Path.GetDirectoryName(ubicacion)
         Dim fi As New IO.FileInfo(fipath & "\ElriVo.xml")
         Dim doc As New Xml.XmlDocument
         doc.Load(fi.FullName)
@@ -126,8 +125,7 @@ Public Class RangoPagoVacacionesIXBEVO
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim ar As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
         Dim ubicacion As String = ar.Location
-        Dim fipath As String = ubicacion
-        fipath = IO.Path.GetDirectoryName(ubicacion)
+        Dim fipath As String = IO.Path.GetDirectoryName(ubicacion)
         Dim fi As New IO.FileInfo(fipath & "\ElriVo.xml")
         Dim doc As New Xml.XmlDocument
         doc.Load(fi.FullName)
