@@ -73,8 +73,7 @@ Public Class RangoPlanillaCuotaSocial
         Dim ruta As String
         myAssembly = Assembly.GetExecutingAssembly
         ruta = myAssembly.Location
-        Dim aux = ruta
-        aux = Path.GetDirectoryName(ruta)
+        Dim aux = Path.GetDirectoryName(ruta)
         fi = New FileInfo(aux + "\ElriVo.xml")
         myXmlDocument = New XmlDocument
         ' A missing file, or a missing configuration or Usuario element, makes this method throw.
@@ -111,8 +110,7 @@ Public Class RangoPlanillaCuotaSocial
         Dim ruta As String
         myAssembly = Assembly.GetExecutingAssembly
         ruta = myAssembly.Location
-        Dim aux = ruta
-        aux = Path.GetDirectoryName(ruta)
+        Dim aux = Path.GetDirectoryName(ruta)
         fi = New FileInfo(aux + "\ElriVo.xml")
         myXmlDocument = New XmlDocument
         myXmlDocument.Load(fi.FullName)
