@@ -74,8 +74,7 @@ Public Class RangoPlanillaSueldoCuentaPorTipoSalario
         ' result does not depend on how the program was started.
         Dim ensambladoActual As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly() 
         Dim rutaCompletaAssemblyActual As String = ensambladoActual.Location 
-        Dim rutaDirectorioAssemblyActual As String = rutaCompletaAssemblyActual 
-        rutaDirectorioAssemblyActual = System.IO.Path.GetDirectoryName(rutaCompletaAssemblyActual)
+        Dim rutaDirectorioAssemblyActual As String = System.IO.Path.GetDirectoryName(rutaCompletaAssemblyActual)
         Dim file As New FileInfo(rutaDirectorioAssemblyActual + "\ElriVo.xml")
         Dim doc As New XmlDocument
         ' A missing or malformed file raises here, and nothing in this method catches it.
@@ -110,8 +109,7 @@ Public Class RangoPlanillaSueldoCuentaPorTipoSalario
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Dim ensambladoActual As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly() 
         Dim rutaCompletaAssemblyActual As String = ensambladoActual.Location 
-        Dim rutaDirectorioAssemblyActual As String = rutaCompletaAssemblyActual 
-        rutaDirectorioAssemblyActual = System.IO.Path.GetDirectoryName(rutaCompletaAssemblyActual)
+        Dim rutaDirectorioAssemblyActual As String = System.IO.Path.GetDirectoryName(rutaCompletaAssemblyActual)
         Dim file As New FileInfo(rutaDirectorioAssemblyActual + "\ElriVo.xml")
         Dim doc As New XmlDocument
         Dim nodo As XmlNode
