@@ -47,7 +47,6 @@ Public Class RangoPlanillaSueldoCuentadetalladoresumido
         Dim ruta As String = Config.Location
         Dim rutap As String
 
-        rutap = ruta
         rutap = System.IO.Path.GetDirectoryName(ruta)
         Dim file As New System.IO.FileInfo(rutap & "\ElriVo.xml")
         Dim xmlconf As New Xml.XmlDocument
@@ -85,7 +84,6 @@ Public Class RangoPlanillaSueldoCuentadetalladoresumido
         Dim ruta As String = Config.Location
         Dim rutap As String
 
-        rutap = ruta
         rutap = System.IO.Path.GetDirectoryName(ruta)
         Dim file As New System.IO.FileInfo(rutap & "\ElriVo.xml")
         Dim xmlconf As New Xml.XmlDocument
