@@ -55,8 +55,7 @@ Public Class RangoPlanillaSueldoDetalle
         Dim LineaItem As XmlNode
         Dim Asm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim Ruta As String = Asm.Location
-        Dim su As String = Ruta
-        su = System.IO.Path.GetDirectoryName(Ruta)
+        Dim su As String = System.IO.Path.GetDirectoryName(Ruta)
         Dim fi As New System.IO.FileInfo(su & "\" & "ElriVo.xml")
         Dim xmlC As New System.Xml.XmlDocument
         xmlC.Load(fi.FullName)
@@ -89,8 +88,7 @@ Public Class RangoPlanillaSueldoDetalle
         Dim LineaItem As XmlNode
         Dim Asm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim Ruta As String = Asm.Location
-        Dim su As String = Ruta
-        su = System.IO.Path.GetDirectoryName(Ruta)
+        Dim su As String = System.IO.Path.GetDirectoryName(Ruta)
         Dim fi As New System.IO.FileInfo(su & "\" & "ElriVo.xml")
         Dim xmlC As New System.Xml.XmlDocument
         xmlC.Load(fi.FullName)
