@@ -85,9 +85,8 @@ Public Class RangoPrestamos
         ' Acceder a la versión  del ejecutable del nodo principal
         Dim objAssemb As [Assembly] = [Assembly].GetExecutingAssembly()
         Dim rutExe As String = objAssemb.Location
-        Dim rutaApp As String = rutExe
+        Dim rutaApp As String = Path.GetDirectoryName(rutExe)
         Dim WinUsuario As String
-        rutaApp = Path.GetDirectoryName(rutExe)
         Dim FicheroXml As New FileInfo(rutaApp + "\ElriVo.xml")
 
         ' Crear una nueva instancia de la clase XmlDocument
@@ -136,8 +135,7 @@ Public Class RangoPrestamos
         ' Acceder a la versión  del ejecutable del nodo principal
         Dim objAssemb As [Assembly] = [Assembly].GetExecutingAssembly()
         Dim rutExe As String = objAssemb.Location
-        Dim rutaApp As String = rutExe
-        rutaApp = Path.GetDirectoryName(rutExe)
+        Dim rutaApp As String = Path.GetDirectoryName(rutExe)
         Dim FicheroXml As New FileInfo(rutaApp + "\ElriVo.xml")
 
         ' Crear una nueva instancia de la clase XmlDocument
