@@ -81,13 +81,13 @@ Public Class RangoListadoCuenta
         Dim assem As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
         Dim _AssemInfo As String = assem.Location
         Dim AssemInfo As String = System.IO.Path.GetDirectoryName(_AssemInfo)
-        Dim seguridad As New System.IO.FileInfo((AssemInfo + "\ElriVo.xml"))
-        Dim GuardarInfo As New Xml.XmlDocument
-        GuardarInfo.Load(seguridad.FullName)
+        Dim archivo As New System.IO.FileInfo((AssemInfo + "\ElriVo.xml"))
+        Dim documento As New Xml.XmlDocument
+        documento.Load(archivo.FullName)
         Dim Info As Xml.XmlNode
         ' Only configuration/Usuario/add entries are read. If either element is absent, Item
         ' returns Nothing and the loop throws.
-        For Each Info In GuardarInfo.Item("configuration").Item("Usuario")
+        For Each Info In documento.Item("configuration").Item("Usuario")
             If Info.Name = "add" Then
                 ' Keys are the form Name, then Name with "Color1" or "Color2" appended, for
                 ' example "RangoListadoCuentaColor1". A value of "1" maximizes the window, and any
@@ -119,11 +119,11 @@ Public Class RangoListadoCuenta
         Dim assem As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
         Dim _AssemInfo As String = assem.Location
         Dim AssemInfo As String = System.IO.Path.GetDirectoryName(_AssemInfo)
-        Dim seguridad As New System.IO.FileInfo((AssemInfo + "\ElriVo.xml"))
-        Dim GuardarInfo As New Xml.XmlDocument
-        GuardarInfo.Load(seguridad.FullName)
+        Dim archivo As New System.IO.FileInfo((AssemInfo + "\ElriVo.xml"))
+        Dim documento As New Xml.XmlDocument
+        documento.Load(archivo.FullName)
         Dim Info As Xml.XmlNode
-        For Each Info In GuardarInfo.Item("configuration").Item("Usuario")
+        For Each Info In documento.Item("configuration").Item("Usuario")
             If Info.Name = "add" Then
                 If Info.Attributes.GetNamedItem("key").Value = Me.Name.ToString Then
                     ' A minimized window is saved as "0" and comes back in the normal state.
@@ -143,7 +143,7 @@ Public Class RangoListadoCuenta
             End If
         Next
         ' The whole file is rewritten on every close, even when nothing changed.
-        GuardarInfo.Save(seguridad.FullName)
+        documento.Save(archivo.FullName)
     End Sub
     ' ********************************[ Salir ]********************************
     ' Descripcion: Cierra el formulario al presionar la Tecla Esc.
