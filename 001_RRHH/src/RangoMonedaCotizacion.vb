@@ -69,10 +69,10 @@ Public Class RangoMonedaCotizacion
         Dim assem As Assembly = Assembly.GetExecutingAssembly()
         Dim sPath As String = assem.Location
         Dim f As New FileInfo(Path.GetDirectoryName(sPath) & "\ElriVo.xml")
-        Dim docCiudad As New XmlDocument
-        docCiudad.Load(f.FullName)
+        Dim doc As New XmlDocument
+        doc.Load(f.FullName)
         Dim usuario As XmlNode
-        For Each usuario In docCiudad("configuration")("Usuario")
+        For Each usuario In doc("configuration")("Usuario")
             If usuario.Name = "add" Then
                 If usuario.Attributes.GetNamedItem("key").Value = Me.Name.ToString Then
                     If usuario.Attributes.GetNamedItem("value").Value = "1" Then
@@ -99,11 +99,11 @@ Public Class RangoMonedaCotizacion
         Dim assem As Assembly = Assembly.GetExecutingAssembly()
         Dim sPath As String = assem.Location
         Dim f As New FileInfo(Path.GetDirectoryName(sPath) & "\ElriVo.xml")
-        Dim docCiudad As New XmlDocument
-        docCiudad.Load(f.FullName)
+        Dim doc As New XmlDocument
+        doc.Load(f.FullName)
 
         Dim usuario As XmlNode
-        For Each usuario In docCiudad("configuration")("Usuario")
+        For Each usuario In doc("configuration")("Usuario")
             If usuario.Name = "add" Then
                 If usuario.Attributes.GetNamedItem("key").Value = Me.Name.ToString Then
                     If WindowState = FormWindowState.Maximized Then
@@ -120,7 +120,7 @@ Public Class RangoMonedaCotizacion
                 End If
             End If
         Next
-        docCiudad.Save(f.FullName)
+        doc.Save(f.FullName)
 
     End Sub
 
