@@ -54,9 +54,9 @@ Public Class RangoPagoAdelantoIXBEVO
 
     Private Sub Configuraciones()
         Dim appFile As IO.FileInfo = New IO.FileInfo(IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) & "\ElriVo.xml")
-        Dim appmer As XmlDocument = New XmlDocument
-        appmer.Load(appFile.FullName)
-        For Each Nodo As XmlNode In appmer("configuration")("Usuario")
+        Dim doc As XmlDocument = New XmlDocument
+        doc.Load(appFile.FullName)
+        For Each Nodo As XmlNode In doc("configuration")("Usuario")
             If Nodo.Name = "add" Then
                 If Nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString Then
                     If Nodo.Attributes.GetNamedItem("value").Value = "1" Then
@@ -76,9 +76,9 @@ Public Class RangoPagoAdelantoIXBEVO
     End Sub
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim appFile As IO.FileInfo = New IO.FileInfo(IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) & "\ElriVo.xml")
-        Dim appmer As XmlDocument = New XmlDocument
-        appmer.Load(appFile.FullName)
-        For Each Nodo As XmlNode In appmer("configuration")("Usuario")
+        Dim doc As XmlDocument = New XmlDocument
+        doc.Load(appFile.FullName)
+        For Each Nodo As XmlNode In doc("configuration")("Usuario")
             If Nodo.Name = "add" Then
                 If Nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString Then
                     If Me.WindowState = FormWindowState.Maximized Then
@@ -95,7 +95,7 @@ Public Class RangoPagoAdelantoIXBEVO
                 End If
             End If
         Next
-        appmer.Save(appFile.FullName)
+        doc.Save(appFile.FullName)
     End Sub
 
     Private Sub Salir(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
