@@ -46,9 +46,9 @@ Public Class RangoPagoAdelantoSUDAMERIS
 
         Dim assembly As assembly = assembly.GetExecutingAssembly()
         Dim strAssemblyFileName As [String] = assembly.Location
-        Dim temp As [String] = System.IO.Path.GetDirectoryName(strAssemblyFileName)
+        Dim carpeta As [String] = System.IO.Path.GetDirectoryName(strAssemblyFileName)
 
-        Dim file1 As New FileInfo(temp & "\ElriVo.xml")
+        Dim file1 As New FileInfo(carpeta & "\ElriVo.xml")
 
         Dim doc1 As New XmlDocument()
 
@@ -79,9 +79,9 @@ Public Class RangoPagoAdelantoSUDAMERIS
 
         Dim assembly As assembly = assembly.GetExecutingAssembly()
         Dim strAssemblyFileName As [String] = assembly.Location
-        Dim temp As [String] = System.IO.Path.GetDirectoryName(strAssemblyFileName)
+        Dim carpeta As [String] = System.IO.Path.GetDirectoryName(strAssemblyFileName)
 
-        Dim file1 As New FileInfo(temp & "\ElriVo.xml")
+        Dim file1 As New FileInfo(carpeta & "\ElriVo.xml")
 
         Dim doc1 As New XmlDocument()
 
