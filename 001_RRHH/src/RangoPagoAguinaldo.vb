@@ -54,13 +54,13 @@ Public Class RangoPagoAguinaldo
         s = Path.GetDirectoryName(_Resultado)
 
         'Lee archivo de Configuraciones
-        Dim olecorreo As New FileInfo(s + "\ElriVo.xml")
-        Dim oledoc As New XmlDocument
+        Dim archivoXml As New FileInfo(s + "\ElriVo.xml")
+        Dim doc As New XmlDocument
         ' With no resolver, loading does not fetch any external resource referenced by the file.
-        oledoc.XmlResolver = Nothing
+        doc.XmlResolver = Nothing
 
-        oledoc.Load(olecorreo.FullName)
-        For Each _Nodo As XmlNode In oledoc("configuration")("Usuario")
+        doc.Load(archivoXml.FullName)
+        For Each _Nodo As XmlNode In doc("configuration")("Usuario")
             If _Nodo.Name = "add" Then
                 If _Nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString Then
                     If _Nodo.Attributes.GetNamedItem("value").Value = "1" Then
@@ -93,12 +93,12 @@ Public Class RangoPagoAguinaldo
         s = Path.GetDirectoryName(_Resultado)
 
         'Lee archivo de Configuraciones
-        Dim olecorreo As New FileInfo(s + "\ElriVo.xml")
-        Dim oledoc As New XmlDocument
-        oledoc.XmlResolver = Nothing
-        oledoc.Load(olecorreo.FullName)
+        Dim archivoXml As New FileInfo(s + "\ElriVo.xml")
+        Dim doc As New XmlDocument
+        doc.XmlResolver = Nothing
+        doc.Load(archivoXml.FullName)
 
-        For Each _Nodo As XmlNode In oledoc("configuration")("Usuario")
+        For Each _Nodo As XmlNode In doc("configuration")("Usuario")
             If _Nodo.Name = "add" Then
                 If _Nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString Then
                     If Me.WindowState = FormWindowState.Maximized Then
@@ -119,7 +119,7 @@ Public Class RangoPagoAguinaldo
 
         Next
         ' Saving rewrites the whole file, not just this form's keys.
-        oledoc.Save(olecorreo.FullName)
+        doc.Save(archivoXml.FullName)
     End Sub
 
     Private Sub Salir(ByVal sender As Object, ByVal e As KeyPressEventArgs)
