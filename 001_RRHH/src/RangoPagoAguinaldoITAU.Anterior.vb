@@ -36,10 +36,10 @@ Public Class RangoPagoAguinaldoITAU
         Me.Refresh()
     End Sub
     Private Sub Configuraciones()
-        Dim Fichero As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-        Dim Directorio As String = Fichero.Location
-        Dim Variable As String = System.IO.Path.GetDirectoryName(Directorio)
-        Dim DocXML As New System.IO.FileInfo(Variable & "\ElriVo.xml")
+        Dim ensamblado As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
+        Dim ruta As String = ensamblado.Location
+        Dim carpeta As String = System.IO.Path.GetDirectoryName(ruta)
+        Dim DocXML As New System.IO.FileInfo(carpeta & "\ElriVo.xml")
         Dim doc As New System.Xml.XmlDocument
         doc.Load(DocXML.FullName)
         For Each nodo As Xml.XmlNode In doc.Item("configuration").Item("Usuario")
@@ -63,10 +63,10 @@ Public Class RangoPagoAguinaldoITAU
     End Sub
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         'Cargo el archivo .xml, el cual se encuentra en el mismo directorio que la Aplicacion
-        Dim Fichero As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-        Dim Directorio As String = Fichero.Location
-        Dim Variable As String = System.IO.Path.GetDirectoryName(Directorio)
-        Dim DocXML As New System.IO.FileInfo(Variable & "\ElriVo.xml")
+        Dim ensamblado As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
+        Dim ruta As String = ensamblado.Location
+        Dim carpeta As String = System.IO.Path.GetDirectoryName(ruta)
+        Dim DocXML As New System.IO.FileInfo(carpeta & "\ElriVo.xml")
         Dim doc As New System.Xml.XmlDocument
         doc.Load(DocXML.FullName)
         For Each nodo As Xml.XmlNode In doc.Item("configuration").Item("Usuario")
