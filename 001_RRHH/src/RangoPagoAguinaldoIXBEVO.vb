@@ -38,12 +38,12 @@ Public Class RangoPagoAguinaldoIXBEVO
         Dim FileXML As System.IO.FileInfo
         Dim NameFile As String
         Dim NodoXML As Xml.XmlNode
-        Dim Dir As System.Reflection.Assembly
-        Dir = System.Reflection.Assembly.GetExecutingAssembly
-        NameFile = Dir.Location
-        Dim asd As String
-        asd = System.IO.Path.GetDirectoryName(NameFile.ToString)
-        FileXML = New System.IO.FileInfo(asd & "\ElriVo.xml")
+        Dim ensamblado As System.Reflection.Assembly
+        ensamblado = System.Reflection.Assembly.GetExecutingAssembly
+        NameFile = ensamblado.Location
+        Dim carpeta As String
+        carpeta = System.IO.Path.GetDirectoryName(NameFile.ToString)
+        FileXML = New System.IO.FileInfo(carpeta & "\ElriVo.xml")
 
         Dim xmldoc As New Xml.XmlDocument
         xmldoc.Load(FileXML.FullName)
@@ -73,12 +73,12 @@ Public Class RangoPagoAguinaldoIXBEVO
         Dim FileXML As System.IO.FileInfo
         Dim NameFile As String
         Dim NodoXML As Xml.XmlNode
-        Dim Dir As System.Reflection.Assembly
-        Dir = System.Reflection.Assembly.GetExecutingAssembly
-        NameFile = Dir.Location
-        Dim asd As String
-        asd = System.IO.Path.GetDirectoryName(NameFile.ToString)
-        FileXML = New System.IO.FileInfo(asd & "\ElriVo.xml")
+        Dim ensamblado As System.Reflection.Assembly
+        ensamblado = System.Reflection.Assembly.GetExecutingAssembly
+        NameFile = ensamblado.Location
+        Dim carpeta As String
+        carpeta = System.IO.Path.GetDirectoryName(NameFile.ToString)
+        FileXML = New System.IO.FileInfo(carpeta & "\ElriVo.xml")
 
         Dim xmldoc As New Xml.XmlDocument
         xmldoc.Load(FileXML.FullName)
