@@ -73,7 +73,7 @@ Public Class RangoPagoAguinaldoItau
     Private Sub Configuraciones()
 
         Dim root As String
-        Dim RootDirectory As FileInfo
+        Dim archivoXml As FileInfo
         Dim fileDoc As XmlDocument
         Dim unNodo As XmlNode
 
@@ -83,12 +83,12 @@ Public Class RangoPagoAguinaldoItau
         root = myAss.Location
         root = Path.GetDirectoryName(root)
 
-        RootDirectory = New FileInfo(root & "\ElriVo.xml")
+        archivoXml = New FileInfo(root & "\ElriVo.xml")
 
         fileDoc = New XmlDocument()
         ' With no resolver, nothing outside the file is fetched while it loads.
         fileDoc.XmlResolver = Nothing
-        fileDoc.Load(RootDirectory.FullName)
+        fileDoc.Load(archivoXml.FullName)
 
         For Each unNodo In fileDoc("configuration")("Usuario")
             If unNodo.Name = "add" Then
@@ -119,7 +119,7 @@ Public Class RangoPagoAguinaldoItau
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim root As String
-        Dim RootDirectory As FileInfo
+        Dim archivoXml As FileInfo
         Dim fileDoc As XmlDocument
         Dim unNodo As XmlNode
 
@@ -129,11 +129,11 @@ Public Class RangoPagoAguinaldoItau
         root = myAss.Location
         root = Path.GetDirectoryName(root)
 
-        RootDirectory = New FileInfo(root & "\ElriVo.xml")
+        archivoXml = New FileInfo(root & "\ElriVo.xml")
 
         fileDoc = New XmlDocument()
         fileDoc.XmlResolver = Nothing
-        fileDoc.Load(RootDirectory.FullName)
+        fileDoc.Load(archivoXml.FullName)
 
         For Each unNodo In fileDoc("configuration")("Usuario")
             If unNodo.Name = "add" Then
@@ -156,7 +156,7 @@ Public Class RangoPagoAguinaldoItau
             End If
         Next
 
-        fileDoc.Save(RootDirectory.FullName)
+        fileDoc.Save(archivoXml.FullName)
     End Sub
     ''' <summary>
     ''' Closes the form on Escape. It is wired up in Texto rather than with Handles.
