@@ -46,8 +46,8 @@ Public Class RangoPagoAguinaldoRegional
         Me.Refresh()
     End Sub
     Private Sub Configuraciones()
-        Dim lee As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
-        Dim archivoconfig As New IO.FileInfo(IO.Path.GetDirectoryName(lee.Location) & "\ElriVo.xml")
+        Dim ensamblado As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
+        Dim archivoconfig As New IO.FileInfo(IO.Path.GetDirectoryName(ensamblado.Location) & "\ElriVo.xml")
         Dim _xml As New Xml.XmlDocument
         _xml.Load(archivoconfig.FullName)
 
@@ -72,8 +72,8 @@ Public Class RangoPagoAguinaldoRegional
         Next
     End Sub
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim lee As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
-        Dim archivoconfig As New IO.FileInfo(IO.Path.GetDirectoryName(lee.Location) & "\ElriVo.xml")
+        Dim ensamblado As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
+        Dim archivoconfig As New IO.FileInfo(IO.Path.GetDirectoryName(ensamblado.Location) & "\ElriVo.xml")
         Dim _xml As New Xml.XmlDocument
         _xml.Load(archivoconfig.FullName)
 
