@@ -60,14 +60,14 @@ Public Class RangoPagoAguinaldoSudameris
     Private Sub Configuraciones()
         Dim entry As Assembly = Assembly.GetExecutingAssembly()
         'Leo el archivo de configuracion
-        Dim test As FileInfo
+        Dim archivoXml As FileInfo
         Dim ruta As String = entry.Location
         Dim carpeta As String = Path.GetDirectoryName(ruta)
         Dim objDocument As XmlDocument
         Dim objnode As XmlNode
-        test = New FileInfo(carpeta + "\ElriVo.xml")
+        archivoXml = New FileInfo(carpeta + "\ElriVo.xml")
         objDocument = New XmlDocument
-        objDocument.Load(test.FullName)
+        objDocument.Load(archivoXml.FullName)
         ' Only "add" elements under configuration/Usuario are read. Their keys are the form Name,
         ' Name + "Color1" and Name + "Color2". A value of "1" means maximized, and anything else
         ' means normal. The file must sit next to the executing assembly.
@@ -94,14 +94,14 @@ Public Class RangoPagoAguinaldoSudameris
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         'Guardo el estado y los colores del formulario
         Dim entry As Assembly = Assembly.GetExecutingAssembly()
-        Dim test As FileInfo
+        Dim archivoXml As FileInfo
         Dim ruta As String = entry.Location
         Dim carpeta As String = Path.GetDirectoryName(ruta)
         Dim objDocument As XmlDocument
         Dim objnode As XmlNode
-        test = New FileInfo(carpeta + "\ElriVo.xml")
+        archivoXml = New FileInfo(carpeta + "\ElriVo.xml")
         objDocument = New XmlDocument
-        objDocument.Load(test.FullName)
+        objDocument.Load(archivoXml.FullName)
         ' Only keys that already exist in the file are updated. Nothing is added for a form that
         ' has no entries.
         For Each objnode In objDocument("configuration")("Usuario")
@@ -123,7 +123,7 @@ Public Class RangoPagoAguinaldoSudameris
             End If
         Next
         ' The whole document is saved back on every close.
-        objDocument.Save(test.FullName)
+        objDocument.Save(archivoXml.FullName)
     End Sub
 
     Private Sub Salir(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
