@@ -69,15 +69,15 @@ Public Class RangoPagoComplemento
     Private Sub Configuraciones()
         Dim RRHH As System.Reflection.Assembly
         Dim strLocation As String
-        Dim strFile As String
+        Dim carpeta As String
         RRHH = Reflection.Assembly.GetExecutingAssembly
         strLocation = RRHH.Location
-        strFile = System.IO.Path.GetDirectoryName(strLocation)
-        Dim RRHH2 As New IO.FileInfo(strFile & "\ElriVo.xml")
+        carpeta = System.IO.Path.GetDirectoryName(strLocation)
+        Dim archivoXml As New IO.FileInfo(carpeta & "\ElriVo.xml")
         Dim xdocument As New System.Xml.XmlDocument
         ' With no resolver, external DTDs and entities in the settings file are not fetched.
         xdocument.XmlResolver = Nothing
-        xdocument.Load(RRHH2.FullName)
+        xdocument.Load(archivoXml.FullName)
         Dim xnode As System.Xml.XmlNode
         ' Expected layout: configuration/Usuario holding add elements with key and value. The keys
         ' are the form name (value "1" means maximized), name & "Color1" and name & "Color2".
@@ -109,14 +109,14 @@ Public Class RangoPagoComplemento
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim RRHH As System.Reflection.Assembly
         Dim strLocation As String
-        Dim strFile As String
+        Dim carpeta As String
         RRHH = Reflection.Assembly.GetExecutingAssembly
         strLocation = RRHH.Location
-        strFile = System.IO.Path.GetDirectoryName(strLocation)
-        Dim RRHH2 As New IO.FileInfo(strFile & "\ElriVo.xml")
+        carpeta = System.IO.Path.GetDirectoryName(strLocation)
+        Dim archivoXml As New IO.FileInfo(carpeta & "\ElriVo.xml")
         Dim xdocument As New System.Xml.XmlDocument
         xdocument.XmlResolver = Nothing
-        xdocument.Load(RRHH2.FullName)
+        xdocument.Load(archivoXml.FullName)
         Dim xnode As System.Xml.XmlNode
         For Each xnode In xdocument("configuration")("Usuario")
             If xnode.Name = "add" Then
@@ -137,7 +137,7 @@ Public Class RangoPagoComplemento
                 End If
             End If
         Next
-        xdocument.Save(RRHH2.FullName)
+        xdocument.Save(archivoXml.FullName)
     End Sub
 
     Private Sub Salir(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
