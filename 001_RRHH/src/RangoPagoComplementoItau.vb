@@ -92,11 +92,11 @@ Public Class RangoPagoComplementoItau
         path = System.IO.Path.GetDirectoryName(filename)
         Dim archivo As New System.IO.FileInfo(path & "\ElriVo.xml")
 
-        Dim bajar As New XmlDocument
-        bajar.Load(archivo.FullName)
+        Dim doc As New XmlDocument
+        doc.Load(archivo.FullName)
         Dim c As XmlNode
 
-        For Each c In bajar("configuration")("Usuario")
+        For Each c In doc("configuration")("Usuario")
 
             If c.Name = "add" Then
                 ' The key equal to the form name holds "1" for maximized; any other value means
@@ -130,11 +130,11 @@ Public Class RangoPagoComplementoItau
         path = System.IO.Path.GetDirectoryName(filename)
         Dim archivo As New System.IO.FileInfo(path & "\ElriVo.xml")
 
-        Dim bajar As New XmlDocument
-        bajar.Load(archivo.FullName)
+        Dim doc As New XmlDocument
+        doc.Load(archivo.FullName)
         Dim c As XmlNode
 
-        For Each c In bajar("configuration")("Usuario")
+        For Each c In doc("configuration")("Usuario")
             If c.Name = "add" Then
                 If c.Attributes.GetNamedItem("key").Value = Me.Name.ToString Then
                     If Me.WindowState = System.Windows.Forms.FormWindowState.Maximized Then
@@ -151,7 +151,7 @@ Public Class RangoPagoComplementoItau
                 End If
             End If
         Next
-        bajar.Save(archivo.FullName)
+        doc.Save(archivo.FullName)
     End Sub
 
     ''' <summary>
