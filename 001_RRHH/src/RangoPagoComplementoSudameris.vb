@@ -67,13 +67,13 @@ Public Class RangoPagoComplementoSudameris
     ''' </summary>
     Private Sub Configuraciones()
 
-        Dim rutaEjecutable As System.Reflection.Assembly
-        Dim docActual As String
+        Dim ensamblado As System.Reflection.Assembly
+        Dim ruta As String
         Dim pathEjecutable As String
 
-        rutaEjecutable = System.Reflection.Assembly.GetExecutingAssembly
-        docActual = rutaEjecutable.Location  'Obtengo la ruta completa
-        pathEjecutable = System.IO.Path.GetDirectoryName(docActual)
+        ensamblado = System.Reflection.Assembly.GetExecutingAssembly
+        ruta = ensamblado.Location  'Obtengo la ruta completa
+        pathEjecutable = System.IO.Path.GetDirectoryName(ruta)
 
         '-----PAso los datos del archivo al sistema
         Dim di As New IO.FileInfo(pathEjecutable & "\ElriVo.xml")
@@ -108,13 +108,13 @@ Public Class RangoPagoComplementoSudameris
     ''' updated; none are created, so a key missing from the file is never saved.
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim rutaEjecutable As System.Reflection.Assembly
-        Dim docActual As String
+        Dim ensamblado As System.Reflection.Assembly
+        Dim ruta As String
         Dim pathEjecutable As String
 
-        rutaEjecutable = System.Reflection.Assembly.GetExecutingAssembly
-        docActual = rutaEjecutable.Location  'Obtengo la ruta completa
-        pathEjecutable = System.IO.Path.GetDirectoryName(docActual)
+        ensamblado = System.Reflection.Assembly.GetExecutingAssembly
+        ruta = ensamblado.Location  'Obtengo la ruta completa
+        pathEjecutable = System.IO.Path.GetDirectoryName(ruta)
 
         Dim di As New IO.FileInfo(pathEjecutable & "\ElriVo.xml")
         Dim strArchivo As String
