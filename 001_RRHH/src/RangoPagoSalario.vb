@@ -46,15 +46,15 @@ Public Class RangoPagoSalario
 
     Private Sub Configuraciones()
 
-        Dim Directorio As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
+        Dim ensamblado As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
         Dim archi As String
-        Dim Configuraciones As String
+        Dim carpeta As String
 
-        archi = Directorio.Location
+        archi = ensamblado.Location
 
-        Configuraciones = System.IO.Path.GetDirectoryName(archi)
+        carpeta = System.IO.Path.GetDirectoryName(archi)
 
-        Dim InfoConfiguraciones As New IO.FileInfo(Configuraciones + "\ElriVo.xml")
+        Dim InfoConfiguraciones As New IO.FileInfo(carpeta + "\ElriVo.xml")
 
         Dim Lector As New Xml.XmlDocument
         Lector.Load(InfoConfiguraciones.FullName)
@@ -86,15 +86,15 @@ Public Class RangoPagoSalario
 
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
-        Dim Directorio As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
+        Dim ensamblado As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
         Dim archi As String
-        Dim Configuraciones As String
+        Dim carpeta As String
 
-        archi = Directorio.Location
+        archi = ensamblado.Location
 
-        Configuraciones = System.IO.Path.GetDirectoryName(archi)
+        carpeta = System.IO.Path.GetDirectoryName(archi)
 
-        Dim InfoConfiguraciones As New IO.FileInfo(Configuraciones + "\ElriVo.xml")
+        Dim InfoConfiguraciones As New IO.FileInfo(carpeta + "\ElriVo.xml")
 
         Dim Lector As New Xml.XmlDocument
         Lector.Load(InfoConfiguraciones.FullName)
