@@ -53,9 +53,9 @@ Public Class RangoPagoSalarioIXBEVO
     Private Sub Configuraciones()
         Dim a As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim Direccion As String = a.Location
-        Dim xpath As String
-        xpath = System.IO.Path.GetDirectoryName(Direccion)
-        Dim archivo As New System.IO.FileInfo(xpath & "\ElriVo.xml")
+        Dim carpeta As String
+        carpeta = System.IO.Path.GetDirectoryName(Direccion)
+        Dim archivo As New System.IO.FileInfo(carpeta & "\ElriVo.xml")
         Dim xmlDoc As New System.Xml.XmlDocument
         Dim xNodo As System.Xml.XmlNode
 
@@ -85,9 +85,9 @@ Public Class RangoPagoSalarioIXBEVO
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim a As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim Direccion As String = a.Location
-        Dim xpath As String
-        xpath = System.IO.Path.GetDirectoryName(Direccion)
-        Dim archivo As New System.IO.FileInfo(xpath & "\ElriVo.xml")
+        Dim carpeta As String
+        carpeta = System.IO.Path.GetDirectoryName(Direccion)
+        Dim archivo As New System.IO.FileInfo(carpeta & "\ElriVo.xml")
         Dim xmlDoc As New System.Xml.XmlDocument
         Dim xNodo As System.Xml.XmlNode
 
