@@ -73,8 +73,8 @@ Public Class RangoPlanillaCuotaSocial
         Dim ruta As String
         myAssembly = Assembly.GetExecutingAssembly
         ruta = myAssembly.Location
-        Dim aux = Path.GetDirectoryName(ruta)
-        fi = New FileInfo(aux + "\ElriVo.xml")
+        Dim carpeta = Path.GetDirectoryName(ruta)
+        fi = New FileInfo(carpeta + "\ElriVo.xml")
         myXmlDocument = New XmlDocument
         ' A missing file, or a missing configuration or Usuario element, makes this method throw.
         ' Every add entry must have key and value attributes.
@@ -110,8 +110,8 @@ Public Class RangoPlanillaCuotaSocial
         Dim ruta As String
         myAssembly = Assembly.GetExecutingAssembly
         ruta = myAssembly.Location
-        Dim aux = Path.GetDirectoryName(ruta)
-        fi = New FileInfo(aux + "\ElriVo.xml")
+        Dim carpeta = Path.GetDirectoryName(ruta)
+        fi = New FileInfo(carpeta + "\ElriVo.xml")
         myXmlDocument = New XmlDocument
         myXmlDocument.Load(fi.FullName)
         For Each myXmlNode In myXmlDocument("configuration")("Usuario")
