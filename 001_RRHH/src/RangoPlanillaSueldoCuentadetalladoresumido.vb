@@ -43,8 +43,8 @@ Public Class RangoPlanillaSueldoCuentadetalladoresumido
     End Sub
 
     Private Sub Configuraciones()
-        Dim Config As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
-        Dim ruta As String = Config.Location
+        Dim ensamblado As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
+        Dim ruta As String = ensamblado.Location
         Dim rutap As String
 
         rutap = System.IO.Path.GetDirectoryName(ruta)
@@ -80,8 +80,8 @@ Public Class RangoPlanillaSueldoCuentadetalladoresumido
     End Sub
 
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim Config As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
-        Dim ruta As String = Config.Location
+        Dim ensamblado As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
+        Dim ruta As String = ensamblado.Location
         Dim rutap As String
 
         rutap = System.IO.Path.GetDirectoryName(ruta)
