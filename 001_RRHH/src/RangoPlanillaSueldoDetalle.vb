@@ -55,8 +55,8 @@ Public Class RangoPlanillaSueldoDetalle
         Dim LineaItem As XmlNode
         Dim Asm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim Ruta As String = Asm.Location
-        Dim su As String = System.IO.Path.GetDirectoryName(Ruta)
-        Dim fi As New System.IO.FileInfo(su & "\" & "ElriVo.xml")
+        Dim carpeta As String = System.IO.Path.GetDirectoryName(Ruta)
+        Dim fi As New System.IO.FileInfo(carpeta & "\" & "ElriVo.xml")
         Dim xmlC As New System.Xml.XmlDocument
         xmlC.Load(fi.FullName)
         For Each LineaItem In xmlC.Item("configuration").Item("Usuario")
@@ -88,8 +88,8 @@ Public Class RangoPlanillaSueldoDetalle
         Dim LineaItem As XmlNode
         Dim Asm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim Ruta As String = Asm.Location
-        Dim su As String = System.IO.Path.GetDirectoryName(Ruta)
-        Dim fi As New System.IO.FileInfo(su & "\" & "ElriVo.xml")
+        Dim carpeta As String = System.IO.Path.GetDirectoryName(Ruta)
+        Dim fi As New System.IO.FileInfo(carpeta & "\" & "ElriVo.xml")
         Dim xmlC As New System.Xml.XmlDocument
         xmlC.Load(fi.FullName)
         For Each LineaItem In xmlC.Item("configuration").Item("Usuario")
