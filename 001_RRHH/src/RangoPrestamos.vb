@@ -86,7 +86,7 @@ Public Class RangoPrestamos
         Dim objAssemb As [Assembly] = [Assembly].GetExecutingAssembly()
         Dim rutExe As String = objAssemb.Location
         Dim rutaApp As String = Path.GetDirectoryName(rutExe)
-        Dim WinUsuario As String
+        Dim estadoVentana As String
         Dim FicheroXml As New FileInfo(rutaApp + "\ElriVo.xml")
 
         ' Crear una nueva instancia de la clase XmlDocument
@@ -103,10 +103,10 @@ Public Class RangoPrestamos
             If nodo.Name = "add" Then
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString Then
 
-                    WinUsuario = nodo.Attributes.GetNamedItem("value").Value
+                    estadoVentana = nodo.Attributes.GetNamedItem("value").Value
                     ' "1" maximizes the window. Any other value, including an empty one, gives a
                     ' normal window.
-                    If WinUsuario = "1" Then
+                    If estadoVentana = "1" Then
                         WindowState = FormWindowState.Maximized
                     Else
                         WindowState = FormWindowState.Normal
