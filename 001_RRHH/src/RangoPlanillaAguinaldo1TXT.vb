@@ -167,7 +167,7 @@ Public Class RangoPlanillaAguinaldo1TXT
         ' The "from" date is built by hand as day/month/year with no zero padding, so month 3
         ' gives "01/3/" followed by the year. The "to" date is the last day of the current month,
         ' 28 to 31 via DaysInMonth, formatted by the current culture.
-        Fecha1.Text = "01/" + Now.Month.ToString + "/" + CStr(Now.Year.ToString)
+        Fecha1.Text = "01/" + Now.Month.ToString + "/" + Now.Year.ToString
         Fecha2.Text = New Date(Now.Year, Now.Month, Date.DaysInMonth(Now.Year, Now.Month)).ToShortDateString
     End Sub
     Private Sub Texto()
@@ -348,7 +348,7 @@ Public Class RangoPlanillaAguinaldo1TXT
             ' Branch codes are compared as text, the same way the quoted SQL literals below
             ' compare them, so "10" counts as lower than "9" and that pair is rejected. The check
             ' runs only when both ends are filled. A single bound is accepted as an open range.
-            If CStr(TextBox9.Text) < CStr(TextBox10.Text) Then
+            If TextBox9.Text < TextBox10.Text Then
                 Mensaje("El Hasta no puede ser menor al desde. Favor Verifique....")
                 TextBox9.Focus()
                 Return False
@@ -356,7 +356,7 @@ Public Class RangoPlanillaAguinaldo1TXT
         End If
         If Not TextBox1.Text.Length = 0 And Not TextBox2.Text.Length = 0 Then
             ' Department codes follow the same text comparison as branch codes.
-            If CStr(TextBox2.Text) < CStr(TextBox1.Text) Then
+            If TextBox2.Text < TextBox1.Text Then
                 Mensaje("El Hasta no puede ser menor al desde. Favor Verifique....")
                 TextBox2.Focus()
                 Return False
@@ -364,7 +364,7 @@ Public Class RangoPlanillaAguinaldo1TXT
         End If
         If Not TextBox5.Text.Length = 0 And Not TextBox6.Text.Length = 0 Then
             ' Division codes follow the same text comparison as branch codes.
-            If CStr(TextBox6.Text) < CStr(TextBox5.Text) Then
+            If TextBox6.Text < TextBox5.Text Then
                 Mensaje("El Hasta no puede ser menor al desde. Favor Verifique....")
                 TextBox6.Focus()
                 Return False
