@@ -169,8 +169,8 @@ Public Class RangoPagoSalarioSudameris
         Label22.Text = ""
         ' The period defaults to the current month: in February 2024 this gives 01/02/2024 and
         ' 29/02/2024. Like Validaciones, this relies on day-first date parsing.
-        Fecha1.Text = CStr(CDate("01/" & Now.Month.ToString & "/" & Now.Year.ToString).ToShortDateString)
-        Fecha2.Text = CStr(CDate(CStr(System.DateTime.DaysInMonth(Now.Year, Now.Month)) & "/" & Now.Month.ToString & "/" & Now.Year.ToString).ToShortDateString)
+        Fecha1.Text = CDate("01/" & Now.Month.ToString & "/" & Now.Year.ToString).ToShortDateString
+        Fecha2.Text = CDate(CStr(System.DateTime.DaysInMonth(Now.Year, Now.Month)) & "/" & Now.Month.ToString & "/" & Now.Year.ToString).ToShortDateString
         ' The picker starts unchecked at midnight, which the Validated handler rejects, so the
         ' user must set a time.
         DateTimePicker1.Tag = 0
