@@ -527,7 +527,7 @@ Public Class RangoPagoVacacionesContinental
         If can = 0 Then
             canDecimales = 0
         Else
-            canDecimales = CInt(CANDECIMALESIMPORTE)
+            canDecimales = CANDECIMALESIMPORTE
         End If
     End Sub
 
