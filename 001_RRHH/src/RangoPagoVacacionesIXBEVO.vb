@@ -574,7 +574,7 @@ Public Class RangoPagoVacacionesIXBEVO
         If CDbl(funcion.Descripcion_Tabla("DECIMALES", "MONEDA", "NUMMONEDA", CStr(MONEDA1), EmpCodigo)) = 0 Then
             canDecimales = 0
         Else
-            canDecimales = CInt(CANDECIMALESIMPORTE)
+            canDecimales = CANDECIMALESIMPORTE
         End If
 
         Call InformeExcel()
@@ -897,7 +897,7 @@ Public Class RangoPagoVacacionesIXBEVO
         If CDbl(funcion.Descripcion_Tabla("DECIMALES", "MONEDA", "NUMMONEDA", CStr(MONEDA1), EmpCodigo)) = 0 Then
             canDecimales = 0
         Else
-            canDecimales = CInt(CANDECIMALESIMPORTE)
+            canDecimales = CANDECIMALESIMPORTE
         End If
     End Sub
 
