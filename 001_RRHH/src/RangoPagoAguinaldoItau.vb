@@ -639,14 +639,14 @@ Public Class RangoPagoAguinaldoItau
     End Sub
     Private Sub infControlPagoSueldoITAU()
         ' Passed on as 0 through CDec.
-        Dim Proceso As String = "0"
+        Dim valor As String = "0"
         Dim fechaPago As Date = Fecha1.FechaCadena
         ' Each call opens a new, non-modal viewer window with a fresh report object.
         Ver = New VerInformes
         reporte = New Reportes.RangoPlanillaAguinaldoItau
         DecimalMoneda()
         Dim canCoeficiente As Integer = 0
-        reporte.SetDataSource(informe.InfControlPagoAguinaldoTorvelixItau(Fecha1.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, SUELDO, TextBox1.Text, TextBox10.Text, CDec(Proceso), canDecimales, canCoeficiente, TextBox4.Text, DateTimePicker1.Value.ToLongTimeString, TextBox2.Text, Label4.Text, CODEMPRESABANCO, CODCONTRATOEMPRESA, CODEMPRESABANCOOTROS))
+        reporte.SetDataSource(informe.InfControlPagoAguinaldoTorvelixItau(Fecha1.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, SUELDO, TextBox1.Text, TextBox10.Text, CDec(valor), canDecimales, canCoeficiente, TextBox4.Text, DateTimePicker1.Value.ToLongTimeString, TextBox2.Text, Label4.Text, CODEMPRESABANCO, CODCONTRATOEMPRESA, CODEMPRESABANCOOTROS))
 
         Ver.MyCrystalReportViewer1.DisplayGroupTree = False
         Ver.MyCrystalReportViewer1.ReportSource = reporte
