@@ -648,7 +648,7 @@ Public Class RangoPagoAdelantoSUDAMERIS
     End Sub
 
     Private Sub infControlPagoSueldo()
-        Dim cancionotas As String = "0"
+        Dim valor As String = "0"
         Dim FechaControl As Date = CType(Fecha1.FechaCadena, Date)
         Ver = New VerInformes
         reporte = New Reportes.infPlanillaControlAguinalBancoSudameris
@@ -664,7 +664,7 @@ Public Class RangoPagoAdelantoSUDAMERIS
                 Exit Sub
             End If
         End If
-        reporte.SetDataSource(informe.InfControlPagoAnticipoSueldoTorvelixSUDAMERIS(Fecha1.FechaCadena, Fecha3.FechaCadena, TextBox2.Text, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, SUELDO, TextBox1.Text, TextBox10.Text, CDec(cancionotas), canDecimales, verificacion, TextBox4.Text, DateTimePicker1.Value.ToLongTimeString, TextBox9.Text, Label15.Text, CODEMPRESABANCO, CODCONTRATOEMPRESA, CODEMPRESABANCOOTROS))
+        reporte.SetDataSource(informe.InfControlPagoAnticipoSueldoTorvelixSUDAMERIS(Fecha1.FechaCadena, Fecha3.FechaCadena, TextBox2.Text, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, SUELDO, TextBox1.Text, TextBox10.Text, CDec(valor), canDecimales, verificacion, TextBox4.Text, DateTimePicker1.Value.ToLongTimeString, TextBox9.Text, Label15.Text, CODEMPRESABANCO, CODCONTRATOEMPRESA, CODEMPRESABANCOOTROS))
         Ver.MyCrystalReportViewer1.DisplayGroupTree = False
         Ver.MyCrystalReportViewer1.ReportSource = reporte
         Ver.WindowState = FormWindowState.Maximized
