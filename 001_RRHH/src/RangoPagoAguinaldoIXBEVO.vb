@@ -479,7 +479,7 @@ Public Class RangoPagoAguinaldoIXBEVO
         Dim ds As DataSet
         Dim Dir As FolderBrowserDialog
 
-        Dim Direccion, cadena As String
+        Dim diasHabiles, cadena As String
         Dim cero As Integer
 
         Dim fechacarga As Date
@@ -488,9 +488,9 @@ Public Class RangoPagoAguinaldoIXBEVO
         codmoneda = 1
         MonedaCotizacion()
 
-        Direccion = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = MONTH('" & Fecha1.FechaCadena & "') AND ANUAL", fechacarga.Year, EmpCodigo)
+        diasHabiles = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = MONTH('" & Fecha1.FechaCadena & "') AND ANUAL", fechacarga.Year, EmpCodigo)
 
-        If Direccion = "" Or Direccion = "0" Then
+        If diasHabiles = "" Or diasHabiles = "0" Then
             mensaje("Debe ingresar la cantidad de días habiles para este periodo de fecha")
             Exit Sub
         End If
@@ -634,7 +634,7 @@ Public Class RangoPagoAguinaldoIXBEVO
 
     End Sub
     Private Sub infControlPagoSueldo()
-        Dim Direccion, cadena As String
+        Dim diasHabiles, cadena As String
         Dim cero As Integer
 
         Dim fechacarga As Date
@@ -645,14 +645,14 @@ Public Class RangoPagoAguinaldoIXBEVO
 
         DecimalMoneda()
 
-        Direccion = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = MONTH('" & Fecha1.FechaCadena & "') AND ANUAL", fechacarga.Year, EmpCodigo)
+        diasHabiles = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = MONTH('" & Fecha1.FechaCadena & "') AND ANUAL", fechacarga.Year, EmpCodigo)
 
-        If Direccion = "" Or Direccion = "0" Then
+        If diasHabiles = "" Or diasHabiles = "0" Then
             mensaje("Debe ingresar la cantidad de días habiles para este periodo de fecha")
             Exit Sub
         End If
 
-        reporte.SetDataSource(informe.InfControlPagoAguinaldo(Fecha1.FechaCadena, Fecha3.FechaCadena, TextBox2.Text, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, SUELDO, TextBox1.Text, TextBox10.Text, Direccion, canDecimales))
+        reporte.SetDataSource(informe.InfControlPagoAguinaldo(Fecha1.FechaCadena, Fecha3.FechaCadena, TextBox2.Text, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, SUELDO, TextBox1.Text, TextBox10.Text, diasHabiles, canDecimales))
 
         Ver.MyCrystalReportViewer1.DisplayGroupTree = False
         Ver.MyCrystalReportViewer1.ReportSource = reporte
@@ -693,13 +693,13 @@ Public Class RangoPagoAguinaldoIXBEVO
     End Sub
 
     Private Sub ExportarExcelDetalle()
-        Dim Direccion, cadena As String
+        Dim diasHabiles, cadena As String
         Dim cero As Integer
 
         Dim fechacarga As Date
         fechacarga = Fecha1.FechaCadena
-        Direccion = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = MONTH('" & Fecha1.FechaCadena & "') AND ANUAL", fechacarga.Year, EmpCodigo)
-        If Direccion = "" Or Direccion = "0" Then
+        diasHabiles = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = MONTH('" & Fecha1.FechaCadena & "') AND ANUAL", fechacarga.Year, EmpCodigo)
+        If diasHabiles = "" Or diasHabiles = "0" Then
             mensaje("Debe ingresar la cantidad de días habiles para este periodo de fecha")
             Exit Sub
         End If
@@ -707,7 +707,7 @@ Public Class RangoPagoAguinaldoIXBEVO
         Dim path, ini, archivo As String
         Dim misproceso As Process
         Dim reporte As New Reportes.InfControlPagoSueldo
-        reporte.SetDataSource(informe.InfControlPagoAguinaldo(Fecha1.FechaCadena, Fecha3.FechaCadena, TextBox2.Text, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, SUELDO, TextBox1.Text, TextBox10.Text, Direccion, canDecimales))
+        reporte.SetDataSource(informe.InfControlPagoAguinaldo(Fecha1.FechaCadena, Fecha3.FechaCadena, TextBox2.Text, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, SUELDO, TextBox1.Text, TextBox10.Text, diasHabiles, canDecimales))
         Dim Cad() As String
 
         Dir = New FolderBrowserDialog()
