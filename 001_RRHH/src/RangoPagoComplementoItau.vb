@@ -909,17 +909,17 @@ Public Class RangoPagoComplementoItau
     Private Sub ExportarExcelDetalle()
         Dim infnomina As Reportes.InfControlPagoSueldo
         Dim file As FolderBrowserDialog
-        Dim horas As String
+        Dim diasHabiles As String
         Dim fechadate As Date = Fecha2.FechaCadena
-        horas = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = MONTH('" & Fecha2.FechaCadena & "') AND ANUAL", CType(fechadate.Year, String), EmpCodigo)
+        diasHabiles = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = MONTH('" & Fecha2.FechaCadena & "') AND ANUAL", CType(fechadate.Year, String), EmpCodigo)
 
-        If horas = "" Or horas = "0" Then
+        If diasHabiles = "" Or diasHabiles = "0" Then
             Mensaje("Debe ingresar la cantidad de días habiles para este periodo de fecha")
         Else
 
 
             infnomina = New Reportes.InfControlPagoSueldo
-            infnomina.SetDataSource(informe.InfControlPagoSueldo(Fecha1.FechaCadena, Fecha2.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, CType(HORASLABORALES, String), HORASLABORALES, CType(DIASLABORALES, String), INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, SUELDO, TextBox1.Text, TextBox10.Text, horas, canDecimales, condicion, 3, TextBox1.Tag))
+            infnomina.SetDataSource(informe.InfControlPagoSueldo(Fecha1.FechaCadena, Fecha2.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, CType(HORASLABORALES, String), HORASLABORALES, CType(DIASLABORALES, String), INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, SUELDO, TextBox1.Text, TextBox10.Text, diasHabiles, canDecimales, condicion, 3, TextBox1.Tag))
 
 
             file = New FolderBrowserDialog
