@@ -415,8 +415,7 @@ Public Class RangoPagoComplemento
     End Sub
 
     Private Sub Fecha1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Fecha1.KeyDown
-        Dim intKeyCode As Integer = e.KeyCode
-        Select Case intKeyCode
+        Select Case e.KeyCode
             Case Keys.Up
                 Fecha3.Focus()
                 e.Handled = True
@@ -427,8 +426,7 @@ Public Class RangoPagoComplemento
     End Sub
 
     Private Sub Fecha2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Fecha2.KeyDown
-        Dim intKeyCode As Integer = e.KeyCode
-        Select Case intKeyCode
+        Select Case e.KeyCode
             Case Keys.Up
                 Fecha1.Focus()
                 e.Handled = True
@@ -439,8 +437,7 @@ Public Class RangoPagoComplemento
     End Sub
 
     Private Sub Texbox2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox2.KeyDown
-        Dim intKeyCode As Integer = e.KeyCode
-        Select Case intKeyCode
+        Select Case e.KeyCode
             Case Keys.Up
                 Fecha2.Focus()
                 e.Handled = True
@@ -451,8 +448,7 @@ Public Class RangoPagoComplemento
     End Sub
 
     Private Sub Texbox5_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox5.KeyDown
-        Dim intKeyCode As Integer = e.KeyCode
-        Select Case intKeyCode
+        Select Case e.KeyCode
             Case Keys.Up
                 TextBox2.Focus()
                 e.Handled = True
@@ -463,8 +459,7 @@ Public Class RangoPagoComplemento
     End Sub
 
     Private Sub Texbox1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox1.KeyDown
-        Dim intKeyCode As Integer = e.KeyCode
-        Select Case intKeyCode
+        Select Case e.KeyCode
             Case Keys.Up
                 TextBox5.Focus()
                 e.Handled = True
@@ -475,8 +470,7 @@ Public Class RangoPagoComplemento
     End Sub
 
     Private Sub Texbox10_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox10.KeyDown
-        Dim intKeyCode As Integer = e.KeyCode
-        Select Case intKeyCode
+        Select Case e.KeyCode
             Case Keys.Up
                 TextBox1.Focus()
                 e.Handled = True
@@ -487,8 +481,7 @@ Public Class RangoPagoComplemento
     End Sub
 
     Private Sub Fecha4_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Fecha4.KeyDown
-        Dim intKeyCode As Integer = e.KeyCode
-        Select Case intKeyCode
+        Select Case e.KeyCode
             Case Keys.Up
                 TextBox10.Focus()
                 e.Handled = True
@@ -499,8 +492,7 @@ Public Class RangoPagoComplemento
     End Sub
 
     Private Sub Fecha3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Fecha3.KeyDown
-        Dim intKeyCode As Integer = e.KeyCode
-        Select Case intKeyCode
+        Select Case e.KeyCode
             Case Keys.Up
                 Fecha4.Focus()
                 e.Handled = True
@@ -511,8 +503,7 @@ Public Class RangoPagoComplemento
     End Sub
 
     Private Sub Textbox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
-        Dim intKeyCode As Integer = e.KeyCode
-        Select Case intKeyCode
+        Select Case e.KeyCode
             Case Keys.Up
                 Fecha3.Focus()
                 e.Handled = True
@@ -523,8 +514,7 @@ Public Class RangoPagoComplemento
     End Sub
 
     Private Sub Textbox4_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox4.KeyDown
-        Dim intKeyCode As Integer = e.KeyCode
-        Select Case intKeyCode
+        Select Case e.KeyCode
             Case Keys.Up
                 TextBox3.Focus()
                 e.Handled = True
@@ -535,8 +525,7 @@ Public Class RangoPagoComplemento
     End Sub
 
     Private Sub Textbox9_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox9.KeyDown
-        Dim intKeyCode As Integer = e.KeyCode
-        Select Case intKeyCode
+        Select Case e.KeyCode
             Case Keys.Up
                 TextBox4.Focus()
                 e.Handled = True
@@ -547,8 +536,7 @@ Public Class RangoPagoComplemento
     End Sub
 
     Private Sub Textbox6_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox6.KeyDown
-        Dim intKeyCode As Integer = e.KeyCode
-        Select Case intKeyCode
+        Select Case e.KeyCode
             Case Keys.Up
                 TextBox9.Focus()
                 e.Handled = True
@@ -559,8 +547,7 @@ Public Class RangoPagoComplemento
     End Sub
 
     Private Sub Textbox7_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox7.KeyDown
-        Dim intKeyCode As Integer = e.KeyCode
-        Select Case intKeyCode
+        Select Case e.KeyCode
             Case Keys.Up
                 TextBox6.Focus()
                 e.Handled = True
@@ -571,8 +558,7 @@ Public Class RangoPagoComplemento
     End Sub
 
     Private Sub Textbox8_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox8.KeyDown
-        Dim intKeyCode As Integer = e.KeyCode
-        Select Case intKeyCode
+        Select Case e.KeyCode
             Case Keys.Up
                 TextBox7.Focus()
                 e.Handled = True
