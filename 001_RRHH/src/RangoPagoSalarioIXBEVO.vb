@@ -188,8 +188,7 @@ Public Class RangoPagoSalarioIXBEVO
         If canDia = "" Or canDia = "0" Then
 
 
-            Dim mensaje As String = "Debe ingresar la cantidad de días habiles para este periodo de fecha"
-            Principal.mensaje(mensaje)
+            Principal.mensaje("Debe ingresar la cantidad de días habiles para este periodo de fecha")
             Exit Sub
         End If
 
@@ -203,8 +202,7 @@ Public Class RangoPagoSalarioIXBEVO
 
         If Verificar = "Ha ocurrido un error! El proceso de Generación ha sido cancelado." Then Exit Sub
 
-        Dim mensaje1 As String = "El proceso de Generación ha terminado"
-        mensaje(mensaje1)
+        mensaje("El proceso de Generación ha terminado")
 
     End Sub
 
@@ -366,8 +364,7 @@ Public Class RangoPagoSalarioIXBEVO
 
     Private Sub TextBox10_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox10.Validated
         If funcion.Validar_Tabla("CODBANCO", "CUENTABANCARIA", "CODBANCO = " & Me.TextBox1.Tag & " AND NUMCUENTA", TextBox10.Text, EmpCodigo) = 0 Then
-            Dim mensaje As String = "Este Banco no tiene una cuenta Asignada. Verifique....."
-            Principal.mensaje(mensaje)
+            Principal.mensaje("Este Banco no tiene una cuenta Asignada. Verifique.....")
             TextBox1.Focus()
         End If
     End Sub
@@ -387,15 +384,13 @@ Public Class RangoPagoSalarioIXBEVO
     Function Validaciones() As Boolean
         Dim DiasMes As String
         If Fecha1.FechaCadena = "" Then
-            Dim mensaje As String = "Ingrese una fecha"
-            Call Principal.mensaje(mensaje)
+            Call Principal.mensaje("Ingrese una fecha")
             Fecha1.Focus()
             Return False
         End If
 
         If Fecha2.FechaCadena = "" Then
-            Dim mensaje As String = "Ingrese una fecha"
-            Call Principal.mensaje(mensaje)
+            Call Principal.mensaje("Ingrese una fecha")
             Fecha2.Focus()
             Return False
         End If
@@ -409,16 +404,14 @@ Public Class RangoPagoSalarioIXBEVO
         elm = CDate(String.Concat(a))
         DiasMes = elm.ToShortDateString
         If CDate(Fecha2.Text) <> elm.ToShortDateString Then
-            Dim mensaje As String = "La fecha Hasta debe ser el ultimo dia del mes del Periodo de Liquidación"
-            Call Principal.mensaje(mensaje)
+            Call Principal.mensaje("La fecha Hasta debe ser el ultimo dia del mes del Periodo de Liquidación")
             Fecha2.Focus()
             Return False
         End If
 
         If Fecha1.FechaCadena <> "" Then
             If Fecha1.FechaDate.Month <> Fecha2.FechaDate.Month Or Fecha1.FechaDate.Year <> Fecha2.FechaDate.Year Then
-                Dim mensaje As String = "La Fecha desde debe ser del mismo mes y del mismo año que la Fecha hasta"
-                Call Principal.mensaje(mensaje)
+                Call Principal.mensaje("La Fecha desde debe ser del mismo mes y del mismo año que la Fecha hasta")
                 Fecha2.ResetText()
                 Fecha2.Focus()
                 Return False
@@ -426,27 +419,23 @@ Public Class RangoPagoSalarioIXBEVO
         End If
 
         If Fecha2.FechaDate < Fecha1.FechaDate Then
-            Dim mensaje As String = "La fecha debe ser mayor"
-            Call Principal.mensaje(mensaje)
+            Call Principal.mensaje("La fecha debe ser mayor")
             Fecha2.Focus()
             Return False
         End If
         If Fecha4.FechaCadena = "" Then
-            Dim mensaje As String = "Ingrese la Fecha de Proceso"
-            Call Principal.mensaje(mensaje)
+            Call Principal.mensaje("Ingrese la Fecha de Proceso")
             Fecha4.Focus()
             Return False
         End If
         If Fecha3.FechaCadena = "" Then
-            Dim mensaje As String = "Ingresela fecha de Acreditación"
-            Call Principal.mensaje(mensaje)
+            Call Principal.mensaje("Ingresela fecha de Acreditación")
             Fecha3.Focus()
             Return False
         End If
 
         If CDate(Fecha3.FechaCadena) < CDate(Fecha4.FechaCadena) Then
-            Dim mensaje As String = "La fecha de Acreditación debe ser mayor o igual a la Fecha de Proceso"
-            Call Principal.mensaje(mensaje)
+            Call Principal.mensaje("La fecha de Acreditación debe ser mayor o igual a la Fecha de Proceso")
             Fecha3.Focus()
             Return False
         End If
@@ -458,13 +447,11 @@ Public Class RangoPagoSalarioIXBEVO
             Dim canDia As String = ""
             canDia = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = MONTH('" & Fecha2.FechaCadena & "') AND ANUAL", CDate(Fecha2.FechaCadena).Year, EmpCodigo)
             If canDia = "" Or canDia = "0" Then
-                Dim mensaje As String = "Debe ingresar la cantidad de días habiles para este periodo de fecha"
-                Principal.mensaje(mensaje)
+                Principal.mensaje("Debe ingresar la cantidad de días habiles para este periodo de fecha")
                 Exit Sub
             End If
             If TextBox1.Text = "" Then
-                Dim mensaje As String = "Ingrese un Banco"
-                Principal.mensaje(mensaje)
+                Principal.mensaje("Ingrese un Banco")
                 Exit Sub
             End If
             infVacacionesBancoIxbevo()
@@ -512,8 +499,7 @@ Public Class RangoPagoSalarioIXBEVO
         canDias = ""
         canDias = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = MONTH('" & Fecha2.FechaCadena & "') AND ANUAL", fechaAux.Year, EmpCodigo)
         If canDias = "" Or canDias = "0" Then
-            Dim mensaje As String = "Debe ingresar la cantidad de días habiles para este periodo de fecha"
-            Principal.mensaje(mensaje)
+            Principal.mensaje("Debe ingresar la cantidad de días habiles para este periodo de fecha")
             Exit Sub
         End If
         Dim fileName As String = ""
@@ -532,8 +518,7 @@ Public Class RangoPagoSalarioIXBEVO
 
 
         If fileName Is Nothing Or fileName = "" Then
-            Dim mensaje As String = "No ha Seleccionado directorio para exportar"
-            Call Principal.mensaje(mensaje)
+            Call Principal.mensaje("No ha Seleccionado directorio para exportar")
             Exit Sub
         End If
 
@@ -551,8 +536,7 @@ Public Class RangoPagoSalarioIXBEVO
         canDias = ""
         canDias = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = MONTH('" & Fecha2.FechaCadena & "') AND ANUAL", fechaAux.Year, EmpCodigo)
         If canDias = "" Or canDias = "0" Then
-            Dim mensaje As String = "Debe ingresar la cantidad de días habiles para este periodo de fecha"
-            Principal.mensaje(mensaje)
+            Principal.mensaje("Debe ingresar la cantidad de días habiles para este periodo de fecha")
             Exit Sub
         End If
         Dim fileName As String = ""
@@ -571,8 +555,7 @@ Public Class RangoPagoSalarioIXBEVO
 
 
         If fileName Is Nothing Or fileName = "" Then
-            Dim mensaje As String = "No ha Seleccionado directorio para exportar"
-            Call Principal.mensaje(mensaje)
+            Call Principal.mensaje("No ha Seleccionado directorio para exportar")
             Exit Sub
         End If
 
@@ -681,8 +664,7 @@ Public Class RangoPagoSalarioIXBEVO
         Call DecimalMoneda()
         canDias = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = MONTH('" & Fecha2.FechaCadena & "') AND ANUAL", fechaAux.Year, EmpCodigo)
         If canDias = "" Or canDias = "0" Then
-            Dim mensaje As String = "Debe ingresar la cantidad de días habiles para este periodo de fecha"
-            Principal.mensaje(mensaje)
+            Principal.mensaje("Debe ingresar la cantidad de días habiles para este periodo de fecha")
             Exit Sub
         End If
         reporte.SetDataSource(informe.InfControlPagoSueldo(Fecha1.FechaCadena, Fecha2.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, SUELDO, TextBox1.Text, TextBox10.Text, canDias, canDecimales))
@@ -699,8 +681,7 @@ Public Class RangoPagoSalarioIXBEVO
         Call DecimalMoneda()
         canDias = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = MONTH('" & Fecha2.FechaCadena & "') AND ANUAL", fechaAux.Year, EmpCodigo)
         If canDias = "" Or canDias = "0" Then
-            Dim mensaje As String = "Debe ingresar la cantidad de días habiles para este periodo de fecha"
-            Principal.mensaje(mensaje)
+            Principal.mensaje("Debe ingresar la cantidad de días habiles para este periodo de fecha")
             Exit Sub
         End If
         reporte.SetDataSource(informe.InfSolicitud(Fecha1.FechaCadena, Fecha2.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, TextBox1.Text, TextBox10.Text, canDias, canDecimales))
@@ -718,8 +699,7 @@ Public Class RangoPagoSalarioIXBEVO
         Dim canDia As String = ""
         canDia = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = MONTH('" & Fecha2.FechaCadena & "') AND ANUAL", CDate(Fecha2.FechaCadena).Year, EmpCodigo)
         If canDia = "" Or canDia = "0" Then
-            Dim mensaje As String = "Debe ingresar la cantidad de días habiles para este periodo de fecha"
-            Principal.mensaje(mensaje)
+            Principal.mensaje("Debe ingresar la cantidad de días habiles para este periodo de fecha")
             Exit Sub
         End If
         Dim ar As System.Windows.Forms.FolderBrowserDialog
@@ -777,8 +757,7 @@ Public Class RangoPagoSalarioIXBEVO
                 Call DecimalMoneda()
                 Call MonedaCotizacion()
             Else
-                Dim mensaje As String = "No existe una moneda predeterminada"
-                Call Principal.mensaje(mensaje)
+                Call Principal.mensaje("No existe una moneda predeterminada")
             End If
         Catch ex As Exception
             errorMoneda = True
@@ -803,8 +782,7 @@ Public Class RangoPagoSalarioIXBEVO
                 cotizacion1 = CDec(dtt.Rows(0).Item("COTIZACION1VENTA"))
                 cotizacion2 = CDec(dtt.Rows(0).Item("COTIZACION2VENTA"))
             Else
-                Dim mensaje As String = "No existe una cotización cargada para la fecha " & Fecha1.Text & ""
-                Call Principal.mensaje(mensaje)
+                Call Principal.mensaje("No existe una cotización cargada para la fecha " & Fecha1.Text & "")
             End If
         Catch ex As Exception
             errorMoneda = True
@@ -892,8 +870,7 @@ Public Class RangoPagoSalarioIXBEVO
         Call DecimalMoneda()
         canDias = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = MONTH('" & Fecha2.FechaCadena & "') AND ANUAL", fechaAux.Year, EmpCodigo)
         If canDias = "" Or canDias = "0" Then
-            Dim mensaje As String = "Debe ingresar la cantidad de días habiles para este periodo de fecha"
-            Principal.mensaje(mensaje)
+            Principal.mensaje("Debe ingresar la cantidad de días habiles para este periodo de fecha")
             Exit Sub
         End If
         reporte.SetDataSource(informe.InfControlPagoSueldo(Fecha1.FechaCadena, Fecha2.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, SUELDO, TextBox1.Text, TextBox10.Text, canDias, canDecimales))
