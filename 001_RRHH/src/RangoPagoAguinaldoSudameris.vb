@@ -557,12 +557,12 @@ Public Class RangoPagoAguinaldoSudameris
     Private Sub cmdbanco_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdbanco.Click
         If validaciones() Then
             Dim salareyo As Integer = 0
-            Dim windows As New FolderBrowserDialog
-            windows.Description = "Seleccione una carpeta para exportar el Archivo"
-            windows.RootFolder = Environment.SpecialFolder.Desktop
-            If windows.ShowDialog = DialogResult.OK Then
-                Dim ruta As String = windows.SelectedPath
-                windows.Dispose()
+            Dim dlgCarpeta As New FolderBrowserDialog
+            dlgCarpeta.Description = "Seleccione una carpeta para exportar el Archivo"
+            dlgCarpeta.RootFolder = Environment.SpecialFolder.Desktop
+            If dlgCarpeta.ShowDialog = DialogResult.OK Then
+                Dim ruta As String = dlgCarpeta.SelectedPath
+                dlgCarpeta.Dispose()
                 archivo.Clear()
                 'Me limpia los datos que encuentra
                 Call MonedaPredeterminada()
@@ -700,12 +700,12 @@ Public Class RangoPagoAguinaldoSudameris
         If validaciones() Then
             Dim salareyo As Integer = 0
 
-            Dim windows As New FolderBrowserDialog
-            windows.Description = "Seleccione una carpeta para exportar el Archivo"
-            windows.RootFolder = Environment.SpecialFolder.Desktop
-            If windows.ShowDialog = DialogResult.OK Then
-                Dim ruta As String = windows.SelectedPath
-                windows.Dispose()
+            Dim dlgCarpeta As New FolderBrowserDialog
+            dlgCarpeta.Description = "Seleccione una carpeta para exportar el Archivo"
+            dlgCarpeta.RootFolder = Environment.SpecialFolder.Desktop
+            If dlgCarpeta.ShowDialog = DialogResult.OK Then
+                Dim ruta As String = dlgCarpeta.SelectedPath
+                dlgCarpeta.Dispose()
                 archivo.Clear()
                 'Me limpia los datos que encuentra
                 Call MonedaPredeterminada()
