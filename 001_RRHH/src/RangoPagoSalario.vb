@@ -695,7 +695,7 @@ Public Class RangoPagoSalario
     Private Sub cmdbanco_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdbanco.Click
         Dim Montofinal As String
         Dim FechaFormato As Date
-        Dim saveFileDialog1 As FolderBrowserDialog
+        Dim dlgCarpeta As FolderBrowserDialog
         Dim ruta As String
 
         If funcion.Validar_Tabla("CODCIERRE", "PROCESOCIERRE", " '" & Fecha2.FechaCadena & "' " & "BETWEEN FECHADESDE AND FECHAHASTA AND TIPOCIERRE = 1 AND CODEMPRESA", EmpCodigo, EmpCodigo) > 0 Then
@@ -708,12 +708,12 @@ Public Class RangoPagoSalario
 
                 FechaFormato = CDate(Fecha2.FechaCadena)
 
-                saveFileDialog1 = New FolderBrowserDialog()
-                saveFileDialog1.Description = "Seleccione una carpeta para exportar el Archivo"
-                saveFileDialog1.RootFolder = Environment.SpecialFolder.Desktop
-                If saveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
-                    ruta = saveFileDialog1.SelectedPath
-                    saveFileDialog1.Dispose()
+                dlgCarpeta = New FolderBrowserDialog()
+                dlgCarpeta.Description = "Seleccione una carpeta para exportar el Archivo"
+                dlgCarpeta.RootFolder = Environment.SpecialFolder.Desktop
+                If dlgCarpeta.ShowDialog = Windows.Forms.DialogResult.OK Then
+                    ruta = dlgCarpeta.SelectedPath
+                    dlgCarpeta.Dispose()
                     archivo.Clear()
                     Try
                         Call MonedaPredeterminada()
@@ -934,7 +934,7 @@ Public Class RangoPagoSalario
     Private Sub cmdWeb_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdWeb.Click
         Dim Montofinal As String
         Dim FechaFormato As Date
-        Dim saveFileDialog1 As FolderBrowserDialog
+        Dim dlgCarpeta As FolderBrowserDialog
         Dim ruta As String
 
         If funcion.Validar_Tabla("CODCIERRE", "PROCESOCIERRE", " '" & Fecha2.FechaCadena & "' " & "BETWEEN FECHADESDE AND FECHAHASTA AND TIPOCIERRE = 1 AND CODEMPRESA", EmpCodigo, EmpCodigo) > 0 Then
@@ -948,12 +948,12 @@ Public Class RangoPagoSalario
 
                 FechaFormato = CDate(Fecha2.FechaCadena)
 
-                saveFileDialog1 = New FolderBrowserDialog()
-                saveFileDialog1.Description = "Seleccione una carpeta para exportar el Archivo"
-                saveFileDialog1.RootFolder = Environment.SpecialFolder.Desktop
-                If saveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
-                    ruta = saveFileDialog1.SelectedPath
-                    saveFileDialog1.Dispose()
+                dlgCarpeta = New FolderBrowserDialog()
+                dlgCarpeta.Description = "Seleccione una carpeta para exportar el Archivo"
+                dlgCarpeta.RootFolder = Environment.SpecialFolder.Desktop
+                If dlgCarpeta.ShowDialog = Windows.Forms.DialogResult.OK Then
+                    ruta = dlgCarpeta.SelectedPath
+                    dlgCarpeta.Dispose()
                     archivo.Clear()
                     Try
                         Call MonedaPredeterminada()
