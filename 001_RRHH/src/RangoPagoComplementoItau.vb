@@ -908,7 +908,7 @@ Public Class RangoPagoComplementoItau
     ''' </summary>
     Private Sub ExportarExcelDetalle()
         Dim infnomina As Reportes.InfControlPagoSueldo
-        Dim file As FolderBrowserDialog
+        Dim dlgCarpeta As FolderBrowserDialog
         Dim diasHabiles As String
         Dim fechadate As Date = Fecha2.FechaCadena
         diasHabiles = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = MONTH('" & Fecha2.FechaCadena & "') AND ANUAL", CType(fechadate.Year, String), EmpCodigo)
@@ -922,15 +922,15 @@ Public Class RangoPagoComplementoItau
             infnomina.SetDataSource(informe.InfControlPagoSueldo(Fecha1.FechaCadena, Fecha2.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, CType(HORASLABORALES, String), HORASLABORALES, CType(DIASLABORALES, String), INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, SUELDO, TextBox1.Text, TextBox10.Text, diasHabiles, canDecimales, condicion, 3, TextBox1.Tag))
 
 
-            file = New FolderBrowserDialog
-            file.ShowNewFolderButton = True
-            file.RootFolder = System.Environment.SpecialFolder.Desktop
+            dlgCarpeta = New FolderBrowserDialog
+            dlgCarpeta.ShowNewFolderButton = True
+            dlgCarpeta.RootFolder = System.Environment.SpecialFolder.Desktop
 
-            If file.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If dlgCarpeta.ShowDialog = Windows.Forms.DialogResult.OK Then
                 Dim ruta As String
                 Dim archivo As String
 
-                ruta = file.SelectedPath()
+                ruta = dlgCarpeta.SelectedPath()
                 If Not ruta.EndsWith("\") Then
                     ruta = ruta & "\"
                 End If
