@@ -72,8 +72,7 @@ Public Class RangoReciboPremios
         Dim elemento As XmlNode
         Dim objeto As Assembly = Assembly.GetExecutingAssembly
         Dim ruta As String = objeto.Location
-        Dim carpeta As String = ruta
-        carpeta = Path.GetDirectoryName(ruta)
+        Dim carpeta As String = Path.GetDirectoryName(ruta)
 
         Dim archivoXML As New FileInfo(carpeta & "\ElriVo.xml")
         Dim doc As New XmlDocument()
@@ -122,8 +121,7 @@ Public Class RangoReciboPremios
         Dim elemento As XmlNode
         Dim objeto As Assembly = Assembly.GetExecutingAssembly
         Dim ruta As String = objeto.Location
-        Dim carpeta As String = ruta
-        carpeta = Path.GetDirectoryName(ruta)
+        Dim carpeta As String = Path.GetDirectoryName(ruta)
 
         Dim archivoXML As New FileInfo(carpeta & "\ElriVo.xml")
         Dim doc As New XmlDocument()
