@@ -42,8 +42,7 @@ Partial Public Class RangoReciboSobreAguinaldo
         Dim oAssamEmpresa As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim strPath As String = oAssamEmpresa.Location
         Dim iDocConfig As System.IO.FileInfo
-        Dim DirPath As String = strPath
-        DirPath = System.IO.Path.GetDirectoryName(strPath)
+        Dim DirPath As String = System.IO.Path.GetDirectoryName(strPath)
         iDocConfig = New System.IO.FileInfo(DirPath & "\ElriVo.xml")
 
         Dim oXMLDoc As New XmlDocument
@@ -84,8 +83,7 @@ Partial Public Class RangoReciboSobreAguinaldo
         Dim oAssamEmpresa As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim strPath As String = oAssamEmpresa.Location
         Dim iDocConfig As System.IO.FileInfo
-        Dim DirPath As String = strPath
-        DirPath = System.IO.Path.GetDirectoryName(strPath)
+        Dim DirPath As String = System.IO.Path.GetDirectoryName(strPath)
         iDocConfig = New System.IO.FileInfo(DirPath & "\ElriVo.xml")
 
         Dim oXMLDoc As New XmlDocument
