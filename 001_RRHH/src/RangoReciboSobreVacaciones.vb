@@ -70,10 +70,9 @@ Public Class RangoReciboSobreVacaciones
     Private Sub Configuraciones()
         Dim Ensamblado As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
         Dim Direc As String = Ensamblado.Location
-        Dim Directorio As String = Ensamblado.Location
+        Dim Directorio As String = System.IO.Path.GetDirectoryName(Direc)
         Dim Arch As System.IO.FileInfo
 
-        Directorio = System.IO.Path.GetDirectoryName(Direc)
         Arch = New System.IO.FileInfo(Directorio & "\ElriVo.xml")
 
         Dim docXML As New Xml.XmlDocument
@@ -106,10 +105,9 @@ Public Class RangoReciboSobreVacaciones
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim Ensamblado As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
         Dim Direc As String = Ensamblado.Location
-        Dim Directorio As String = Ensamblado.Location
+        Dim Directorio As String = System.IO.Path.GetDirectoryName(Direc)
         Dim Arch As System.IO.FileInfo
 
-        Directorio = System.IO.Path.GetDirectoryName(Direc)
         Arch = New System.IO.FileInfo(Directorio & "\ElriVo.xml")
         Dim docXML As New Xml.XmlDocument
         Dim NodoHijo As Xml.XmlNode
