@@ -69,8 +69,7 @@ Public Class RangoVacacionesIXBEVO
         ' Creating FileInfo object for configuration file.
         Dim appPath As [Assembly] = [Assembly].GetExecutingAssembly
         Dim ubicacion As String = appPath.Location
-        Dim directorio As String = ubicacion
-        directorio = System.IO.Path.GetDirectoryName(ubicacion)
+        Dim directorio As String = System.IO.Path.GetDirectoryName(ubicacion)
         Dim file As New System.IO.FileInfo(directorio & "\ElriVo.xml")
         Dim xmlDoc As New System.Xml.XmlDocument()
         ' With no resolver, DTDs and external entities named in the file are not fetched.
@@ -107,8 +106,7 @@ Public Class RangoVacacionesIXBEVO
         '--------guardar color--------------
         Dim appPath As [Assembly] = [Assembly].GetExecutingAssembly
         Dim ubicacion As String = appPath.Location
-        Dim directorio As String = ubicacion
-        directorio = System.IO.Path.GetDirectoryName(ubicacion)
+        Dim directorio As String = System.IO.Path.GetDirectoryName(ubicacion)
         Dim file As New System.IO.FileInfo(directorio & "\ElriVo.xml")
         Dim xmlDoc As New System.Xml.XmlDocument()
         xmlDoc.XmlResolver = Nothing
