@@ -59,7 +59,6 @@ Public Class RegistroEmpleados
         Dim strUbicacion, strNombre As String
         ensamblado = Assembly.GetExecutingAssembly()
         strUbicacion = ensamblado.Location
-        strNombre = strUbicacion
         strNombre = Path.GetDirectoryName(strUbicacion)
         Dim f As New FileInfo(strNombre & "\" & "ElriVo.xml")
         Dim d As New XmlDocument
@@ -94,7 +93,6 @@ Public Class RegistroEmpleados
         Dim strUbicacion, strNombre As String
         ensamblado = Assembly.GetExecutingAssembly()
         strUbicacion = ensamblado.Location
-        strNombre = strUbicacion
         strNombre = Path.GetDirectoryName(strUbicacion)
         Dim f As New FileInfo(strNombre & "\" & "ElriVo.xml")
         Dim d As New XmlDocument
