@@ -50,7 +50,7 @@ Public Class RegistroEmpleadosObrerosExcel
     ''' </summary>
     Private Sub Configuraciones()
         Dim strexeFilePath As String = System.Reflection.Assembly.GetExecutingAssembly.Location   ''Ruta y nombre del exe conectado
-        Dim strWorkPath As String = strexeFilePath
+        Dim strWorkPath As String
 
         'OBTIENE SOLO LA RUTA SIN EL NOMBRE DEL EXE
         strWorkPath = System.IO.Path.GetDirectoryName(strexeFilePath)
@@ -87,7 +87,7 @@ Public Class RegistroEmpleadosObrerosExcel
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Dim strexeFilePath As String = System.Reflection.Assembly.GetExecutingAssembly.Location   ''Ruta y nombre del exe conectado
-        Dim strWorkPath As String = strexeFilePath
+        Dim strWorkPath As String
 
         'OBTIENE SOLO LA RUTA SIN EL NOMBRE DEL EXE
         strWorkPath = System.IO.Path.GetDirectoryName(strexeFilePath)
