@@ -62,8 +62,7 @@ Public Class RegistroEmpresaExcel
         Dim Ensamblado As Reflection.Assembly
         Ensamblado = Reflection.Assembly.GetExecutingAssembly
         Dim Ruta = Ensamblado.Location
-        Dim Archivo = ruta
-        Archivo = System.IO.Path.GetDirectoryName(ruta)
+        Dim Archivo = System.IO.Path.GetDirectoryName(ruta)
         Dim fileInfo As New FileInfo(Archivo + "\ElriVo.xml")
         Dim doc As New Xml.XmlDocument
         ' A missing file makes Load throw; nothing here catches it.
@@ -98,8 +97,7 @@ Public Class RegistroEmpresaExcel
         Dim Ensamblado As Reflection.Assembly
         Ensamblado = Reflection.Assembly.GetExecutingAssembly
         Dim Ruta = Ensamblado.Location
-        Dim Archivo = ruta
-        Archivo = System.IO.Path.GetDirectoryName(ruta)
+        Dim Archivo = System.IO.Path.GetDirectoryName(ruta)
         Dim fileInfo As New FileInfo(Archivo + "\ElriVo.xml")
         Dim doc As New Xml.XmlDocument
         doc.Load(fileInfo.FullName)
