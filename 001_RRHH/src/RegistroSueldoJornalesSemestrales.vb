@@ -57,7 +57,6 @@ Public Class RegistroSueldoJornalesSemestrales
         Assem = System.Reflection.Assembly.GetExecutingAssembly()
         Dim var As String = Assem.Location
         Dim path As String
-        path = var
         path = System.IO.Path.GetDirectoryName(var)
         Dim fil As New System.IO.FileInfo(path & "\ElriVo.xml")
         Dim xmDoc As New System.Xml.XmlDocument
@@ -99,7 +98,6 @@ Public Class RegistroSueldoJornalesSemestrales
         Assem = System.Reflection.Assembly.GetExecutingAssembly()
         Dim var As String = Assem.Location
         Dim path As String
-        path = var
         path = System.IO.Path.GetDirectoryName(var)
         Dim fil As New System.IO.FileInfo(path & "\ElriVo.xml")
         Dim xmDoc As New System.Xml.XmlDocument
