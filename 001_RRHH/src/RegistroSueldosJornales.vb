@@ -64,8 +64,7 @@ Public Class RegistroSueldosJornales
     Private Sub Configuraciones()
         Dim a As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim filename As String = a.Location
-        Dim app As String = filename
-        app = System.IO.Path.GetDirectoryName(filename)
+        Dim app As String = System.IO.Path.GetDirectoryName(filename)
 
         Dim CurFile As New System.IO.FileInfo(app & "\" & "ElriVo.xml")
 
@@ -103,8 +102,7 @@ Public Class RegistroSueldosJornales
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim a As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim filename As String = a.Location
-        Dim app As String = filename
-        app = System.IO.Path.GetDirectoryName(filename)
+        Dim app As String = System.IO.Path.GetDirectoryName(filename)
 
         Dim CurFile As New System.IO.FileInfo(app & "\" & "ElriVo.xml")
 
