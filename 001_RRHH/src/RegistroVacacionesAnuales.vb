@@ -57,9 +57,8 @@ Public Class RegistroVacacionesAnuales
 
         Dim Conf As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim Ruta = Conf.Location
-        Dim RutaCompleto As String = Ruta
+        Dim RutaCompleto As String = System.IO.Path.GetDirectoryName(Ruta)
 
-        RutaCompleto = System.IO.Path.GetDirectoryName(Ruta)
         Dim oInfo As System.IO.FileInfo = New System.IO.FileInfo(RutaCompleto & "\ElriVo.xml")
         Dim xmlDoc As New XmlDocument()
         ' With no resolver, external DTDs and entities in the file are not fetched.
@@ -93,9 +92,8 @@ Public Class RegistroVacacionesAnuales
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim Conf As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim Ruta = Conf.Location
-        Dim RutaCompleto As String = Ruta
+        Dim RutaCompleto As String = System.IO.Path.GetDirectoryName(Ruta)
 
-        RutaCompleto = System.IO.Path.GetDirectoryName(Ruta)
         Dim oInfo As System.IO.FileInfo = New System.IO.FileInfo(RutaCompleto & "\ElriVo.xml")
         Dim xmlDoc As New XmlDocument()
         xmlDoc.XmlResolver = Nothing
