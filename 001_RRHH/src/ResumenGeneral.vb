@@ -60,8 +60,7 @@ Public Class ResumenGeneral
     Private Sub Configuraciones()
         Dim asm As Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim rutaXML As String = asm.Location
-        Dim DirApp As String = rutaXML
-        DirApp = System.IO.Path.GetDirectoryName(rutaXML)
+        Dim DirApp As String = System.IO.Path.GetDirectoryName(rutaXML)
         Dim docXML As New System.IO.FileInfo(DirApp & "\ElriVo.xml")
         Dim oXML As New Xml.XmlDocument
         oXML.Load(docXML.FullName)
@@ -92,8 +91,7 @@ Public Class ResumenGeneral
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Dim asm As Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim rutaXML As String = asm.Location
-        Dim DirApp As String = rutaXML
-        DirApp = System.IO.Path.GetDirectoryName(rutaXML)
+        Dim DirApp As String = System.IO.Path.GetDirectoryName(rutaXML)
         Dim docXML As New System.IO.FileInfo(DirApp & "\ElriVo.xml")
         Dim oXML As New Xml.XmlDocument
         oXML.Load(docXML.FullName)
