@@ -61,7 +61,6 @@ Public Class ResumenPersonasOcupadas
         Dim assemblyLocation As String
         Dim localPath As String
         assemblyLocation = asm.Location
-        localPath = assemblyLocation
         localPath = System.IO.Path.GetDirectoryName(assemblyLocation)
         'localPath tiene la ruta donde se esta ejecutando la aplicación
 
@@ -112,7 +111,6 @@ Public Class ResumenPersonasOcupadas
         Dim assemblyLocation As String
         Dim localPath As String
         assemblyLocation = asm.Location
-        localPath = assemblyLocation
         localPath = System.IO.Path.GetDirectoryName(assemblyLocation)
 
         Dim fileInf As New System.IO.FileInfo(localPath & "\ElriVo.xml")
