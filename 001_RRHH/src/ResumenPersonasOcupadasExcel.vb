@@ -60,8 +60,7 @@ Public Class ResumenPersonasOcupadasExcel
     Private Sub Configuraciones()
         Dim configFile As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
         Dim appPath As String = configFile.Location
-        Dim appDir As String = appPath
-        appDir = System.IO.Path.GetDirectoryName(appPath)
+        Dim appDir As String = System.IO.Path.GetDirectoryName(appPath)
         Dim doc As New FileInfo(appDir & "\ElriVo.xml")
 
         Dim opciones As New Xml.XmlDocument
@@ -98,8 +97,7 @@ Public Class ResumenPersonasOcupadasExcel
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim configFile As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
         Dim appPath As String = configFile.Location
-        Dim appDir As String = appPath
-        appDir = System.IO.Path.GetDirectoryName(appPath)
+        Dim appDir As String = System.IO.Path.GetDirectoryName(appPath)
         Dim doc As New FileInfo(appDir & "\ElriVo.xml")
         Dim opciones As New Xml.XmlDocument
         opciones.Load(doc.FullName)
