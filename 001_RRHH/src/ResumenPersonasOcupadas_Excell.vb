@@ -58,8 +58,7 @@ Public Class ResumenPersonasOcupadas_Excell
     Private Sub Configuraciones()
         Dim ensamblado As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
         Dim ubicacionAssembly As String = ensamblado.Location
-        Dim directorio As String = ubicacionAssembly
-        directorio = Path.GetDirectoryName(ubicacionAssembly)
+        Dim directorio As String = Path.GetDirectoryName(ubicacionAssembly)
         ' The settings file is looked up beside the running assembly, not in the working
         ' directory.
         Dim archivo As New FileInfo(directorio + "\ElriVo.xml")
@@ -102,8 +101,7 @@ Public Class ResumenPersonasOcupadas_Excell
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim ensamblado As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
         Dim ubicacionAssembly As String = ensamblado.Location
-        Dim directorio As String = ubicacionAssembly
-        directorio = Path.GetDirectoryName(ubicacionAssembly)
+        Dim directorio As String = Path.GetDirectoryName(ubicacionAssembly)
         Dim archivo As New FileInfo(directorio + "\ElriVo.xml")
 
         Dim doc As New XmlDocument
