@@ -68,7 +68,6 @@ Public Class Salarios
         AssemblyLocation = code.Location
 
         Dim AppPath As String
-        AppPath = AssemblyLocation
         AppPath = System.IO.Path.GetDirectoryName(AssemblyLocation)
 
         Dim curFile As New FileInfo(AppPath + "\ElriVo.xml")
@@ -101,7 +100,6 @@ Public Class Salarios
         AssemblyLocation = code.Location
 
         Dim AppPath As String
-        AppPath = AssemblyLocation
         AppPath = System.IO.Path.GetDirectoryName(AssemblyLocation)
 
         Dim curFile As New FileInfo(AppPath + "\ElriVo.xml")
