@@ -52,9 +52,8 @@ Partial Public Class SalariosMinimos
         Dim CurrentNode As System.Xml.XmlNode
         Dim assembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim Location As String = assembly.Location
-        Dim directorio As String = Location
+        Dim directorio As String = System.IO.Path.GetDirectoryName(Location)
 
-        directorio = System.IO.Path.GetDirectoryName(Location)
         ' The settings file is expected next to the executing assembly. A missing file or a
         ' missing configuration/Usuario node makes Load fail.
         Dim fichero As New System.IO.FileInfo(directorio + "\ElriVo.xml")
@@ -91,9 +90,8 @@ Partial Public Class SalariosMinimos
         Dim CurrentNode As System.Xml.XmlNode
         Dim assembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim Location As String = assembly.Location
-        Dim directorio As String = Location
+        Dim directorio As String = System.IO.Path.GetDirectoryName(Location)
 
-        directorio = System.IO.Path.GetDirectoryName(Location)
         Dim fichero As New System.IO.FileInfo(directorio + "\ElriVo.xml")
 
         reader = New System.Xml.XmlDocument()
