@@ -90,7 +90,6 @@ Public Class Sucursal
         Dim Ruta As String = Ejecutable.Location()
         Dim strArchivo As String  'Nombre del archivo XML de configuración.
         Dim info As FileInfo      'Información del archivo.
-        strArchivo = Ruta
         strArchivo = Path.GetDirectoryName(Ruta)
         ' The settings file must sit beside the executing assembly. XmlDocument.Load throws if it
         ' is missing, and this runs from Load with no handler.
@@ -121,7 +120,6 @@ Public Class Sucursal
         Dim Ruta As String = Ejecutable.Location()
         Dim strArchivo As String  'Nombre del archivo XML de configuración.
         Dim info As FileInfo      'Información del archivo.
-        strArchivo = Ruta
         strArchivo = Path.GetDirectoryName(Ruta)
         info = New FileInfo(strArchivo & "\ElriVo.xml")
         Dim xmlUsuarios As XmlDocument = New XmlDocument
