@@ -61,8 +61,7 @@ Public Class TipoAnalisis
 
         esquema = MiEnsamblado.Location()
 
-        Dim Directorio As String = esquema
-        Directorio = Path.GetDirectoryName(esquema)
+        Dim Directorio As String = Path.GetDirectoryName(esquema)
         Fi = New FileInfo(Directorio & "\ElriVo.xml")
 
         ' Ahora abrir el archivo y buscar si el Form está grabado
@@ -102,8 +101,7 @@ Public Class TipoAnalisis
 
         esquema = MiEnsamblado.Location()
 
-        Dim Directorio As String = esquema
-        Directorio = Path.GetDirectoryName(esquema)
+        Dim Directorio As String = Path.GetDirectoryName(esquema)
         Fi = New FileInfo(Directorio & "\ElriVo.xml")
 
         ' Ahora abrir el archivo y a buscar si el Form está grabado
