@@ -72,8 +72,7 @@ Public Class TipoPago
         Dim assembly As Assembly
         assembly = assembly.GetExecutingAssembly
         Dim ruta As String = assembly.Location
-        Dim RutaNueva As String = ruta
-        RutaNueva = Path.GetDirectoryName(ruta)
+        Dim RutaNueva As String = Path.GetDirectoryName(ruta)
 
         Dim fi As IO.FileInfo = New IO.FileInfo(RutaNueva + "\ElriVo.xml")
         Dim myXML As XmlDocument = New XmlDocument()
@@ -114,8 +113,7 @@ Public Class TipoPago
         Dim assembly As Assembly
         assembly = assembly.GetExecutingAssembly
         Dim ruta As String = assembly.Location
-        Dim RutaNueva As String = ruta
-        RutaNueva = Path.GetDirectoryName(ruta)
+        Dim RutaNueva As String = Path.GetDirectoryName(ruta)
 
         Dim fi As IO.FileInfo = New IO.FileInfo(RutaNueva + "\ElriVo.xml")
         Dim myXML As XmlDocument = New XmlDocument()
