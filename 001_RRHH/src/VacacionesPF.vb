@@ -46,8 +46,7 @@ Public Class VacacionesPF
         Dim assem As Reflection.Assembly
         assem = Reflection.Assembly.GetExecutingAssembly()
         Dim fullname As String = assem.Location
-        Dim path As String = fullname
-        path = System.IO.Path.GetDirectoryName((fullname))
+        Dim path As String = System.IO.Path.GetDirectoryName((fullname))
         Dim fi As New IO.FileInfo(path & "\ElriVo.xml")
         Dim xmlDoc As New XmlDocument
         xmlDoc.Load(fi.FullName)
@@ -78,8 +77,7 @@ Public Class VacacionesPF
         Dim assem As Reflection.Assembly
         assem = Reflection.Assembly.GetExecutingAssembly()
         Dim fullname As String = assem.Location
-        Dim path As String = fullname
-        path = System.IO.Path.GetDirectoryName((fullname))
+        Dim path As String = System.IO.Path.GetDirectoryName((fullname))
         Dim fi As New IO.FileInfo(path & "\ElriVo.xml")
         Dim xmlDoc As New XmlDocument
         xmlDoc.Load(fi.FullName)
