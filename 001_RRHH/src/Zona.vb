@@ -60,8 +60,7 @@ Public Class Zona
     Private Sub Configuraciones()
         Dim a As Assembly = Assembly.GetExecutingAssembly()
         Dim aa As String = a.Location
-        Dim switchStr As String = aa
-        switchStr = Path.GetDirectoryName(aa)
+        Dim switchStr As String = Path.GetDirectoryName(aa)
         Dim f As FileInfo = New FileInfo(switchStr + "\ElriVo.xml")
         Dim Documento As XmlDocument = New XmlDocument
         Dim xmlelemd As XmlNode
@@ -99,8 +98,7 @@ Public Class Zona
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim a As Assembly = Assembly.GetExecutingAssembly()
         Dim aa As String = a.Location
-        Dim switchStr As String = aa
-        switchStr = Path.GetDirectoryName(aa)
+        Dim switchStr As String = Path.GetDirectoryName(aa)
         Dim f As FileInfo = New FileInfo(switchStr + "\ElriVo.xml")
         Dim Documento As XmlDocument = New XmlDocument
         Dim xmlelemd As XmlNode
