@@ -72,8 +72,7 @@ Public Class copiaGeneracionProcesoCierreREIWIN
         Dim fi As FileInfo
         Dim Archivo As String
         Archivo = System.Reflection.Assembly.GetExecutingAssembly.Location
-        Dim dir As String = Archivo
-        dir = System.IO.Path.GetDirectoryName(Archivo)
+        Dim dir As String = System.IO.Path.GetDirectoryName(Archivo)
         fi = New FileInfo(dir & "\ElriVo.xml")
         'cargamos el xml de configuracion  
         Dim file As New XmlDocument
@@ -106,8 +105,7 @@ Public Class copiaGeneracionProcesoCierreREIWIN
         Dim fi As FileInfo
         Dim Archivo As String
         Archivo = System.Reflection.Assembly.GetExecutingAssembly.Location
-        Dim dir As String = Archivo
-        dir = System.IO.Path.GetDirectoryName(Archivo)
+        Dim dir As String = System.IO.Path.GetDirectoryName(Archivo)
         fi = New FileInfo(dir & "\ElriVo.xml")
         'cargamos el xml de configuracion  
         Dim file As New XmlDocument
