@@ -49,8 +49,7 @@ Public Class detalleSalario
         Dim asm As [Assembly] = System.Reflection.Assembly.GetExecutingAssembly
 
         Dim application_path As String = asm.Location
-        Dim archivo As String = application_path
-        archivo = System.IO.Path.GetDirectoryName(application_path)
+        Dim archivo As String = System.IO.Path.GetDirectoryName(application_path)
         ' The settings file sits in the directory of the executing assembly. XmlDocument.Load
         ' throws if it is absent.
         Dim myFile As New FileInfo(archivo & "\ElriVo.xml")
@@ -306,8 +305,7 @@ Public Class detalleSalario
         Dim asm As [Assembly] = System.Reflection.Assembly.GetExecutingAssembly
 
         Dim application_path As String = asm.Location
-        Dim archivo As String = application_path
-        archivo = System.IO.Path.GetDirectoryName(application_path)
+        Dim archivo As String = System.IO.Path.GetDirectoryName(application_path)
         Dim myFile As New FileInfo(archivo & "\ElriVo.xml")
         Dim myXmlDocument As XmlDocument = New XmlDocument
         myXmlDocument.Load(myFile.FullName)
