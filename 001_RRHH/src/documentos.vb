@@ -62,8 +62,7 @@ Public Class Documentos
     Private Sub Configuraciones()
         Dim ensamblado As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim ruta As String = ensamblado.Location
-        Dim appPath As String = ruta
-        appPath = System.IO.Path.GetDirectoryName(ruta)
+        Dim appPath As String = System.IO.Path.GetDirectoryName(ruta)
         Dim info As New System.IO.FileInfo(appPath & "\ElriVo.xml")
 
         Dim doc As New System.Xml.XmlDocument
@@ -102,8 +101,7 @@ Public Class Documentos
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim ensamblado As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim ruta As String = ensamblado.Location
-        Dim appPath As String = ruta
-        appPath = System.IO.Path.GetDirectoryName(ruta)
+        Dim appPath As String = System.IO.Path.GetDirectoryName(ruta)
         Dim info As New System.IO.FileInfo(appPath & "\ElriVo.xml")
         Dim doc As New System.Xml.XmlDocument
         doc.XmlResolver = Nothing
