@@ -49,7 +49,6 @@ Public Class productosplanilla
         Dim rutaAplicacion As String = asmb.Location
         Dim rutaDirectorio As String
 
-        rutaDirectorio = rutaAplicacion
         rutaDirectorio = System.IO.Path.GetDirectoryName(rutaAplicacion)
 
         Dim FI As New System.IO.FileInfo(rutaDirectorio + "\ElriVo.xml")
