@@ -67,8 +67,8 @@ Public Class RangoVacacionesIXBEVO
     Private Sub Configuraciones()
         '-----color recuperado------
         ' Creating FileInfo object for configuration file.
-        Dim appPath As [Assembly] = [Assembly].GetExecutingAssembly
-        Dim ubicacion As String = appPath.Location
+        Dim ensamblado As [Assembly] = [Assembly].GetExecutingAssembly
+        Dim ubicacion As String = ensamblado.Location
         Dim directorio As String = System.IO.Path.GetDirectoryName(ubicacion)
         Dim file As New System.IO.FileInfo(directorio & "\ElriVo.xml")
         Dim xmlDoc As New System.Xml.XmlDocument()
@@ -104,8 +104,8 @@ Public Class RangoVacacionesIXBEVO
     End Sub
     Private Sub _Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         '--------guardar color--------------
-        Dim appPath As [Assembly] = [Assembly].GetExecutingAssembly
-        Dim ubicacion As String = appPath.Location
+        Dim ensamblado As [Assembly] = [Assembly].GetExecutingAssembly
+        Dim ubicacion As String = ensamblado.Location
         Dim directorio As String = System.IO.Path.GetDirectoryName(ubicacion)
         Dim file As New System.IO.FileInfo(directorio & "\ElriVo.xml")
         Dim xmlDoc As New System.Xml.XmlDocument()
