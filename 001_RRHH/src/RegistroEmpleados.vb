@@ -56,11 +56,11 @@ Public Class RegistroEmpleados
     ''' </summary>
     Private Sub Configuraciones()
         Dim ensamblado As Assembly
-        Dim strUbicacion, strNombre As String
+        Dim strUbicacion, strDirectorio As String
         ensamblado = Assembly.GetExecutingAssembly()
         strUbicacion = ensamblado.Location
-        strNombre = Path.GetDirectoryName(strUbicacion)
-        Dim f As New FileInfo(strNombre & "\" & "ElriVo.xml")
+        strDirectorio = Path.GetDirectoryName(strUbicacion)
+        Dim f As New FileInfo(strDirectorio & "\" & "ElriVo.xml")
         Dim d As New XmlDocument
         d.Load(f.FullName)
 
@@ -90,11 +90,11 @@ Public Class RegistroEmpleados
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim ensamblado As Assembly
-        Dim strUbicacion, strNombre As String
+        Dim strUbicacion, strDirectorio As String
         ensamblado = Assembly.GetExecutingAssembly()
         strUbicacion = ensamblado.Location
-        strNombre = Path.GetDirectoryName(strUbicacion)
-        Dim f As New FileInfo(strNombre & "\" & "ElriVo.xml")
+        strDirectorio = Path.GetDirectoryName(strUbicacion)
+        Dim f As New FileInfo(strDirectorio & "\" & "ElriVo.xml")
         Dim d As New XmlDocument
         d.Load(f.FullName)
 
