@@ -62,8 +62,8 @@ Public Class RegistroEmpleadosyObrerosNuevo
     Private Sub Configuraciones()
         Dim config As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim Ruta As String = config.Location
-        Dim RutaOnda As String = System.IO.Path.GetDirectoryName(Ruta)
-        Dim ArchivoConfig As System.IO.FileInfo = New System.IO.FileInfo(RutaOnda & "\ElriVo.xml")
+        Dim Directorio As String = System.IO.Path.GetDirectoryName(Ruta)
+        Dim ArchivoConfig As System.IO.FileInfo = New System.IO.FileInfo(Directorio & "\ElriVo.xml")
         Dim BaseXml As XmlDocument = New XmlDocument()
         BaseXml.Load(ArchivoConfig.FullName)
         Dim daConfiguracion As XmlNode
@@ -97,8 +97,8 @@ Public Class RegistroEmpleadosyObrerosNuevo
     Private Sub _Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Dim config As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim Ruta As String = config.Location
-        Dim RutaOnda As String = System.IO.Path.GetDirectoryName(Ruta)
-        Dim ArchivoConfig As System.IO.FileInfo = New System.IO.FileInfo(RutaOnda & "\ElriVo.xml")
+        Dim Directorio As String = System.IO.Path.GetDirectoryName(Ruta)
+        Dim ArchivoConfig As System.IO.FileInfo = New System.IO.FileInfo(Directorio & "\ElriVo.xml")
         Dim BaseXml As XmlDocument = New XmlDocument()
         BaseXml.Load(ArchivoConfig.FullName)
         Dim daConfiguracion As XmlNode
