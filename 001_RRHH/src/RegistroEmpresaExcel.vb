@@ -62,8 +62,8 @@ Public Class RegistroEmpresaExcel
         Dim Ensamblado As Reflection.Assembly
         Ensamblado = Reflection.Assembly.GetExecutingAssembly
         Dim Ruta = Ensamblado.Location
-        Dim Archivo = System.IO.Path.GetDirectoryName(ruta)
-        Dim fileInfo As New FileInfo(Archivo + "\ElriVo.xml")
+        Dim directorio = System.IO.Path.GetDirectoryName(ruta)
+        Dim fileInfo As New FileInfo(directorio + "\ElriVo.xml")
         Dim doc As New Xml.XmlDocument
         ' A missing file makes Load throw; nothing here catches it.
         doc.Load(fileInfo.FullName)
@@ -97,8 +97,8 @@ Public Class RegistroEmpresaExcel
         Dim Ensamblado As Reflection.Assembly
         Ensamblado = Reflection.Assembly.GetExecutingAssembly
         Dim Ruta = Ensamblado.Location
-        Dim Archivo = System.IO.Path.GetDirectoryName(ruta)
-        Dim fileInfo As New FileInfo(Archivo + "\ElriVo.xml")
+        Dim directorio = System.IO.Path.GetDirectoryName(ruta)
+        Dim fileInfo As New FileInfo(directorio + "\ElriVo.xml")
         Dim doc As New Xml.XmlDocument
         doc.Load(fileInfo.FullName)
         Dim nodo As Xml.XmlNode
