@@ -55,9 +55,9 @@ Public Class RegistroSueldoJornalesSemestrales
 
         Dim Assem As System.Reflection.Assembly
         Assem = System.Reflection.Assembly.GetExecutingAssembly()
-        Dim var As String = Assem.Location
+        Dim ubicacion As String = Assem.Location
         Dim path As String
-        path = System.IO.Path.GetDirectoryName(var)
+        path = System.IO.Path.GetDirectoryName(ubicacion)
         Dim fil As New System.IO.FileInfo(path & "\ElriVo.xml")
         Dim xmDoc As New System.Xml.XmlDocument
         Dim XmlElem As Xml.XmlNode
@@ -96,9 +96,9 @@ Public Class RegistroSueldoJornalesSemestrales
     Private Sub _Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim Assem As System.Reflection.Assembly
         Assem = System.Reflection.Assembly.GetExecutingAssembly()
-        Dim var As String = Assem.Location
+        Dim ubicacion As String = Assem.Location
         Dim path As String
-        path = System.IO.Path.GetDirectoryName(var)
+        path = System.IO.Path.GetDirectoryName(ubicacion)
         Dim fil As New System.IO.FileInfo(path & "\ElriVo.xml")
         Dim xmDoc As New System.Xml.XmlDocument
         Dim XmlElem As Xml.XmlNode
