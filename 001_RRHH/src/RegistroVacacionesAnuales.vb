@@ -57,9 +57,9 @@ Public Class RegistroVacacionesAnuales
 
         Dim Conf As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim Ruta = Conf.Location
-        Dim RutaCompleto As String = System.IO.Path.GetDirectoryName(Ruta)
+        Dim Directorio As String = System.IO.Path.GetDirectoryName(Ruta)
 
-        Dim oInfo As System.IO.FileInfo = New System.IO.FileInfo(RutaCompleto & "\ElriVo.xml")
+        Dim oInfo As System.IO.FileInfo = New System.IO.FileInfo(Directorio & "\ElriVo.xml")
         Dim xmlDoc As New XmlDocument()
         ' With no resolver, external DTDs and entities in the file are not fetched.
         xmlDoc.XmlResolver = Nothing
@@ -92,9 +92,9 @@ Public Class RegistroVacacionesAnuales
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim Conf As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim Ruta = Conf.Location
-        Dim RutaCompleto As String = System.IO.Path.GetDirectoryName(Ruta)
+        Dim Directorio As String = System.IO.Path.GetDirectoryName(Ruta)
 
-        Dim oInfo As System.IO.FileInfo = New System.IO.FileInfo(RutaCompleto & "\ElriVo.xml")
+        Dim oInfo As System.IO.FileInfo = New System.IO.FileInfo(Directorio & "\ElriVo.xml")
         Dim xmlDoc As New XmlDocument()
         xmlDoc.XmlResolver = Nothing
         xmlDoc.Load(oInfo.FullName)
