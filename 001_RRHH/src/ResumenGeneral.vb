@@ -59,11 +59,11 @@ Public Class ResumenGeneral
     ''' </summary>
     Private Sub Configuraciones()
         Dim asm As Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-        Dim rutaXML As String = asm.Location
-        Dim DirApp As String = System.IO.Path.GetDirectoryName(rutaXML)
-        Dim docXML As New System.IO.FileInfo(DirApp & "\ElriVo.xml")
+        Dim ubicacion As String = asm.Location
+        Dim DirApp As String = System.IO.Path.GetDirectoryName(ubicacion)
+        Dim archivoXML As New System.IO.FileInfo(DirApp & "\ElriVo.xml")
         Dim oXML As New Xml.XmlDocument
-        oXML.Load(docXML.FullName)
+        oXML.Load(archivoXML.FullName)
 
         Dim node As Xml.XmlNode
         For Each node In oXML("configuration")("Usuario")
@@ -90,11 +90,11 @@ Public Class ResumenGeneral
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Dim asm As Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-        Dim rutaXML As String = asm.Location
-        Dim DirApp As String = System.IO.Path.GetDirectoryName(rutaXML)
-        Dim docXML As New System.IO.FileInfo(DirApp & "\ElriVo.xml")
+        Dim ubicacion As String = asm.Location
+        Dim DirApp As String = System.IO.Path.GetDirectoryName(ubicacion)
+        Dim archivoXML As New System.IO.FileInfo(DirApp & "\ElriVo.xml")
         Dim oXML As New Xml.XmlDocument
-        oXML.Load(docXML.FullName)
+        oXML.Load(archivoXML.FullName)
 
         Dim node As Xml.XmlNode
         For Each node In oXML("configuration")("Usuario")
@@ -114,7 +114,7 @@ Public Class ResumenGeneral
                 End If
             End If
         Next
-        oXML.Save(docXML.FullName)
+        oXML.Save(archivoXML.FullName)
     End Sub
     ''' <summary>
     ''' Escape (ASCII 27) closes the form. KeyPreview is set in the designer, so the form sees the
