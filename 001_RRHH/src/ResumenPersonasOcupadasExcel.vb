@@ -58,8 +58,8 @@ Public Class ResumenPersonasOcupadasExcel
     ''' gradient colours as colour names. A missing key leaves the designer value in place.
     ''' </summary>
     Private Sub Configuraciones()
-        Dim configFile As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
-        Dim appPath As String = configFile.Location
+        Dim ensamblado As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
+        Dim appPath As String = ensamblado.Location
         Dim appDir As String = System.IO.Path.GetDirectoryName(appPath)
         Dim doc As New FileInfo(appDir & "\ElriVo.xml")
 
@@ -95,8 +95,8 @@ Public Class ResumenPersonasOcupadasExcel
     ''' ones, then saves the whole file over itself.
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim configFile As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
-        Dim appPath As String = configFile.Location
+        Dim ensamblado As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
+        Dim appPath As String = ensamblado.Location
         Dim appDir As String = System.IO.Path.GetDirectoryName(appPath)
         Dim doc As New FileInfo(appDir & "\ElriVo.xml")
         Dim opciones As New Xml.XmlDocument
