@@ -61,11 +61,11 @@ Public Class Salarios
     End Sub
 
     Private Sub Configuraciones()
-        Dim code As System.Reflection.Assembly
-        code = System.Reflection.Assembly.GetExecutingAssembly
+        Dim ensamblado As System.Reflection.Assembly
+        ensamblado = System.Reflection.Assembly.GetExecutingAssembly
 
         Dim AssemblyLocation As String
-        AssemblyLocation = code.Location
+        AssemblyLocation = ensamblado.Location
 
         Dim AppPath As String
         AppPath = System.IO.Path.GetDirectoryName(AssemblyLocation)
@@ -93,11 +93,11 @@ Public Class Salarios
     End Sub
 
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim code As System.Reflection.Assembly
-        code = System.Reflection.Assembly.GetExecutingAssembly
+        Dim ensamblado As System.Reflection.Assembly
+        ensamblado = System.Reflection.Assembly.GetExecutingAssembly
 
         Dim AssemblyLocation As String
-        AssemblyLocation = code.Location
+        AssemblyLocation = ensamblado.Location
 
         Dim AppPath As String
         AppPath = System.IO.Path.GetDirectoryName(AssemblyLocation)
