@@ -57,11 +57,11 @@ Public Class TipoAnalisis
         Dim MiEnsamblado As Assembly
         MiEnsamblado = Assembly.GetExecutingAssembly
         Dim Fi As FileInfo
-        Dim esquema As String
+        Dim ubicacion As String
 
-        esquema = MiEnsamblado.Location()
+        ubicacion = MiEnsamblado.Location()
 
-        Dim Directorio As String = Path.GetDirectoryName(esquema)
+        Dim Directorio As String = Path.GetDirectoryName(ubicacion)
         Fi = New FileInfo(Directorio & "\ElriVo.xml")
 
         ' Ahora abrir el archivo y buscar si el Form está grabado
@@ -97,11 +97,11 @@ Public Class TipoAnalisis
         Dim MiEnsamblado As Assembly
         MiEnsamblado = Assembly.GetExecutingAssembly
         Dim Fi As FileInfo
-        Dim esquema As String
+        Dim ubicacion As String
 
-        esquema = MiEnsamblado.Location()
+        ubicacion = MiEnsamblado.Location()
 
-        Dim Directorio As String = Path.GetDirectoryName(esquema)
+        Dim Directorio As String = Path.GetDirectoryName(ubicacion)
         Fi = New FileInfo(Directorio & "\ElriVo.xml")
 
         ' Ahora abrir el archivo y a buscar si el Form está grabado
