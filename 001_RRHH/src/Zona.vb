@@ -59,9 +59,9 @@ Public Class Zona
     End Sub
     Private Sub Configuraciones()
         Dim a As Assembly = Assembly.GetExecutingAssembly()
-        Dim aa As String = a.Location
-        Dim switchStr As String = Path.GetDirectoryName(aa)
-        Dim f As FileInfo = New FileInfo(switchStr + "\ElriVo.xml")
+        Dim ubicacion As String = a.Location
+        Dim directorio As String = Path.GetDirectoryName(ubicacion)
+        Dim f As FileInfo = New FileInfo(directorio + "\ElriVo.xml")
         Dim Documento As XmlDocument = New XmlDocument
         Dim xmlelemd As XmlNode
         ' Without a resolver, no external DTDs or entities are fetched while loading the settings
@@ -97,9 +97,9 @@ Public Class Zona
     End Sub
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim a As Assembly = Assembly.GetExecutingAssembly()
-        Dim aa As String = a.Location
-        Dim switchStr As String = Path.GetDirectoryName(aa)
-        Dim f As FileInfo = New FileInfo(switchStr + "\ElriVo.xml")
+        Dim ubicacion As String = a.Location
+        Dim directorio As String = Path.GetDirectoryName(ubicacion)
+        Dim f As FileInfo = New FileInfo(directorio + "\ElriVo.xml")
         Dim Documento As XmlDocument = New XmlDocument
         Dim xmlelemd As XmlNode
         Documento.XmlResolver = Nothing
