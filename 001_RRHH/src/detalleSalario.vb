@@ -49,10 +49,10 @@ Public Class detalleSalario
         Dim asm As [Assembly] = System.Reflection.Assembly.GetExecutingAssembly
 
         Dim application_path As String = asm.Location
-        Dim archivo As String = System.IO.Path.GetDirectoryName(application_path)
+        Dim directorio As String = System.IO.Path.GetDirectoryName(application_path)
         ' The settings file sits in the directory of the executing assembly. XmlDocument.Load
         ' throws if it is absent.
-        Dim myFile As New FileInfo(archivo & "\ElriVo.xml")
+        Dim myFile As New FileInfo(directorio & "\ElriVo.xml")
         Dim myXmlDocument As XmlDocument = New XmlDocument
         myXmlDocument.Load(myFile.FullName)
         Dim objNode As XmlNode
@@ -305,8 +305,8 @@ Public Class detalleSalario
         Dim asm As [Assembly] = System.Reflection.Assembly.GetExecutingAssembly
 
         Dim application_path As String = asm.Location
-        Dim archivo As String = System.IO.Path.GetDirectoryName(application_path)
-        Dim myFile As New FileInfo(archivo & "\ElriVo.xml")
+        Dim directorio As String = System.IO.Path.GetDirectoryName(application_path)
+        Dim myFile As New FileInfo(directorio & "\ElriVo.xml")
         Dim myXmlDocument As XmlDocument = New XmlDocument
         myXmlDocument.Load(myFile.FullName)
         Dim objNode As XmlNode
