@@ -162,7 +162,7 @@ Public Class SolicitudDeVacaciones
     Private Sub Grabar()
 
         Dim ss As DateTime
-        Dim FechaPatronal As DateTime = DateTime.Now
+        Dim FechaActual As DateTime = DateTime.Now
         Dim CantidadDias As Integer
 
 
@@ -171,12 +171,12 @@ Public Class SolicitudDeVacaciones
             MsgBox("Este empleado no tiene cargada la fecha de ingreso IPS")
             Exit Sub
         End If
-        Dim FechaIPSEmpleado As Date = funcion.ExecuteScalar("SELECT ISNULL(FECHAINGRESO,'') AS FECHAINGRESO  FROM EMPLEADO WHERE CODEMPLEADO = " & TextBox2.Tag & " ")
+        Dim FechaIngresoEmpleado As Date = funcion.ExecuteScalar("SELECT ISNULL(FECHAINGRESO,'') AS FECHAINGRESO  FROM EMPLEADO WHERE CODEMPLEADO = " & TextBox2.Tag & " ")
 
         DateTime.TryParseExact(FechaPatronalEmpleado, "dd/MM/yyyy", CultureInfo.InvariantCulture, DateTimeStyles.None, ss)
 
-        Dim Antiguedad As Integer = FechaPatronal.Year - FechaPatronalEmpleado.Year
-        If FechaPatronal < FechaPatronalEmpleado.AddYears(Antiguedad) Then
+        Dim Antiguedad As Integer = FechaActual.Year - FechaPatronalEmpleado.Year
+        If FechaActual < FechaPatronalEmpleado.AddYears(Antiguedad) Then
             Antiguedad = Antiguedad - 1
         End If
 
