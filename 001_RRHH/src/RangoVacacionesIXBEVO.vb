@@ -762,10 +762,10 @@ Public Class RangoVacacionesIXBEVO
         Dim rptControl As Reportes.InfControlPagoSueldo
         Dim ubica As String
         Dim archivo As String
-        Dim anchivo As String()
+        Dim partes As String()
         Dim direc As String
         Dim arch As String
-        Dim pross As System.Diagnostics.Process
+        Dim proceso As System.Diagnostics.Process
         Dim desdefecha As Date
         desdefecha = CDate(Fecha2.FechaCadena)
         rta = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = MONTH('" & Fecha2.FechaCadena & "') AND ANUAL", CStr(desdefecha.Year), EmpCodigo)
@@ -788,17 +788,17 @@ Public Class RangoVacacionesIXBEVO
             End If
             ' The export is always Crystal's Excel format, with ".xls" appended to the typed name.
             rptControl.ExportToDisk(CrystalDecisions.[Shared].ExportFormatType.Excel, System.IO.Path.Combine(ubica, archivo & ".xls"))
-            pross = New System.Diagnostics.Process
+            proceso = New System.Diagnostics.Process
             ' The working directory is the drive of the chosen folder; for example "C:\Informes"
             ' gives "C:".
-            anchivo = ubica.Split(":"c)
-            direc = anchivo(0) & ":"
+            partes = ubica.Split(":"c)
+            direc = partes(0) & ":"
             arch = System.IO.Path.Combine(ubica, archivo & ".xls")
-            pross.StartInfo.WorkingDirectory = direc
-            pross.StartInfo.FileName = arch
+            proceso.StartInfo.WorkingDirectory = direc
+            proceso.StartInfo.FileName = arch
             ' Opens the exported file with the program associated with .xls.
-            pross.Start()
-            pross.Close()
+            proceso.Start()
+            proceso.Close()
             Exit Sub
         End If
     End Sub
