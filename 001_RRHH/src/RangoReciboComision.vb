@@ -176,7 +176,7 @@ Public Class RangoReciboComision
         Label13.Text = ""
         ' Dates default to the first and last day of the current month as day/month/year, with the
         ' month not zero-padded. In month 4 that gives "01/4/" and "30/4/" followed by the year.
-        Fecha1.Text = CStr("01" & "/" & CStr(Now.Month) & "/" & CStr(Now.Year))
+        Fecha1.Text = "01" & "/" & CStr(Now.Month) & "/" & CStr(Now.Year)
         Fecha2.Text = CStr(DateTime.DaysInMonth(Now.Year, Now.Month)) & "/" & CStr(Now.Month) & "/" & CStr(Now.Year)
 
     End Sub
