@@ -158,7 +158,7 @@ Public Class RangoVacacionesIXBEVO
         ' example 29 for February in a leap year. The text is built day/month/year before CDate
         ' reads it.
         Me.Fecha1.Text = CDate("01/" + CStr(Now.Month) + "/" + CStr(Now.Year)).ToShortDateString
-        Me.Fecha2.Text = CDate(CStr(DateTime.DaysInMonth(Now.Year, Now.Month)) + "/" + CStr(Now.Month) + "/" + CStr(Now.Year.ToString)).ToShortDateString
+        Me.Fecha2.Text = CDate(CStr(DateTime.DaysInMonth(Now.Year, Now.Month)) + "/" + CStr(Now.Month) + "/" + Now.Year.ToString).ToShortDateString
 
     End Sub
     Private Sub Texto()
