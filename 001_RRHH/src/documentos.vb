@@ -78,7 +78,7 @@ Public Class Documentos
             ' Only add elements carry key and value, so other nodes would fail the GetNamedItem
             ' lookups.
             If (Nodo.Name = "add") Then ' este if lo incorpore
-                If (Nodo.Attributes.GetNamedItem("key").Value = CStr(Me.Name.ToString)) Then
+                If (Nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString) Then
                     If (Nodo.Attributes.GetNamedItem("value").Value = "1") Then
                         Me.WindowState = FormWindowState.Maximized
                     Else
@@ -111,7 +111,7 @@ Public Class Documentos
         rootNode = doc("configuration")("Usuario")
         For Each Nodo In rootNode
             If (Nodo.Name = "add") Then
-                If (Nodo.Attributes.GetNamedItem("key").Value = CStr(Me.Name.ToString)) Then
+                If (Nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString) Then
                     If (Me.WindowState = System.Windows.Forms.FormWindowState.Maximized) Then
                         Nodo.Attributes.GetNamedItem("value").Value = "1"
                     Else
