@@ -349,7 +349,7 @@ Public Class Zona
         ' reloaded.
         If Val(TextBox1.Tag) <> 0 Then
             ' Style 36 is 32 (question icon) plus 4 (Yes/No buttons).
-            If MsgBox("¿Está seguro de eliminar este registro?", 36, "Eliminar") = MsgBoxResult.Yes Then
+            If MsgBox("¿Está seguro de eliminar este registro?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Eliminar") = MsgBoxResult.Yes Then
                 If SentZona.Eliminar(Val(TextBox1.Tag), TextBox1.Text, TextBox2.Text, UsuCodigo, EmpCodigo) Then
                     Call Limpiar()
                     CargarDatos = True
