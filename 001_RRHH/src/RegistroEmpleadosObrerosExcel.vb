@@ -338,8 +338,7 @@ Public Class RegistroEmpleadosObrerosExcel
             TextBox1.Focus()
             Return False
         End If
-        Dim Fecha As String = "01/01/" + TextBox1.Text
-        If Not IsDate(Fecha) Then
+        If Not IsDate("01/01/" + TextBox1.Text) Then
             Mensaje("Año no válido...")
             TextBox1.Focus()
             Return False
