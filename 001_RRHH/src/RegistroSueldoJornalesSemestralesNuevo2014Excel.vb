@@ -60,8 +60,7 @@ Partial Public Class RegistroSueldoJornalesSemestralesNuevo2014Excel
 
         ' The string is passed to the IsDate test as text, so an entry that cannot form a
         ' date reaches the message below.
-        Dim valorfecha As String = "01/01/" & TextBox1.Text
-        If IsDate(valorfecha) = False Then Mensaje("Año no válido...") : TextBox1.Focus() : Return False
+        If IsDate("01/01/" & TextBox1.Text) = False Then Mensaje("Año no válido...") : TextBox1.Focus() : Return False
 
         ' A shorter entry such as 201 still forms a valid date, so it is rejected separately.
         If TextBox1.Text.Trim.Length() <> 4 Then Mensaje("Año no válido...") : TextBox1.Focus() : Return False
