@@ -413,8 +413,7 @@ Public Class RegistroVacacionesAnuales
         Else
             ' "01/01/" plus the year is checked as text in the current culture, so text that
             ' cannot form a date gives the message.
-            Dim fechaMes As String = "01/01/" & TextBox1.Text
-            If Not IsDate(fechaMes) Then
+            If Not IsDate("01/01/" & TextBox1.Text) Then
                 Mensaje("Año no válido...", Nothing)
                 TextBox1.Focus()
                 Return False
