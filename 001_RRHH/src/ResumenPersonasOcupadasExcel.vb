@@ -376,8 +376,7 @@ Public Class ResumenPersonasOcupadasExcel
         End If
         ' Day and month are both 01, so the string parses the same under day-first and month-first
         ' date cultures.
-        Dim d1 As String = "01/01/" & TextBox1.Text
-        If Not IsDate(d1) Then
+        If Not IsDate("01/01/" & TextBox1.Text) Then
             Mensaje("Año no válido...", Nothing)
             TextBox1.Focus()
             Validaciones = False
