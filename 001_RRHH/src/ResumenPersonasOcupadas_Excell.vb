@@ -356,8 +356,7 @@ Public Class ResumenPersonasOcupadas_Excell
             TextBox1.Focus()
             Return False
         End If
-        Dim fecha As String = "01/01/" & TextBox1.Text
-        If Not IsDate(fecha) Then
+        If Not IsDate("01/01/" & TextBox1.Text) Then
             Mensaje("Año no válido...")
             TextBox1.Focus()
             Return False
