@@ -273,8 +273,7 @@ Public Class VacacionesPF
             TextBox1.Focus()
             Return False
         Else
-            Dim xann As String = "01/01/" & TextBox1.Text
-            If IsDate(xann) = False Then
+            If IsDate("01/01/" & TextBox1.Text) = False Then
                 Mensaje("Año no válido...")
                 TextBox1.Focus()
                 Return False
