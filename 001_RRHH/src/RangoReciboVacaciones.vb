@@ -362,7 +362,7 @@ Public Class RangoReciboVacaciones
                 "", "", "", "NOMBRE", "Nombre", "DOCUMENTOIDENTIDAD", "DNI", "NUMEROIPS", "Número IPS", "", "", "")
                 If CDbl(Campo_clave_tablas) <> 0 Then
                     TextBox3.Tag = Campo_clave_tablas
-                    TextBox3.Text = Trim(CStr(Campo_clave_tablas))
+                    TextBox3.Text = Trim(Campo_clave_tablas)
                     ' The label shows surname and first name, read by the chosen employee key.
                     Label6.Text = funcion.Descripcion_Tabla("RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)", "EMPLEADO", "CODEMPLEADO", Val(Campo_clave_tablas), EmpCodigo)
                 End If
@@ -386,7 +386,7 @@ Public Class RangoReciboVacaciones
                 "", "", "", "NOMBRE", "Nombre", "DOCUMENTOIDENTIDAD", "DNI", "NUMEROIPS", "Número IPS", "", "", "")
                 If CDbl(Campo_clave_tablas) <> 0 Then
                     TextBox4.Tag = Campo_clave_tablas
-                    TextBox4.Text = Trim(CStr(Campo_clave_tablas))
+                    TextBox4.Text = Trim(Campo_clave_tablas)
                     Label8.Text = funcion.Descripcion_Tabla("RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)", "EMPLEADO", "CODEMPLEADO", Val(Campo_clave_tablas), EmpCodigo)
                 End If
                 KeyAscii = 0
