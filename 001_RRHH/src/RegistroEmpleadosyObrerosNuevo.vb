@@ -202,8 +202,7 @@ Public Class RegistroEmpleadosyObrerosNuevo
         If KeyAscii = 13 Then TextBox2.Focus()
         If KeyAscii = 42 Then
             TextBox1.Text = Now.Year
-            Dim msg As String = "Año Actual"
-            Mensaje(msg)
+            Mensaje("Año Actual")
             e.Handled = True
         End If
         If KeyAscii = 0 Then e.Handled = True
@@ -308,12 +307,10 @@ Public Class RegistroEmpleadosyObrerosNuevo
         End Select
     End Sub
     Private Sub TextBox5_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox5.Validated
-        Dim msg As String = funcion.descripcion_rango(TextBox5, Label12, "NUMSUCURSAL", "SUCURSAL", "DESSUCURSAL", EmpCodigo)
-        Mensaje(msg)
+        Mensaje(funcion.descripcion_rango(TextBox5, Label12, "NUMSUCURSAL", "SUCURSAL", "DESSUCURSAL", EmpCodigo))
     End Sub
     Private Sub TextBox6_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox6.Validated
-        Dim msg As String = funcion.descripcion_rango(TextBox6, Label13, "NUMSUCURSAL", "SUCURSAL", "DESSUCURSAL", EmpCodigo)
-        Mensaje(msg)
+        Mensaje(funcion.descripcion_rango(TextBox6, Label13, "NUMSUCURSAL", "SUCURSAL", "DESSUCURSAL", EmpCodigo))
     End Sub
 
     ''' <summary>
@@ -323,22 +320,19 @@ Public Class RegistroEmpleadosyObrerosNuevo
     Function Validaciones() As Boolean
         Dim FImprimir As Date
         If TextBox1.Text.Trim.Length = 0 Then
-            Dim msg As String = "Especifique el Año..."
-            Mensaje(msg)
+            Mensaje("Especifique el Año...")
             TextBox1.Focus()
             Return False
         ElseIf IsDate("01/01/" & TextBox1.Text) Then
             FImprimir = CDate("01/01/" & TextBox1.Text)
         End If
         If Not IsDate("01/01/" & TextBox1.Text) Then
-            Dim msg As String = "Año no válido..."
-            Mensaje(msg)
+            Mensaje("Año no válido...")
             TextBox1.Focus()
             Return False
         End If
         If TextBox1.Text.Trim.Length = 3 Then
-            Dim msg As String = "Año no válido..."
-            Mensaje(msg)
+            Mensaje("Año no válido...")
             TextBox1.Focus()
             Return False
         End If
@@ -348,15 +342,13 @@ Public Class RegistroEmpleadosyObrerosNuevo
             ' as strings.
             If IsNumeric(TextBox5.Text) And IsNumeric(TextBox6.Text) Then
                 If Val(TextBox5.Text) > Val(TextBox6.Text) Then
-                    Dim msg As String = "El Hasta no puede ser menor al desde. Favor Verifique...."
-                    Mensaje(msg)
+                    Mensaje("El Hasta no puede ser menor al desde. Favor Verifique....")
                     TextBox6.Focus()
                     Return False
                 End If
             Else
                 If TextBox5.Text > TextBox6.Text Then
-                    Dim msg As String = "El Hasta no puede ser menor al desde. Favor Verifique...."
-                    Mensaje(msg)
+                    Mensaje("El Hasta no puede ser menor al desde. Favor Verifique....")
                     TextBox5.Focus()
                     Return False
                 End If
@@ -413,8 +405,7 @@ Public Class RegistroEmpleadosyObrerosNuevo
         ' A cancelled dialog leaves fileName empty; only a message is shown and Excel is never
         ' started.
         If fileName = "" Then
-            Dim msg As String = "No ha Seleccionado directorio para exportar"
-            Mensaje(msg)
+            Mensaje("No ha Seleccionado directorio para exportar")
         Else
             Dim dsEx As New DataSet
             Dim semestre As Integer = 0
