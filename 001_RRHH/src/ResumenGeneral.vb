@@ -181,8 +181,7 @@ Public Class ResumenGeneral
         End If
         If KeyAscii = Asc("*") Then
             TextBox1.Text = Now.Year
-            Dim Titulo As String = "Año Actual"
-            Principal.Mensaje(Titulo)
+            Principal.Mensaje("Año Actual")
             e.Handled = True
         End If
         If KeyAscii = 0 Then
@@ -280,21 +279,18 @@ Public Class ResumenGeneral
     Function Validaciones() As Boolean
         Dim Fecha As Date
         If TextBox1.Text.Trim.Length = 0 Then
-            Dim Titulo As String = "Especifique el Año..."
-            Principal.Mensaje(Titulo)
+            Principal.Mensaje("Especifique el Año...")
             TextBox1.Focus()
             Return False
         End If
         If Not IsDate("01/01/" + TextBox1.Text) Then
-            Dim Titulo As String = "Año no válido..."
-            Principal.Mensaje(Titulo)
+            Principal.Mensaje("Año no válido...")
             TextBox1.Focus()
             Return False
         End If
         Fecha = CDate("01/01/" + TextBox1.Text)
         If TextBox1.Text.Trim.Length < 4 Then
-            Dim Titulo As String = "Año no válido..."
-            Principal.Mensaje(Titulo)
+            Principal.Mensaje("Año no válido...")
             TextBox1.Focus()
             Return False
         End If
@@ -341,8 +337,7 @@ Public Class ResumenGeneral
         Dim sFileName As String = ""
         If dlExportar.ShowDialog() = DialogResult.OK Then sFileName = dlExportar.FileName
         If String.IsNullOrEmpty(sFileName) Then
-            Dim Titulo As String = "No ha Seleccionado directorio para exportar"
-            Principal.Mensaje(Titulo)
+            Principal.Mensaje("No ha Seleccionado directorio para exportar")
             Exit Sub
         End If
         Dim patronal As String
