@@ -39,8 +39,8 @@ Partial Public Class RangoReciboSobreAguinaldo
         Me.Refresh()
     End Sub
     Private Sub Configuraciones()
-        Dim oAssamEmpresa As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
-        Dim strPath As String = oAssamEmpresa.Location
+        Dim ensamblado As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
+        Dim strPath As String = ensamblado.Location
         Dim iDocConfig As System.IO.FileInfo
         Dim DirPath As String = System.IO.Path.GetDirectoryName(strPath)
         iDocConfig = New System.IO.FileInfo(DirPath & "\ElriVo.xml")
@@ -80,8 +80,8 @@ Partial Public Class RangoReciboSobreAguinaldo
     ''' are updated, since no key is ever added. The whole file is saved again.
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim oAssamEmpresa As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
-        Dim strPath As String = oAssamEmpresa.Location
+        Dim ensamblado As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
+        Dim strPath As String = ensamblado.Location
         Dim iDocConfig As System.IO.FileInfo
         Dim DirPath As String = System.IO.Path.GetDirectoryName(strPath)
         iDocConfig = New System.IO.FileInfo(DirPath & "\ElriVo.xml")
