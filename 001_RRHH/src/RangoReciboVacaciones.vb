@@ -74,8 +74,8 @@ Public Class RangoReciboVacaciones
     Private Sub Configuraciones()
         Dim o As XmlNode
         Dim Entrada As XmlElement
-        Dim typ As Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
-        Dim Archivo As New FileInfo(Path.GetDirectoryName(typ.Location) + "\ElriVo.xml")
+        Dim ensamblado As Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
+        Dim Archivo As New FileInfo(Path.GetDirectoryName(ensamblado.Location) + "\ElriVo.xml")
         Dim xmlDoc As New XmlDocument
         xmlDoc.Load(Archivo.FullName)
         ' Every "add" element needs both key and value attributes, because a missing one returns
@@ -109,8 +109,8 @@ Public Class RangoReciboVacaciones
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim o As XmlNode
         Dim Entrada As XmlElement
-        Dim typ As Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
-        Dim Archivo As New FileInfo(Path.GetDirectoryName(typ.Location) + "\ElriVo.xml")
+        Dim ensamblado As Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
+        Dim Archivo As New FileInfo(Path.GetDirectoryName(ensamblado.Location) + "\ElriVo.xml")
         Dim xmlDoc As New XmlDocument
         xmlDoc.Load(Archivo.FullName)
         For Each o In xmlDoc("configuration")("Usuario")
