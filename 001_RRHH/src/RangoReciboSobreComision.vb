@@ -55,8 +55,8 @@ Public Class RangoReciboSobreComision
     ''' </summary>
     Private Sub Configuraciones()
         Dim Lnodo As Xml.XmlNode
-        Dim Direccion As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
-        Dim file As IO.FileInfo = New IO.FileInfo(IO.Path.GetDirectoryName(Direccion.Location) & _
+        Dim ensamblado As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
+        Dim file As IO.FileInfo = New IO.FileInfo(IO.Path.GetDirectoryName(ensamblado.Location) & _
           "\ElriVo.xml")
         Dim doc As New Xml.XmlDocument
         doc.Load(file.FullName)
@@ -84,8 +84,8 @@ Public Class RangoReciboSobreComision
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim Lnodo As Xml.XmlNode
-        Dim Direccion As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
-        Dim file As IO.FileInfo = New IO.FileInfo(IO.Path.GetDirectoryName(Direccion.Location) & _
+        Dim ensamblado As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
+        Dim file As IO.FileInfo = New IO.FileInfo(IO.Path.GetDirectoryName(ensamblado.Location) & _
           "\ElriVo.xml")
         Dim doc As New Xml.XmlDocument
         doc.Load(file.FullName)
