@@ -88,12 +88,12 @@ Public Class Sucursal
     Private Sub Configuraciones()
         Dim Ejecutable As Assembly = Assembly.GetExecutingAssembly
         Dim Ruta As String = Ejecutable.Location()
-        Dim strArchivo As String  'Nombre del archivo XML de configuración.
+        Dim strDirectorio As String  'Carpeta del archivo XML de configuración.
         Dim info As FileInfo      'Información del archivo.
-        strArchivo = Path.GetDirectoryName(Ruta)
+        strDirectorio = Path.GetDirectoryName(Ruta)
         ' The settings file must sit beside the executing assembly. XmlDocument.Load throws if it
         ' is missing, and this runs from Load with no handler.
-        info = New FileInfo(strArchivo & "\ElriVo.xml")
+        info = New FileInfo(strDirectorio & "\ElriVo.xml")
         Dim xmlUsuarios As XmlDocument = New XmlDocument
         xmlUsuarios.Load(info.FullName)
         Dim xmlNode As XmlNode
@@ -118,10 +118,10 @@ Public Class Sucursal
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim Ejecutable As Assembly = Assembly.GetExecutingAssembly
         Dim Ruta As String = Ejecutable.Location()
-        Dim strArchivo As String  'Nombre del archivo XML de configuración.
+        Dim strDirectorio As String  'Carpeta del archivo XML de configuración.
         Dim info As FileInfo      'Información del archivo.
-        strArchivo = Path.GetDirectoryName(Ruta)
-        info = New FileInfo(strArchivo & "\ElriVo.xml")
+        strDirectorio = Path.GetDirectoryName(Ruta)
+        info = New FileInfo(strDirectorio & "\ElriVo.xml")
         Dim xmlUsuarios As XmlDocument = New XmlDocument
         xmlUsuarios.Load(info.FullName)
         Dim xmlNode As XmlNode
