@@ -435,7 +435,7 @@ Partial Public Class Funcion
             A3 = 0
             cual = 1
             cargando = ""
-            For temp = 0 To CInt(Len(objeto)) - 1
+            For temp = 0 To Len(objeto) - 1
                 Select Case objeto.Substring(temp, 1)
                     Case ","
                         Select Case cual
@@ -471,7 +471,7 @@ Partial Public Class Funcion
             A3 = 0
             cual = 1
             cargando = ""
-            For temp = 0 To CInt(Len(objeto)) - 1
+            For temp = 0 To Len(objeto) - 1
                 Select Case objeto.Substring(temp, 1)
                     Case ","
                         Select Case cual
@@ -507,7 +507,7 @@ Partial Public Class Funcion
             A3 = 0
             cual = 1
             cargando = ""
-            For temp = 0 To CInt(Len(objeto)) - 1
+            For temp = 0 To Len(objeto) - 1
                 Select Case objeto.Substring(temp, 1)
                     Case ","
                         Select Case cual
