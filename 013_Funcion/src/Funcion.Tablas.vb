@@ -378,9 +378,7 @@ Partial Public Class Funcion
                 ser.Cerrar(cnn)
             End Try
         Catch ex As Exception
-            Dim err As String
-            err = ex.ToString
-            MsgBox(err)
+            MsgBox(ex.ToString)
 
         Finally
             ser.Cerrar(cnn)
@@ -441,9 +439,7 @@ Partial Public Class Funcion
                 ser.Cerrar(cnn)
             End Try
         Catch ex As Exception
-            Dim err As String
-            err = ex.ToString
-            MsgBox(err)
+            MsgBox(ex.ToString)
 
         Finally
             ser.Cerrar(cnn)
@@ -521,13 +517,9 @@ Partial Public Class Funcion
                 If (Not trans.Connection Is Nothing) Then
                     Return False
                 End If
-                Dim err As String
-                err = ex2.ToString
-                MsgBox(err)
+                MsgBox(ex2.ToString)
             End Try
-            Dim err2 As String
-            err2 = ex.ToString
-            MsgBox(err2)
+            MsgBox(ex.ToString)
             Return False
         Finally
             ser.Cerrar(cnn)
