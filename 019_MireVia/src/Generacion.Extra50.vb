@@ -81,9 +81,9 @@ Partial Public Class Generacion
             Dim total50descontados As Decimal = 0
             Dim total50restados As Decimal = 0
             Dim dif2, dif2M, dif2H, dif3H, dif3M, dif0H, dif0M, dif4H, dif4M, dif5M, dif5H, totalC50, hab As Decimal
-            Dim tfk As String
-            Dim carga As Char
-            Dim dias50, ausencia2, totalh50, qh1, qd16sh1 As Decimal
+            Dim feriado As String
+            Dim separador As Char
+            Dim dias50, ausencia2, totalh50, horasHorario, salario As Decimal
             For i = 0 To dt.Rows.Count - 1
 
                 Dim cont As Integer = dt.Rows.Count - 1
@@ -94,17 +94,17 @@ Partial Public Class Generacion
                     em1 = dt.Rows(i)("NUMEMPLEADO")
                     em1 = dt.Rows(i)("EMPLEADO")
                     ingreso = dt.Rows(i)("INGRESO")
-                    qd16sh1 = dt.Rows(i)("SALARIO")
+                    salario = dt.Rows(i)("SALARIO")
                     '================================================================================================
                     fech1 = dt.Rows(i)("FECHAMARCACION")
-                    qh1 = funcion.Descripcion_Tabla("'') AS NADA, ISNULL(HORASLABORALES,0", "HORARIO", _
+                    horasHorario = funcion.Descripcion_Tabla("'') AS NADA, ISNULL(HORASLABORALES,0", "HORARIO", _
                                                 " CAST('" & fech1 & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, " & _
                                                 "CAST( '" & fech1 & "' AS DATETIME)) " & _
                                                 " AND CODEMPLEADO = " & empleg1 & " AND CODEMPRESA = " & codEmpresa & _
                                                 " --------", "CALTAVEL", 1)
 
-                    auxHoraL1 = Math.Truncate(qh1)
-                    auxHoraA1 = (qh1 - auxHoraL1) * 100
+                    auxHoraL1 = Math.Truncate(horasHorario)
+                    auxHoraA1 = (horasHorario - auxHoraL1) * 100
                     hora48 = auxHoraL1 * 60 + auxHoraA1
                     tiempotrabajado = 0
                 End If
@@ -542,11 +542,11 @@ Partial Public Class Generacion
                         ' MINUTOS 30 DESCONTADOS --------------------------------------------
                         exadescontada = (total - (total Mod 60)) / 60
                         ext1 = total Mod 60
-                        tfk = funcion.Descripcion_Tabla("ISNULL(CONVERT(VARCHAR(10),FECHA,103),'')", "FERIADOS", "FECHA", fech1, codEmpresa)
+                        feriado = funcion.Descripcion_Tabla("ISNULL(CONVERT(VARCHAR(10),FECHA,103),'')", "FERIADOS", "FECHA", fech1, codEmpresa)
                         If CDate(fech1).DayOfWeek = DayOfWeek.Sunday Then
 
                         Else
-                            If tfk = fech1 Then
+                            If feriado = fech1 Then
                                 hab = exadescontada * 60
                                 dias50 = ext1
                                 total50descontados = total50descontados + hab + dias50
@@ -567,14 +567,14 @@ Partial Public Class Generacion
                         total = 0
                         ' MINUTOS 30 DESCONTADOS --------------------------------------------
                         fech1 = dt.Rows(i)("FECHAMARCACION")
-                        qh1 = funcion.Descripcion_Tabla("'') AS NADA, ISNULL(HORASLABORALES,0", "HORARIO", _
+                        horasHorario = funcion.Descripcion_Tabla("'') AS NADA, ISNULL(HORASLABORALES,0", "HORARIO", _
                                                 " CAST('" & fech1 & "' AS DATETIME) BETWEEN FECHADESDE AND ISNULL(FECHAHASTA, " & _
                                                 "CAST( '" & fech1 & "' AS DATETIME)) " & _
                                                 " AND CODEMPLEADO = " & empleg1 & " AND CODEMPRESA = " & codEmpresa & _
                                                 " --------", "CALTAVEL", 1)
 
-                        auxHoraL1 = Math.Truncate(qh1)
-                        auxHoraA1 = (qh1 - auxHoraL1) * 100
+                        auxHoraL1 = Math.Truncate(horasHorario)
+                        auxHoraA1 = (horasHorario - auxHoraL1) * 100
                         hora48 = auxHoraL1 * 60 + auxHoraA1
 
                         tipo = dt.Rows(i)("TIPO")
@@ -657,11 +657,11 @@ Partial Public Class Generacion
                     ' MINUTOS 30 DESCONTADOS --------------------------------------------
                     exadescontada = (total - (total Mod 60)) / 60
                     ext1 = total Mod 60
-                    tfk = funcion.Descripcion_Tabla("ISNULL(CONVERT(VARCHAR(10),FECHA,103),'')", "FERIADOS", "FECHA", fech1, codEmpresa)
+                    feriado = funcion.Descripcion_Tabla("ISNULL(CONVERT(VARCHAR(10),FECHA,103),'')", "FERIADOS", "FECHA", fech1, codEmpresa)
                     If CDate(fech1).DayOfWeek = DayOfWeek.Sunday Then
 
                     Else
-                        If tfk = fech1 Then
+                        If feriado = fech1 Then
                             hab = exadescontada * 60
                             dias50 = ext1
                             total50descontados = total50descontados + hab + dias50
@@ -697,15 +697,15 @@ Partial Public Class Generacion
 
 
                     If dt.Rows(i)("TIPOAUSENCIA") = 0 Then
-                        If qh1 = 7.3 Then
-                            qh1 = 7.5
+                        If horasHorario = 7.3 Then
+                            horasHorario = 7.5
                         End If
-                        If qh1 = 12 Or qh1 = 7.5 Or qh1 = 9 Or qh1 > 9.3 Then
-                            If faltantes <= (((diashabil - ausencia2) * qh1) * 60) Then
+                        If horasHorario = 12 Or horasHorario = 7.5 Or horasHorario = 9 Or horasHorario > 9.3 Then
+                            If faltantes <= (((diashabil - ausencia2) * horasHorario) * 60) Then
                                 total50restados = 0
                                 totalh50 = faltantes
                             Else
-                                totalh50 = (((diashabil - ausencia2) * qh1) * 60)
+                                totalh50 = (((diashabil - ausencia2) * horasHorario) * 60)
                             End If
 
                         Else
@@ -750,7 +750,7 @@ Partial Public Class Generacion
                 End If
 
             Next
-            carga = "?"
+            separador = "?"
             If dif0H < 0 Then
                 dif0H = 0
             End If
@@ -760,7 +760,7 @@ Partial Public Class Generacion
             End If
 
 
-            Return CInt(dif0H) & "," & CInt(dif0M) & carga & qd16sh1
+            Return CInt(dif0H) & "," & CInt(dif0M) & separador & salario
 
         Catch es As Exception
             MsgBox(es.ToString)
