@@ -94,7 +94,7 @@ Partial Public Class Generacion
             Dim contadoraux As Integer
             Dim timeEDOS As DateTime = CDate("20:00:00")    ' Entrada Doble Escritorio
             Dim timeSDOS As DateTime = CDate("06:00:00")    ' Salida Doble Escritorio
-            Dim decretoaux As Char
+            Dim separador As Char
 
             For contador = 0 To dtMarcaciones.Rows.Count - 1
                 contadoraux = (dtMarcaciones.Rows.Count - 1)
@@ -669,9 +669,9 @@ Partial Public Class Generacion
 
             Next
 
-            decretoaux = "?"c
+            separador = "?"c
 
-            Return hh & "," & ms & decretoaux & salario
+            Return hh & "," & ms & separador & salario
 
         Catch ex As Exception
             MsgBox(ex.ToString)
