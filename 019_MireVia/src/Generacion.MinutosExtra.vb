@@ -425,7 +425,7 @@ Partial Public Class Generacion
         Dim tiempohasta As DateTime
         Dim horasindividuales As Double
         Dim horasventana As Double = 0
-        Dim lasalud As Decimal = 0
+        Dim horasempleado As Decimal = 0
         ' "00:00:00" marks a value that is not set. Time-only text converts to a DateTime on the
         ' same base date, so subtracting two of them gives just the time difference.
         Dim tiempodesdex As DateTime = "00:00:00"
@@ -451,7 +451,7 @@ Partial Public Class Generacion
                 ' An authorisation row keeps its rate, dates and window, and thora starts as the
                 ' full length of the window.
                 If TABLA.Rows(j)("ORDEN") = 1 Then
-                    lasalud = TABLA.Rows(j)("HORAS")
+                    horasempleado = TABLA.Rows(j)("HORAS")
                     salario = TABLA.Rows(j)("SALARIO")
                     fechadesdex = TABLA.Rows(j)("FECHADESDE")
                     fechahastax = TABLA.Rows(j)("FECHAHASTA")
@@ -559,7 +559,7 @@ Partial Public Class Generacion
             Dim cadena As String
             ' Hours, amount with premium, and HORAS of the last authorisation row (0 if there is
             ' none) are joined by "?".
-            cadena = horasextras & separador & nhorasext & separador & lasalud
+            cadena = horasextras & separador & nhorasext & separador & horasempleado
             Return cadena
 
         Catch ex As Exception
