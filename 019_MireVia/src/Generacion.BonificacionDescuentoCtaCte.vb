@@ -74,12 +74,12 @@ Partial Public Class Generacion
             cmd.Parameters.Add("@PDIASLABORALES", SqlDbType.VarChar).Value = If(DIASLABORALES, "")
             cmd.CommandText = sql
             dr = cmd.ExecuteReader
-            Dim P As Char = "?"
+            Dim separador As Char = "?"
             importe = 0
             If dr.HasRows Then
                 dr.Read()
                 importe = Round(dr("IMPORTE"), canDecimales)
-                Return importe & P & dr("CANTIDADHIJOS")
+                Return importe & separador & dr("CANTIDADHIJOS")
             Else
                 Return 0
             End If
