@@ -438,7 +438,7 @@ Partial Public Class Generacion
 
                     ' An empty FECHAINGRESOIPS makes CDate throw, and the function then returns
                     ' "0" through the Catch.
-                    Dim dam As Date = CDate(ingresoips)
+                    Dim fechaIngresoIps As Date = CDate(ingresoips)
 
                     ' A one-day period takes its day count from diasausencia instead of dias.
                     If fechadesde = fechahasta Then
@@ -448,9 +448,9 @@ Partial Public Class Generacion
                     Else
                         ' When hired during the period, the dias result for the days before the
                         ' hire date is subtracted from diashabiles. Example: 22 - 5 = 17.
-                        If CDate(fechadesde) < dam Then
+                        If CDate(fechadesde) < fechaIngresoIps Then
 
-                            CantAusentismos = diashabiles - (dias(fechadesde, dam.AddDays(-1), codEmpresa))
+                            CantAusentismos = diashabiles - (dias(fechadesde, fechaIngresoIps.AddDays(-1), codEmpresa))
                         ElseIf sale <> "01/01/1900" And CDate(sale) <= CDate(fechahasta) Then
 
 
