@@ -19,7 +19,7 @@ Partial Public Class Generacion
                                                   ByVal CodPago As Long, ByVal Tipo As Integer, _
                                                   ByVal barra As ProgressBar) As Object
 
-        Dim s As Decimal, x As Decimal, z As Decimal, importesalario As Decimal
+        Dim total_sumaingreso As Decimal, total_sumadescuento As Decimal, total_ips As Decimal, importesalario As Decimal
         ser.Abrir(sqlc)
         Dim dt As New DataTable
         Dim ss As String
@@ -324,9 +324,9 @@ Partial Public Class Generacion
 
 
                     importesalario = Math.Round(importesalario)
-                    s = s + importesalario
-                    neto = Math.Round(s - x)
-                    z = Math.Round(z + importesalario)
+                    total_sumaingreso = total_sumaingreso + importesalario
+                    neto = Math.Round(total_sumaingreso - total_sumadescuento)
+                    total_ips = Math.Round(total_ips + importesalario)
 
                     strHoras = dt.Rows(i)("HORAS")
                     strHoras = strHoras.Replace(".", "")
@@ -340,7 +340,7 @@ Partial Public Class Generacion
                     strImporte = strImporte.Replace(".", "")
                     strImporte = strImporte.Replace(",", ".")
 
-                    strImporteIps = z
+                    strImporteIps = total_ips
                     strImporteIps = strImporteIps.Replace(".", "")
                     strImporteIps = strImporteIps.Replace(",", ".")
 
@@ -355,11 +355,11 @@ Partial Public Class Generacion
                                                 " AND CODTIPOMOV = " & IPS & " " & vbCrLf & vbCrLf
 
                     totalHoras = 0
-                    s = 0
+                    total_sumaingreso = 0
                     totalIps = 0
-                    x = 0
+                    total_sumadescuento = 0
                     neto = 0
-                    z = 0
+                    total_ips = 0
                 Else
 
                     strCotizacion1 = dt.Rows(i)("COTIZACION1")
@@ -373,9 +373,9 @@ Partial Public Class Generacion
 
                     If CodTipomov <> "0" And dt.Rows(i)("CODTIPOMOV") <> IPS Then
                         If dt.Rows(i)("SUMARESTA") = 1 Then
-                            z = z + dt.Rows(i)("INGRESOS")
+                            total_ips = total_ips + dt.Rows(i)("INGRESOS")
                         Else
-                            z = z - (dt.Rows(i)("DESCUENTOS"))
+                            total_ips = total_ips - (dt.Rows(i)("DESCUENTOS"))
                         End If
                     End If
 
@@ -401,7 +401,7 @@ Partial Public Class Generacion
                                                       " VALUES(@CODIGO, @PFECHAINICIO, @PFECHAFIN, '" & dt.Rows(i)("FECHAIPS") & "', " & " " & dt.Rows(i)("CODLIQUIDACION") & ", " & dt.Rows(i)("CODEMPLEADO") & ", " & dt.Rows(i)("CODTIPOMOV") & ", " & " " & strHoras & ",  " & strImporte & ",  " & dt.Rows(i)("CODMONEDA") & ", " & " " & strCotizacion1 & ", " & strCotizacion2 & ", " & _
                                                       strsalario & " , " & " 0 , " & dt.Rows(i)("SUMARESTA") & ", " & dt.Rows(i)("CODCATEGORIA") & ", " & dt.Rows(i)("CODSUCURSAL") & ", " & strHorasTrabajo & ", " & " " & empcodigo & ", " & codusuario & ", GETDATE(), " & dt.Rows(i)("TIPOSALARIO") & ", " & Tipo & ", " & CodPago & ") " & vbCrLf & vbCrLf
 
-                        s = s + dt.Rows(i)("INGRESOS")
+                        total_sumaingreso = total_sumaingreso + dt.Rows(i)("INGRESOS")
                     Else
                         strHoras = dt.Rows(i)("HORAS2")
                         strHoras = strHoras.Replace(".", "")
@@ -416,7 +416,7 @@ Partial Public Class Generacion
                                                       " NETO, SUMARESTA, CODCATEGORIA, CODSUCURSAL, HORASLABORALES, CODEMPRESA, CODUSUARIO, FECGRA, CODTIPOSALARIO, TIPOCIERRE, CODPAGO)" & _
                                                       " VALUES(@CODIGO, @PFECHAINICIO, @PFECHAFIN, '" & dt.Rows(i)("FECHAIPS") & "', " & " " & dt.Rows(i)("CODLIQUIDACION") & ", " & dt.Rows(i)("CODEMPLEADO") & ", " & dt.Rows(i)("CODTIPOMOV") & ", " & " " & strHoras & ", " & strImporte & ", " & dt.Rows(i)("CODMONEDA") & ", " & " " & strCotizacion1 & ", " & strCotizacion2 & ", " & _
                                                       strsalario & " ,  " & " 0, " & dt.Rows(i)("SUMARESTA") & ", " & dt.Rows(i)("CODCATEGORIA") & ",  " & dt.Rows(i)("CODSUCURSAL") & ", " & strHorasTrabajo & ", " & " " & empcodigo & ", " & codusuario & ", GETDATE(), " & dt.Rows(i)("TIPOSALARIO") & ", " & Tipo & ", " & CodPago & ") " & vbCrLf & vbCrLf
-                        x = x + dt.Rows(i)("DESCUENTOS")
+                        total_sumadescuento = total_sumadescuento + dt.Rows(i)("DESCUENTOS")
                     End If
 
                 End If
