@@ -58,10 +58,7 @@ Partial Public Class Generacion
                 importe = dr.Item("SALDO")
             Else
             End If
-            Dim cadena As String
-            cadena = moneda & espacio & importe
-
-            Return cadena
+            Return moneda & espacio & importe
         Catch ex As Exception
             MsgBox(ex.ToString)
         Finally
@@ -314,9 +311,7 @@ Partial Public Class Generacion
                 importe = Math.Round(VALOR * (Salario / 60), candecimales)
             End If
 
-            Dim cadena As String
-            cadena = VALOR & espacio & importe & espacio & HS
-            Return cadena
+            Return VALOR & espacio & importe & espacio & HS
         Catch ex As Exception
             MsgBox(ex.ToString)
         Finally
