@@ -273,12 +273,9 @@ Partial Public Class Generacion
                 importe = Math.Round(thora * (salario / 60), candecimales)
             End If
 
-            Dim cadena As String
             ' The result is minutes, amount and HORAS joined by "?", and callers split on that
             ' character. The numbers are formatted with the current culture.
-            cadena = thora & separador & importe & separador & horasempleado
-
-            Return cadena
+            Return thora & separador & importe & separador & horasempleado
 
         Catch ex As Exception
             ' On any error the message is shown and the function returns 0, which becomes the
@@ -556,11 +553,9 @@ Partial Public Class Generacion
             nhorasext = nhorasext + (nhorasext * (porcentaje / 100))
             nhorasext = Math.Round(nhorasext, candecimales)
 
-            Dim cadena As String
             ' Hours, amount with premium, and HORAS of the last authorisation row (0 if there is
             ' none) are joined by "?".
-            cadena = horasextras & separador & nhorasext & separador & horasempleado
-            Return cadena
+            Return horasextras & separador & nhorasext & separador & horasempleado
 
         Catch ex As Exception
             ' On error the message is shown and "0" is returned, with no separators.
