@@ -519,14 +519,12 @@ Partial Public Class Generacion
                 End If
 
             Next
-            Dim mensaje As String
             Dim simbolo As Char
             simbolo = "?"
             ' The result layout is overtime hours,minutes ? Sunday hours,minutes ? night
             ' hours,minutes ? salary. With no rows every figure is 0. salario is the value
             ' from the last row read.
-            mensaje = totalhorasexplusymultiplo & "," & totalminutosexplusymultiplo & simbolo & totalhorasextrasymultiplo & "," & totalhorasextrasyresto & simbolo & totalhorasextrasfindesemana & "," & totalminutosextrasfindesemana & simbolo & salario
-            Return (mensaje)
+            Return totalhorasexplusymultiplo & "," & totalminutosexplusymultiplo & simbolo & totalhorasextrasymultiplo & "," & totalhorasextrasyresto & simbolo & totalhorasextrasfindesemana & "," & totalminutosextrasfindesemana & simbolo & salario
         Catch ex As Exception
             ' On any failure the full exception text is shown, and the function returns "0"
             ' instead of the layout above.
