@@ -431,8 +431,7 @@ Partial Public Class Generacion
             ' holiday minutes, so callers split on "?" before splitting on ",". With no punches in
             ' the range the loop never runs and the result is "0,0?0".
             Dim separador As Char = "?"
-            Dim totaldehoras As String = t_hora2 & "," & t_min2 & separador & salario
-            Return totaldehoras
+            Return t_hora2 & "," & t_min2 & separador & salario
         Catch ex As Exception
             MsgBox(ex.ToString)
         Finally
