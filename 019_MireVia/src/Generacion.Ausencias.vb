@@ -536,12 +536,9 @@ Partial Public Class Generacion
             Next
 
             Dim separacion As Char = "?"
-            Dim ResultadoConsulta As String
             ' The caller must split on "?" for the salary, then on "," for hours and minutes.
             ' Convert.ToInt32 rounds any fractional values.
-            ResultadoConsulta = CStr(Convert.ToInt32(TotalHoras)) & "," & CStr(Convert.ToInt32(TotalMinutos)) & separacion & endineros 'concateno el resultado de la consulta y separo lso resultados con un "?"
-
-            Return ResultadoConsulta
+            Return CStr(Convert.ToInt32(TotalHoras)) & "," & CStr(Convert.ToInt32(TotalMinutos)) & separacion & endineros 'concateno el resultado de la consulta y separo lso resultados con un "?"
 
         Catch e As Exception
             ' Shows the full exception to the user, then execution falls through to the final
