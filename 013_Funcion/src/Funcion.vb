@@ -228,7 +228,7 @@ Partial Public Class Funcion
 
 
     Public Function MaximoMas1(ByVal nombre_campo As String, ByVal nombre_tabla As String, ByVal numcnn As SqlClient.SqlConnection) As Long
-        Dim resultado As Long, valor_a_buscar As Long = 1
+        Dim valor_a_buscar As Long = 1
         ser = New BD.ABD
 
         sql = ""
@@ -239,8 +239,7 @@ Partial Public Class Funcion
             Try
                 dr.Read()
                 valor_a_buscar = CLng(dr.Item("maximo") + 1)
-                resultado = valor_a_buscar
-                Return resultado
+                Return valor_a_buscar
             Catch ex As Exception
                 Return valor_a_buscar
             Finally
@@ -251,7 +250,7 @@ Partial Public Class Funcion
     End Function
 
     Public Function AsientoDeDonde(ByVal Codigo_De_Empresa As Long, ByVal Codigo_De_Asiento As Long) As String
-        Dim Resultado, campo As String
+        Dim campo As String
         ser = New BD.ABD
         cnn = ser.Abrir
         Try
@@ -263,8 +262,7 @@ Partial Public Class Funcion
                 dr.Read()
                 campo = dr.Item("Resultado")
                 If campo <> "" Or Not campo = 0 Then
-                    Resultado = " Compras"
-                    Return Resultado
+                    Return " Compras"
                 End If
             Catch
                 dr.Close()
@@ -278,8 +276,7 @@ Partial Public Class Funcion
                 dr.Read()
                 campo = dr.Item("Resultado")
                 If campo <> "" Or Not campo = 0 Then
-                    Resultado = " Ventas"
-                    Return Resultado
+                    Return " Ventas"
                 End If
             Catch
                 dr.Close()
