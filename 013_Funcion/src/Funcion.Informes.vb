@@ -412,7 +412,6 @@ Partial Public Class Funcion
 
         If crear = True Then
             mIva = New DataTable("IVA")
-            mIva = New DataTable("IVA")
             Dim column As DataColumn
             column = New DataColumn("Codigo", System.Type.GetType("System.Int32"))
             mIva.Columns.Add(column)
