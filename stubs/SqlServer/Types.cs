@@ -276,7 +276,7 @@ public static class Conv
                 }
             case K.Decimal: case K.Money: case K.SmallMoney:
                 {
-                    if (src.IsTemporal) return (double)(ParseIso((string)v) - Base1900).TotalDays;
+                    if (src.IsTemporal) return (ParseIso((string)v) - Base1900).TotalDays;
                     decimal m;
                     try
                     {
