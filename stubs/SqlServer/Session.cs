@@ -489,8 +489,7 @@ public sealed partial class Session : IDisposable
     public bool Test(BooleanExpression b)
     {
         var tr = new Translator(this);
-        var s = tr.B(b, null);
-        var rows = tr.Rows($"SELECT CASE WHEN {s} THEN 1 ELSE 0 END");
+        var rows = tr.Rows($"SELECT CASE WHEN {tr.B(b, null)} THEN 1 ELSE 0 END");
         return rows.Count > 0 && rows[0][0] is long l && l == 1;
     }
 
@@ -622,8 +621,7 @@ public sealed partial class Session : IDisposable
         if (depth > 32) { depth--; Frame = saved; throw new TsqlException(217, "Maximum stored procedure, function, trigger, or view nesting level exceeded (limit 32)."); }
         try
         {
-            var body = def.StatementList;
-            try { RunList(body); }
+            try { RunList(def.StatementList); }
             catch (TsqlException e) { if (string.IsNullOrEmpty(e.Proc)) e.Proc = m.Name; throw; }
         }
         finally
@@ -658,8 +656,7 @@ public sealed partial class Session : IDisposable
             inProc = true;
             try
             {
-                var r = CallProc(name, args, out var outs);
-                ret = Convert.ToInt32(r);
+                ret = Convert.ToInt32(CallProc(name, args, out var outs));
                 foreach (var (target, val, t) in outs)
                 {
                     var p = ps.First(x => x.Name.Equals(target, StringComparison.OrdinalIgnoreCase));
