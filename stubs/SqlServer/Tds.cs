@@ -448,8 +448,7 @@ public sealed class TdsConnection
         int newSize = reqPacket >= 512 && reqPacket <= 32767 ? reqPacket : 4096;
         tw.EnvChange(4, newSize.ToString(), packetSize.ToString());
         tw.LoginAck();
-        var data = tw.Finish();
-        Send(data);
+        Send(tw.Finish());
         packetSize = newSize;
         Log($"login {user} from {host} ({app}) db {database}");
     }
