@@ -453,8 +453,6 @@ namespace SentOTFennobex
         /// </summary>
         public DataTable Importar(string Libro, string Hoja, string Rango)
         {
-            DataTable dt = null;
-
             //Cadena de conexion para el Libro
             string con = @"Provider=Microsoft.ACE.OLEDB.12.0;" + "Data Source=" + Libro + ";Extended Properties=\"Excel 12.0 Xml;HDR=YES;IMEX=1\"";
 
@@ -473,7 +471,7 @@ namespace SentOTFennobex
                 , MessageBoxButtons.OK
                 , MessageBoxIcon.Error);
  
-                return dt;
+                return null;
             }
             // The sheet name is given without the trailing '$'. It is added here, and the brackets
             // allow names that contain spaces.
@@ -491,9 +489,7 @@ namespace SentOTFennobex
                     "\r\nDe lo Contrario comuniquese con el Administrador del Sistema.." , "Ingreso Producto por Planilla" , MessageBoxButtons.OK , MessageBoxIcon.Error);
             }
 
-            dt=hoja;
-         
-            return dt;
+            return hoja;
         }
 
         public DataTable DsRecorrerFilas(long codigo)
