@@ -188,12 +188,12 @@ namespace TalnoTec
                 cmd.Connection = sqlc;
                 cmd.CommandText = sql;
                 dr = cmd.ExecuteReader();
-                int cantidad = 0;
+                int cabeceras = 0;
                 try
                 {
                     while (dr.Read())
                     {
-                        if (cantidad == 0)
+                        if (cabeceras == 0)
                         {
                             row = ds.Tables["Cabecera"].NewRow();
                             row["Campo1"] = empDescripcion;
@@ -212,7 +212,7 @@ namespace TalnoTec
                             row["Numero1"] = dr["NUMORDENCOMPRA"];
                             row["Numero2"] = dr["COTIZACION"];
                             ds.Tables["Cabecera"].Rows.Add(row);
-                            cantidad = 1;
+                            cabeceras = 1;
                         }
 
                         row = ds.Tables["Detalle"].NewRow();
