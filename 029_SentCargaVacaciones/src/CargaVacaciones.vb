@@ -372,7 +372,7 @@ Public Class CargaVacaciones
             Dim montoprom As String
             Dim montomes As String
             Dim total As Decimal = 0
-            Dim fechaGene As String
+            Dim existentes As String
             Dim montoTotal As String
             sql = ""
             ' periodo is MM/yyyy with the month zero-padded (month 3 gives "03/" then the year)
@@ -422,10 +422,9 @@ Public Class CargaVacaciones
                 ' Checks whether the row's CODIGOCARGA already exists. Existing rows are skipped,
                 ' not updated, and add nothing to total.
                 cmd.CommandText = "select  COUNT(*)  from CARGAVACACION WHERE CODCARGA=@codigocarga" & q & " "
-                fechaGene = Convert.ToString(cmd.ExecuteScalar())
+                existentes = Convert.ToString(cmd.ExecuteScalar())
 
-                ' fechaGene holds that count as text; "0" means the row is new.
-                If fechaGene = "0" Then
+                If existentes = "0" Then
 
                     sql = "INSERT INTO CARGAVACACION(" & _
                        "CODCARGA,CODEMPLEADO,LINEA,CODEMPRESA,CODUSUARIO," & _
