@@ -128,7 +128,7 @@ Public Class DiasLibres
     End Function
 
     Public Function Eliminar(ByVal codigo As Long, _
-                             ByVal fechadesde As Long, _
+                             ByVal codDiaLibre As Long, _
                              ByVal coddepartamento As Long, _
                              ByVal CODDIVISION As Long, _
                              ByVal CODSUCURSAL As String, _
@@ -140,16 +140,16 @@ Public Class DiasLibres
         cmd.Connection = sqlc
         cmd.Transaction = myTrans
         Try
-            ' A zero fechadesde removes every day off of employee codigo. Any other value is taken
+            ' A zero codDiaLibre removes every day off of employee codigo. Any other value is taken
             ' as a single CODDIASLIBRES.
-            If fechadesde = 0 Then
+            If codDiaLibre = 0 Then
                 sql = ""
                 sql = "DELETE FROM DIASLIBRES WHERE CODEMPLEADO = " & codigo & " "
                 auditoria.InsertarTabla("Dias Libres", "EMPLEADO " & funcion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", codigo, codEmpresa) & " - Todos los Dias Libres", "", 0, 0, 1, codUsuario, codEmpresa, cmd)
             Else
                 sql = ""
-                sql = "DELETE FROM DIASLIBRES WHERE CODDIASLIBRES = " & fechadesde & " "
-                auditoria.InsertarTabla("Dias Libres", "EMPLEADO " & funcion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", codigo, codEmpresa) & " - Dias Libres -", "Fecha = " & fechadesde & " fue el dia libre del empleado codigo" & codigo & " de la division codigo = " & CODDIVISION & " departamento codigo = " & coddepartamento & " de la sucursal codigo " & CODSUCURSAL & " guardado por el usuario codigo " & codUsuario, 0, 0, 1, codUsuario, codEmpresa, cmd)
+                sql = "DELETE FROM DIASLIBRES WHERE CODDIASLIBRES = " & codDiaLibre & " "
+                auditoria.InsertarTabla("Dias Libres", "EMPLEADO " & funcion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", codigo, codEmpresa) & " - Dias Libres -", "Fecha = " & codDiaLibre & " fue el dia libre del empleado codigo" & codigo & " de la division codigo = " & CODDIVISION & " departamento codigo = " & coddepartamento & " de la sucursal codigo " & CODSUCURSAL & " guardado por el usuario codigo " & codUsuario, 0, 0, 1, codUsuario, codEmpresa, cmd)
             End If
 
             ' The DELETE text is set only after the audit call, because that call receives the
