@@ -136,16 +136,16 @@ Public Class HorasCompensadas
 
     End Function
 
-    Public Function Eliminar(ByVal codigo As Long, ByVal fechadesde As Long, ByVal coddepartamento As Long, ByVal CODDIVISION As Long, ByVal CODSUCURSAL As String, ByVal codUsuario As Long, ByVal codEmpresa As Long) As Boolean
+    Public Function Eliminar(ByVal codigo As Long, ByVal codHoraCompensada As Long, ByVal coddepartamento As Long, ByVal CODDIVISION As Long, ByVal CODSUCURSAL As String, ByVal codUsuario As Long, ByVal codEmpresa As Long) As Boolean
         ser.Abrir(sqlc)
 
         myTrans = sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "EliminarDiaCompensa")
         cmd.Connection = sqlc
         cmd.Transaction = myTrans
         Try
-            ' A fechadesde of 0 deletes every row of employee codigo. Any other value is taken as
+            ' A codHoraCompensada of 0 deletes every row of employee codigo. Any other value is taken as
             ' the CODHORACOMPENSADA of the single row to delete.
-            If fechadesde = 0 Then
+            If codHoraCompensada = 0 Then
                 sql = ""
                 sql = "DELETE FROM HORASCOMPENSADAS WHERE CODEMPLEADO = " & codigo & " "
                 ' The audit receives cmd, which already carries myTrans, before the DELETE runs.
@@ -155,9 +155,9 @@ Public Class HorasCompensadas
                         0, 0, 1, codUsuario, codEmpresa, cmd, "", 0)
             Else
                 sql = ""
-                sql = "DELETE FROM HORASCOMPENSADAS WHERE CODHORACOMPENSADA = " & fechadesde & " "
+                sql = "DELETE FROM HORASCOMPENSADAS WHERE CODHORACOMPENSADA = " & codHoraCompensada & " "
                 auditoria.InsertarTabla("HORASCOMPENSADAS", "EMPLEADO " & funcion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", codigo, codEmpresa) & " - Horas Compensadas -", _
-                                        "Fecha = " & fechadesde & " fue el dia compensado del empleado codigo" & codigo & " de la division codigo = " & CODDIVISION & " departamento codigo = " & coddepartamento & " de la sucursal codigo " & CODSUCURSAL & " guardado por el usuario codigo " & codUsuario, _
+                                        "Fecha = " & codHoraCompensada & " fue el dia compensado del empleado codigo" & codigo & " de la division codigo = " & CODDIVISION & " departamento codigo = " & coddepartamento & " de la sucursal codigo " & CODSUCURSAL & " guardado por el usuario codigo " & codUsuario, _
                                         0, 0, 1, codUsuario, codEmpresa, cmd, "", 0)
             End If
 
