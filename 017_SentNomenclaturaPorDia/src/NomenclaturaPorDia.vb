@@ -143,10 +143,10 @@ Public Class NomenclaturaPorDia
     End Function
 
     ''' <summary>
-    ''' fechadesde is a row key, not a date. Zero deletes every row for employee codigo. Any other
-    ''' value deletes only the row with that CODNOMENCLATURADIA.
+    ''' A codNomenclatura of zero deletes every row for employee codigo. Any other value deletes only
+    ''' the row with that CODNOMENCLATURADIA.
     ''' </summary>
-    Public Function Eliminar(ByVal codigo As Long, ByVal fechadesde As Long, ByVal coddepartamento As Long, _
+    Public Function Eliminar(ByVal codigo As Long, ByVal codNomenclatura As Long, ByVal coddepartamento As Long, _
                               ByVal CODDIVISION As Long, ByVal CODSUCURSAL As String, ByVal codUsuario As Long, _
                          ByVal codEmpresa As Long, ByVal descripcion As String) As Boolean
         ser.Abrir(sqlc)
@@ -154,14 +154,14 @@ Public Class NomenclaturaPorDia
         cmd.Connection = sqlc
         cmd.Transaction = myTrans
         Try
-            If fechadesde = 0 Then
+            If codNomenclatura = 0 Then
                 sql = ""
                 sql = "DELETE FROM NOMENCLATURAPORDIA WHERE CODEMPLEADO = " & codigo & " "
                 auditoria.InsertarTabla("Dias con ingreso de Nomenclatura", "EMPLEADO " & objFuncion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", CStr(codigo), codEmpresa) & " - Todos los Dias con ingreso de Nomenclatura", "", 0, 0, 1, codUsuario, codEmpresa, cmd, "", 0)
             Else
                 sql = ""
-                sql = "DELETE FROM NOMENCLATURAPORDIA WHERE CODNOMENCLATURADIA = " & fechadesde & " "
-                auditoria.InsertarTabla("NOMENCLATURAPORDIA", "EMPLEADO " & objFuncion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", CStr(codigo), codEmpresa) & " - Dias que se cargo una nomenclatura -", "Fecha = " & fechadesde & " fue el dia que se ingreso la nomencletura del empleado codigo" & codigo & " de la division codigo = " & CODDIVISION & " departamento codigo = " & coddepartamento & " de la sucursal codigo " & CODSUCURSAL & " guardado por el usuario codigo " & codUsuario, 0, 0, 1, codUsuario, codEmpresa, cmd, "", 0)
+                sql = "DELETE FROM NOMENCLATURAPORDIA WHERE CODNOMENCLATURADIA = " & codNomenclatura & " "
+                auditoria.InsertarTabla("NOMENCLATURAPORDIA", "EMPLEADO " & objFuncion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", CStr(codigo), codEmpresa) & " - Dias que se cargo una nomenclatura -", "Fecha = " & codNomenclatura & " fue el dia que se ingreso la nomencletura del empleado codigo" & codigo & " de la division codigo = " & CODDIVISION & " departamento codigo = " & coddepartamento & " de la sucursal codigo " & CODSUCURSAL & " guardado por el usuario codigo " & codUsuario, 0, 0, 1, codUsuario, codEmpresa, cmd, "", 0)
             End If
             ' CommandText is set only after the audit call, because that call receives this same
             ' command.
