@@ -172,10 +172,10 @@ namespace SentHoraTotalMes
 			return functionReturnValue;
 		}
 		/// <summary>
-		/// If fechadesde is 0, every row of employee codigo is deleted. Otherwise fechadesde is
+		/// If codHoraTotalMes is 0, every row of employee codigo is deleted. Otherwise codHoraTotalMes is
 		/// used as the CODHORATOTALMES key of a single row.
 		/// </summary>
-		public bool Eliminar(long codigo, long fechadesde, long coddepartamento, long CODDIVISION, string CODSUCURSAL, long codUsuario, long codEmpresa)
+		public bool Eliminar(long codigo, long codHoraTotalMes, long coddepartamento, long CODDIVISION, string CODSUCURSAL, long codUsuario, long codEmpresa)
 		{
 			ser.Abrir(ref sqlc);
 			myTrans = sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "EliminarTotalHoraMes");
@@ -184,7 +184,7 @@ namespace SentHoraTotalMes
 			bool functionReturnValue = false;
 			try
 			{
-				if (fechadesde == 0)
+				if (codHoraTotalMes == 0)
 				{
 					sql = "";
 					sql = "DELETE FROM HORATOTALMES WHERE CODEMPLEADO = " + codigo + " ";
@@ -195,8 +195,8 @@ namespace SentHoraTotalMes
 				else
 				{
 					sql = "";
-					sql = "DELETE FROM HORATOTALMES WHERE CODHORATOTALMES = " + fechadesde + " ";
-					auditoria.InsertarTabla("HORATOTALMES", "EMPLEADO " + funcion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", Conversion.Int(codigo).ToString(), codEmpresa) + " - Total de Hora del mes -", "Fecha = " + fechadesde + " es el total hora del mes del empleado codigo" + codigo + " de la division codigo = " + CODDIVISION  + " departamento codigo = " + coddepartamento + " de la sucursal codigo " + CODSUCURSAL + " guardado por el usuario codigo " + codUsuario, 0, 0, 1, codUsuario, codEmpresa, cmd);
+					sql = "DELETE FROM HORATOTALMES WHERE CODHORATOTALMES = " + codHoraTotalMes + " ";
+					auditoria.InsertarTabla("HORATOTALMES", "EMPLEADO " + funcion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", Conversion.Int(codigo).ToString(), codEmpresa) + " - Total de Hora del mes -", "Fecha = " + codHoraTotalMes + " es el total hora del mes del empleado codigo" + codigo + " de la division codigo = " + CODDIVISION  + " departamento codigo = " + coddepartamento + " de la sucursal codigo " + CODSUCURSAL + " guardado por el usuario codigo " + codUsuario, 0, 0, 1, codUsuario, codEmpresa, cmd);
 				}
 				// CommandText is set only after the audit call, because the audit reuses cmd and
 				// would replace an earlier text.
