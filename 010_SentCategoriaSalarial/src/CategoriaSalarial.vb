@@ -177,16 +177,15 @@ Public Class CategoriaSalarial
     '//////////////////////////// RECORREER TABLA CATEGORIA SALARIAL ///////////////////////////////
     '///////////////////////////////////////////////////////////////////////////////////////////////
 
-    Public Function DsRecorrerCodigo(ByVal codigo As Long) As DataTable
+    Public Function DsRecorrerCodigo(ByVal codEmpresa As Long) As DataTable
 
         ' The same DataTable instance is returned on every call, so earlier results held by a
         ' caller are cleared and refilled too.
         dtCodigo.Rows.Clear()
         ser.Abrir(sqlc)
         sql = ""
-        ' Despite its name, codigo is matched against CODEMPRESA, so this lists every category key
-        ' of one company.
-        sql = "SELECT CODCATEGORIASA FROM CATEGORIASALARIAL WHERE CODEMPRESA = " & codigo & ""
+        ' This lists every category key of one company.
+        sql = "SELECT CODCATEGORIASA FROM CATEGORIASALARIAL WHERE CODEMPRESA = " & codEmpresa & ""
         Try
             cmd.Connection = sqlc
             cmd.CommandText = sql
