@@ -177,14 +177,13 @@ Public Class ActualizaSalario
         End Try
     End Function
 
-    Public Function DsRecorrerCodigo(ByVal codigo As Long) As DataTable
+    Public Function DsRecorrerCodigo(ByVal codEmpresa As Long) As DataTable
         ' The same DataTable instance is cleared and refilled on each call, so a table returned
         ' earlier changes too. If the query fails, the caller gets it back with no rows.
         dtCodigo.Rows.Clear()
         ser.Abrir(sqlc)
         sql = ""
-        ' The argument is used as a company code here, not a position code.
-        sql = "SELECT CODCARGO FROM CARGO WHERE CODEMPRESA = " & codigo & ""
+        sql = "SELECT CODCARGO FROM CARGO WHERE CODEMPRESA = " & codEmpresa & ""
         Try
             cmd.Connection = sqlc
             cmd.CommandText = sql
