@@ -183,15 +183,15 @@ Public Class NomenclaturaPorDia
         End Try
     End Function
 
-    Public Function DsRecorrerCodigo(ByVal codigo As Long) As DataTable
+    Public Function DsRecorrerCodigo(ByVal codEmpresa As Long) As DataTable
         ' The table is reused between calls, so old rows are cleared first. If the query fails,
         ' the error is swallowed and the cleared table is returned.
         dtCodigo.Rows.Clear()
         ser.Abrir(sqlc)
         sql = ""
-        ' codigo is a company code here. LTRIM drops the leading space when APELLIDO is empty.
+        ' LTRIM drops the leading space when APELLIDO is empty.
         sql = "SELECT CODEMPLEADO, NUMEMPLEADO, LTRIM(APELLIDO +' '+ NOMBRE) AS EMPLEADO " & vbCrLf & _
-        "FROM EMPLEADO WHERE CODEMPRESA = " & codigo & " " & vbCrLf & _
+        "FROM EMPLEADO WHERE CODEMPRESA = " & codEmpresa & " " & vbCrLf & _
         "ORDER BY /*CONVERT(NUMERIC,*/NUMEMPLEADO/*)*/ " & vbCrLf
         Try
             cmd.Connection = sqlc
