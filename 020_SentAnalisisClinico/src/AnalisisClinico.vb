@@ -122,7 +122,7 @@ Public Function CodigoEmpleado(ByVal empCodigo As Long, ByVal numempleado As Str
 
     End Function
 '----------------------------------------------------------------------------------- para tipo de analisis
-Public Function CodigoTipoAnalisis(ByVal empCodigo As Long, ByVal numempleado As String) As Long
+Public Function CodigoTipoAnalisis(ByVal empCodigo As Long, ByVal numTipoAnalisis As String) As Long
 
         ser = New BD.ABD
         cnn = ser.Abrir
@@ -133,8 +133,7 @@ Public Function CodigoTipoAnalisis(ByVal empCodigo As Long, ByVal numempleado As
 
         Try
             cmd = New SqlClient.SqlCommand(sql, cnn)
-            ' numempleado here carries the NUMTIPOANALISIS value.
-            cmd.Parameters.AddWithValue("@NUMTIPOANALISIS", If(numempleado, ""))
+            cmd.Parameters.AddWithValue("@NUMTIPOANALISIS", If(numTipoAnalisis, ""))
             dr = cmd.ExecuteReader
             Try
                 dr.Read()
