@@ -228,9 +228,9 @@ namespace SentHoraTotalMes
 			return functionReturnValue;
 		}
 		/// <summary>
-		/// codigo is a company code. Only employees with CODTIPOSALARIO = 3 are listed.
+		/// Only employees with CODTIPOSALARIO = 3 are listed.
 		/// </summary>
-		public DataTable DsRecorrerCodigo(long codigo)
+		public DataTable DsRecorrerCodigo(long codEmpresa)
 		{
 			// The same DataTable instance is returned by every call, so each call clears the rows
 			// that earlier callers received.
@@ -239,7 +239,7 @@ namespace SentHoraTotalMes
 			sql = "";
 			// The sort converts NUMEMPLEADO to a number, so "10" comes after "9". A non-numeric
 			// value makes the query fail.
-			sql = "SELECT CODEMPLEADO, NUMEMPLEADO, LTRIM(APELLIDO +' '+ NOMBRE) AS EMPLEADO FROM EMPLEADO WHERE CODEMPRESA = " + codigo + " AND CODTIPOSALARIO = 3 ORDER BY CONVERT(NUMERIC,NUMEMPLEADO) ";
+			sql = "SELECT CODEMPLEADO, NUMEMPLEADO, LTRIM(APELLIDO +' '+ NOMBRE) AS EMPLEADO FROM EMPLEADO WHERE CODEMPRESA = " + codEmpresa + " AND CODTIPOSALARIO = 3 ORDER BY CONVERT(NUMERIC,NUMEMPLEADO) ";
 			try
 			{
 				cmd.Connection = sqlc;
