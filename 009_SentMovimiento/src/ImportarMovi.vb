@@ -453,11 +453,11 @@ Public Class ImportarMovi
         empleados.Load(dr)
         dr.Close()
         Dim marcaciones As New DataTable
-        For Each row1 As DataRow In fechas.Rows
-            For Each row2 As DataRow In empleados.Rows
+        For Each filaFecha As DataRow In fechas.Rows
+            For Each filaEmpleado As DataRow In empleados.Rows
                 Try
                     sql = ""
-                    sql = "EXEC [dbo].[P_MARCACIONESRELOJ_HORARIO] " & EmpCodigo & ",'" & row1.Item("FECHA") & "', " & MoviRetardo & "," & MoviHoraExtra & ", " & MoviAusencia & " ,0,'" & row2.Item("EMPLEADO") & "','" & row2.Item("EMPLEADO") & "','';"
+                    sql = "EXEC [dbo].[P_MARCACIONESRELOJ_HORARIO] " & EmpCodigo & ",'" & filaFecha.Item("FECHA") & "', " & MoviRetardo & "," & MoviHoraExtra & ", " & MoviAusencia & " ,0,'" & filaEmpleado.Item("EMPLEADO") & "','" & filaEmpleado.Item("EMPLEADO") & "','';"
 
                     cmd.CommandText = sql
                     dr = cmd.ExecuteReader
