@@ -79,7 +79,7 @@ namespace SentHoraTotalMes
 				// Passing cmd keeps the audit row in this transaction, so the commit or rollback
 				// covers both. The flags 1,0,0 here, 0,1,0 in Modificar and 0,0,1 in Eliminar
 				// follow each method's operation.
-				auditoria.InsertarTabla("HORATOTALMES", "EMPLEADO " + funcion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", Conversion.Int(codigo).ToString(), codEmpresa) + " - Total de Hora del mes -", "Fecha = " + fechadesde + " es el total hora del mes del empleado codigo" + codigo + " de la division codigo = " + CODDIVISION  + " departamento codigo = " + coddepartamento + " de la sucursal codigo " + CODSUCURSAL + " guardado por el usuario codigo " + codUsuario, 1, 0, 0, codUsuario, codEmpresa, cmd);
+				auditoria.InsertarTabla("HORATOTALMES", "EMPLEADO " + funcion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", codigo.ToString(), codEmpresa) + " - Total de Hora del mes -", "Fecha = " + fechadesde + " es el total hora del mes del empleado codigo" + codigo + " de la division codigo = " + CODDIVISION  + " departamento codigo = " + coddepartamento + " de la sucursal codigo " + CODSUCURSAL + " guardado por el usuario codigo " + codUsuario, 1, 0, 0, codUsuario, codEmpresa, cmd);
 				myTrans.Commit();
 				functionReturnValue = true;
 			}
@@ -143,7 +143,7 @@ namespace SentHoraTotalMes
 				cmd.Parameters.AddWithValue("@TOTALSALARIO", ValorNumerico(TOTALSAL));
 				cmd.ExecuteNonQuery();
 				cmd.Parameters.Clear();
-				auditoria.InsertarTabla("HORATOTALMES", "EMPLEADO " + funcion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", Conversion.Int(codigo).ToString(), codEmpresa) + " - Total de Hora del mes -", "Fecha = " + fechadesde + " es el total hora del mes del empleado codigo" + codigo + " de la division codigo = " + CODDIVISION  + " departamento codigo = " + coddepartamento + " de la sucursal codigo " + CODSUCURSAL + " guardado por el usuario codigo " + codUsuario, 0, 1, 0, codUsuario, codEmpresa, cmd);
+				auditoria.InsertarTabla("HORATOTALMES", "EMPLEADO " + funcion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", codigo.ToString(), codEmpresa) + " - Total de Hora del mes -", "Fecha = " + fechadesde + " es el total hora del mes del empleado codigo" + codigo + " de la division codigo = " + CODDIVISION  + " departamento codigo = " + coddepartamento + " de la sucursal codigo " + CODSUCURSAL + " guardado por el usuario codigo " + codUsuario, 0, 1, 0, codUsuario, codEmpresa, cmd);
 				myTrans.Commit();
 				functionReturnValue = true;
 			}
@@ -190,13 +190,13 @@ namespace SentHoraTotalMes
 					sql = "DELETE FROM HORATOTALMES WHERE CODEMPLEADO = " + codigo + " ";
 							// The audit is written before the delete, but in the same transaction,
 							// so a failed delete rolls it back too.
-							auditoria.InsertarTabla("Total Hora Mes", "EMPLEADO " + funcion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", Conversion.Int(codigo).ToString(), codEmpresa) + " - Total Hora Mes ", "", 0, 0, 1, codUsuario, codEmpresa, cmd);
+							auditoria.InsertarTabla("Total Hora Mes", "EMPLEADO " + funcion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", codigo.ToString(), codEmpresa) + " - Total Hora Mes ", "", 0, 0, 1, codUsuario, codEmpresa, cmd);
 				}
 				else
 				{
 					sql = "";
 					sql = "DELETE FROM HORATOTALMES WHERE CODHORATOTALMES = " + codHoraTotalMes + " ";
-					auditoria.InsertarTabla("HORATOTALMES", "EMPLEADO " + funcion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", Conversion.Int(codigo).ToString(), codEmpresa) + " - Total de Hora del mes -", "Fecha = " + codHoraTotalMes + " es el total hora del mes del empleado codigo" + codigo + " de la division codigo = " + CODDIVISION  + " departamento codigo = " + coddepartamento + " de la sucursal codigo " + CODSUCURSAL + " guardado por el usuario codigo " + codUsuario, 0, 0, 1, codUsuario, codEmpresa, cmd);
+					auditoria.InsertarTabla("HORATOTALMES", "EMPLEADO " + funcion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", codigo.ToString(), codEmpresa) + " - Total de Hora del mes -", "Fecha = " + codHoraTotalMes + " es el total hora del mes del empleado codigo" + codigo + " de la division codigo = " + CODDIVISION  + " departamento codigo = " + coddepartamento + " de la sucursal codigo " + CODSUCURSAL + " guardado por el usuario codigo " + codUsuario, 0, 0, 1, codUsuario, codEmpresa, cmd);
 				}
 				// CommandText is set only after the audit call, because the audit reuses cmd and
 				// would replace an earlier text.
