@@ -79,7 +79,7 @@ Public Class DiasLibres
         End Try
     End Function
 
-    Public Function Modificar(ByVal codigo As Long, _
+    Public Function Modificar(ByVal codDiaLibre As Long, _
                               ByVal fechadesde As String, _
                               ByVal coddepartamento As Long, _
                               ByVal CODDIVISION As Long, _
@@ -94,14 +94,13 @@ Public Class DiasLibres
         Try
             cmd.CommandText = "SELECT ISNULL(MAX(CODEMPLEADO), 0) FROM DIASLIBRES WHERE CODDIASLIBRES = @CODDIASLIBRES"
             cmd.Parameters.Clear()
-            cmd.Parameters.AddWithValue("@CODDIASLIBRES", codigo)
+            cmd.Parameters.AddWithValue("@CODDIASLIBRES", codDiaLibre)
             Dim codEmpleado As Long = Convert.ToInt64(cmd.ExecuteScalar())
             sql = ""
             sql = "UPDATE DIASLIBRES "
 
-            ' Here codigo is matched against CODDIASLIBRES, not CODEMPLEADO.
             sql = sql & " SET FECHADESDE = @FECHADESDE,CODDEPARTAMENTO = " & coddepartamento & ", CODDIVISION = " & CODDIVISION & ", CODSUCURSAL = @CODSUCURSAL, CODUSUARIO = " & codUsuario & _
-                        ", FECGRA = GETDATE() WHERE CODDIASLIBRES = " & codigo & ""
+                        ", FECGRA = GETDATE() WHERE CODDIASLIBRES = " & codDiaLibre & ""
             cmd.CommandText = sql
             cmd.Parameters.Clear()
             cmd.Parameters.AddWithValue("@FECHADESDE", If(fechadesde, ""))
