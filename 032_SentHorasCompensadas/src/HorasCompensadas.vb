@@ -85,19 +85,18 @@ Public Class HorasCompensadas
 
     End Function
 
-    Public Function Modificar(ByVal codigo As Long, ByVal fechadesde As String, ByVal coddepartamento As Long, ByVal CODDIVISION As Long, ByVal CODSUCURSAL As String, ByVal codUsuario As Long, ByVal codEmpresa As Long, ByVal cantidadhora As String) As Boolean
+    Public Function Modificar(ByVal codHoraCompensada As Long, ByVal fechadesde As String, ByVal coddepartamento As Long, ByVal CODDIVISION As Long, ByVal CODSUCURSAL As String, ByVal codUsuario As Long, ByVal codEmpresa As Long, ByVal cantidadhora As String) As Boolean
         ser.Abrir(sqlc)
         myTrans = sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "ModificarDiaHoraCompensado")
         cmd.Connection = sqlc
         cmd.Transaction = myTrans
         Try
             sql = ""
-            ' Here codigo identifies the row by CODHORACOMPENSADA, not the employee. CODEMPRESA
-            ' and CODEMPLEADO are left unchanged.
+            ' CODEMPRESA and CODEMPLEADO are left unchanged.
             sql = "UPDATE HORASCOMPENSADAS "
 
             sql = sql & " SET FECHA = @FECHA, CANTIDADHORA = @CANTIDADHORA, CODDEPARTAMENTO = " & coddepartamento & ", CODDIVISION = " & CODDIVISION & ", CODSUCURSAL = @CODSUCURSAL, CODUSUARIO = " & codUsuario & _
-                     ", FECGRA = GETDATE() WHERE CODHORACOMPENSADA = " & codigo & ""
+                     ", FECGRA = GETDATE() WHERE CODHORACOMPENSADA = " & codHoraCompensada & ""
 
             cmd.CommandText = sql
             cmd.Parameters.Clear()
@@ -107,13 +106,13 @@ Public Class HorasCompensadas
             cmd.ExecuteNonQuery()
             cmd.Parameters.Clear()
             cmd.CommandText = "SELECT CODEMPLEADO FROM HORASCOMPENSADAS WHERE CODHORACOMPENSADA = @CODHORACOMPENSADA"
-            cmd.Parameters.AddWithValue("@CODHORACOMPENSADA", codigo)
+            cmd.Parameters.AddWithValue("@CODHORACOMPENSADA", codHoraCompensada)
             Dim codEmpleado As Long = CLng(cmd.ExecuteScalar())
             cmd.Parameters.Clear()
 
             '---------------------  auditoria ----------------------
             auditoria.InsertarTabla("HORASCOMPENSADAS", "EMPLEADO " & funcion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", codEmpleado, codEmpresa) & " - HOras Compensadas -", _
-                                    "Fecha = " & fechadesde & " fue el dia compensado del empleado codigo" & codigo & " de la division codigo = " & CODDIVISION & " departamento codigo = " & coddepartamento & " de la sucursal codigo " & CODSUCURSAL & " guardado por el usuario codigo " & codUsuario, _
+                                    "Fecha = " & fechadesde & " fue el dia compensado del empleado codigo" & codHoraCompensada & " de la division codigo = " & CODDIVISION & " departamento codigo = " & coddepartamento & " de la sucursal codigo " & CODSUCURSAL & " guardado por el usuario codigo " & codUsuario, _
                                     0, 1, 0, codUsuario, codEmpresa, cmd, "", 0)
             '-------------------- fin de la auditoria ---------------------
 
