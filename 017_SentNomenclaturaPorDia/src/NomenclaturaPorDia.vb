@@ -91,11 +91,7 @@ Public Class NomenclaturaPorDia
         End Try
     End Function
 
-    ''' <summary>
-    ''' Here codigo is the row key CODNOMENCLATURADIA, not the employee code that Insertar takes
-    ''' under the same name.
-    ''' </summary>
-    Public Function Modificar(ByVal codigo As Long, ByVal fechadesde As String, ByVal coddepartamento As Long,
+    Public Function Modificar(ByVal codNomenclatura As Long, ByVal fechadesde As String, ByVal coddepartamento As Long,
                               ByVal CODDIVISION As Long, ByVal CODSUCURSAL As String, ByVal codUsuario As Long, _
                          ByVal codEmpresa As Long, ByVal descripcion As String) As Boolean
         ser.Abrir(sqlc)
@@ -111,7 +107,7 @@ Public Class NomenclaturaPorDia
                   "CODSUCURSAL = @CODSUCURSAL_NPD, " & vbCrLf & _
                   "CODUSUARIO = " & codUsuario & ", FECGRA = GETDATE(), " & vbCrLf & _
                   " DESNOMENCLATURADIA = @DESNOMENCLATURADIA_NPD " & vbCrLf & _
-                  " WHERE CODNOMENCLATURADIA = " & codigo & vbCrLf
+                  " WHERE CODNOMENCLATURADIA = " & codNomenclatura & vbCrLf
             cmd.CommandText = sql
             cmd.Parameters.Clear()
             cmd.Parameters.AddWithValue("@FECHADESDE_NPD", If(fechadesde, ""))
@@ -120,11 +116,11 @@ Public Class NomenclaturaPorDia
             cmd.ExecuteNonQuery()
             cmd.Parameters.Clear()
             cmd.CommandText = "SELECT CODEMPLEADO FROM NOMENCLATURAPORDIA WHERE CODNOMENCLATURADIA = @CODNOMENCLATURADIA_NPD"
-            cmd.Parameters.AddWithValue("@CODNOMENCLATURADIA_NPD", codigo)
+            cmd.Parameters.AddWithValue("@CODNOMENCLATURADIA_NPD", codNomenclatura)
             Dim codEmpleado As String = Convert.ToString(cmd.ExecuteScalar())
             cmd.Parameters.Clear()
             ' Same audit text as Insertar. Only the three flag arguments differ.
-            auditoria.InsertarTabla("NOMENCLATURAPORDIA", "EMPLEADO " & objFuncion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", codEmpleado, codEmpresa) & " - Dias que se cargo una nomenclatura -", "Fecha = " & fechadesde & " fue el dia que se ingreso la nomencletura del empleado codigo" & codigo & " de la division codigo = " & CODDIVISION & " departamento codigo = " & coddepartamento & " de la sucursal codigo " & CODSUCURSAL & " guardado por el usuario codigo " & codUsuario, 0, 1, 0, codUsuario, codEmpresa, cmd, "", 0)
+            auditoria.InsertarTabla("NOMENCLATURAPORDIA", "EMPLEADO " & objFuncion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", codEmpleado, codEmpresa) & " - Dias que se cargo una nomenclatura -", "Fecha = " & fechadesde & " fue el dia que se ingreso la nomencletura del empleado codigo" & codNomenclatura & " de la division codigo = " & CODDIVISION & " departamento codigo = " & coddepartamento & " de la sucursal codigo " & CODSUCURSAL & " guardado por el usuario codigo " & codUsuario, 0, 1, 0, codUsuario, codEmpresa, cmd, "", 0)
             myTrans.Commit()
             Modificar = True
         Catch ex As Exception
