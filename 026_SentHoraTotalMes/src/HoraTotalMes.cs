@@ -108,10 +108,7 @@ namespace SentHoraTotalMes
 
 			return functionReturnValue;
 		}
-		/// <summary>
-		/// codigo is the CODHORATOTALMES key of the row to update, not the employee code.
-		/// </summary>
-		public bool Modificar(long codigo, string fechadesde, long coddepartamento, long CODDIVISION, string CODSUCURSAL, long codUsuario, long codEmpresa, string mes, string año, string TOTALHORAMES, string TOTALdiaMES,string TOTALSAL)
+		public bool Modificar(long codHoraTotalMes, string fechadesde, long coddepartamento, long CODDIVISION, string CODSUCURSAL, long codUsuario, long codEmpresa, string mes, string año, string TOTALHORAMES, string TOTALdiaMES,string TOTALSAL)
 		{
 			ser.Abrir(ref sqlc);
 			myTrans = sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "ModificarTotalHoraMes");
@@ -132,7 +129,7 @@ namespace SentHoraTotalMes
 			{
 				sql = "";
 				sql = "UPDATE HORATOTALMES ";
-				sql = sql + " SET MES = @MES, ANHIO = @ANHIO, TOTALHORAMES = @TOTALHORAMES, TOTALDIAMES = @TOTALDIAMES, CODDEPARTAMENTO = " + coddepartamento + ", CODDIVISION = " + CODDIVISION + ", CODSUSCURSAL = @CODSUCURSAL, TOTALSALARIO = @TOTALSALARIO, CODUSUARIO = " + codUsuario + ", FECGRA = GETDATE() WHERE CODHORATOTALMES = " + codigo;
+				sql = sql + " SET MES = @MES, ANHIO = @ANHIO, TOTALHORAMES = @TOTALHORAMES, TOTALDIAMES = @TOTALDIAMES, CODDEPARTAMENTO = " + coddepartamento + ", CODDIVISION = " + CODDIVISION + ", CODSUSCURSAL = @CODSUCURSAL, TOTALSALARIO = @TOTALSALARIO, CODUSUARIO = " + codUsuario + ", FECGRA = GETDATE() WHERE CODHORATOTALMES = " + codHoraTotalMes;
 				cmd.CommandText = sql;
 				cmd.Parameters.Clear();
 				cmd.Parameters.AddWithValue("@MES", (object)mes ?? DBNull.Value);
@@ -143,7 +140,7 @@ namespace SentHoraTotalMes
 				cmd.Parameters.AddWithValue("@TOTALSALARIO", ValorNumerico(TOTALSAL));
 				cmd.ExecuteNonQuery();
 				cmd.Parameters.Clear();
-				auditoria.InsertarTabla("HORATOTALMES", "EMPLEADO " + funcion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", codigo.ToString(), codEmpresa) + " - Total de Hora del mes -", "Fecha = " + fechadesde + " es el total hora del mes del empleado codigo" + codigo + " de la division codigo = " + CODDIVISION  + " departamento codigo = " + coddepartamento + " de la sucursal codigo " + CODSUCURSAL + " guardado por el usuario codigo " + codUsuario, 0, 1, 0, codUsuario, codEmpresa, cmd);
+				auditoria.InsertarTabla("HORATOTALMES", "EMPLEADO " + funcion.Descripcion_Tabla("DOCUMENTOIDENTIDAD", "EMPLEADO", "CODEMPLEADO", codHoraTotalMes.ToString(), codEmpresa) + " - Total de Hora del mes -", "Fecha = " + fechadesde + " es el total hora del mes del empleado codigo" + codHoraTotalMes + " de la division codigo = " + CODDIVISION  + " departamento codigo = " + coddepartamento + " de la sucursal codigo " + CODSUCURSAL + " guardado por el usuario codigo " + codUsuario, 0, 1, 0, codUsuario, codEmpresa, cmd);
 				myTrans.Commit();
 				functionReturnValue = true;
 			}
