@@ -88,8 +88,7 @@ Public Class RangoPagoComplementoItau
 
         Dim assem As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
         Dim filename As String = assem.Location
-        Dim path As String = filename
-        path = System.IO.Path.GetDirectoryName(filename)
+        Dim path As String = System.IO.Path.GetDirectoryName(filename)
         Dim archivo As New System.IO.FileInfo(path & "\ElriVo.xml")
 
         Dim doc As New XmlDocument
@@ -126,8 +125,7 @@ Public Class RangoPagoComplementoItau
 
         Dim assem As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
         Dim filename As String = assem.Location
-        Dim path As String = filename
-        path = System.IO.Path.GetDirectoryName(filename)
+        Dim path As String = System.IO.Path.GetDirectoryName(filename)
         Dim archivo As New System.IO.FileInfo(path & "\ElriVo.xml")
 
         Dim doc As New XmlDocument
