@@ -786,7 +786,7 @@ Public Class GeneracionCtaCteProveedores
         If CDbl(funcion.Descripcion_Tabla("DECIMALES", "MONEDA", "CODMONEDA", Val(TextBox8.Tag), EmpCodigo)) = Nothing Then
             canDecimales = Nothing
         Else
-            canDecimales = CType(CANDECIMALESIMPORTE, Int32)
+            canDecimales = CANDECIMALESIMPORTE
         End If
     End Sub
 
