@@ -511,7 +511,7 @@ Public Class RegistroVacacionesAnuales
         If funcion.Descripcion_Tabla("DECIMALES", "MONEDA", "NUMMONEDA", MONEDA1, EmpCodigo) = 0 Then
             canDecimales = 0
         Else
-            canDecimales = CInt(CANDECIMALESIMPORTE)
+            canDecimales = CANDECIMALESIMPORTE
         End If
 
         ' Validaciones has already ensured TextBox1 is not empty before CInt runs. The employer
