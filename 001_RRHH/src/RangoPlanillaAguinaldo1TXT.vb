@@ -779,7 +779,7 @@ Public Class RangoPlanillaAguinaldo1TXT
                 Buscar_Tabla("EMPLEADO", "APELLIDO", "CODEMPLEADO", "NUMEMPLEADO", "Buscar Empleado", "", "", "", "NOMBRE", "Nombre", "DOCUMENTOIDENTIDAD", "DNI", "NUMEROIPS", "Número IPS", "", "", "")
                 If Campo_clave_tablas <> 0 Then
                     TextBox3.Tag = Campo_clave_tablas
-                    TextBox3.Text = CStr(Campo_clave_tablas)
+                    TextBox3.Text = Campo_clave_tablas
                     ' The label shows surname and name, each right-trimmed and joined by a space.
                     ' It is looked up by the key the lookup returned, not by the typed code.
                     Label6.Text = funcion.Descripcion_Tabla("RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)", "EMPLEADO", "CODEMPLEADO", Val(Campo_clave_tablas), EmpCodigo)
@@ -827,7 +827,7 @@ Public Class RangoPlanillaAguinaldo1TXT
                 Buscar_Tabla("EMPLEADO", "APELLIDO", "CODEMPLEADO", "NUMEMPLEADO", "Buscar Empleado", "", "", "", "NOMBRE", "Nombre", "DOCUMENTOIDENTIDAD", "DNI", "NUMEROIPS", "Número IPS", "", "", "")
                 If Campo_clave_tablas <> 0 Then
                     TextBox4.Tag = Campo_clave_tablas
-                    TextBox4.Text = CStr(Campo_clave_tablas)
+                    TextBox4.Text = Campo_clave_tablas
                     Label8.Text = funcion.Descripcion_Tabla("RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)", "EMPLEADO", "CODEMPLEADO", Val(Campo_clave_tablas), EmpCodigo)
                 End If
                 ' Esto hace que cuando el foco retorne de la ayuda el KeyAscii sea cero (0)
