@@ -891,13 +891,11 @@ Public Class CorreccionRewin
     Private Sub MakeTable()
         'Arma la tabla temporal para el primer Dataset
         Dim cod As DataColumn
-        Dim desc As DataColumn
         Dim codmov As DataColumn
         Dim nummov As DataColumn
         Dim dessmov As DataColumn
         Dim cantidadminutos As DataColumn
 
-        Dim dc As DataColumn
 
         dtDetalle = New DataTable("dtDetalle")
 
