@@ -480,7 +480,6 @@ Public Class GeneracionProcesoCierre
     Private Sub cmdrevertir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdrevertir.Click
         Dim proceso As Long
         Dim resultado As String
-        Dim sucursal As String
         Dim desde As String
         Dim hasta As String
 
