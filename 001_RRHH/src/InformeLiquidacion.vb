@@ -56,7 +56,6 @@ Partial Class InformeLiquidacion
     ''' "Color1" and Name &amp; "Color2". A value of "1" means maximized.
     ''' </summary>
     Private Sub Configuraciones()
-        Dim reader As XmlNodeReader
         Dim info As FileInfo
         Dim nodes As XmlNode
         Dim asm As System.Reflection.Assembly
@@ -93,7 +92,6 @@ Partial Class InformeLiquidacion
     ''' document back beside the assembly, so that folder must be writable.
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim reader As XmlNodeReader
         Dim info As FileInfo
         Dim nodes As XmlNode
         Dim asm As System.Reflection.Assembly
@@ -757,7 +755,6 @@ Partial Class InformeLiquidacion
         Dim cotizacionEval As String
         Dim fechahastaTMP As Date
         fechahastaTMP = CDate(Fecha2.FechaCadena)
-        Dim incluir As Integer
         Ver = New RRHH.VerInformes
         DecimalMoneda()
         Dim agruparxdivision As Integer = 0
