@@ -151,7 +151,7 @@ Partial Public Class Movimiento
 
     Private Sub TxtMoneda4_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TxtMoneda4.Validated
         If cmdGrabar.Enabled = True Then
-            Dim decProcent, importehora As Decimal
+            Dim decProcent As Decimal
             If IsNumeric(TxtMoneda4.Text) Then
                 If control <> 1 Then
                     If horas > 0 Then
