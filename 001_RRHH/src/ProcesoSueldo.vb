@@ -78,9 +78,7 @@ Public Class ProcesoSueldo
     Private Sub Configuraciones()
 
         Dim dirInfo As FileInfo
-        Dim AttributeCollection As XmlAttributeCollection
         Dim Path As String
-        Dim Atributo As XmlAttribute
         Dim xmlnodo As XmlNode
 
 
@@ -118,7 +116,6 @@ Public Class ProcesoSueldo
         Dim dirInfo As FileInfo
         Dim xmlnodo As XmlNode
         Dim Path As String
-        Dim Atributo As XmlAttribute
 
         Path = System.Reflection.Assembly.GetExecutingAssembly.Location
         Path = System.IO.Path.GetDirectoryName(Path)
@@ -310,7 +307,6 @@ Public Class ProcesoSueldo
 
     Private Sub cmdgenerar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdgenerar.Click
         Dim controlproceso As Integer
-        Dim Sql As String
         If Fecha2.Text.Replace("/", "").Trim <> "" OrElse Fecha3.FechaCadena = "" Then
             If Not Validaciones() Then Exit Sub
         End If
