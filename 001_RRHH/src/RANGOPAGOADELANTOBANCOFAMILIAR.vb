@@ -545,7 +545,6 @@ Public Class RangoPagoAdelantoBancoFamiliar
 
         Call DecimalMoneda()
 
-        Dim fecha As Date
         Dim paramSelect As Integer = 0
         If CheckBox1.Checked = True Then
             paramSelect = 1
@@ -583,7 +582,6 @@ Public Class RangoPagoAdelantoBancoFamiliar
         Ver.WindowState = FormWindowState.Maximized
         Ver.Show()
 
-        Dim fecha As Date
     End Sub
     Private Sub cmdlimpiar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdlimpiar.Click
         Call Limpiar()
@@ -723,7 +721,6 @@ Public Class RangoPagoAdelantoBancoFamiliar
     End Sub
     Public Sub CreaObjetoExcel(ByVal dsEx As DataSet, ByVal fileName As String)
         Dim dt As New DataTable
-        Dim valor As String
         Dim objExcel As Excel.Application = CreateObject("Excel.Application")
         Dim objLibro As Excel.Workbook = objExcel.Workbooks.Add
         Dim objHoja As Excel.Worksheet = objLibro.Worksheets(1)
@@ -732,12 +729,6 @@ Public Class RangoPagoAdelantoBancoFamiliar
         Dim nTotal As Long = 0
 
 
-        Dim salario As Long
-        Dim auxconta As Long
-        Dim Msg As String
-        Dim i As Long
-        Dim T As Long
-        Dim U As Long
         Dim fila As Long = 13
 
         dsEx.Tables("Detalle").DefaultView.Sort = "campo3"
@@ -904,7 +895,6 @@ Public Class RangoPagoAdelantoBancoFamiliar
     Public Sub CreaObjetoExcelANTICIPOANTESDELCAMBIO30052014(ByVal dsEx As DataSet, ByVal fileName As String)
         Dim dt As New DataTable
 
-        Dim valor As String
 
         Dim objExcel As Excel.Application = CreateObject("Excel.Application")
         Dim objLibro As Excel.Workbook = objExcel.Workbooks.Add
@@ -914,12 +904,6 @@ Public Class RangoPagoAdelantoBancoFamiliar
         Dim nTotal As Long = 0
 
 
-        Dim salario As Long
-        Dim auxconta As Long
-        Dim Msg As String
-        Dim i As Long
-        Dim T As Long
-        Dim U As Long
         Dim fila As Long = 13
 
         dsEx.Tables("Detalle").DefaultView.Sort = "campo3"
