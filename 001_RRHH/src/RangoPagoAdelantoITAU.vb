@@ -650,7 +650,6 @@ Public Class RangoPagoAdelantoITAU
     End Sub
 
     Private Sub InfSolicitudLiquidacion()
-        Dim fechaReporte As Date
 
         Ver = New VerInformes
 
