@@ -516,7 +516,6 @@ Public Class RangoPagoAdelantoIXBEVO
         Dim dt As New DataTable
 
         Dim f As Long
-        Dim c As Long
 
         Dim i As Long
 
