@@ -675,7 +675,6 @@ Public Class RangoPagoAdelantoSUDAMERIS
         Ver = New VerInformes
         reporte = New Reportes.InfSolicitudBanco
         DecimalMoneda()
-        Dim FechaControl As Date
         Dim verificacion As Integer = 0
 
         If CheckBox1.Checked Then
@@ -700,7 +699,6 @@ Public Class RangoPagoAdelantoSUDAMERIS
         Ver = New VerInformes
         reporte = New Reportes.InfSolicitudBanco
         DecimalMoneda()
-        Dim FechaControl As Date
         reporte.SetDataSource(informe.InfSolicitudAdelantoLiquidacion(Fecha1.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, TextBox2.Text, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, TextBox1.Text, TextBox10.Text, TextBox2.Tag, canDecimales))
 
         Ver.MyCrystalReportViewer1.DisplayGroupTree = False
