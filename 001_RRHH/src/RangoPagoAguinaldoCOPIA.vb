@@ -897,7 +897,6 @@ Public Class RangoPagoAguinaldoCOPIA
     End Sub
 
     Private Sub InfSolicitud()
-        Dim fechaproceso As Date
         Ver = New VerInformes
         reporte = New infSolicitudBancoFamiliar()
         ' DecimalMoneda sets canDecimales from MONEDA1 before the report query uses it.
