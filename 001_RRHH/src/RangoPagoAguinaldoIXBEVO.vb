@@ -479,7 +479,7 @@ Public Class RangoPagoAguinaldoIXBEVO
         Dim ds As DataSet
         Dim Dir As FolderBrowserDialog
 
-        Dim diasHabiles, cadena As String
+        Dim diasHabiles As String
         Dim cero As Integer
 
         Dim fechacarga As Date
@@ -523,14 +523,13 @@ Public Class RangoPagoAguinaldoIXBEVO
     End Sub
     Public Sub CreaObjetoExcel(ByVal dsEx As DataSet, ByVal fileName As String)
 
-        Dim dt, dato As DataTable
+        Dim dt As DataTable
 
         Dim xlApp As New Microsoft.Office.Interop.Excel.Application
         Dim xlWorkBook As Microsoft.Office.Interop.Excel.Workbook
         Dim xlWorkSheet As Microsoft.Office.Interop.Excel.Worksheet
 
         Dim misValue As Object = System.Reflection.Missing.Value
-        Dim nrohoja As String
         Dim cont As Long = 0
 
         Dim col, fil As Long
@@ -634,8 +633,7 @@ Public Class RangoPagoAguinaldoIXBEVO
 
     End Sub
     Private Sub infControlPagoSueldo()
-        Dim diasHabiles, cadena As String
-        Dim cero As Integer
+        Dim diasHabiles As String
 
         Dim fechacarga As Date
 
@@ -693,8 +691,7 @@ Public Class RangoPagoAguinaldoIXBEVO
     End Sub
 
     Private Sub ExportarExcelDetalle()
-        Dim diasHabiles, cadena As String
-        Dim cero As Integer
+        Dim diasHabiles As String
 
         Dim fechacarga As Date
         fechacarga = Fecha1.FechaCadena
@@ -704,7 +701,7 @@ Public Class RangoPagoAguinaldoIXBEVO
             Exit Sub
         End If
         Dim Dir As FolderBrowserDialog
-        Dim path, ini, archivo As String
+        Dim path, archivo As String
         Dim misproceso As Process
         Dim reporte As New Reportes.InfControlPagoSueldo
         reporte.SetDataSource(informe.InfControlPagoAguinaldo(Fecha1.FechaCadena, Fecha3.FechaCadena, TextBox2.Text, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, SUELDO, TextBox1.Text, TextBox10.Text, diasHabiles, canDecimales))
