@@ -823,7 +823,6 @@ Public Class RangoPagoComplementoSudameris
         Dim rutita As String
         Dim Examinar As FolderBrowserDialog
         Dim monto As String
-        Dim Referencia As String
 
         If Validaciones() = True Then
 
@@ -1123,7 +1122,6 @@ Public Class RangoPagoComplementoSudameris
         Dim rutita As String
         Dim Examinar As FolderBrowserDialog
         Dim monto As String
-        Dim Referencia As String
 
         If Validaciones() = True Then
 
