@@ -192,7 +192,7 @@ Public Class RangoPagoSalarioRegional
     End Sub
 
     Private Sub InformeExcel()
-        Dim datecod, coddia As Date
+        Dim datecod As Date
         Dim diastexto As String
         datecod = Me.Fecha2.FechaCadena
         Dim fileName As String = ""
@@ -212,7 +212,6 @@ Public Class RangoPagoSalarioRegional
     End Sub
     Public Sub CreaObjetoExcel(ByVal dsEx As DataSet, ByVal fileName As String)
         Dim dt As New DataTable
-        Dim Fila As String
         Dim i As Long
         ' Late binding through CreateObject needs Excel installed on the machine running this
         ' form.
@@ -681,7 +680,6 @@ Public Class RangoPagoSalarioRegional
     End Sub
 
     Private Sub MonedaPredeterminada()
-        Dim coddia As Date
         Try
             Dim dtLocal As New DataTable
             dtLocal = funcion.Predeterminado("CODMONEDA", "NUMMONEDA", "DESMONEDA", "MONEDA", EmpCodigo, "PRIORIDAD").Tables("Table")
