@@ -37,7 +37,6 @@ Public Class RangoReciboSobre
     ''' </summary>
     Protected Overloads Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)
         Dim b As Brush
-        Dim g As Graphics
         Try
             ' An empty client rectangle, as when the form is minimized, makes the brush
             ' constructor throw; the empty Catch then skips the paint.
