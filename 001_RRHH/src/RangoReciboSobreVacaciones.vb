@@ -150,7 +150,6 @@ Public Class RangoReciboSobreVacaciones
     ''' zero-padded: for month 2 of a leap year, "01/2/yyyy" to "29/2/yyyy".
     ''' </summary>
     Private Sub Limpiar()
-        Dim Ini, Fin As String
         condicion = ""
         Fecha1.ResetText()
         Fecha2.ResetText()
@@ -629,7 +628,6 @@ Public Class RangoReciboSobreVacaciones
     ''' canDecimales is one of its arguments.
     ''' </summary>
     Private Sub infLiquidacion()
-        Dim ua As String
         Dim Finmes As Date
         Finmes = CDate(Fecha2.FechaCadena)
         ver = New VerInformes
