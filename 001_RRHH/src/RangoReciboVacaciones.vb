@@ -73,7 +73,6 @@ Public Class RangoReciboVacaciones
     ''' </summary>
     Private Sub Configuraciones()
         Dim o As XmlNode
-        Dim Entrada As XmlElement
         Dim ensamblado As Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim Archivo As New FileInfo(Path.GetDirectoryName(ensamblado.Location) + "\ElriVo.xml")
         Dim xmlDoc As New XmlDocument
@@ -108,7 +107,6 @@ Public Class RangoReciboVacaciones
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim o As XmlNode
-        Dim Entrada As XmlElement
         Dim ensamblado As Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim Archivo As New FileInfo(Path.GetDirectoryName(ensamblado.Location) + "\ElriVo.xml")
         Dim xmlDoc As New XmlDocument
