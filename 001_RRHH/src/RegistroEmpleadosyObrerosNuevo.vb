@@ -433,7 +433,6 @@ Public Class RegistroEmpleadosyObrerosNuevo
         Dim oSheet As Excel.Worksheet = oBook.Worksheets(1)
         Dim CantReg As Long = 0
         Dim Regis As Long = 1
-        Dim ua As String
 
         ' The sort is applied to DefaultView, and every read below goes through
         ' DefaultView(CantReg), so rows come out ordered by Campo27, the value written under
