@@ -36,7 +36,6 @@ Partial Public Class RegistroSueldoJornalesSemestralesNuevo2014Excel
 
         inicio = 1
         fila = 0
-        Dim sexo As String
         ' Sorting the DefaultView rather than the table means fila indexes rows in Campo1 order,
         ' so the sheet follows Campo1 and not the order rows were added. Campo1 is only the sort
         ' key; it is not written to any column.
