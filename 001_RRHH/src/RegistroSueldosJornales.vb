@@ -669,7 +669,6 @@ Public Class RegistroSueldosJornales
     Private Sub infSueldosJornales()
         Dim diaspagados As String
         Dim FechaInicio As Date
-        Dim conMoneda As Integer
         FechaInicio = CDate(Fecha2.FechaCadena)
 
         ' The paid-days figure sent to the report is 30 whatever the month's length. The month
