@@ -255,7 +255,7 @@ Partial Public Class Funcion
         'Convierte un número a su equivalente en letras (máximo 12 dígitos antes del decimal)
         'Ej. NumeroAletras(1234.56) = UN MIL DOSCIENTOS TREINTA Y CUATRO CON 56/100
         Dim vm As String, Numero As String, Exponente As Long, k As Long, vuelta As Long
-        Dim centenas As String, miles As String, millones As String, miles_millones As String, Cadena As String, expresion As String
+        Dim centenas As String, miles As String, millones As String, miles_millones As String, Cadena As String
         Dim lonent As Long, valor As Long, vuelta1 As Long
         Dim Num As Decimal = vnum
 
