@@ -13,7 +13,6 @@ Partial Public Class Generacion
         horasLaborales = horasLaborales.Replace(",", ".")
         diasLaborales = diasLaborales.Replace(".", "")
         diasLaborales = diasLaborales.Replace(",", ".")
-        Dim result As Decimal
         Dim anho As String = Month(fecha)
         sql = ""
         ' Window runs from January 1 of fecha's year to fecha. Only type 1 closings lying wholly
@@ -64,7 +63,6 @@ Partial Public Class Generacion
         horasLaborales = horasLaborales.Replace(",", ".")
         diasLaborales = diasLaborales.Replace(".", "")
         diasLaborales = diasLaborales.Replace(",", ".")
-        Dim result As Decimal
         Dim anho As String = Month(fecha)
         ' Bonus base by pay type. Mensual uses FNIMPORTEAGUINALDO per SALARIO row. Destajo sums
         ' SALARIO amounts valid in the window. Any other type sums closing movements of the given
