@@ -60,23 +60,21 @@ Partial Public Class Generacion
         Dim i As Integer
         Dim dT1Hora, dT2Hora As DateTime
         Dim TotalHoras, TotalMinutos, TotalHoras1, TotalMinutos1, TotalHoras2, TotalMinutos2 As Decimal
-        Dim dAuxiliarCorte, dAuxiliarMinutoHora, dAuxiliar, maxMinutos, Minutos, Horas As Decimal
+        Dim dAuxiliar As Decimal
         Dim cFecha, cLegajo As String
-        Dim horaentrada, horasalida, tipo, tipoentrada, tiposalida As String
+        Dim tipo As String
         Dim e1 As String
         Dim contador As Integer
         Dim dHoraAnterior As Date
-        Dim dHoraLibre1, dHoraLibre2, dHoraPosterior, dHoraMenor As Date
+        Dim dHoraLibre1, dHoraPosterior, dHoraMenor As Date
         Dim entradaAM, salidaAM, entradaPM, salidapm As String
-        Dim HorasTotales, MinutosTotales, HorasTotales1 As Decimal
-        Dim TotalTerminoLaboral, TotalResiduos, TotalLibre, TardeAuxiliar, TardeEntrada As Decimal
-        Dim CantAusentismos, diasdeausencia As Decimal
-        Dim MaximoAMAnterior, MaximoPMAnterior, MaximoArribaAnterior, Intervalo, maximoarriba, diasLicencia, Divadias As Decimal
+        Dim HorasTotales, HorasTotales1 As Decimal
+        Dim TotalTerminoLaboral, TotalResiduos, TotalLibre As Decimal
+        Dim CantAusentismos As Decimal
+        Dim diasLicencia As Decimal
         Dim NumEmpleado As String
         Dim endineros As Decimal
         Dim candias As Integer
-        Dim intervaloantes As Integer
-        Dim dr As DataRow
         Dim n As Integer
         Try
             cmd.Connection = sqlc
