@@ -25,7 +25,7 @@ Partial Public Class Generacion
         Dim dta As New System.Data.DataTable
 
 
-        Dim importe, importe2, nuevo_importe As Decimal
+        Dim importe, importe2 As Decimal
         Dim nuevo_importe_ips As Decimal
         Dim resultado As String
         Dim mensaje As String
@@ -33,7 +33,6 @@ Partial Public Class Generacion
         Dim total_ausencia As Decimal
         Dim total_horas As Decimal
         Dim total_salario1, total_salarioreal As Decimal
-        Dim importeverdadero As Decimal
 
 
         diasLaborales = diasLaborales.Replace(".", "")
