@@ -331,17 +331,14 @@ Partial Public Class Generacion
             Dim hora2 As Decimal = HORAS
 
 
-            Dim importeips As Decimal
             Dim codigoips As String
-            Dim importeipsreal As Decimal
             Dim descuentoips As Decimal
             Dim TOTAl As Decimal
-            Dim formula, formula1, formula2 As String
+            Dim formula As String
             Dim importeVacaciones As Decimal
             Dim importeTrabajado As Decimal
             Dim strCotizacion1, strCotizacion2 As String
             Dim strHorasLaborales As String
-            Dim fechai As Date
             strHorasLaborales = CStr(HORAS)
             myTrans = sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "ProcesarCierreFinal")
             cmd.Connection = sqlc
