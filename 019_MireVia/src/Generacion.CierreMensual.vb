@@ -24,10 +24,10 @@ Partial Public Class Generacion
         Dim dt As New DataTable
         Dim ss As String
         Dim cantidadDias As Decimal
-        Dim importeips As Decimal, CodSucursal As Decimal
+        Dim importeips As Decimal
         Dim neto As Decimal, totalHoras As Decimal, totalIps As Decimal
         Dim fechafinal As String, fechaactual As Date, CodTipomov As String
-        Dim strCotizacion1 As String, strCotizacion2 As String, FechaIps As String
+        Dim strCotizacion1 As String, strCotizacion2 As String
         Dim strHorasTrabajo As String
 
         diasLaborales = diasLaborales.Replace(".", "")
