@@ -74,15 +74,7 @@ Partial Public Class Generacion
             Dim detalle As Decimal
             Dim tipo As String
             Dim fecha As String
-            Dim horaentrada As Date
-            Dim horasalida As Date
             Dim minutos As Decimal
-            Dim horastdia As Decimal
-            Dim vminutos As Decimal
-            Dim vhoras As Decimal
-            Dim vcanth As Decimal
-            Dim vminh As Decimal
-            Dim antfecha As String
             Dim feriado As String
             Dim entradaam As String
             Dim salidaam As String
@@ -91,11 +83,7 @@ Partial Public Class Generacion
 
             Dim totalhoras As Decimal
             Dim auxhoras As Decimal
-            Dim auxminutos As Decimal
             Dim cont As Integer
-            Dim hmin As Decimal
-            Dim hmax As Decimal
-            Dim haux As Decimal
 
             Dim t_hora As Decimal
             Dim t_min As Decimal
