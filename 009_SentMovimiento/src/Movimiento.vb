@@ -364,10 +364,10 @@ Public Class Movimiento
         HorasLaborales = HorasLaborales.Replace(",", ".")
 
         sql = ""
-        ' @HORASLABORALES and @DIASLABORALES are NUMERIC(18) with no scale, so the cast values are
-        ' rounded to whole numbers: 7,5 hours reaches the function as 8.
+        ' @HORASLABORALES and @DIASLABORALES keep five decimals, as the function takes them: 7,5
+        ' hours reaches it as 7.5.
         sql = " DECLARE @CODEMPLEADO AS NUMERIC(18), " _
-            & " @FECHAINICIO AS DATETIME, @FECHAFIN DATETIME, @HORASLABORALES NUMERIC(18), @DIASLABORALES NUMERIC(18), @CANDECIMALES INTEGER " _
+            & " @FECHAINICIO AS DATETIME, @FECHAFIN DATETIME, @HORASLABORALES NUMERIC(18,5), @DIASLABORALES NUMERIC(18,5), @CANDECIMALES INTEGER " _
             & " SET @CODEMPLEADO = " & empleado & " " _
             & " SET @FECHAINICIO = CAST(@pFechaInicio AS DATETIME) " _
             & " SET @FECHAFIN = CAST(@pFecha AS DATETIME) " _

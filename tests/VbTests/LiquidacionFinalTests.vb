@@ -110,4 +110,11 @@ Public Class LiquidacionFinalTests
         Assert.Equal(0D, CDec(Ejecutar("SELECT SUM(SALDOCUOTA) FROM PRESTAMOEMPLEADODETALLE WHERE CODPRESTAMO = 13501")))
     End Sub
 
+    <Fact>
+    Public Sub SueldoDelMesDeSalidaTomaLosDiasLaboralesConDecimales()
+        Empleado(13512, "MEDIODIA", #2/1/2013#, 3000000)
+        ' The salary of the exit month as the screen asks for it: 15 days of 3.000.000 / 22,5.
+        Assert.Equal(2000000D, New SentMovimiento.Movimiento().RecuperaImporteSueldo(13512, "15/06/2013", "7,5", "22,5", 0))
+    End Sub
+
 End Class
