@@ -275,7 +275,7 @@ Public Class ImportarMovi
         Bdactual = sentFuncion.ExecuteScalar("SELECT DB_NAME()")
 
         Consulta = " BULK INSERT " & Bdactual.Trim & "..MARCACIONTXT " & _
-                        " FROM '" & Direccionreloj.Trim & archivo & "' " & _
+                        " FROM '" & (Direccionreloj.Trim & archivo).Replace("'", "''") & "' " & _
                         " WITH " & _
                         " ( FIELDTERMINATOR = '\t', ROWTERMINATOR = '\n')"
         Try

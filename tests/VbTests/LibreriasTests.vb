@@ -281,4 +281,14 @@ Public Class ImportarMoviTests
         Assert.Equal(40D, CDec(existencia("CANTIDAD")))
     End Sub
 
+    <Fact>
+    Public Sub MarcacionesDelRelojSeImportanDeUnaCarpetaConApostrofo()
+        Dim carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), "reloj O'Higgins " & Guid.NewGuid.ToString("N")) & IO.Path.DirectorySeparatorChar
+        IO.Directory.CreateDirectory(carpeta)
+        IO.File.WriteAllText(carpeta & "marcas.txt", "18404" & vbTab & "06/03/2018 07:58:00" & vbTab & "0" & vbCrLf)
+        Dim importar As New SentMovimiento.ImportarMovi
+        Assert.Equal(1, importar.importarTxt("marcas.txt", carpeta))
+        Assert.True(importar.Eliminar("18404", "", "0", "06/03/2018", 1, 18))
+    End Sub
+
 End Class
