@@ -485,10 +485,13 @@ Public Class ImportarMovi
         cmd.Transaction = myTrans
         Try
             sql = ""
-            sql = "DELETE FROM HORAIMPORTACIONDIARIO WHERE CODEMPLEADO = (SELECT MAX(CODEMPLEADO) FROM EMPLEADO WHERE NUMEMPLEADO = '" & Codempleado & "') AND CAST(FECHA AS DATE) = '" & Fecha & "'" & vbCrLf & _
-                    "EXEC [dbo].[P_MARCACIONESRELOJ_HORARIO] " & EmpCodigo & ",'" & Fecha & "', " & MoviRetardo & "," & MoviHoraExtra & ", " & MoviAusencia & ",NULL, '" & Codempleado & "','" & Codempleado & "','';"
+            sql = "DELETE FROM HORAIMPORTACIONDIARIO WHERE CODEMPLEADO = (SELECT MAX(CODEMPLEADO) FROM EMPLEADO WHERE NUMEMPLEADO = @pCodEmpleado) AND CAST(FECHA AS DATE) = @pFecha" & vbCrLf & _
+                    "EXEC [dbo].[P_MARCACIONESRELOJ_HORARIO] " & EmpCodigo & ", @pFecha, " & MoviRetardo & "," & MoviHoraExtra & ", " & MoviAusencia & ",NULL, @pCodEmpleado, @pCodEmpleado,'';"
 
             cmd.CommandText = sql
+            cmd.Parameters.Clear()
+            cmd.Parameters.AddWithValue("@pCodEmpleado", If(Codempleado, ""))
+            cmd.Parameters.AddWithValue("@pFecha", If(Fecha, ""))
             dr = cmd.ExecuteReader
 
             Dim marcaciones As New DataTable
