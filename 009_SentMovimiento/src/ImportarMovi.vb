@@ -661,6 +661,7 @@ Public Class ImportarMovi
             myTrans = sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "InsertarHoraIportacionDiario")
             cmd.Connection = sqlc
             cmd.Transaction = myTrans
+            cmd.Parameters.Clear()
             Consulta = "DECLARE @CODIGO AS NUMERIC(18,0)" & vbCrLf & _
                        "SET @CODIGO = (SELECT ISNULL(MAX(CODHORADIARIO), 0) + 1 FROM HORAIMPORTACIONDIARIO)" & vbCrLf
             Dim f As New Funcion.Funcion()
@@ -677,7 +678,8 @@ Public Class ImportarMovi
                                     "HORASLABORALES,CODSUCURSAL,CODEMPRESA,CODUSUARIO,FECGRA, GENERADO, OBSERVACION) VALUES " & vbCrLf & _
                                     "(@CODIGO, " & row.Item("CODEMPLEADO") & ", " & DT.Rows.IndexOf(row) + 1 & ",'" & FechaDesde & "','" & FechaHasta & "'," & vbCrLf
 
-                        Consulta += "'" & row.Item("FECHA") & "', " & row.Item("CODMOVIMIENTO") & "," & row.Item("MINUTOS") & "," & (Val(row.Item("MINUTOS")) / 60).ToString.Replace(",", ".") & "," & Sucursal & "," & EMPCODIGO & "," & vbCrLf & CODUSUARIO & ", GETDATE(), 1, '" & row.Item("OBS") & "')" & vbCrLf
+                        Consulta += "'" & row.Item("FECHA") & "', " & row.Item("CODMOVIMIENTO") & "," & row.Item("MINUTOS") & "," & (Val(row.Item("MINUTOS")) / 60).ToString.Replace(",", ".") & "," & Sucursal & "," & EMPCODIGO & "," & vbCrLf & CODUSUARIO & ", GETDATE(), 1, @pObs" & DT.Rows.IndexOf(row) & ")" & vbCrLf
+                        cmd.Parameters.AddWithValue("@pObs" & DT.Rows.IndexOf(row), Convert.ToString(row.Item("OBS")))
                     End If
                 End If
             Next

@@ -51,4 +51,33 @@ Public Class MarcacionesTests
         Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM MARCACIONTXT WHERE CODIGOEMPLEADO IN (10511, 10512)")))
     End Sub
 
+    <Fact>
+    Public Sub UnaObservacionConApostrofoSeGuardaConLasHorasDelDia()
+        Ingresar()
+        Const DIA2 As String = "05/01/2010"
+        Empleado(10513, "RELOJ", #1/1/2009#, 3000000D)
+        Ejecutar("INSERT INTO HORARIO(CODHORARIO, CODEMPLEADO, CODEMPRESA, FECHADESDE, HORASLABORALES, ENTRADAAM, SALIDAAM, ENTRADAPM, SALIDAPM) " &
+                 "VALUES (@p0, @p0, 1, '01/01/2010', 8, '01/01/1900 07:00', '01/01/1900 11:00', '01/01/1900 12:00', '01/01/1900 16:00')", 10513)
+        Dim carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), "reloj_" & Guid.NewGuid.ToString("N")) & IO.Path.DirectorySeparatorChar
+        IO.Directory.CreateDirectory(carpeta)
+        IO.File.WriteAllText(carpeta & "marcaciones.txt", String.Join(vbLf, {
+            "10513" & vbTab & DIA2 & " 07:30" & vbTab & "0" & vbTab & vbTab & "0" & vbTab & "1" & vbTab & DIA2 & vbTab & vbTab & vbTab & vbTab & vbTab & "1",
+            "10513" & vbTab & DIA2 & " 16:00" & vbTab & "0" & vbTab & vbTab & "0" & vbTab & "1" & vbTab & DIA2 & vbTab & vbTab & vbTab & vbTab & vbTab & "1"}) & vbLf)
+
+        Dim importar As New SentMovimiento.ImportarMovi
+        Assert.Equal(2, importar.importarTxt("marcaciones.txt", carpeta))
+        Dim hallazgos As DataTable = importar.ImportarMarcaciones(IpMaquina, EmpCodigo, UsuCodigo, LLEGADASTARDIAS, HORASEXTRASNORMALES, AUSENCIAS)
+        ' The late arrival goes with the remark that explains it.
+        hallazgos.Columns("OBS").ReadOnly = False
+        For Each r As DataRow In hallazgos.Rows
+            r("OBS") = "AVISÓ POR EL CORTE DE LA AVDA. O'HIGGINS"
+        Next
+        importar.ImportarMarcacionesDiarias(hallazgos, DIA2, DIA2, SucCodigo, EmpCodigo, UsuCodigo)
+        Assert.Equal(LLEGADASTARDIAS & "=30", Horas(10513))
+        Assert.Equal("AVISÓ POR EL CORTE DE LA AVDA. O'HIGGINS", Ejecutar("SELECT OBSERVACION FROM HORAIMPORTACIONDIARIO WHERE CODEMPLEADO = 10513"))
+
+        Assert.True(importar.revertirMovimientosImportados(DIA2, "", EmpCodigo, UsuCodigo, "") > 0)
+        Assert.Equal("", Horas(10513))
+    End Sub
+
 End Class
