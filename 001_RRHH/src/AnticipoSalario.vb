@@ -992,9 +992,6 @@ Partial Public Class AnticipoSalario
         If tecla = 13 Then
             cmdGenerar.Focus()
         End If
-        ' tecla is cleared unconditionally, so every keypress on TxtMoneda3 is marked handled.
-        ' Only the focus move on Enter is acted on here.
-        tecla = Nothing
         If tecla = Nothing Then
             e.Handled = True
         End If

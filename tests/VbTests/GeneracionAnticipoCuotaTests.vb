@@ -47,4 +47,14 @@ Public Class GeneracionAnticipoCuotaTests
         f.Dispose()
     End Sub
 
+    ''' <summary>A digit typed in the percentage box reaches it.</summary>
+    <Fact>
+    Public Sub ElPorcentajeDelAnticipoSeEscribeConElTeclado()
+        Dim f As AnticipoSalario = Abrir(Of AnticipoSalario)("Generación", "Generación de Anticipo de Salarios")
+        Dim tecla As New KeyPressEventArgs("5"c)
+        GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.TxtMoneda3, {tecla})
+        Assert.False(tecla.Handled)
+        f.Dispose()
+    End Sub
+
 End Class
