@@ -284,9 +284,8 @@ Partial Class MovimientosFijos
             confirmacion.lblMensaje.Text = "¿Está seguro de eliminar todos los registros?"
             confirmacion.ShowDialog()
             If confirmacion.DialogResult = DialogResult.Yes Then
-                ' Fecha1.Tag here is the line last picked in the grid, or 0 if the editors were
-                ' cleared. The arguments are the same ones the single-line delete sends.
-                If sentMovimientosFijos.Eliminar(Val(TextBox1.Tag), Val(Fecha1.Tag), Label8.Text, Fecha1.FechaCadena, Fecha2.FechaCadena, TxtMoneda1.TxtMonedaBase, UsuCodigo, EmpCodigo) = True Then
+                ' A code of 0 deletes all of the employee's lines, whichever line was last picked.
+                If sentMovimientosFijos.Eliminar(Val(TextBox1.Tag), 0, Label8.Text, Fecha1.FechaCadena, Fecha2.FechaCadena, TxtMoneda1.TxtMonedaBase, UsuCodigo, EmpCodigo) = True Then
                     Mensaje("Registros Eliminados")
                     CargarMovimientosFijos()
                 Else

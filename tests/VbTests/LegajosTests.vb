@@ -449,4 +449,34 @@ Public Class LegajosTests
         f.Close()
     End Sub
 
+    ''' <summary>Eliminar deletes all of the employee's fixed lines, even with one of them picked in the grid.</summary>
+    <Fact>
+    Public Sub MovimientoFijoEliminarBorraTodasLasLineasAunConUnaElegida()
+        Empleado(9015, "MOVTODOS", #1/2/2024#, 3000000)
+        Dim f As MovimientosFijos = Abrir(Of MovimientosFijos)("Legajos", "Movimientos Fijos por Empleado")
+        f.TextBox1.Text = "9015"
+        f.TextBox1.Tag = 9015
+        For Each importe As String In {"40000", "60000"}
+            f.TextBox3.Text = "2"
+            f.TextBox3.Tag = 2
+            f.Label8.Text = "AUSENCIAS"
+            f.Fecha1.Text = "01/03/2024"
+            f.Fecha2.Text = "31/12/2024"
+            f.TxtMoneda1.Text = importe
+            f.TextBox2.Text = "1"
+            f.TextBox2.Tag = 1
+            Clic(f.Volcar2)
+            Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        Next
+        Dim celda As Drawing.Rectangle = f.dgMovimientosFijos.GetCellBounds(0, 0)
+        GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.dgMovimientosFijos,
+            {New MouseEventArgs(MouseButtons.Left, 1, celda.X + 20, celda.Y + celda.Height \ 2, 0)})
+        Assert.Equal(40000D, CDec(f.TxtMoneda1.Text))
+        Responder(DialogResult.Yes)
+        f.cmdEliminar.PerformClick()
+        Assert.Equal("Registros Eliminados", MDI.lblMensaje.Text)
+        Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM MOVIMIENTOSFIJOS WHERE CODEMPLEADO = 9015")))
+        f.Close()
+    End Sub
+
 End Class
