@@ -1064,7 +1064,7 @@ Public Class LiquidacionFormaPago
         ' Prefills the amount with what is still owed, in the line's currency. For the settlement
         ' currency this is diferencia as is. Otherwise it is diferencia divided by the rate in
         ' TxtMoneda36, rounded to the line currency's decimals. Example: 1,460,000 owed at a rate
-        ' of 7,300 gives 200.
+        ' of 7,300 gives 200. With no rate loaded (0) the amount is left for the user to type.
         If Moneda = NumMoneda Then
 
             TxtMoneda32.Text = Math.Round(diferencia, canDecimalesFormaPago)
@@ -1075,7 +1075,7 @@ Public Class LiquidacionFormaPago
             importeAuxiliar = diferencia * aux
             aux = TxtMoneda36.Text
 
-            TxtMoneda32.Text = Math.Round(importeAuxiliar / aux, canDecimalesFormaPago)
+            If aux <> 0 Then TxtMoneda32.Text = Math.Round(importeAuxiliar / aux, canDecimalesFormaPago)
 
         End If
 
