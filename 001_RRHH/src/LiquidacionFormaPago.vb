@@ -1655,8 +1655,8 @@ Public Class LiquidacionFormaPago
     End Sub
     ''' <summary>
     ''' Runs the close procedure matching tipo with the CodPago just saved and shows the message it
-    ''' returns. Types 3, 4, 6 and 7 reload the rates first because TxtMoneda36 and TxtMoneda34 are
-    ''' passed along.
+    ''' returns. Types 3, 4, 6 and 7 pass codmoneda, TxtMoneda36 and TxtMoneda34 along, which each
+    ''' added line has cleared, so the default currency and its rates are reloaded first.
     ''' </summary>
     Private Sub Cierre()
         Select Case tipo
@@ -1666,13 +1666,13 @@ Public Class LiquidacionFormaPago
                 Call Principal.Mensaje(mensaje, Nothing)
 
             Case 3
-                Call MonedaCotizacionPago()
+                Call MonedaPredeterminadaPago()
 
                 Dim mensaje As String = MireVia.InsertarprocesocierreMensualOtro(desde, Hasta, SUELDO, DIASLABORALES, HORASLABORALES, HORASLABORALES, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, AGUINALDO, VACACIONES, MENSUAL, DESTAJO, JORNAL, 0, IPS, canDecimales, codmoneda, TxtMoneda36.Text, TxtMoneda34.Text, UsuCodigo, EmpCodigo, "", Val(CodPago), tipo, MDI.ProgressBar1)
                 Call Principal.Mensaje(mensaje, Nothing)
 
             Case 4
-                Call MonedaCotizacionPago()
+                Call MonedaPredeterminadaPago()
 
                 ' The complement close is tied to the type 3 close whose FECHADESDE and FECHAHASTA
                 ' equal these exact dates.
@@ -1687,14 +1687,14 @@ Public Class LiquidacionFormaPago
                 Call Principal.Mensaje(mensaje, Nothing)
 
             Case 6
-                Call MonedaCotizacionPago()
+                Call MonedaPredeterminadaPago()
 
                 Dim mensaje As String = MireVia.InsertarprocesocierreExtraordinario(desde, Hasta, SUELDO, DIASLABORALES, HORASLABORALES, HORASLABORALES, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, AGUINALDO, VACACIONES, MENSUAL, DESTAJO, JORNAL, 0, IPS, canDecimales, codmoneda, TxtMoneda36.Text, TxtMoneda34.Text, UsuCodigo, EmpCodigo, "", Val(CodPago), tipo, MDI.ProgressBar1)
                 Call Principal.Mensaje(mensaje, Nothing)
 
 
             Case 7
-                Call MonedaCotizacionPago()
+                Call MonedaPredeterminadaPago()
                 ' For the final settlement, CodPago is re-read by employee only and replaces the
                 ' value Insertar returned.
                 CodPago = Principal.funcion.ExecuteScalar("SELECT isnull(CODPAGO,0)  FROM LIQUIDACIONFORMAPAGO WHERE CODEMPLEADO = " & Val(CodEmpleado) & "")

@@ -117,4 +117,55 @@ Public Class LiquidacionFinalTests
         Assert.Equal(2000000D, New SentMovimiento.Movimiento().RecuperaImporteSueldo(13512, "15/06/2013", "7,5", "22,5", 0))
     End Sub
 
+    <Fact>
+    Public Sub FormaDePagoEnDolaresCierraLaLiquidacionEnLaMonedaPredeterminada()
+        EmpleadoSalido(13585, "LIQDOLAR")
+        Dim f As LiquidacionFinal = Abrir(Of LiquidacionFinal)(Grupo, "Liquidación Final")
+        f.cmdNuevo.PerformClick()
+        f.TextBox1.Text = "13585"
+        PrestamosTests.Dejar(f.TextBox1)
+        f.Fecha5.Text = "20/06/2013"
+        PrestamosTests.Dejar(f.TextBox3)
+        f.TxtMoneda2.Text = "7300"
+        f.TextBox7.Text = "21"
+        PrestamosTests.Dejar(f.TextBox7)
+        f.TxtMoneda3.Text = "5"
+        f.TxtMoneda4.Text = "100000"
+        PrestamosTests.Dejar(f.TxtMoneda4)
+        PrestamosTests.Tecla(f.TxtMoneda5, ChrW(13))
+        Assert.Equal(2000000D, CDec(f.TxtMoneda6.Text))
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        f.Close()
+
+        Dim g As LiquidacionFinal = Abrir(Of LiquidacionFinal)(Grupo, "Liquidación Final")
+        AlAbrirseDialogo(Sub(d)
+                             Dim b As BuscadoresGrilla = d
+                             b.txtBuscar.Text = "LIQDOLAR"
+                             b.cmdAceptar.PerformClick()
+                         End Sub)
+        g.cmdBuscar.PerformClick()
+        Assert.Equal("13585", g.TextBox1.Text)
+        ' The payment: one line of 200 dollars at 10.000, the net of 2.000.000.
+        AlAbrirseDialogo(Sub(d)
+                             Dim p As LiquidacionFormaPago = d
+                             p.Fecha2.Text = "20/06/2013"
+                             p.TextBox5.Text = "EFE"
+                             PrestamosTests.Dejar(p.TextBox5)
+                             p.TextBox24.Text = "2"
+                             PrestamosTests.Dejar(p.TextBox24)
+                             p.TxtMoneda36.Text = "10000"
+                             p.TxtMoneda34.Text = "1"
+                             p.TxtMoneda32.Text = "200"
+                             p.cmdAceptaFormaPago.PerformClick()
+                             p.cmdAceptar.PerformClick()
+                         End Sub)
+        g.cmdforma.PerformClick()
+        Assert.Equal("El Proceso de Generación ha terminado", MDI.lblMensaje.Text)
+        g.Close()
+        ' The close is kept in the company's currency, not in the last payment line's.
+        Assert.True(CInt(Ejecutar("SELECT COUNT(*) FROM PROCESOCIERRE WHERE CODEMPLEADO = 13585 AND TIPOCIERRE = 7")) > 0)
+        Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM PROCESOCIERRE WHERE CODEMPLEADO = 13585 AND TIPOCIERRE = 7 AND CODMONEDA <> 1")))
+    End Sub
+
 End Class
