@@ -589,8 +589,8 @@ Partial Public Class RegistroSueldoJornalesSemestralesNuevo2014Excel
             xlHoja1.Cells(inicio, 28).Font.Name = "Arial"
             xlHoja1.Cells(inicio, 28).Font.Size = 8
 
-            ' The overtime columns read Numero15, Numero31 and Numero16, in that order, and not
-            ' consecutive fields.
+            ' The overtime columns read Numero15, Numero31, Numero16 and Numero32, in that order,
+            ' and not consecutive fields.
             xlHoja1.Cells(inicio, 29) = dsEx.Tables("detalle").DefaultView(fila)("Numero15")
             xlHoja1.Cells(inicio, 29).Font.Name = "Arial"
             xlHoja1.Cells(inicio, 29).Font.Size = 8
@@ -603,6 +603,9 @@ Partial Public Class RegistroSueldoJornalesSemestralesNuevo2014Excel
             xlHoja1.Cells(inicio, 31).Font.Name = "Arial"
             xlHoja1.Cells(inicio, 31).Font.Size = 8
             xlHoja1.Range("AE" & inicio, "AE" & inicio).NumberFormat = "###0"
+            xlHoja1.Cells(inicio, 32) = dsEx.Tables("detalle").DefaultView(fila)("Numero32")
+            xlHoja1.Cells(inicio, 32).Font.Name = "Arial"
+            xlHoja1.Cells(inicio, 32).Font.Size = 8
 
 
             ' Header order is AGUINALDO, BENEFICIOS, BONIFICACIONES, VACACION, but the fields are

@@ -443,4 +443,27 @@ Public Class RegistrosTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub SueldosYJornalesSemestralAlLibroConLasHorasExtrasAlCien()
+        EmpleadoSJ17(17085, "EXTRAS")
+        Cierre(17085, #3/1/2035#, 1, 240, 3000000)
+        Cierre(17085, #3/1/2035#, 5, 4, 80000)
+        Dim f As RegistroSueldoJornalesSemestralesNuevo2014Excel = Abrir(Of RegistroSueldoJornalesSemestralesNuevo2014Excel)("Registros e informes", "Sueldos y Jornales - Semestral - Excel")
+        f.TextBox1.Text = "2035"
+        f.TextBox9.Text = "1703"
+        f.TextBox9.Tag = 17003
+        f.FlatComboBox1.Text = "SJ17"
+        f.TextBox2.Text = "1"
+        f.TextBox3.Text = "17085"
+        f.TextBox4.Text = "17085"
+        Dim ruta As String = NuevoArchivo("extras")
+        GuardarComo(ruta)
+        f.cmdMostrar.PerformClick()
+        Dim h As ISheet = Hoja(ruta)
+        Assert.Equal("S_100", h.GetRow(0).GetCell(31).StringCellValue)
+        Assert.Equal(4.0, Fila(h, 1, "17085").GetCell(30).NumericCellValue)
+        Assert.Equal(80000.0, Fila(h, 1, "17085").GetCell(31).NumericCellValue)
+        f.Close()
+    End Sub
+
 End Class
