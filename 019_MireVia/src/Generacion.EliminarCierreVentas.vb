@@ -48,7 +48,7 @@ Partial Public Class Generacion
                 myTrans.Commit()
                 Return "El Proceso se ha revertido correctamente"
 
-            ElseIf (reversion = 1 And reversion = 2) Then
+            Else
 
                 sql = "DELETE PROCESOCIERRE " +
                 " FROM PROCESOCIERRE P WITH(NOLOCK)" +

@@ -136,4 +136,23 @@ Public Class GeneracionCierreTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub SinTipoMarcadoRevierteTodosLosCierresDelPeriodo()
+        PrepararEmpleados()
+        Dim f As GeneracionProcesoCierre = Cerrar("01/06/2024", "30/06/2024")
+        f.Fecha1.Text = "01/06/2024"
+        f.Fecha2.Text = "30/06/2024"
+        f.TextBox3.Text = "11001"
+        f.TextBox4.Text = "11002"
+        ' Neither Liquidación Mensual nor Liquidación Final marked: every closing type is reverted.
+        f.CheckBox1.Checked = False
+        f.CheckBox2.Checked = False
+        Responder(DialogResult.Yes)
+        f.cmdrevertir.Focus()
+        f.cmdrevertir.PerformClick()
+        Assert.Equal("El Proceso se ha revertido correctamente", MDI.lblMensaje.Text)
+        Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM PROCESOCIERRE WHERE CODEMPLEADO IN (11001, 11002) AND FECHADESDE = '01/06/2024'")))
+        f.Close()
+    End Sub
+
 End Class
