@@ -205,6 +205,7 @@ Partial Public Class Generacion
             MsgBox(ex.ToString)
         Finally
             If dr IsNot Nothing Then dr.Close()
+            ser.Cerrar(sqlc)
         End Try
         Return 0
     End Function
