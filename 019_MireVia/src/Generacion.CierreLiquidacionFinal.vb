@@ -482,6 +482,12 @@ Partial Public Class Generacion
                                 TOTALINGRESOIPS = TOTALINGRESOIPS - dt.Rows(i)("DESCUENTOS")
                             End If
                         End If
+                        ' An employee's movement rows come before his salary row: each takes its own employee's salary.
+                        If dt.Rows(i)("TIPOSALARIO") = mensual Then
+                            SALARIOTEMPORAL = Math.Round(dt.Rows(i)("SALARIONETO"))
+                        Else
+                            SALARIOTEMPORAL = Math.Round(((SALARIODIARIO * HORAS) - dt.Rows(i)("HORASNOCTURNAS")) * dt.Rows(i)("SALARIO"))
+                        End If
                         strsalario = CStr(SALARIOTEMPORAL)
                         strsalario = strsalario.Replace(".", "")
                         strsalario = strsalario.Replace(",", ".")

@@ -106,6 +106,8 @@ Public Class LiquidacionFinalTests
         Assert.Equal(1000000D, CDec(lineas.Rows(0)("IMPORTE")))
         Assert.Equal("20/06/2013", lineas.Rows(0)("FECHAPAGO"))
         Assert.True(CInt(Ejecutar("SELECT COUNT(*) FROM PROCESOCIERRE WHERE CODEMPLEADO = 13501 AND TIPOCIERRE = 7 AND CODPAGO = @p0", pago)) > 0)
+        ' The movement rows of the close come before the salary row, and carry the employee's salary of the exit month.
+        Assert.Equal(1500000D, CDec(Ejecutar("SELECT MIN(SALARIO) FROM PROCESOCIERRE WHERE CODEMPLEADO = 13501 AND TIPOCIERRE = 7")))
         ' The close applied the instalments discounted at the exit: nothing is owed any more.
         Assert.Equal(0D, CDec(Ejecutar("SELECT SUM(SALDOCUOTA) FROM PRESTAMOEMPLEADODETALLE WHERE CODPRESTAMO = 13501")))
     End Sub
