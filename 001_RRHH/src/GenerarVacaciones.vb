@@ -766,7 +766,8 @@ Public Class GenerarVacaciones
         End If
 
         If Not TextBox3.Text.Length = 0 And Not TextBox4.Text.Length = 0 Then
-            If TextBox4.Text < TextBox3.Text Then
+            ' The employee range is filtered on the numeric CODEMPLEADO, so it compares as numbers.
+            If Val(TextBox4.Text) < Val(TextBox3.Text) Then
                 Principal.Mensaje("El Hasta no puede ser menor al desde. Favor Verifique....")
                 Me.TextBox4.Focus()
                 Return False

@@ -299,4 +299,22 @@ Public Class VacacionesTests
         r.Close()
     End Sub
 
+    <Fact>
+    Public Sub GenerarVacacionesAceptaUnRangoDeEmpleadosDeDistintoLargo()
+        Dim inicio As Date = InicioVacaciones(10)
+        EmpleadoConCierres(12010, Today.AddYears(-3).AddDays(-20), New Date(inicio.Year, inicio.Month, 1))
+        CalcularVacaciones(12010, inicio).Close()
+        Dim g As GenerarVacaciones = Abrir(Of GenerarVacaciones)("Vacaciones", "Generación de Vacaciones")
+        g.Fecha1.Text = New Date(inicio.Year, inicio.Month, 1).ToString("dd/MM/yyyy")
+        g.Fecha3.Text = New Date(inicio.Year, inicio.Month, 1).AddMonths(2).AddDays(-1).ToString("dd/MM/yyyy")
+        ' 9999 to 12010 is a valid range, though as text "12010" sorts before "9999".
+        g.TextBox3.Text = "9999"
+        g.TextBox4.Text = "12010"
+        g.cmdGenerar.PerformClick()
+        Assert.Equal("El Proceso de Generación ha terminado", MDI.lblMensaje.Text)
+        Assert.Equal(1200000D, CDec(Principal.funcion.ExecuteScalar("SELECT SUM(D.IMPORTE) FROM MOVISUELDODETALLE D INNER JOIN MOVISUELDO M ON M.CODMOVI = D.CODMOVI " &
+                                                          "WHERE D.CODEMPLEADO = 12010 AND M.CODTIPOMOV = " & VACACIONES)))
+        g.Close()
+    End Sub
+
 End Class
