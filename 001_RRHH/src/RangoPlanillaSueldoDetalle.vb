@@ -825,9 +825,9 @@ Public Class RangoPlanillaSueldoDetalle
             ' radio buttons are mapped here. The year is passed as a separate argument after the
             ' month condition.
             codLiquidacion = funcion.Validar_Tabla("CODLIQUIDACION", "LIQUIDACIONBANCO", "TIPO = " & TIPO & " AND MONTH(FECHADESDE) = " & Month(CDate(Fecha2.Text)) & " AND YEAR(FECHADESDE)", Year(CDate(Fecha2.Text)), EmpCodigo)
-            ' Only TextBox9 chooses the rule. TextBox10 just has to be non-empty for this block to
-            ' run at all. "DB" or "TAR" keeps employees found in that bank liquidation. Any other
-            ' value excludes them.
+            ' TextBox9 chooses the rule: "DB" or "TAR" keeps employees found in that bank
+            ' liquidation, any other value excludes them. The payment type must then also lie
+            ' between TextBox9 and TextBox10.
             If TextBox9.Text = "DB" Or TextBox9.Text = "TAR" Then
                 condicion = condicion & "AND PC.CODEMPLEADO IN (SELECT L.CODEMPLEADO FROM LIQUIDACIONBANCO L WHERE L.CODEMPLEADO = PC.CODEMPLEADO AND L.CODLIQUIDACION = " & codLiquidacion & ") "
                 condiciones2 = "AND TP.NUMTIPOPAGO IN ('DB', 'TAR') "
@@ -835,6 +835,7 @@ Public Class RangoPlanillaSueldoDetalle
                 condicion = condicion & "AND PC.CODEMPLEADO NOT IN (SELECT L.CODEMPLEADO FROM LIQUIDACIONBANCO L WHERE L.CODEMPLEADO = PC.CODEMPLEADO AND L.CODLIQUIDACION = " & codLiquidacion & ") "
                 condiciones2 = "AND TP.NUMTIPOPAGO NOT IN ('DB', 'TAR') "
             End If
+            condiciones2 = condiciones2 & "AND TP.NUMTIPOPAGO >= '" & ComillaSql(TextBox9.Text.Trim) & "' AND TP.NUMTIPOPAGO <= '" & ComillaSql(TextBox10.Text.Trim) & "' "
         End If
     End Sub
     Private Sub DecimalMoneda()

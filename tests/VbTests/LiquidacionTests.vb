@@ -232,4 +232,21 @@ Public Class LiquidacionTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub ElResumenDeControlTraeSoloLasFormasDePagoDelRango()
+        Dim f As Form = Pantalla("Resumen - Liquidación de Salario Control")
+        ' 16001 is paid in cash (EFE), 16002 by cheque (CHE).
+        Ejecutar("UPDATE EMPLEADO SET CODTIPOPAGO = CASE CODEMPLEADO WHEN 16001 THEN 1 ELSE 2 END WHERE CODEMPLEADO IN (16001, 16002)")
+        Try
+            Rango(f, "Resumen - Liquidación de Salario Control", "01/10/2016", "31/10/2016")
+            Campo(f, "TextBox9").Text = "EFE"
+            Campo(f, "TextBox10").Text = "EFE"
+            Dim dt As DataTable = Informe(f, "cmdMostrar")
+            Assert.NotEmpty(De(dt, 16001))
+            Assert.Empty(De(dt, 16002))
+        Finally
+            Ejecutar("UPDATE EMPLEADO SET CODTIPOPAGO = NULL WHERE CODEMPLEADO IN (16001, 16002)")
+        End Try
+    End Sub
+
 End Class
