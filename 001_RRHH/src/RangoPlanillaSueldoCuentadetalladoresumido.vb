@@ -847,8 +847,8 @@ Public Class RangoPlanillaSueldoCuentadetalladoresumido
             ' The month and year come from Fecha2, not Fecha1. Validaciones expects both dates to
             ' fall in the same month.
             codliquidacion = funcion.Validar_Tabla("CODLIQUIDACION", "LIQUIDACIONBANCO", "TIPO = " & Tipo & " AND MONTH(FECHADESDE) = " & Month(CDate(Fecha2.Text)) & " AND YEAR(FECHADESDE)", Year(CDate(Fecha2.Text)), EmpCodigo)
-            ' Only the Desde value decides the branch, and it must be exactly DB or TAR. TextBox10
-            ' is not read here.
+            ' Only the Desde value decides the branch, and it must be exactly DB or TAR. The
+            ' payment type must then also lie between TextBox9 and TextBox10.
             If TextBox9.Text = "DB" Or TextBox9.Text = "TAR" Then
                 ' DB or TAR keeps only employees listed in the bank settlement found above. Any
                 ' other value keeps only employees who are not listed.
@@ -858,6 +858,7 @@ Public Class RangoPlanillaSueldoCuentadetalladoresumido
                 condicion = condicion & "AND PC.CODEMPLEADO NOT IN (SELECT L.CODEMPLEADO FROM LIQUIDACIONBANCO L WHERE L.CODEMPLEADO = PC.CODEMPLEADO AND L.CODLIQUIDACION = " & codliquidacion & ") "
                 condiciones2 = "AND TP.NUMTIPOPAGO NOT IN ('DB', 'TAR') "
             End If
+            condiciones2 = condiciones2 & "AND TP.NUMTIPOPAGO >= '" & TextoSql(TextBox9.Text.Trim) & "' AND TP.NUMTIPOPAGO <= '" & TextoSql(TextBox10.Text.Trim) & "' "
         End If
 
     End Sub
