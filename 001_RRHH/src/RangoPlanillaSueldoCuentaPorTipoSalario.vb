@@ -810,9 +810,10 @@ Public Class RangoPlanillaSueldoCuentaPorTipoSalario
             ' in Fecha2's month. The year goes in as the separate argument after the condition
             ' text.
             Asientos = funcion.Validar_Tabla("CODLIQUIDACION", "LIQUIDACIONBANCO", "TIPO = " & tipoliq & " AND MONTH(FECHADESDE) = " & Month(Fecha2.Text) & " AND YEAR(FECHADESDE)", Year(Fecha2.Text), EmpCodigo)
-            ' Only the "from" payment code decides the branch. The boxes force upper case, so
+            ' The "from" payment code decides the bank rule. The boxes force upper case, so
             ' typing "db" also matches. Only the exact texts DB and TAR count; any other code,
-            ' including one with spaces, selects the NOT IN branch.
+            ' including one with spaces, selects the NOT IN branch. The payment type must then
+            ' also lie between TextBox9 and TextBox10.
             If TextBox9.Text = "DB" Or TextBox9.Text = "TAR" Then
                 condicion = condicion & "AND PC.CODEMPLEADO IN (SELECT L.CODEMPLEADO FROM LIQUIDACIONBANCO L WHERE L.CODEMPLEADO = PC.CODEMPLEADO AND L.CODLIQUIDACION = " & Asientos & ") "
                 condiciones2 = "AND TP.NUMTIPOPAGO IN ('DB', 'TAR') "
@@ -820,6 +821,7 @@ Public Class RangoPlanillaSueldoCuentaPorTipoSalario
                 condicion = condicion & "AND PC.CODEMPLEADO NOT IN (SELECT L.CODEMPLEADO FROM LIQUIDACIONBANCO L WHERE L.CODEMPLEADO = PC.CODEMPLEADO AND L.CODLIQUIDACION = " & Asientos & ") "
                 condiciones2 = "AND TP.NUMTIPOPAGO NOT IN ('DB', 'TAR') "
             End If
+            condiciones2 = condiciones2 & "AND TP.NUMTIPOPAGO >= '" & Comillas(TextBox9.Text.Trim) & "' AND TP.NUMTIPOPAGO <= '" & Comillas(TextBox10.Text.Trim) & "' "
         End If
 
 

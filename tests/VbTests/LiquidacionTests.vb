@@ -267,4 +267,22 @@ Public Class LiquidacionTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ElResumenPorTipoDeSalarioTraeSoloLasFormasDePagoDelRango()
+        Dim titulo As String = "Resumen - Liquidación de Salario - Cuenta Contable - Por Tipo de Salario"
+        Dim f As Form = Pantalla(titulo)
+        ' 16001 is paid in cash (EFE), 16002 by cheque (CHE).
+        Ejecutar("UPDATE EMPLEADO SET CODTIPOPAGO = CASE CODEMPLEADO WHEN 16001 THEN 1 ELSE 2 END WHERE CODEMPLEADO IN (16001, 16002)")
+        Try
+            Rango(f, titulo, "01/10/2016", "31/10/2016")
+            Campo(f, "TextBox9").Text = "EFE"
+            Campo(f, "TextBox10").Text = "EFE"
+            Dim sueldo As DataRow = Informe(f, "cmdMostrar").Select("DESTIPOMOV = 'SUELDO'").Single()
+            Assert.Equal(1D, CDec(sueldo("EMPLEADOS")))
+            Assert.Equal(3000000D, CDec(sueldo("IMPORTE")))
+        Finally
+            Ejecutar("UPDATE EMPLEADO SET CODTIPOPAGO = NULL WHERE CODEMPLEADO IN (16001, 16002)")
+        End Try
+    End Sub
+
 End Class
