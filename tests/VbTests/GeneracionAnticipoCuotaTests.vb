@@ -57,4 +57,23 @@ Public Class GeneracionAnticipoCuotaTests
         f.Dispose()
     End Sub
 
+    ''' <summary>A branch range filters the generation and its check for a period already generated.</summary>
+    <Fact>
+    Public Sub AnticipoConRangoDeSucursalSeGenera()
+        PrepararEmpleados()
+        Dim f As AnticipoSalario = Abrir(Of AnticipoSalario)("Generación", "Generación de Anticipo de Salarios")
+        f.Fecha1.Text = "01/03/2021"
+        f.Fecha3.Text = "31/03/2021"
+        f.TextBox10.Text = "1"
+        f.TextBox9.Text = "1"
+        f.TextBox5.Text = "11"
+        f.TextBox6.Text = "11"
+        f.TxtMoneda3.Text = "50"
+        f.cmdGenerar.Focus()
+        f.cmdGenerar.PerformClick()
+        Assert.Equal("El Proceso de Generación ha terminado", MDI.lblMensaje.Text)
+        Assert.Equal(1500000D, Movido(11001, ANTICIPO, #3/1/2021#, #3/31/2021#))
+        f.Dispose()
+    End Sub
+
 End Class
