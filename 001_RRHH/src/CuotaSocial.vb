@@ -264,6 +264,7 @@ Public Class CuotaSocial
                               " inner join TIPOMOVIMIENTOSUELDO t on m.CODTIPOMOV=t.CODTIPOMOV " & vbCrLf & _
                               " inner join MOVISUELDODETALLE md on m.CODMOVI=md.CODMOVI " & _
                               " inner join EMPLEADO e on md.CODEMPLEADO=e.CODEMPLEADO " & vbCrLf & _
+                              " inner join SUCURSAL SS on e.CODSUCURSAL=SS.CODSUCURSAL " & _
                               " inner join DEPARTAMENTOEMPRESA d on e.CODDEPARTAMENTO=d.CODDEPARTAMENTO" & _
                               " inner join DIVISIONEMPRESA DI on e.CODDIVISION=DI.CODDIVISION " & vbCrLf & _
                               " where FECHAMOVI between CAST('" & Me.Fecha1.Text.Replace("'", "''") & "' AS DATETIME) " & _

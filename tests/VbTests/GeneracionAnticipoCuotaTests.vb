@@ -76,4 +76,23 @@ Public Class GeneracionAnticipoCuotaTests
         f.Dispose()
     End Sub
 
+    ''' <summary>A branch range filters the generation and its check for a period already generated.</summary>
+    <Fact>
+    Public Sub CuotaSocialConRangoDeSucursalSeGenera()
+        PrepararEmpleados()
+        Dim f As CuotaSocial = Abrir(Of CuotaSocial)("Generación", "Generación de Cuotas Social")
+        f.Fecha1.Text = "01/04/2021"
+        f.Fecha3.Text = "30/04/2021"
+        f.TextBox10.Text = "1"
+        f.TextBox9.Text = "1"
+        f.TextBox5.Text = "11"
+        f.TextBox6.Text = "11"
+        f.TxtMoneda3.Text = "50.000"
+        f.cmdGenerar.Focus()
+        f.cmdGenerar.PerformClick()
+        Assert.Equal("El Proceso de Generación ha terminado", MDI.lblMensaje.Text)
+        Assert.Equal(50000D, Movido(11001, CUOTA, #4/1/2021#, #4/30/2021#))
+        f.Dispose()
+    End Sub
+
 End Class
