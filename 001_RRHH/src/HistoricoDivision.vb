@@ -245,7 +245,7 @@ Public Class HistoricoDivision
             respuesta = InputBox("Ingrese el tipo de reporte" + vbCrLf + _
                               "1 De todos los Empleados" + vbCrLf + _
                               "2 Sólo de este Empleado")
-            If respuesta = 2 Then
+            If respuesta = "2" Then
                 ' Typing 2 limits the report to the employee in TextBox1.Tag; any other number
                 ' reports all employees.
                 tipo = 1

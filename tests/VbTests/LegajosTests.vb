@@ -479,4 +479,15 @@ Public Class LegajosTests
         f.Close()
     End Sub
 
+    ''' <summary>Cancelling the report-type prompt (right click on Reporte) leaves the report of all employees.</summary>
+    <Fact>
+    Public Sub HistoricoDivisionCancelarElTipoDeReporteNoFalla()
+        Dim f As HistoricoDivision = Abrir(Of HistoricoDivision)("Legajos", "DivisiónEmpleado")
+        AlAbrirseDialogo(Sub(d) d.DialogResult = DialogResult.Cancel)
+        GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.cmdReporte,
+            {New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)})
+        Assert.Equal(0, CInt(GetType(HistoricoDivision).GetField("tipo", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+        f.Close()
+    End Sub
+
 End Class
