@@ -283,8 +283,8 @@ Partial Public Class AnticipoSalario
                          " inner join MOVISUELDODETALLE md on m.CODMOVI=md.CODMOVI " & _
                          " inner join EMPLEADO e on md.CODEMPLEADO=e.CODEMPLEADO " & vbCrLf & _
                          " inner join SUCURSAL SS on e.CODSUCURSAL=SS.CODSUCURSAL " & _
-                         " inner join DEPARTAMENTOEMPRESA d on e.CODDEPARTAMENTO=d.CODDEPARTAMENTO" & _
-                         " inner join DIVISIONEMPRESA DI on e.CODDIVISION=DI.CODDIVISION " & vbCrLf & _
+                         " left outer join DEPARTAMENTOEMPRESA d on e.CODDEPARTAMENTO=d.CODDEPARTAMENTO" & _
+                         " left outer join DIVISIONEMPRESA DI on e.CODDIVISION=DI.CODDIVISION " & vbCrLf & _
                          " where FECHAMOVI between CAST('" & Replace(Me.Fecha1.Text, "'", "''") & "' AS DATETIME) and CAST('" & Replace(Me.Fecha3.Text, "'", "''") & "' AS DATETIME)" & _
                          " and t.NUMTIPOMOV= '" & Replace(TextBox7.Text.Trim, "'", "''") & "'" & vbCrLf & _
                          " " & condicion & " ),0)")

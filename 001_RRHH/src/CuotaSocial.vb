@@ -265,8 +265,8 @@ Public Class CuotaSocial
                               " inner join MOVISUELDODETALLE md on m.CODMOVI=md.CODMOVI " & _
                               " inner join EMPLEADO e on md.CODEMPLEADO=e.CODEMPLEADO " & vbCrLf & _
                               " inner join SUCURSAL SS on e.CODSUCURSAL=SS.CODSUCURSAL " & _
-                              " inner join DEPARTAMENTOEMPRESA d on e.CODDEPARTAMENTO=d.CODDEPARTAMENTO" & _
-                              " inner join DIVISIONEMPRESA DI on e.CODDIVISION=DI.CODDIVISION " & vbCrLf & _
+                              " left outer join DEPARTAMENTOEMPRESA d on e.CODDEPARTAMENTO=d.CODDEPARTAMENTO" & _
+                              " left outer join DIVISIONEMPRESA DI on e.CODDIVISION=DI.CODDIVISION " & vbCrLf & _
                               " where FECHAMOVI between CAST('" & Me.Fecha1.Text.Replace("'", "''") & "' AS DATETIME) " & _
                               "and CAST('" & Me.Fecha3.Text.Replace("'", "''") & "' AS DATETIME) and t.NUMTIPOMOV= '" & Me.TextBox7.Text.Trim.Replace("'", "''") & "' " & vbCrLf & _
                               " " & condicion & " ")

@@ -95,4 +95,29 @@ Public Class GeneracionAnticipoCuotaTests
         f.Dispose()
     End Sub
 
+    ''' <summary>A period already generated is refused again for an employee with no department or division.</summary>
+    <Fact>
+    Public Sub SinDepartamentoNiDivisionElPeriodoNoSeGeneraDosVeces()
+        Ingresar()
+        Empleado(11090, "SINDIVISION", New Date(2020, 1, 1), 3000000D)
+        For Each pantalla As String In {"Generación de Anticipo de Salarios", "Generación de Cuotas Social"}
+            For vez As Integer = 1 To 2
+                Dim f As Form = Abrir(Of Form)("Generación", pantalla)
+                Dim campo As Func(Of String, Control) = Function(n) f.Controls.Find(n, True).First()
+                campo("Fecha1").Text = "01/05/2021"
+                campo("Fecha3").Text = "31/05/2021"
+                For Each n As String In {"TextBox3", "TextBox4"}
+                    campo(n).Text = "11090"
+                    campo(n).Tag = 11090
+                Next
+                campo("TxtMoneda3").Text = "50"
+                CType(campo("cmdGenerar"), Button).PerformClick()
+                Assert.Equal(If(vez = 1, "El Proceso de Generación ha terminado", "Ya existe un movimiento generado en el periodo. 05/2021"), MDI.lblMensaje.Text)
+                f.Dispose()
+            Next
+        Next
+        Assert.Equal(1500000D, Movido(11090, ANTICIPO, #5/1/2021#, #5/31/2021#))
+        Assert.Equal(50D, Movido(11090, CUOTA, #5/1/2021#, #5/31/2021#))
+    End Sub
+
 End Class
