@@ -372,7 +372,7 @@ Partial Public Class Funcion
                 If vuelta = 4 And Val(vm) = 1 Then
                     Cadena = Cadena + "MIL "
                 Else
-                    If vuelta = 3 And Val(vm) = 1 Then
+                    If vuelta = 3 And Val(vm) = 1 And Val(miles_millones) = 0 Then
                         Cadena = Cadena + "MILLON "
                     Else
                         Cadena = Cadena + MI(vuelta)

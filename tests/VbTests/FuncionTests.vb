@@ -44,4 +44,9 @@ Public Class FuncionTests
         Assert.False(f.IsValidEmail(""))
     End Sub
 
+    <Fact>
+    Public Sub NumeroaLetrasDiceMillonesTrasLosMilesDeMillones()
+        Assert.Equal("UN MIL UN MILLONES QUINIENTOS MIL ", Funcion.Funcion.NumeroaLetras(1001500000D))
+    End Sub
+
 End Class
