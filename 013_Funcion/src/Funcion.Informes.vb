@@ -442,6 +442,7 @@ Partial Public Class Funcion
             If sql.Equals("") = False Then
                 If MsgBox("¿Desea ejecutar este SCRIPT?" & vbNewLine & sql, MsgBoxStyle.Question Or MsgBoxStyle.YesNo, "Función") = MsgBoxResult.Yes Then
                     ser.Abrir(cnn)
+                    cmd = New SqlCommand
                     cmd.Connection = cnn
                     cmd.CommandText = sql
                     cmd.ExecuteNonQuery()

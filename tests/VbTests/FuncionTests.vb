@@ -49,4 +49,16 @@ Public Class FuncionTests
         Assert.Equal("UN MIL UN MILLONES QUINIENTOS MIL ", Funcion.Funcion.NumeroaLetras(1001500000D))
     End Sub
 
+    <Fact>
+    Public Sub EjecutarScriptCorreElScriptDeSuCarpetaYLoBorra()
+        CargarConfiguracion()
+        Vigilar()
+        Dim archivo As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Funcion.Funcion).Assembly.Location), "SCRIPT.SQL")
+        IO.File.WriteAllText(archivo, "CREATE TABLE SCRIPTPRUEBA (CODIGO NUMERIC(18,0) NULL)")
+        Responder(DialogResult.Yes)
+        Assert.True(New Funcion.Funcion().EjecutarScript())
+        Assert.False(IO.File.Exists(archivo))
+        Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM SCRIPTPRUEBA")))
+    End Sub
+
 End Class
