@@ -1375,11 +1375,12 @@ Public Class LiquidacionFormaPago
             importePago = TxtImporteFormaPago.Text
 
             ' In edit mode importeIngresado already lacks the row's old amount (see
-            ' dgFormaPago_MouseUp), so adding the new amount brings the total back up to date.
+            ' dgFormaPago_MouseUp), so adding the new amount brings the total back up to date, and
+            ' ImporteControl takes that total rather than keeping the old amount too.
             If Moneda = NumMoneda Then
 
                 importeIngresado = importeIngresado + importePago
-                ImporteControl = ImporteControl + importePago
+                ImporteControl = importeIngresado
 
             Else
                 ' Same conversion as in CargarFormaPago.
@@ -1394,7 +1395,7 @@ Public Class LiquidacionFormaPago
                 End If
                 importeIngresado = importeIngresado + Math.Round(importeAuxiliar / aux, canDecimalesRedondeoFormaPago)
 
-                ImporteControl = ImporteControl + Math.Round(importeAuxiliar / aux, canDecimalesRedondeoFormaPago)
+                ImporteControl = importeIngresado
             End If
 
             TxtImporteIngresado.TextoSQL(importeIngresado)

@@ -170,4 +170,67 @@ Public Class LiquidacionFinalTests
         Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM PROCESOCIERRE WHERE CODEMPLEADO = 13585 AND TIPOCIERRE = 7 AND CODMONEDA <> 1")))
     End Sub
 
+    ''' <summary>
+    ''' The settlement of an employee who leaves (net 1.500.000, the salary of the exit month), saved,
+    ''' with its payment in cash already stored, found again; accion runs on the payment form opened
+    ''' to change that payment, which is then closed unsaved.
+    ''' </summary>
+    Private Shared Sub CambiarFormaDePago(ByVal codigo As Long, ByVal nombre As String, ByVal accion As Action(Of LiquidacionFormaPago))
+        EmpleadoSalido(codigo, nombre)
+        Dim f As LiquidacionFinal = Abrir(Of LiquidacionFinal)(Grupo, "Liquidación Final")
+        f.cmdNuevo.PerformClick()
+        f.TextBox1.Text = CStr(codigo)
+        PrestamosTests.Dejar(f.TextBox1)
+        f.Fecha5.Text = "20/06/2013"
+        PrestamosTests.Dejar(f.TextBox3)
+        f.TxtMoneda2.Text = "7300"
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        f.Close()
+        Ejecutar("INSERT INTO LIQUIDACIONFORMAPAGO(CODPAGO, CODEMPLEADO, CODEMPRESA, TIPOLIQUIDACION, FECHADESDE, FECHAHASTA, FECHAPAGO) " &
+                 "VALUES (@p0, @p0, 1, 7, '01/06/2013', '30/06/2013', '20/06/2013')", codigo)
+        Ejecutar("INSERT INTO LIQUIDACIONFORMAPAGODETALLE(CODPAGO, LIN, CODTIPOPAGO, CODMONEDA, COTIZACION1, COTIZACION2, IMPORTE, CODBANCO, CODDEBITO, FECHAPAGO, CODEMPRESA) " &
+                 "VALUES (@p0, 1, 1, 1, 1, 1, 1500000, 0, 0, '20/06/2013', 1)", codigo)
+
+        Dim g As LiquidacionFinal = Abrir(Of LiquidacionFinal)(Grupo, "Liquidación Final")
+        AlAbrirseDialogo(Sub(d)
+                             Dim b As BuscadoresGrilla = d
+                             b.txtBuscar.Text = nombre
+                             b.cmdAceptar.PerformClick()
+                         End Sub)
+        g.cmdBuscar.PerformClick()
+        Assert.Equal(CStr(codigo), g.TextBox1.Text)
+        AlAbrirseDialogo(Sub(d)
+                             Dim p As LiquidacionFormaPago = d
+                             accion(p)
+                             p.DialogResult = DialogResult.Cancel
+                         End Sub)
+        g.cmdforma.PerformClick()
+        g.Close()
+    End Sub
+
+    ''' <summary>A click on the payment form's first line, as the user picks it.</summary>
+    Private Shared Sub ElegirPrimeraLinea(ByVal p As LiquidacionFormaPago)
+        Dim celda As System.Drawing.Rectangle = p.dgFormaPago.GetCellBounds(0, 0)
+        GetType(Control).GetMethod("OnMouseUp", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance).Invoke(p.dgFormaPago,
+            {New MouseEventArgs(MouseButtons.Left, 1, celda.X + 2, celda.Y + 2, 0)})
+    End Sub
+
+    <Fact>
+    Public Sub LineaDePagoAceptadaDeNuevoNoSeCuentaDosVeces()
+        Dim elegida As String = "", aceptada As String = ""
+        ' The stored line is picked and accepted as it is, then picked and accepted again.
+        CambiarFormaDePago(13586, "LIQPAGOSI", Sub(p)
+                                                   ElegirPrimeraLinea(p)
+                                                   p.cmdAceptaFormaPago.PerformClick()
+                                                   ElegirPrimeraLinea(p)
+                                                   elegida = p.Label74.Text
+                                                   p.cmdAceptaFormaPago.PerformClick()
+                                                   aceptada = p.Label74.Text
+                                               End Sub)
+        ' While the only line is picked nothing else is paid; accepted, it pays the net once.
+        Assert.Equal(0D, CDec(elegida))
+        Assert.Equal(1500000D, CDec(aceptada))
+    End Sub
+
 End Class
