@@ -639,9 +639,12 @@ Public Class LiquidacionFormaPago
                 TxtTotalFormaPago.TextoSQL(TxtTotalFormaPago.Text)
                 Call CalcularVuelto()
             Else
-                ' Answering No keeps the row. modificarFormaPago is still cleared below, so the
-                ' next Agregar appends instead of overwriting.
+                ' Answering No keeps the row, and its amount goes back into the totals that the
+                ' pick took it off. modificarFormaPago is still cleared below, so the next Agregar
+                ' appends instead of overwriting.
                 dgFormaPago.UnSelect(lineaPago)
+                importeIngresado = ImporteControl
+                Call CalcularVuelto()
             End If
 
             modificarFormaPago = False

@@ -233,4 +233,17 @@ Public Class LiquidacionFinalTests
         Assert.Equal(1500000D, CDec(aceptada))
     End Sub
 
+    <Fact>
+    Public Sub LineaDePagoQueNoSeEliminaSigueEnElTotal()
+        Dim total As String = ""
+        ' The stored line is picked, Eliminar pressed and the question answered No.
+        CambiarFormaDePago(13587, "LIQPAGONO", Sub(p)
+                                                   ElegirPrimeraLinea(p)
+                                                   Responder(DialogResult.No)
+                                                   p.cmdEliminaFormaPago.PerformClick()
+                                                   total = p.Label74.Text
+                                               End Sub)
+        Assert.Equal(1500000D, CDec(total))
+    End Sub
+
 End Class
