@@ -496,10 +496,13 @@ Partial Public Class LiquidacionFinal
         ' Setting CargarDatos makes the next VerificarDatos call reload the code list.
         CargarDatos = True
 
-        ' After an update the loaded record stays on screen. After an insert the form is cleared,
-        ' the code list reloads and the view moves to its last row.
+        ' After an update the loaded record stays on screen, its saved lines read again (the
+        ' save writes their movements anew, under new numbers) and no removal left pending. After
+        ' an insert the form is cleared, the code list reloads and the view moves to its last row.
         If cmdGrabar.Text = "&Grabar Mod." Then
             cmdGrabar.Text = "&Grabar"
+            dtEliminar.Rows.Clear()
+            AsignarDataBindsBuscar()
         Else
             Call Limpiar()
             ' actualizaDetalle is False only while the list reloads. It is set back before the

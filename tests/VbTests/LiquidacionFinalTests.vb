@@ -246,4 +246,48 @@ Public Class LiquidacionFinalTests
         Assert.Equal(1500000D, CDec(total))
     End Sub
 
+    <Fact>
+    Public Sub LineaQuitadaTrasGuardarUnaModificacionQuitaSuMovimiento()
+        EmpleadoSalido(13588, "LIQDOSVECES")
+        Dim f As LiquidacionFinal = Abrir(Of LiquidacionFinal)(Grupo, "Liquidación Final")
+        f.cmdNuevo.PerformClick()
+        f.TextBox1.Text = "13588"
+        PrestamosTests.Dejar(f.TextBox1)
+        f.Fecha5.Text = "20/06/2013"
+        PrestamosTests.Dejar(f.TextBox3)
+        f.TxtMoneda2.Text = "7300"
+        f.TextBox7.Text = "21"
+        PrestamosTests.Dejar(f.TextBox7)
+        f.TxtMoneda3.Text = "5"
+        f.TxtMoneda4.Text = "100000"
+        PrestamosTests.Dejar(f.TxtMoneda4)
+        PrestamosTests.Tecla(f.TxtMoneda5, ChrW(13))
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        ' Another employee's payroll movement is written meanwhile, under the next number.
+        Ejecutar("INSERT INTO MOVISUELDO(CODMOVI, NUMMOVI, CODTIPOMOV, FECHAMOVI, CODMONEDA, COTIZACION1, COTIZACION2, TIPO, CODEMPRESA, CODSUCURSAL, CODUSUARIO, FECGRA) " &
+                 "SELECT MAX(CODMOVI) + 1, MAX(CODMOVI) + 1, 21, '10/06/2013', 1, 1, 1, 1, 1, 1, 1, GETDATE() FROM MOVISUELDO")
+        Ejecutar("INSERT INTO MOVISUELDODETALLE(CODMOVIDETALLE, CODMOVI, CODEMPLEADO, IMPORTE, HORAS, DIAS, GENERADO, CODIVA, CODEMPRESA, FECGRA) " &
+                 "SELECT 1, MAX(CODMOVI), 13589, 1000, 0, 0, 0, 1, 1, GETDATE() FROM MOVISUELDO")
+        ' The settlement is changed and saved as it is, then changed again: the vacations line removed.
+        f.cmdModificar.PerformClick()
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro Modificado", MDI.lblMensaje.Text)
+        f.cmdModificar.PerformClick()
+        f.dgDetalle.CurrentRowIndex = 1
+        f.dgDetalle.Select(1)
+        Dim celda As System.Drawing.Rectangle = f.dgDetalle.GetCellBounds(1, 1)
+        GetType(Control).GetMethod("OnMouseUp", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance).Invoke(f.dgDetalle,
+            {New MouseEventArgs(MouseButtons.Left, 1, celda.X + 2, celda.Y + 2, 0)})
+        Assert.Equal("21", f.TextBox7.Text)
+        Responder(DialogResult.Yes)
+        LegajosTests.Clic(f.Borrar2)
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro Modificado", MDI.lblMensaje.Text)
+        f.Close()
+        ' The employee is no longer paid the vacations through payroll.
+        Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM MOVISUELDO M INNER JOIN MOVISUELDODETALLE MD ON M.CODMOVI = MD.CODMOVI " &
+                                      "WHERE MD.CODEMPLEADO = 13588 AND M.CODTIPOMOV = 21")))
+    End Sub
+
 End Class
