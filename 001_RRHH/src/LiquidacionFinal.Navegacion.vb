@@ -145,10 +145,10 @@ Partial Public Class LiquidacionFinal
         CargarDetalle()
         ' Removes the bindings after the row is shown, so the controls keep the loaded values but
         ' no longer follow or write back to dtDescripcion. The TextoSQL calls below then only
-        ' reformat the plain text.
+        ' reformat the plain text; the rates come as the query's text ("7300.0000"), which Val reads.
         LimpiarDatabinds()
-        TxtMoneda1.TextoSQL(TxtMoneda1.Text)
-        TxtMoneda2.TextoSQL(TxtMoneda2.Text)
+        TxtMoneda1.TextoSQL(Val(TxtMoneda1.Text))
+        TxtMoneda2.TextoSQL(Val(TxtMoneda2.Text))
         TxtMoneda8.TextoSQL(TxtMoneda8.Text)
         TxtMoneda9.TextoSQL(TxtMoneda9.Text)
         TxtMoneda10.TextoSQL(TxtMoneda10.Text)
@@ -190,8 +190,8 @@ Partial Public Class LiquidacionFinal
         CargarOtro(TxtMoneda8.Text)
         CargarDetalle()
         LimpiarDatabinds()
-        TxtMoneda1.TextoSQL(TxtMoneda1.Text)
-        TxtMoneda2.TextoSQL(TxtMoneda2.Text)
+        TxtMoneda1.TextoSQL(Val(TxtMoneda1.Text))
+        TxtMoneda2.TextoSQL(Val(TxtMoneda2.Text))
         TxtMoneda8.TextoSQL(TxtMoneda8.Text)
         TxtMoneda9.TextoSQL(TxtMoneda9.Text)
         TxtMoneda10.TextoSQL(TxtMoneda10.Text)

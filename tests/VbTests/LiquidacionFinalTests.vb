@@ -290,4 +290,33 @@ Public Class LiquidacionFinalTests
                                       "WHERE MD.CODEMPLEADO = 13588 AND M.CODTIPOMOV = 21")))
     End Sub
 
+    <Fact>
+    Public Sub LiquidacionBuscadaYModificadaGuardaSusCotizaciones()
+        EmpleadoSalido(13590, "LIQCOTIZ")
+        Dim f As LiquidacionFinal = Abrir(Of LiquidacionFinal)(Grupo, "Liquidación Final")
+        f.cmdNuevo.PerformClick()
+        f.TextBox1.Text = "13590"
+        PrestamosTests.Dejar(f.TextBox1)
+        f.Fecha5.Text = "20/06/2013"
+        PrestamosTests.Dejar(f.TextBox3)
+        f.TxtMoneda2.Text = "7300"
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        f.Close()
+
+        Dim g As LiquidacionFinal = Abrir(Of LiquidacionFinal)(Grupo, "Liquidación Final")
+        AlAbrirseDialogo(Sub(d)
+                             Dim b As BuscadoresGrilla = d
+                             b.txtBuscar.Text = "LIQCOTIZ"
+                             b.cmdAceptar.PerformClick()
+                         End Sub)
+        g.cmdBuscar.PerformClick()
+        Assert.Equal(7300D, CDec(g.TxtMoneda2.Text))
+        g.cmdModificar.PerformClick()
+        g.cmdGrabar.PerformClick()
+        Assert.Equal("Registro Modificado", MDI.lblMensaje.Text)
+        g.Close()
+        Assert.Equal(7300D, CDec(Ejecutar("SELECT COTIZACION2 FROM LIQUIDACIONSUELDO WHERE CODEMPLEADO = 13590")))
+    End Sub
+
 End Class
