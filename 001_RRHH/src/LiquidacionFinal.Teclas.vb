@@ -426,8 +426,11 @@ Partial Public Class LiquidacionFinal
 
     Private Sub TextBox1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.Validated
 
-        ' The detail lines are emptied on every validation, so lines from a previously chosen
-        ' employee never carry over.
+        ' While a record is edited the employee box is read-only: the employee cannot change, and
+        ' the lines being edited are kept.
+        If cmdGrabar.Text = "&Grabar Mod." Then Exit Sub
+        ' The detail lines are emptied on every other validation, so lines from a previously
+        ' chosen employee never carry over.
         dtDetalle.Rows.Clear()
         ' The filter admits only employees whose FECHASALIDA is set. On a match, TextBox1.Tag
         ' receives the employee key and Label2 receives the name.

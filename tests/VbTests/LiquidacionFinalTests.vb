@@ -319,4 +319,26 @@ Public Class LiquidacionFinalTests
         Assert.Equal(7300D, CDec(Ejecutar("SELECT COTIZACION2 FROM LIQUIDACIONSUELDO WHERE CODEMPLEADO = 13590")))
     End Sub
 
+    <Fact>
+    Public Sub LiquidacionEnModificacionConservaSusLineasAlDejarElEmpleado()
+        EmpleadoSalido(13591, "LIQTABULA")
+        Dim f As LiquidacionFinal = Abrir(Of LiquidacionFinal)(Grupo, "Liquidación Final")
+        f.cmdNuevo.PerformClick()
+        f.TextBox1.Text = "13591"
+        PrestamosTests.Dejar(f.TextBox1)
+        f.Fecha5.Text = "20/06/2013"
+        PrestamosTests.Dejar(f.TextBox3)
+        f.TxtMoneda2.Text = "7300"
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        ' The settlement is changed: the (read-only) employee box is passed through, then it is saved.
+        f.cmdModificar.PerformClick()
+        PrestamosTests.Dejar(f.TextBox1)
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro Modificado", MDI.lblMensaje.Text)
+        f.Close()
+        Dim codigo As Long = CLng(Ejecutar("SELECT MAX(CODLIQUIDACION) FROM LIQUIDACIONSUELDO WHERE CODEMPLEADO = 13591"))
+        Assert.Equal({"1 1500000"}, New SentLiquidacionFinal.LiquidacionFinal().DsRecorrerDetalle(codigo).Rows.Cast(Of DataRow).Select(Function(r) r("CODTIPOMOV") & " " & CDec(r("IMPORTE")).ToString("0")).ToArray())
+    End Sub
+
 End Class
