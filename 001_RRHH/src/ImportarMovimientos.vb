@@ -208,9 +208,8 @@ Public Class ImportarMovimientos
 
             xlApp.Workbooks.Open(TextBox2.Text)
             xlWorkBook = xlApp.Workbooks(1)
-            ' Rows are always read from the first worksheet; the sheet named like the movement
-            ' only decides whether loading goes ahead.
-            Dim xlWorkSheet As Excel.Worksheet = xlWorkBook.Worksheets(1)
+            ' Rows are read from the sheet named like the movement, the one Verificarhojas found.
+            Dim xlWorkSheet As Excel.Worksheet = xlWorkBook.Worksheets(Label2.Text.Trim)
 
             Dim xlRange As Excel.Range
 

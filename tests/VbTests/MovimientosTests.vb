@@ -208,4 +208,36 @@ Public Class MovimientosTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub ImportarLeeLaHojaDelMovimientoAunqueNoSeaLaPrimera()
+        Empleado(10013, "IRMA", #1/1/2020#, 3000000D)
+        Empleado(10014, "JUAN", #1/1/2020#, 2500000D)
+        ' The first sheet belongs to another movement; the movement's own sheet comes second.
+        Dim ruta As String = IO.Path.Combine(IO.Path.GetTempPath(), "importar_" & Guid.NewGuid.ToString("N") & ".xls")
+        Dim wb As New NPOI.HSSF.UserModel.HSSFWorkbook
+        For Each hoja As Object() In {New Object() {"OTRO", 99000, 88000}, New Object() {"SANCIONES", 55000, 65000}}
+            Dim sh As NPOI.SS.UserModel.ISheet = wb.CreateSheet(CStr(hoja(0)))
+            sh.CreateRow(0).CreateCell(0).SetCellValue("CEDULA")
+            For i As Integer = 1 To 2
+                Dim r As NPOI.SS.UserModel.IRow = sh.CreateRow(i)
+                r.CreateCell(0).SetCellValue(CStr(10012 + i))
+                r.CreateCell(1).SetCellValue("EMPLEADO")
+                r.CreateCell(2).SetCellValue(CDbl(hoja(i)))
+            Next
+        Next
+        Using fs As New IO.FileStream(ruta, IO.FileMode.Create)
+            wb.Write(fs)
+        End Using
+        Responder()
+        Dim f As ImportarMovimientos = Abrir(Of ImportarMovimientos)("Movimientos", "Importar Movimientos")
+        f.TextBox3.Text = "18"
+        Validar(f.TextBox3)
+        f.Fecha1.Text = Today.ToString("dd/MM/yyyy")
+        f.TextBox2.Text = ruta
+        f.Btn_refrescar.PerformClick()
+        f.cmdProcesar.PerformClick()
+        Assert.Equal("10013=55000;10014=65000", Importes(Principal.funcion.Maximo("CODMOVI", "MOVISUELDO")))
+        f.Close()
+    End Sub
+
 End Class
