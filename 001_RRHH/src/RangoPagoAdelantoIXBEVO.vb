@@ -375,7 +375,7 @@ Public Class RangoPagoAdelantoIXBEVO
     End Sub
 
     Private Sub TextBox10_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox10.Validated
-        If funcion.Validar_Tabla("CODBANCO", "CUENTABANCARIA", "CODBANCO = " & TextBox1.Tag & " AND NUMCUENTA", TextBox10.Text, EmpCodigo) = 0 Then
+        If funcion.Validar_Tabla("CODBANCO", "CUENTABANCARIA", "CODBANCO = " & Val(TextBox1.Tag) & " AND NUMCUENTA", TextBox10.Text, EmpCodigo) = 0 Then
             Call mensaje("Este Banco no tiene una cuenta Asignada. Verifique.....", Nothing)
             TextBox1.Focus()
         Else

@@ -431,7 +431,7 @@ Public Class RangoPagoSalarioRegional
     Private Sub TextBox10_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox10.Validated
         ' A result of 0 means the typed account does not exist for this bank. Focus goes back to
         ' the bank field.
-        If funcion.Validar_Tabla("CODBANCO", "CUENTABANCARIA", "CODBANCO = " & TextBox1.Tag & " AND NUMCUENTA", TextBox10.Text, EmpCodigo) = 0 Then
+        If funcion.Validar_Tabla("CODBANCO", "CUENTABANCARIA", "CODBANCO = " & Val(TextBox1.Tag) & " AND NUMCUENTA", TextBox10.Text, EmpCodigo) = 0 Then
             mensaje("Este Banco no tiene una cuenta Asignada. Verifique.....")
             TextBox1.Focus()
         Else

@@ -473,4 +473,19 @@ Public Class PagosBancariosTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub UnaCuentaTipeadaAntesDelBancoDiceQueElBancoNoTieneCuenta()
+        Ingresar()
+        Dim f As RangoPagoAdelantoIXBEVO = Abrir(Of RangoPagoAdelantoIXBEVO)(Grupo, "Proceso - Acreditación de Anticipos - IXBEVO")
+        f.TextBox10.Text = "2001400"
+        Validar(f.TextBox10)
+        Assert.Equal("Este Banco no tiene una cuenta Asignada. Verifique.....", MDI.lblMensaje.Text)
+        f.Close()
+        Dim r As RangoPagoSalarioRegional = Abrir(Of RangoPagoSalarioRegional)(Grupo, "Proceso - Pago Salario - Banco Regional")
+        r.TextBox10.Text = "5001500"
+        Validar(r.TextBox10)
+        Assert.Equal("Este Banco no tiene una cuenta Asignada. Verifique.....", MDI.lblMensaje.Text)
+        r.Close()
+    End Sub
+
 End Class
