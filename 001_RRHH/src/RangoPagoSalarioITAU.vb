@@ -214,6 +214,7 @@ Public Class RangoPagoSalarioITAU
         Dim cantidadDias As String
         Dim fecha As DateTime
         fecha = Fecha2.FechaCadena
+        cantidadDias = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = " & fecha.Month & " AND ANUAL", fecha.Year, EmpCodigo)
 
         Ver = New VerInformes
         reporte = New Reportes.infPlanillaBancoItau
@@ -549,6 +550,7 @@ Public Class RangoPagoSalarioITAU
             Dim fecha As DateTime
             fecha = Fecha2.FechaCadena
             Dim cantidadDias As String
+            cantidadDias = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = " & fecha.Month & " AND ANUAL", fecha.Year, EmpCodigo)
             Call ArmarCondicion()
             Dim folderBrowserDialog1 As New System.Windows.Forms.FolderBrowserDialog
             ' Set options
