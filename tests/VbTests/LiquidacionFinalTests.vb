@@ -69,13 +69,7 @@ Public Class LiquidacionFinalTests
         Assert.Equal(500000D, CDec(Ejecutar("SELECT SUM(MD.IMPORTE) FROM MOVISUELDO M INNER JOIN MOVISUELDODETALLE MD ON M.CODMOVI = MD.CODMOVI " &
                                             "WHERE MD.CODEMPLEADO = 13501 AND M.CODTIPOMOV = 21 AND M.FECHAMOVI = '15/06/2013'")))
 
-        Dim g As LiquidacionFinal = Abrir(Of LiquidacionFinal)(Grupo, "Liquidación Final")
-        AlAbrirseDialogo(Sub(d)
-                             Dim b As BuscadoresGrilla = d
-                             b.txtBuscar.Text = "LIQFINAL"
-                             b.cmdAceptar.PerformClick()
-                         End Sub)
-        g.cmdBuscar.PerformClick()
+        Dim g As LiquidacionFinal = Buscada("LIQFINAL")
         Assert.Equal("13501", g.TextBox1.Text)
         Assert.Equal(1000000D, CDec(g.TxtMoneda6.Text))
         Responder(DialogResult.Yes)
@@ -140,13 +134,7 @@ Public Class LiquidacionFinalTests
         Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
         f.Close()
 
-        Dim g As LiquidacionFinal = Abrir(Of LiquidacionFinal)(Grupo, "Liquidación Final")
-        AlAbrirseDialogo(Sub(d)
-                             Dim b As BuscadoresGrilla = d
-                             b.txtBuscar.Text = "LIQDOLAR"
-                             b.cmdAceptar.PerformClick()
-                         End Sub)
-        g.cmdBuscar.PerformClick()
+        Dim g As LiquidacionFinal = Buscada("LIQDOLAR")
         Assert.Equal("13585", g.TextBox1.Text)
         ' The payment: one line of 200 dollars at 10.000, the net of 2.000.000.
         AlAbrirseDialogo(Sub(d)
@@ -170,13 +158,8 @@ Public Class LiquidacionFinalTests
         Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM PROCESOCIERRE WHERE CODEMPLEADO = 13585 AND TIPOCIERRE = 7 AND CODMONEDA <> 1")))
     End Sub
 
-    ''' <summary>
-    ''' The settlement of an employee who leaves (net 1.500.000, the salary of the exit month), saved,
-    ''' with its payment in cash already stored, found again; accion runs on the payment form opened
-    ''' to change that payment, which is then closed unsaved.
-    ''' </summary>
-    Private Shared Sub CambiarFormaDePago(ByVal codigo As Long, ByVal nombre As String, ByVal accion As Action(Of LiquidacionFormaPago))
-        EmpleadoSalido(codigo, nombre)
+    ''' <summary>A new settlement of the employee who left, on 20/06/2013 at a rate of 7.300, saved; its screen stays open.</summary>
+    Private Shared Function Guardada(ByVal codigo As Long) As LiquidacionFinal
         Dim f As LiquidacionFinal = Abrir(Of LiquidacionFinal)(Grupo, "Liquidación Final")
         f.cmdNuevo.PerformClick()
         f.TextBox1.Text = CStr(codigo)
@@ -186,12 +169,11 @@ Public Class LiquidacionFinalTests
         f.TxtMoneda2.Text = "7300"
         f.cmdGrabar.PerformClick()
         Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
-        f.Close()
-        Ejecutar("INSERT INTO LIQUIDACIONFORMAPAGO(CODPAGO, CODEMPLEADO, CODEMPRESA, TIPOLIQUIDACION, FECHADESDE, FECHAHASTA, FECHAPAGO) " &
-                 "VALUES (@p0, @p0, 1, 7, '01/06/2013', '30/06/2013', '20/06/2013')", codigo)
-        Ejecutar("INSERT INTO LIQUIDACIONFORMAPAGODETALLE(CODPAGO, LIN, CODTIPOPAGO, CODMONEDA, COTIZACION1, COTIZACION2, IMPORTE, CODBANCO, CODDEBITO, FECHAPAGO, CODEMPRESA) " &
-                 "VALUES (@p0, 1, 1, 1, 1, 1, 1500000, 0, 0, '20/06/2013', 1)", codigo)
+        Return f
+    End Function
 
+    ''' <summary>A new Liquidación Final screen showing the settlement found by the employee's name.</summary>
+    Private Shared Function Buscada(ByVal nombre As String) As LiquidacionFinal
         Dim g As LiquidacionFinal = Abrir(Of LiquidacionFinal)(Grupo, "Liquidación Final")
         AlAbrirseDialogo(Sub(d)
                              Dim b As BuscadoresGrilla = d
@@ -199,6 +181,23 @@ Public Class LiquidacionFinalTests
                              b.cmdAceptar.PerformClick()
                          End Sub)
         g.cmdBuscar.PerformClick()
+        Return g
+    End Function
+
+    ''' <summary>
+    ''' The settlement of an employee who leaves (net 1.500.000, the salary of the exit month), saved,
+    ''' with its payment in cash already stored, found again; accion runs on the payment form opened
+    ''' to change that payment, which is then closed unsaved.
+    ''' </summary>
+    Private Shared Sub CambiarFormaDePago(ByVal codigo As Long, ByVal nombre As String, ByVal accion As Action(Of LiquidacionFormaPago))
+        EmpleadoSalido(codigo, nombre)
+        Guardada(codigo).Close()
+        Ejecutar("INSERT INTO LIQUIDACIONFORMAPAGO(CODPAGO, CODEMPLEADO, CODEMPRESA, TIPOLIQUIDACION, FECHADESDE, FECHAHASTA, FECHAPAGO) " &
+                 "VALUES (@p0, @p0, 1, 7, '01/06/2013', '30/06/2013', '20/06/2013')", codigo)
+        Ejecutar("INSERT INTO LIQUIDACIONFORMAPAGODETALLE(CODPAGO, LIN, CODTIPOPAGO, CODMONEDA, COTIZACION1, COTIZACION2, IMPORTE, CODBANCO, CODDEBITO, FECHAPAGO, CODEMPRESA) " &
+                 "VALUES (@p0, 1, 1, 1, 1, 1, 1500000, 0, 0, '20/06/2013', 1)", codigo)
+
+        Dim g As LiquidacionFinal = Buscada(nombre)
         Assert.Equal(CStr(codigo), g.TextBox1.Text)
         AlAbrirseDialogo(Sub(d)
                              Dim p As LiquidacionFormaPago = d
@@ -209,10 +208,10 @@ Public Class LiquidacionFinalTests
         g.Close()
     End Sub
 
-    ''' <summary>A click on the payment form's first line, as the user picks it.</summary>
-    Private Shared Sub ElegirPrimeraLinea(ByVal p As LiquidacionFormaPago)
-        Dim celda As System.Drawing.Rectangle = p.dgFormaPago.GetCellBounds(0, 0)
-        GetType(Control).GetMethod("OnMouseUp", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance).Invoke(p.dgFormaPago,
+    ''' <summary>A click on a grid's cell, as the user picks its line.</summary>
+    Private Shared Sub Elegir(ByVal grilla As DataGrid, ByVal fila As Integer, ByVal columna As Integer)
+        Dim celda As System.Drawing.Rectangle = grilla.GetCellBounds(fila, columna)
+        GetType(Control).GetMethod("OnMouseUp", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance).Invoke(grilla,
             {New MouseEventArgs(MouseButtons.Left, 1, celda.X + 2, celda.Y + 2, 0)})
     End Sub
 
@@ -221,9 +220,9 @@ Public Class LiquidacionFinalTests
         Dim elegida As String = "", aceptada As String = ""
         ' The stored line is picked and accepted as it is, then picked and accepted again.
         CambiarFormaDePago(13586, "LIQPAGOSI", Sub(p)
-                                                   ElegirPrimeraLinea(p)
+                                                   Elegir(p.dgFormaPago, 0, 0)
                                                    p.cmdAceptaFormaPago.PerformClick()
-                                                   ElegirPrimeraLinea(p)
+                                                   Elegir(p.dgFormaPago, 0, 0)
                                                    elegida = p.Label74.Text
                                                    p.cmdAceptaFormaPago.PerformClick()
                                                    aceptada = p.Label74.Text
@@ -238,7 +237,7 @@ Public Class LiquidacionFinalTests
         Dim total As String = ""
         ' The stored line is picked, Eliminar pressed and the question answered No.
         CambiarFormaDePago(13587, "LIQPAGONO", Sub(p)
-                                                   ElegirPrimeraLinea(p)
+                                                   Elegir(p.dgFormaPago, 0, 0)
                                                    Responder(DialogResult.No)
                                                    p.cmdEliminaFormaPago.PerformClick()
                                                    total = p.Label74.Text
@@ -276,9 +275,7 @@ Public Class LiquidacionFinalTests
         f.cmdModificar.PerformClick()
         f.dgDetalle.CurrentRowIndex = 1
         f.dgDetalle.Select(1)
-        Dim celda As System.Drawing.Rectangle = f.dgDetalle.GetCellBounds(1, 1)
-        GetType(Control).GetMethod("OnMouseUp", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance).Invoke(f.dgDetalle,
-            {New MouseEventArgs(MouseButtons.Left, 1, celda.X + 2, celda.Y + 2, 0)})
+        Elegir(f.dgDetalle, 1, 1)
         Assert.Equal("21", f.TextBox7.Text)
         Responder(DialogResult.Yes)
         LegajosTests.Clic(f.Borrar2)
@@ -293,24 +290,8 @@ Public Class LiquidacionFinalTests
     <Fact>
     Public Sub LiquidacionBuscadaYModificadaGuardaSusCotizaciones()
         EmpleadoSalido(13590, "LIQCOTIZ")
-        Dim f As LiquidacionFinal = Abrir(Of LiquidacionFinal)(Grupo, "Liquidación Final")
-        f.cmdNuevo.PerformClick()
-        f.TextBox1.Text = "13590"
-        PrestamosTests.Dejar(f.TextBox1)
-        f.Fecha5.Text = "20/06/2013"
-        PrestamosTests.Dejar(f.TextBox3)
-        f.TxtMoneda2.Text = "7300"
-        f.cmdGrabar.PerformClick()
-        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
-        f.Close()
-
-        Dim g As LiquidacionFinal = Abrir(Of LiquidacionFinal)(Grupo, "Liquidación Final")
-        AlAbrirseDialogo(Sub(d)
-                             Dim b As BuscadoresGrilla = d
-                             b.txtBuscar.Text = "LIQCOTIZ"
-                             b.cmdAceptar.PerformClick()
-                         End Sub)
-        g.cmdBuscar.PerformClick()
+        Guardada(13590).Close()
+        Dim g As LiquidacionFinal = Buscada("LIQCOTIZ")
         Assert.Equal(7300D, CDec(g.TxtMoneda2.Text))
         g.cmdModificar.PerformClick()
         g.cmdGrabar.PerformClick()
@@ -322,15 +303,7 @@ Public Class LiquidacionFinalTests
     <Fact>
     Public Sub LiquidacionEnModificacionConservaSusLineasAlDejarElEmpleado()
         EmpleadoSalido(13591, "LIQTABULA")
-        Dim f As LiquidacionFinal = Abrir(Of LiquidacionFinal)(Grupo, "Liquidación Final")
-        f.cmdNuevo.PerformClick()
-        f.TextBox1.Text = "13591"
-        PrestamosTests.Dejar(f.TextBox1)
-        f.Fecha5.Text = "20/06/2013"
-        PrestamosTests.Dejar(f.TextBox3)
-        f.TxtMoneda2.Text = "7300"
-        f.cmdGrabar.PerformClick()
-        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        Dim f As LiquidacionFinal = Guardada(13591)
         ' The settlement is changed: the (read-only) employee box is passed through, then it is saved.
         f.cmdModificar.PerformClick()
         PrestamosTests.Dejar(f.TextBox1)

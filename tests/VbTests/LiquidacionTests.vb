@@ -232,57 +232,42 @@ Public Class LiquidacionTests
         f.Close()
     End Sub
 
-    <Fact>
-    Public Sub ElResumenDeControlTraeSoloLasFormasDePagoDelRango()
-        Dim f As Form = Pantalla("Resumen - Liquidación de Salario Control")
-        ' 16001 is paid in cash (EFE), 16002 by cheque (CHE).
+    ''' <summary>
+    ''' The report of a summary screen for October 2016, asked for the payment forms EFE to EFE:
+    ''' 16001 is paid in cash (EFE), 16002 by cheque (CHE).
+    ''' </summary>
+    Private Shared Function SoloEfectivo(ByVal titulo As String) As DataTable
+        Dim f As Form = Pantalla(titulo)
         Ejecutar("UPDATE EMPLEADO SET CODTIPOPAGO = CASE CODEMPLEADO WHEN 16001 THEN 1 ELSE 2 END WHERE CODEMPLEADO IN (16001, 16002)")
         Try
-            Rango(f, "Resumen - Liquidación de Salario Control", "01/10/2016", "31/10/2016")
+            Rango(f, titulo, "01/10/2016", "31/10/2016")
             Campo(f, "TextBox9").Text = "EFE"
             Campo(f, "TextBox10").Text = "EFE"
-            Dim dt As DataTable = Informe(f, "cmdMostrar")
-            Assert.NotEmpty(De(dt, 16001))
-            Assert.Empty(De(dt, 16002))
+            Return Informe(f, "cmdMostrar")
         Finally
             Ejecutar("UPDATE EMPLEADO SET CODTIPOPAGO = NULL WHERE CODEMPLEADO IN (16001, 16002)")
         End Try
+    End Function
+
+    <Fact>
+    Public Sub ElResumenDeControlTraeSoloLasFormasDePagoDelRango()
+        Dim dt As DataTable = SoloEfectivo("Resumen - Liquidación de Salario Control")
+        Assert.NotEmpty(De(dt, 16001))
+        Assert.Empty(De(dt, 16002))
     End Sub
 
     <Fact>
     Public Sub ElResumenPorCuentaTraeSoloLasFormasDePagoDelRango()
-        Dim titulo As String = "Resumen - Liquidación de Salario - Cuenta Contable"
-        Dim f As Form = Pantalla(titulo)
-        ' 16001 is paid in cash (EFE), 16002 by cheque (CHE).
-        Ejecutar("UPDATE EMPLEADO SET CODTIPOPAGO = CASE CODEMPLEADO WHEN 16001 THEN 1 ELSE 2 END WHERE CODEMPLEADO IN (16001, 16002)")
-        Try
-            Rango(f, titulo, "01/10/2016", "31/10/2016")
-            Campo(f, "TextBox9").Text = "EFE"
-            Campo(f, "TextBox10").Text = "EFE"
-            Dim sueldo As DataRow = Informe(f, "cmdMostrar").Select("DESTIPOMOV = 'SUELDO'").Single()
-            Assert.Equal(1D, CDec(sueldo("EMPLEADOS")))
-            Assert.Equal(3000000D, CDec(sueldo("IMPORTE")))
-        Finally
-            Ejecutar("UPDATE EMPLEADO SET CODTIPOPAGO = NULL WHERE CODEMPLEADO IN (16001, 16002)")
-        End Try
+        Dim sueldo As DataRow = SoloEfectivo("Resumen - Liquidación de Salario - Cuenta Contable").Select("DESTIPOMOV = 'SUELDO'").Single()
+        Assert.Equal(1D, CDec(sueldo("EMPLEADOS")))
+        Assert.Equal(3000000D, CDec(sueldo("IMPORTE")))
     End Sub
 
     <Fact>
     Public Sub ElResumenPorTipoDeSalarioTraeSoloLasFormasDePagoDelRango()
-        Dim titulo As String = "Resumen - Liquidación de Salario - Cuenta Contable - Por Tipo de Salario"
-        Dim f As Form = Pantalla(titulo)
-        ' 16001 is paid in cash (EFE), 16002 by cheque (CHE).
-        Ejecutar("UPDATE EMPLEADO SET CODTIPOPAGO = CASE CODEMPLEADO WHEN 16001 THEN 1 ELSE 2 END WHERE CODEMPLEADO IN (16001, 16002)")
-        Try
-            Rango(f, titulo, "01/10/2016", "31/10/2016")
-            Campo(f, "TextBox9").Text = "EFE"
-            Campo(f, "TextBox10").Text = "EFE"
-            Dim sueldo As DataRow = Informe(f, "cmdMostrar").Select("DESTIPOMOV = 'SUELDO'").Single()
-            Assert.Equal(1D, CDec(sueldo("EMPLEADOS")))
-            Assert.Equal(3000000D, CDec(sueldo("IMPORTE")))
-        Finally
-            Ejecutar("UPDATE EMPLEADO SET CODTIPOPAGO = NULL WHERE CODEMPLEADO IN (16001, 16002)")
-        End Try
+        Dim sueldo As DataRow = SoloEfectivo("Resumen - Liquidación de Salario - Cuenta Contable - Por Tipo de Salario").Select("DESTIPOMOV = 'SUELDO'").Single()
+        Assert.Equal(1D, CDec(sueldo("EMPLEADOS")))
+        Assert.Equal(3000000D, CDec(sueldo("IMPORTE")))
     End Sub
 
 End Class
