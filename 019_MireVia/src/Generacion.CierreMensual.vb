@@ -434,7 +434,7 @@ Partial Public Class Generacion
         Catch ex As Exception
             MsgBox(ex.ToString())
             Try
-                myTrans.Rollback("ProcesarCierre")
+                If myTrans IsNot Nothing Then myTrans.Rollback("ProcesarCierre")
             Catch ex1 As Exception
                 If Not myTrans.Connection Is Nothing Then
                     Return "Ha ocurrido un error! El proceso de Generación ha sido cancelado."

@@ -155,4 +155,15 @@ Public Class GeneracionCierreTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub UnCierreMensualCuyaLecturaFallaDaElMensajeDeError()
+        PrepararEmpleados()
+        ' A date the server cannot read fails the load, before any transaction is started.
+        Responder(DialogResult.OK)
+        Assert.Equal("Ha ocurrido un error! El proceso de Generación ha sido cancelado.",
+                     CStr(New MireVia.Generacion().InsertarprocesocierreMensual("31/02/2025", "28/02/2025", SUELDO, "30", "8", 8, AUSENCIAS, HORASEXTRASNORMALES,
+                          HORASEXTRASNOCTURNAS, HORASEXTRAS30, AGUINALDO, VACACIONES, MENSUAL, DESTAJO, JORNAL, 0, CByte(IPS), 0, 1, "1", "1",
+                          UsuCodigo, EmpCodigo, "", 0, 3, MDI.ProgressBar1)))
+    End Sub
+
 End Class
