@@ -486,6 +486,7 @@ Partial Public Class Generacion
                             totalhorasextrasyresto = totalminutosresto
                             totalhorasextras = totalhorasextras + totalhorasextrasymultiplo + totalhorasextrasyresto
                         End If
+                        totalminutosexplusy = totalminutosexplusy - totalhorasexplusy
                     Else
                         If totalhorasy >= diacompleto Then
                             totalhorasexplusymultiplo = (totalhorasmultiplos - horasexcedentes) * 60

@@ -80,4 +80,24 @@ Public Class MarcacionesTests
         Assert.Equal("", Horas(10513))
     End Sub
 
+    <Fact>
+    Public Sub LosMinutosNocturnosDeLosDomingosNoQuedanEnLosDelPeriodo()
+        Ingresar()
+        Empleado(10514, "RELOJ", #1/1/2009#, 3000000D)
+        Ejecutar("INSERT INTO HORARIO(CODHORARIO, CODEMPLEADO, CODEMPRESA, FECHADESDE, HORASLABORALES, ENTRADAAM, SALIDAAM, ENTRADAPM, SALIDAPM) " &
+                 "VALUES (@p0, @p0, 1, '01/01/2010', 8, '01/01/1900 07:00', '01/01/1900 11:00', '01/01/1900 12:00', '01/01/1900 16:00')", 10514)
+        ' Sunday 3, Monday 4 and Sunday 10 January 2010 (the last day marked), each from 08:00 to 21:00: an hour of night a day.
+        For Each dia As Date In {#1/3/2010#, #1/4/2010#, #1/10/2010#}
+            For Each hora As Date In {#1/1/1900 8:00:00 AM#, #1/1/1900 9:00:00 PM#}
+                Ejecutar("INSERT INTO MARCACIONES(FECHAMARCACION, HORAMARCACION, CODEMPLEADO, CODEMPRESA) VALUES (@p0, @p1, 10514, 1)", dia, hora)
+            Next
+        Next
+        Dim generacion As New MireVia.Generacion
+        ' The routine reads through the class's connection, which its other routines set up.
+        generacion.validarfechaingresada("01/01/2010", "31/01/2010", EmpCodigo, "")
+        ' Overtime hours,minutes ? Sunday hours,minutes ? night hours,minutes ? salary: only Monday's night hour stays.
+        Dim totales As String() = generacion.PROCESOMARCACIONES(10514, 1, "01/01/2010", "31/01/2010", MENSUAL, DESTAJO, JORNAL, 30, 8, "", 0, 0, 1, EmpCodigo).Split("?"c)
+        Assert.Equal("1,0", totales(2))
+    End Sub
+
 End Class
