@@ -77,6 +77,7 @@ Partial Public Class Generacion
         Dim candias As Integer
         Dim n As Integer
         Try
+            ser.Abrir(sqlc)
             cmd.Connection = sqlc
             cmd.CommandText = sql
             cmd.Parameters.Clear()
@@ -91,6 +92,7 @@ Partial Public Class Generacion
                 ' Cleared in Finally so the shared cmd carries no parameters into its next use,
                 ' even if Fill throws.
                 cmd.Parameters.Clear()
+                ser.Cerrar(sqlc)
             End Try
 
             i = 0

@@ -54,6 +54,7 @@ Partial Public Class Generacion
 
 
         Try
+            ser.Abrir(sqlc)
             cmd.Connection = sqlc
             cmd.CommandText = sql
             cmd.Parameters.Clear()
@@ -426,6 +427,7 @@ Partial Public Class Generacion
             ' cmd is a class field, so its parameters are cleared here whether or not the query
             ' failed.
             If cmd IsNot Nothing Then cmd.Parameters.Clear()
+            ser.Cerrar(sqlc)
         End Try
         ' Reached only after an exception, so the caller gets "0", which has no "?" separator.
         Return 0

@@ -57,6 +57,7 @@ Partial Public Class Generacion
         Dim tiempotrabajado As Integer = 0
 
         Try
+            ser.Abrir(sqlc)
             cmd.Connection = sqlc
             cmd.CommandText = sql
             cmd.Parameters.Clear()
@@ -67,6 +68,7 @@ Partial Public Class Generacion
                 da.Fill(dt)
             Finally
                 cmd.Parameters.Clear()
+                ser.Cerrar(sqlc)
             End Try
             i = 0
             Dim hora20 As Date = "20:00:00"

@@ -429,7 +429,8 @@ Partial Public Class Generacion
         Dim tiempohastax As DateTime = "00:00:00"
 
         Try
-            ' Fill opens the connection if it is closed and closes it again afterwards.
+            ' The connection is opened here and closed again in Finally.
+            ser.Abrir(sqlc)
             cmd.Connection = sqlc
             cmd.CommandText = sql
             da = New SqlDataAdapter(cmd)
@@ -561,7 +562,7 @@ Partial Public Class Generacion
             ' On error the message is shown and "0" is returned, with no separators.
             MsgBox(ex.ToString)
         Finally
-
+            ser.Cerrar(sqlc)
         End Try
 
         Return 0

@@ -80,6 +80,7 @@ Partial Public Class Generacion
         Dim auxcontador As Integer
 
         Try
+            ser.Abrir(sqlc)
             cmd.Connection = sqlc
             cmd.CommandText = sql    ' Asignando a cmd el sql de las Marcaciones Entre Fechas
             cmd.Parameters.Clear()
@@ -676,7 +677,7 @@ Partial Public Class Generacion
         Catch ex As Exception
             MsgBox(ex.ToString)
         Finally
-
+            ser.Cerrar(sqlc)
         End Try
         Return 0
 

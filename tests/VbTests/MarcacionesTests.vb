@@ -100,4 +100,26 @@ Public Class MarcacionesTests
         Assert.Equal("1,0", totales(2))
     End Sub
 
+    <Fact>
+    Public Sub LasHorasExtraDeLasMarcacionesSeCalculanConUnaGeneracionNueva()
+        Ingresar()
+        ' A morning-only schedule (no afternoon shift), a holiday and an ordinary day a month later.
+        Empleado(10515, "EXTRA", #1/1/2016#, 3000000D)
+        Ejecutar("INSERT INTO HORARIO(CODHORARIO, CODEMPLEADO, CODEMPRESA, FECHADESDE, HORASLABORALES, ENTRADAAM, SALIDAAM) " &
+                 "VALUES (@p0, @p0, 1, '01/01/2016', 4, '01/01/1900 08:00', '01/01/1900 12:00')", 10515)
+        Ejecutar("INSERT INTO FERIADOS(CODFERIADO, FECHA, CODEMPRESA, DESFERIADO) VALUES (10515, @p0, 1, 'DIA DEL TRABAJADOR')", #5/1/2017#)
+        For Each marca As Date In {#5/1/2017 7:00:00 AM#, #5/1/2017 12:00:00 PM#, #6/1/2017 7:00:00 AM#, #6/1/2017 1:00:00 PM#}
+            Ejecutar("INSERT INTO MARCACIONES(FECHAMARCACION, HORAMARCACION, CODEMPLEADO, CODEMPRESA, TIPO) VALUES (@p0, @p1, 10515, 1, '')",
+                     marca.Date, #1/1/1900#.Add(marca.TimeOfDay))
+        Next
+        ' 07:00 to 12:00 on the holiday: 5 hours at 100%.
+        Assert.StartsWith("5,0?", New MireVia.Generacion().Totalextra100(10515, 1, "01/01/2016", "01/05/2017", "01/06/2017", 1, 0, 0, 30, 4, 100, 0, 1, 1))
+        ' 07:00 to 13:00 on an ordinary day, against a 4-hour day: 2 hours at 50%.
+        Assert.StartsWith("2,0?", New MireVia.Generacion().Totalextra50(10515, 1, "01/01/2016", "01/06/2017", "01/06/2017", 1, 0, 0, 30, 4, 50, 0, 0, 1, 1))
+        ' The other totals of the marks run on a new Generacion too: a failure would give "0", with no "?".
+        Assert.Contains("?", New MireVia.Generacion().Totalextra30(10515, 1, "01/01/2016", "01/06/2017", "01/06/2017", 1, 0, 0, 30, 4, 30, 0, 1, 0, 1))
+        Assert.Contains("?", New MireVia.Generacion().Totalextra(10515, 1, "01/06/2017", "01/06/2017", 1, 0, 0, 30, 4, 1, 50, 0, 1))
+        Assert.Contains("?", New MireVia.Generacion().TotalAusencia(10515, 1, 1, "01/01/2016", 0, "01/06/2017", "01/06/2017", 1, 0, 0, 30, 4, 100, 0, 1, 1))
+    End Sub
+
 End Class
