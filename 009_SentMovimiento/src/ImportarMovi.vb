@@ -672,7 +672,7 @@ Public Class ImportarMovi
                     If autorizado = "1" Then
                         númeroREGS += 1
                     Else
-                        Consulta += "DELETE FROM HORAIMPORTACIONDIARIO WHERE GENERADO = 1 AND CODEMPLEADO = " & row.Item("CODEMPLEADO") & " And CAST(FECHA As Date) = '" & row("FECHA") & "'" & vbCrLf
+                        Consulta += "DELETE FROM HORAIMPORTACIONDIARIO WHERE GENERADO = 1 AND CODEMPLEADO = " & row.Item("CODEMPLEADO") & " And CAST(FECHA As Date) = '" & row("FECHA") & "' AND CODMOVI = " & row.Item("CODMOVIMIENTO") & vbCrLf
                         número += 1
                         Consulta += "INSERT INTO HORAIMPORTACIONDIARIO(CODHORADIARIO,CODEMPLEADO, NUMMOVIMIENTO, FECHADESDE,FECHAHASTA, FECHA,CODMOVI,CANTIDADMINUTOS,  " & vbCrLf & _
                                     "HORASLABORALES,CODSUCURSAL,CODEMPRESA,CODUSUARIO,FECGRA, GENERADO, OBSERVACION) VALUES " & vbCrLf & _

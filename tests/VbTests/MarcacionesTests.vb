@@ -122,4 +122,28 @@ Public Class MarcacionesTests
         Assert.Contains("?", New MireVia.Generacion().TotalAusencia(10515, 1, 1, "01/01/2016", 0, "01/06/2017", "01/06/2017", 1, 0, 0, 30, 4, 100, 0, 1, 1))
     End Sub
 
+    <Fact>
+    Public Sub UnaLlegadaTardiaYUnaHoraExtraDelMismoDiaQuedanAmbas()
+        Ingresar()
+        Const DIA3 As String = "06/01/2010"
+        Empleado(10516, "RELOJ", #1/1/2009#, 3000000D)
+        Ejecutar("INSERT INTO HORARIO(CODHORARIO, CODEMPLEADO, CODEMPRESA, FECHADESDE, HORASLABORALES, ENTRADAAM, SALIDAAM, ENTRADAPM, SALIDAPM) " &
+                 "VALUES (@p0, @p0, 1, '01/01/2010', 8, '01/01/1900 07:00', '01/01/1900 11:00', '01/01/1900 12:00', '01/01/1900 16:00')", 10516)
+        Dim carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), "reloj_" & Guid.NewGuid.ToString("N")) & IO.Path.DirectorySeparatorChar
+        IO.Directory.CreateDirectory(carpeta)
+        IO.File.WriteAllText(carpeta & "marcaciones.txt", String.Join(vbLf, {
+            "10516" & vbTab & DIA3 & " 07:30" & vbTab & "0" & vbTab & vbTab & "0" & vbTab & "1" & vbTab & DIA3 & vbTab & vbTab & vbTab & vbTab & vbTab & "1",
+            "10516" & vbTab & DIA3 & " 17:00" & vbTab & "0" & vbTab & vbTab & "0" & vbTab & "1" & vbTab & DIA3 & vbTab & vbTab & vbTab & vbTab & vbTab & "1"}) & vbLf)
+
+        Dim importar As New SentMovimiento.ImportarMovi
+        Assert.Equal(2, importar.importarTxt("marcaciones.txt", carpeta))
+        Dim hallazgos As DataTable = importar.ImportarMarcaciones(IpMaquina, EmpCodigo, UsuCodigo, LLEGADASTARDIAS, HORASEXTRASNORMALES, AUSENCIAS)
+        ' Late in the morning and over time in the evening: the day keeps both movements.
+        Assert.Equal(2L, importar.ImportarMarcacionesDiarias(hallazgos, DIA3, DIA3, SucCodigo, EmpCodigo, UsuCodigo)(0))
+        Assert.Equal(HORASEXTRASNORMALES & "=60;" & LLEGADASTARDIAS & "=30", Horas(10516))
+
+        Assert.True(importar.revertirMovimientosImportados(DIA3, "", EmpCodigo, UsuCodigo, "") > 0)
+        Assert.Equal("", Horas(10516))
+    End Sub
+
 End Class
