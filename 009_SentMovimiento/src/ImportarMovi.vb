@@ -826,8 +826,8 @@ Public Class ImportarMovi
                         " " & vbCrLf & _
                         "END "
             cmd.CommandText = Consulta
-            número = cmd.ExecuteNonQuery()
             cmd.CommandTimeout = 999999999
+            número = cmd.ExecuteNonQuery()
             auditoria.InsertarTabla("Hora Importación", "Desde " & FECHA1 & " hasta " & FECHA2, "importacion de HORAS TOTALES horaimportacion", 1, 0, 0, CODUSUARIO, EMPCODIGO, cmd)
 
             myTrans.Commit()
