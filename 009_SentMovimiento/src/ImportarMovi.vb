@@ -520,6 +520,11 @@ Public Class ImportarMovi
             myTrans.Commit()
         Catch ex As Exception
             MsgBox(ex.ToString)
+            Try
+                myTrans.Rollback("InsertarHoraIportacionDiario")
+            Catch excn As Exception
+            End Try
+            ser.Cerrar(sqlc)
             Return False
         End Try
         ser.Cerrar(sqlc)
