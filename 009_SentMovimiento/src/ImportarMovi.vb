@@ -358,6 +358,7 @@ Public Class ImportarMovi
         Catch ex As Exception
             MsgBox(ex.Message)
             myTrans.Rollback("InsertarTxt")
+            filas = 0
         End Try
 
         Return filas

@@ -240,4 +240,34 @@ Public Class MovimientosTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub ImportarUnLibroConUnMontoVacioNoDiceQueImporto()
+        Empleado(10015, "KARINA", #1/1/2020#, 3000000D)
+        Empleado(10016, "LUIS", #1/1/2020#, 2500000D)
+        ' The second employee's amount is left empty, so the movement is not saved.
+        Dim ruta As String = IO.Path.Combine(IO.Path.GetTempPath(), "importar_" & Guid.NewGuid.ToString("N") & ".xls")
+        Dim wb As New NPOI.HSSF.UserModel.HSSFWorkbook
+        Dim sh As NPOI.SS.UserModel.ISheet = wb.CreateSheet("SANCIONES")
+        sh.CreateRow(0).CreateCell(0).SetCellValue("CEDULA")
+        Dim r As NPOI.SS.UserModel.IRow = sh.CreateRow(1)
+        r.CreateCell(0).SetCellValue("10015") : r.CreateCell(1).SetCellValue("KARINA") : r.CreateCell(2).SetCellValue(70000.0)
+        r = sh.CreateRow(2)
+        r.CreateCell(0).SetCellValue("10016") : r.CreateCell(1).SetCellValue("LUIS")
+        Using fs As New IO.FileStream(ruta, IO.FileMode.Create)
+            wb.Write(fs)
+        End Using
+        Responder()
+        Dim f As ImportarMovimientos = Abrir(Of ImportarMovimientos)("Movimientos", "Importar Movimientos")
+        f.TextBox3.Text = "18"
+        Validar(f.TextBox3)
+        f.Fecha1.Text = Today.ToString("dd/MM/yyyy")
+        f.TextBox2.Text = ruta
+        f.Btn_refrescar.PerformClick()
+        Dim antes As Long = Principal.funcion.Maximo("CODMOVI", "MOVISUELDO")
+        f.cmdProcesar.PerformClick()
+        Assert.Equal(antes, Principal.funcion.Maximo("CODMOVI", "MOVISUELDO"))
+        Assert.EndsWith("No se han importado registros", Dialogos.Last())
+        f.Close()
+    End Sub
+
 End Class
