@@ -405,7 +405,13 @@ Public Class ResumenPersonasOcupadasExcel
         ' A new VerInformes is assigned to Ver before every export.
         Ver = New VerInformes
 
-        InformeExcel()
+        ' Only tipo 0 (annual) is exported. Tipo 1 (semestral, by right-clicking Mostrar) shows a
+        ' message and asks for no file.
+        If tipo = 0 Then
+            InformeExcel()
+        Else
+            Mensaje("Opción no disponible", Nothing)
+        End If
 
     End Sub
     Private Sub InformeExcel()

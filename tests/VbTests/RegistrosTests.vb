@@ -466,4 +466,25 @@ Public Class RegistrosTests
         f.Close()
     End Sub
 
+    ''' <summary>The semestral type (right click on Mostrar, answer 2) is not available: no workbook of the whole year is written for it.</summary>
+    <Fact>
+    Public Sub ResumenDePersonasOcupadasSemestralNoDisponible()
+        PersonalP17()
+        Dim f As ResumenPersonasOcupadasExcel = Abrir(Of ResumenPersonasOcupadasExcel)("Registros e informes", "Resumen de Personas Ocupadas Excel")
+        AlAbrirseDialogo(Sub(d)
+                             Controles(d).OfType(Of TextBox).First().Text = "2"
+                             d.DialogResult = DialogResult.OK
+                         End Sub)
+        GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.cmdMostrar,
+            {New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)})
+        f.TextBox1.Text = "2033"
+        f.TextBox2.Text = "1"
+        Dim ruta As String = NuevoArchivo("semestral")
+        GuardarComo(ruta)
+        f.cmdMostrar.PerformClick()
+        Assert.Equal("Opción no disponible", MDI.lblMensaje.Text)
+        Assert.False(IO.File.Exists(ruta))
+        f.Close()
+    End Sub
+
 End Class
