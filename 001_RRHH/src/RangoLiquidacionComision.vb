@@ -758,8 +758,8 @@ Public Class RangoLiquidacionComision
         Dim idemp2 As Integer
 
         ' Sets codmoneda, canDecimales and both quotes before SetDataSource reads them. If there
-        ' is no default currency or no quote, only a message is shown. The report still runs with
-        ' whatever values these fields already held.
+        ' is no default currency or no quote, or a lookup fails, only a message is shown. The
+        ' report still runs with whatever values these fields already held.
         MonedaPredeterminada()
 
         ' These ids are always 0 here; the ranges are passed as condicion instead.
@@ -797,8 +797,8 @@ Public Class RangoLiquidacionComision
 
 
     ''' <summary>
-    ''' Takes the first row Predeterminado returns as the default currency. Any exception is
-    ''' swallowed by the empty Catch, leaving codmoneda and the dependent fields unchanged.
+    ''' Takes the first row Predeterminado returns as the default currency. An exception is shown,
+    ''' leaving codmoneda and the dependent fields unchanged.
     ''' </summary>
     Private Sub MonedaPredeterminada()
         Dim dtMoneda As New DataTable
@@ -812,15 +812,16 @@ Public Class RangoLiquidacionComision
             Else
                 Call Mensaje("No existe una moneda predeterminada", Nothing)
             End If
-        Catch
+        Catch ex As Exception
+            Call Mensaje(ex.Message, Nothing)
         Finally
 
         End Try
     End Sub
 
     ''' <summary>
-    ''' Reads the selling quotes for the end date, Fecha2. Errors are swallowed and the quotes stay
-    ''' as they were.
+    ''' Reads the selling quotes for the end date, Fecha2. An error is shown and the quotes stay as
+    ''' they were.
     ''' </summary>
     Private Sub MonedaCotizacion()
         Dim dtcotizacion As New DataTable
@@ -835,6 +836,7 @@ Public Class RangoLiquidacionComision
                 Call Mensaje("No existe una cotización cargada para la fecha " & Fecha1.Text, Nothing)
             End If
         Catch ex As Exception
+            Call Mensaje(ex.Message, Nothing)
         Finally
             dtcotizacion.Dispose()
         End Try
