@@ -877,7 +877,7 @@ Partial Public Class AnticipoSalario
     ''' <summary>
     ''' Predeterminado is given PRIORIDAD, and the first row returned becomes the currency. Its
     ''' CODMONEDA in TextBox8.Tag drives both the rates and the generation. DecimalMoneda must run
-    ''' before MonedaCotizacion. Any exception is swallowed, which leaves the previous currency in
+    ''' before MonedaCotizacion. An exception is shown, which leaves the previous currency in
     ''' place.
     ''' </summary>
     Private Sub MonedaPredeterminada()
@@ -893,7 +893,8 @@ Partial Public Class AnticipoSalario
             Else
                 Mensaje("No existe una moneda predeterminada")
             End If
-        Catch
+        Catch ex As Exception
+            Mensaje(ex.Message)
         Finally
         End Try
     End Sub
@@ -901,7 +902,7 @@ Partial Public Class AnticipoSalario
     ''' <summary>
     ''' Rates are looked up for the currency in TextBox8.Tag on Fecha1's date, and only
     ''' COTIZACION1VENTA and COTIZACION2VENTA are kept. With no row, a message is shown and the
-    ''' previous rates stay. Exceptions are swallowed.
+    ''' previous rates stay. Exceptions are shown.
     ''' </summary>
     Private Sub MonedaCotizacion()
         Dim ad As New DataTable
@@ -915,6 +916,7 @@ Partial Public Class AnticipoSalario
                 Mensaje("No existe una cotización cargada para la fecha " & Fecha1.Text & "")
             End If
         Catch ex As Exception
+            Mensaje(ex.Message)
         Finally
             ad.Dispose()
         End Try

@@ -565,7 +565,7 @@ Public Class CorreccionRewin
     End Sub
     ''' <summary>
     ''' Takes the first row returned as the default currency, then sets the decimals and the
-    ''' exchange rates. Any error is swallowed.
+    ''' exchange rates. Any error is shown.
     ''' </summary>
     Private Sub MonedaPredeterminada()
         Try
@@ -578,7 +578,8 @@ Public Class CorreccionRewin
             Else
                 Principal.mensaje("No existe una moneda predeterminada")
             End If
-        Catch
+        Catch ex As Exception
+            Principal.mensaje(ex.Message)
         Finally
 
         End Try
@@ -599,6 +600,7 @@ Public Class CorreccionRewin
 
 
         Catch ex As Exception
+            Principal.mensaje(ex.Message)
         Finally
             dtCotizacion.Dispose()
         End Try

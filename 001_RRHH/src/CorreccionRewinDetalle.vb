@@ -393,7 +393,7 @@ Partial Public Class CorreccionRewinDetalle
     Private Sub MonedaPredeterminada()
         Try
             Dim fResul As New DataTable
-            ' The first row is taken as the default currency. Any exception is swallowed, which
+            ' The first row is taken as the default currency. An exception is shown, which
             ' leaves codmoneda and the quotes as they were.
             fResul = funcion.Predeterminado("CODMONEDA", "NUMMONEDA", "DESMONEDA", "MONEDA", EmpCodigo, "PRIORIDAD").Tables("Table")
             If fResul.Rows.Count <> 0 Then
@@ -403,7 +403,8 @@ Partial Public Class CorreccionRewinDetalle
             Else
                 Principal.mensaje("No existe una moneda predeterminada")
             End If
-        Catch
+        Catch ex As Exception
+            Principal.mensaje(ex.Message)
         Finally
         End Try
     End Sub
@@ -418,6 +419,7 @@ Partial Public Class CorreccionRewinDetalle
                 Principal.mensaje("No existe una cotización cargada para la fecha " & Me.Fecha2.Text & "")
             End If
         Catch oExc As Exception
+            Principal.mensaje(oExc.Message)
         Finally
             fResul.Dispose()
         End Try

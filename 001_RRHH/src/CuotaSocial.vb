@@ -794,7 +794,7 @@ Public Class CuotaSocial
   'actualiza campo de Moneda del encabezaro con moneda Predeterminada
   Private Sub MonedaPredeterminada()
     ' TextBox8.Tag holds the CODMONEDA used by MonedaCotizacion, DecimalMoneda and
-    ' cmdGenerar_Click. Any exception is swallowed, so TextBox8.Tag keeps its previous value.
+    ' cmdGenerar_Click. An exception is shown, and TextBox8.Tag keeps its previous value.
     Try
       'variable para almacenar datatable 
       Dim dt As New DataTable
@@ -814,7 +814,8 @@ Public Class CuotaSocial
         'Mensaje de moneda predeterminada no existe
         Mensaje("No existe una moneda predeterminada", Nothing)
       End If
-    Catch
+    Catch ex As Exception
+      Mensaje(ex.Message, Nothing)
     Finally
     End Try
   End Sub

@@ -811,6 +811,7 @@ Public Class GeneracionDescuentoCtaCtedeEmpleados
                 Mensaje("No existe una moneda predeterminada")
             End If
         Catch ex As Exception
+            Mensaje(ex.Message)
         Finally
 
         End Try
@@ -830,6 +831,7 @@ Public Class GeneracionDescuentoCtaCtedeEmpleados
                 Mensaje("No existe una cotización cargada para la fecha " & Fecha3.Text & "")
             End If
         Catch ex As Exception
+            Mensaje(ex.Message)
         Finally
             dt.Dispose()
         End Try

@@ -413,7 +413,7 @@ Public Class GeneracionMovimientosFijos1
 
 #Region "DevoverMoneda_Cotizacion"
    ''' <summary>
-   ''' Takes the first row as the default currency. Any exception is swallowed so the form still
+   ''' Takes the first row as the default currency. An exception is shown and the form still
    ''' loads.
    ''' </summary>
    Private Sub MonedaPredeterminada()
@@ -430,7 +430,8 @@ Public Class GeneracionMovimientosFijos1
             frases = "No existe una moneda predeterminada"
             mensaje(frases)
          End If
-      Catch
+      Catch ex As Exception
+         mensaje(ex.Message)
       Finally
       End Try
    End Sub

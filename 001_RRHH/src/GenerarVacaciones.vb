@@ -838,7 +838,7 @@ Public Class GenerarVacaciones
     ''' <summary>
     ''' Loads the company's default currency, taking the first row returned. TextBox8.Tag must be
     ''' set first, because DecimalMoneda and MonedaCotizacion both read it. Any exception is
-    ''' swallowed, and the previous currency stays on screen.
+    ''' shown, and the previous currency stays on screen.
     ''' </summary>
     Private Sub MonedaPredeterminada()
         Try
@@ -853,7 +853,8 @@ Public Class GenerarVacaciones
             Else
                 Principal.Mensaje("No existe una moneda predeterminada")
             End If
-        Catch
+        Catch ex As Exception
+            Principal.Mensaje(ex.Message)
 
         Finally
 

@@ -783,7 +783,7 @@ Public Class GenerarVacacionesAnticipadas
     ''' <summary>
     ''' TextBox8.Tag must be set before DecimalMoneda and MonedaCotizacion, since both read it. An
     ''' empty result only shows a message and keeps the previous currency. Any exception is
-    ''' swallowed, with the same effect.
+    ''' shown, with the same effect.
     ''' </summary>
     Private Sub MonedaPredeterminada()
         Try
@@ -801,7 +801,8 @@ Public Class GenerarVacacionesAnticipadas
                 Mensaje("No existe una moneda predeterminada")
             End If
 
-        Catch
+        Catch ex As Exception
+            Mensaje(ex.Message)
         Finally
         End Try
     End Sub
@@ -809,7 +810,7 @@ Public Class GenerarVacacionesAnticipadas
 
     ''' <summary>
     ''' Takes the first rate row for the currency in TextBox8.Tag on Fecha1. If there is no row, it
-    ''' shows a message and leaves the rate boxes as they were. Exceptions are swallowed.
+    ''' shows a message and leaves the rate boxes as they were. Exceptions are shown.
     ''' </summary>
     Private Sub MonedaCotizacion()
 
@@ -827,6 +828,7 @@ Public Class GenerarVacacionesAnticipadas
             End If
 
         Catch ex As Exception
+            Mensaje(ex.Message)
 
         Finally
 

@@ -642,7 +642,7 @@ Public Class PAGOSALARIOITAUPRUEBA
 
     ''' <summary>
     ''' Loads the default currency, then its decimals and rate. The two calls below rely on
-    ''' codmoneda being set first. Any exception is swallowed, leaving the earlier values in place.
+    ''' codmoneda being set first. An exception is shown, leaving the earlier values in place.
     ''' </summary>
     Private Sub MonedaPredeterminada()
         Dim dt_Tabla As New DataTable
@@ -656,7 +656,8 @@ Public Class PAGOSALARIOITAUPRUEBA
             Else
                 Mensaje("No existe una moneda predeterminada")
             End If
-        Catch
+        Catch ex As Exception
+            Mensaje(ex.Message)
         Finally
         End Try
     End Sub
@@ -688,6 +689,7 @@ Public Class PAGOSALARIOITAUPRUEBA
                 Mensaje("No existe una cotización cargada para la fecha " + Fecha2.Text + "")
             End If
         Catch ex As System.Exception
+            Mensaje(ex.Message)
         Finally
             dt_Tabla.Dispose()
         End Try

@@ -721,7 +721,7 @@ Public Class RangoLiquidacionSueldo
 
     ''' <summary>
     ''' Takes the first row returned as the default currency, then refreshes its decimals and rate.
-    ''' Any error is swallowed and the previous values remain.
+    ''' An error is shown and the previous values remain.
     ''' </summary>
     Private Sub MonedaPredeterminada()
         Try
@@ -734,7 +734,8 @@ Public Class RangoLiquidacionSueldo
             Else
                 Mensaje("No existe una moneda predeterminada")
             End If
-        Catch
+        Catch ex As Exception
+            Mensaje(ex.Message)
         Finally
         End Try
     End Sub

@@ -600,6 +600,7 @@ Public Class RangoPagoAdelantoContinental
             End If
 
         Catch ex As Exception
+            mensaje(ex.Message)
         Finally
             dtcotizacion.Dispose()
         End Try

@@ -743,7 +743,8 @@ Public Class RangoPagoAdelantoITAU
                 Mensaje("No existe una moneda predeterminada")
             End If
 
-        Catch
+        Catch ex As Exception
+            Mensaje(ex.Message)
         Finally
 
         End Try
@@ -764,6 +765,7 @@ Public Class RangoPagoAdelantoITAU
             End If
 
         Catch ex As Exception
+            Mensaje(ex.Message)
 
         Finally
 

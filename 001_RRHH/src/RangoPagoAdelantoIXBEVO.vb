@@ -730,7 +730,8 @@ Public Class RangoPagoAdelantoIXBEVO
             Else
                 Call mensaje("No existe una moneda predeterminada", Nothing)
             End If
-        Catch
+        Catch ex As Exception
+            Call mensaje(ex.Message, Nothing)
         Finally
 
         End Try

@@ -756,7 +756,8 @@ Public Class RangoPagoAguinaldoIXBEVO
                 mensaje("No existe una moneda predeterminada")
             End If
 
-        Catch
+        Catch ex As Exception
+            mensaje(ex.Message)
         Finally
 
         End Try

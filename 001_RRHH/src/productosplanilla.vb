@@ -443,6 +443,7 @@ Fallo:
                 Mensaje("No existe una cotización cargada para la fecha " & fecha1, WinPopup1)
             End If
         Catch ex As Exception
+            Mensaje(ex.Message, WinPopup1)
 
         Finally
             dt.Dispose()
