@@ -176,15 +176,15 @@ Public Class PlanillaPremiosAdelantos
     Private Sub Texto()
         Label16.Text = "Desde Sucursal*"
         Label15.Text = "Hasta Sucursal*"
-        Label1.Text = "Desde División*"
-        Label3.Text = "Hasta División*"
+        Label1.Text = "Desde Departamento*"
+        Label3.Text = "Hasta Departamento*"
         Label5.Text = "Desde Empleado*"
         Label7.Text = "Hasta Empleado*"
 
         Label14.Text = "Desde Fecha"
         Label9.Text = "Hasta Fecha"
-        Label10.Text = "Desde Departamento*"
-        Label12.Text = "Hasta Departamento*"
+        Label10.Text = "Desde División*"
+        Label12.Text = "Hasta División*"
 
         cmdMostrar.Text = "&Generar"
         cmdLimpiar.Text = "&Limpiar"

@@ -270,4 +270,23 @@ Public Class LiquidacionTests
         Assert.Equal(3000000D, CDec(sueldo("IMPORTE")))
     End Sub
 
+    ''' <summary>A division typed in the boxes captioned División keeps only that division's employee on the bonus and advances sheet.</summary>
+    <Fact>
+    Public Sub LaPlanillaDePremiosAdelantosFiltraLaDivisionDeLasCajasConSuRotulo()
+        Dim f As Form = Pantalla("Planilla de Premios-Adelantos")
+        Rango(f, "Planilla de Premios-Adelantos", "01/10/2016", "31/10/2016")
+        Ejecutar("INSERT INTO DIVISIONEMPRESA(CODDIVISION, NUMDIVISION, DESDIVISION, CODEMPRESA) VALUES (16001, '1601', 'DIVISION 16', 1)")
+        Ejecutar("UPDATE EMPLEADO SET CODDIVISION = 16001 WHERE CODEMPLEADO = 16001")
+        Try
+            For Each rotulo As Label In f.Controls.OfType(Of Label).Where(Function(l) l.Text.EndsWith("División*")).ToList()
+                f.Controls.OfType(Of TextBox).Single(Function(c) c.Top = rotulo.Top).Text = "1601"
+            Next
+            Dim dt As DataTable = Informe(f, "cmdMostrar")
+            Assert.NotEmpty(De(dt, 16001))
+            Assert.Empty(De(dt, 16002))
+        Finally
+            Ejecutar("UPDATE EMPLEADO SET CODDIVISION = NULL WHERE CODEMPLEADO = 16001")
+        End Try
+    End Sub
+
 End Class
