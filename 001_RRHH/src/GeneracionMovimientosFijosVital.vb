@@ -501,7 +501,7 @@ Public Class GeneracionMovimientosFijosVital
         Principal.Mensaje(funcion.descripcion_rango(TextBox4, Label8, "NUMEMPLEADO", "EMPLEADO", "APELLIDO +' '+ NOMBRE", EmpCodigo))
     End Sub
     ''' <summary>
-    ''' Errors are swallowed. With no default currency row, codmoneda, the decimals and the rates
+    ''' Errors are shown. With no default currency row, codmoneda, the decimals and the rates
     ''' keep their previous values.
     ''' </summary>
     Private Sub MonedaPredeterminada()
