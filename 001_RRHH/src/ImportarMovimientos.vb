@@ -258,7 +258,7 @@ Public Class ImportarMovimientos
                 For i = tot To 0 Step -1
                     ' Item(0) is the employee ID column, so the columns added in _Load must keep
                     ' that order.
-                    If dt.Rows(i).Item(0) <> TextBox4.Text.Trim Then
+                    If dt.Rows(i).Item(0).ToString <> TextBox4.Text.Trim Then
                         dt.Rows.Remove(dt.Rows(i))
                     End If
                 Next

@@ -270,4 +270,32 @@ Public Class MovimientosTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub ImportarConFiltroDeEmpleadoPasaPorUnaFilaEnBlanco()
+        Empleado(10017, "MARTA", #1/1/2020#, 3000000D)
+        Empleado(10018, "NORA", #1/1/2020#, 2500000D)
+        Dim ruta As String = Libro("SANCIONES", New Object() {"10017", "MARTA", 30000}, New Object() {"", "", 0}, New Object() {"10018", "NORA", 40000})
+        ' The second data row is left without cells, as a blank line inside the sheet.
+        Dim wb As NPOI.HSSF.UserModel.HSSFWorkbook
+        Using fs As New IO.FileStream(ruta, IO.FileMode.Open)
+            wb = New NPOI.HSSF.UserModel.HSSFWorkbook(fs)
+        End Using
+        wb.GetSheetAt(0).RemoveRow(wb.GetSheetAt(0).GetRow(2))
+        Using fs As New IO.FileStream(ruta, IO.FileMode.Create)
+            wb.Write(fs)
+        End Using
+        Responder()
+        Dim f As ImportarMovimientos = Abrir(Of ImportarMovimientos)("Movimientos", "Importar Movimientos")
+        f.TextBox3.Text = "18"
+        Validar(f.TextBox3)
+        ' A month of its own, so that the other imports of this class find no import in their period.
+        f.Fecha1.Text = "15/08/2025"
+        f.TextBox4.Text = "10018"
+        f.TextBox2.Text = ruta
+        f.Btn_refrescar.PerformClick()
+        f.cmdProcesar.PerformClick()
+        Assert.Equal("10018=40000", Importes(Principal.funcion.Maximo("CODMOVI", "MOVISUELDO")))
+        f.Close()
+    End Sub
+
 End Class
