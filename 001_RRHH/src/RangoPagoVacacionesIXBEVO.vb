@@ -630,6 +630,7 @@ Public Class RangoPagoVacacionesIXBEVO
             Call mensaje("No ha Seleccionado directorio para exportar", Nothing)
         Else
             Call ArmarCondicion()
+            dir = funcion.Descripcion_Tabla("CODDIAS", "DIASHABILESPORMES", "MES = " & CDate(Fecha2.FechaCadena).Month & " AND ANUAL", Year(CDate(Fecha2.FechaCadena)), EmpCodigo)
             ' The employee filter, the bank number, the account and the bank code in TextBox1.Tag
             ' all go into this query, so bank and range must be settled before this call.
             ds = informe.InfPagoVacacionesIXBEVO(Fecha1.FechaCadena, Fecha2.FechaCadena, Fecha3.FechaCadena, Fecha4.FechaCadena, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, HORASEXTRAS30, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, HORASLABORALES, DIASLABORALES, INDEMNIZACION, PREAVISO, REPOSO, LLEGADASTARDIAS, MENSUAL, DESTAJO, JORNAL, IPS, ANTICIPO, TextBox1.Text, TextBox10.Text, TextBox1.Tag, CDec(dir), canDecimales, codmoneda, cotizacion1, cotizacion2, UsuCodigo, SUELDO, condicion, PAGOVACACIONES)
