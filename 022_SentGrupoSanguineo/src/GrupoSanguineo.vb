@@ -49,7 +49,7 @@ Public Class GrupoSanguineo
 
             ' cmd still carries myTrans, so the audit write belongs to this transaction. If it
             ' throws, the insert is rolled back too.
-            auditoria.InsertarTabla("Categoría", codigo, descripcion, 1, 0, 0, _
+            auditoria.InsertarTabla("GrupoSanguineo", codigo, descripcion, 1, 0, 0, _
                                     codUsuario, codEmpresa, cmd, "", 0)
             myTrans.Commit()
             Return True
@@ -96,7 +96,7 @@ Public Class GrupoSanguineo
             cmd.ExecuteNonQuery()
             cmd.Parameters.Clear()
 
-            auditoria.InsertarTabla("Categoría", numCodigo, descripcion, 0, 1, 0, codUsuario, codEmpresa, cmd, "", 0)
+            auditoria.InsertarTabla("GrupoSanguineo", numCodigo, descripcion, 0, 1, 0, codUsuario, codEmpresa, cmd, "", 0)
             myTrans.Commit()
             Return True
 
@@ -132,7 +132,7 @@ Public Class GrupoSanguineo
             cmd.CommandText = sql
             cmd.ExecuteNonQuery()
 
-            auditoria.InsertarTabla("Categoría", numCodigo, descripcion, 0, 0, 1, codUsuario, codEmpresa, cmd, "", 0)
+            auditoria.InsertarTabla("GrupoSanguineo", numCodigo, descripcion, 0, 0, 1, codUsuario, codEmpresa, cmd, "", 0)
             myTrans.Commit()
             Return True
 

@@ -545,4 +545,14 @@ Public Class MaestrosTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub GrupoSanguineoSeAuditaComoGrupoSanguineo()
+        Dim g As New SentGrupoSanguineo.GrupoSanguineo
+        Assert.True(g.Insertar("G9", "O NUEVE", 1, 18))
+        Dim codigo As Long = CLng(Ejecutar("SELECT CODGRUPOSAN FROM GRUPOSANGUINEO WHERE NUMGRUPOSAN = 'G9'"))
+        Assert.True(g.Modificar(codigo, "G9", "O NUEVE NEG", 1, 18))
+        Assert.True(g.Eliminar(codigo, "G9", "O NUEVE NEG", 1, 18))
+        Assert.Equal(3, CInt(Ejecutar("SELECT COUNT(*) FROM AUDITORIATABLAS WHERE TABLA = 'GrupoSanguineo' AND NUMCODIGO = 'G9'")))
+    End Sub
+
 End Class
