@@ -150,6 +150,7 @@ Public Class Auditoria
             cmd.CommandText = sql
             cmd.ExecuteNonQuery()
         Catch ex As Exception
+            Throw
         Finally
         End Try
     End Sub

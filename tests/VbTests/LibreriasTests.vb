@@ -124,6 +124,15 @@ Public Class AuditoriaTests
         Assert.Equal({"Si", "Si", "No", "No", "Si"}, {permisos("SELECTS"), permisos("INSERTS"), permisos("UPDATES"), permisos("DELETES"), permisos("PRINTS")})
     End Sub
 
+    <Fact>
+    Public Sub EliminarQueNoPuedeBorrarLoDiceAlQueLlama()
+        ' The caller's command has no open connection: the delete fails and the caller must know.
+        Using cmd As New SqlClient.SqlCommand With {.Connection = New SqlClient.SqlConnection}
+            Dim auditoria As New VelneLin.Auditoria
+            Assert.ThrowsAny(Of InvalidOperationException)(Sub() auditoria.Eliminar(18002, cmd))
+        End Using
+    End Sub
+
 End Class
 
 ''' <summary>SentNotificaciónVacaciones.calvetra.NotificacionVacaciones: the vacation requests.</summary>
