@@ -56,6 +56,7 @@ Partial Public Class Generacion
           & " ORDER BY CAST(FECHAMARCACION AS DATETIME), CAST(HORAMARCACION AS DATETIME) "
 
         Try
+            ser.Abrir(sqlc)
             cmd.Connection = sqlc
             cmd.CommandText = sql
             cmd.Parameters.Clear()
@@ -531,6 +532,7 @@ Partial Public Class Generacion
             ' instead of the layout above.
             MsgBox(ex.ToString)
         Finally
+            ser.Cerrar(sqlc)
         End Try
         Return 0
     End Function

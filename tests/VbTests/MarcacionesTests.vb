@@ -92,11 +92,8 @@ Public Class MarcacionesTests
                 Ejecutar("INSERT INTO MARCACIONES(FECHAMARCACION, HORAMARCACION, CODEMPLEADO, CODEMPRESA) VALUES (@p0, @p1, 10514, 1)", dia, hora)
             Next
         Next
-        Dim generacion As New MireVia.Generacion
-        ' The routine reads through the class's connection, which its other routines set up.
-        generacion.validarfechaingresada("01/01/2010", "31/01/2010", EmpCodigo, "")
         ' Overtime hours,minutes ? Sunday hours,minutes ? night hours,minutes ? salary: only Monday's night hour stays.
-        Dim totales As String() = generacion.PROCESOMARCACIONES(10514, 1, "01/01/2010", "31/01/2010", MENSUAL, DESTAJO, JORNAL, 30, 8, "", 0, 0, 1, EmpCodigo).Split("?"c)
+        Dim totales As String() = New MireVia.Generacion().PROCESOMARCACIONES(10514, 1, "01/01/2010", "31/01/2010", MENSUAL, DESTAJO, JORNAL, 30, 8, "", 0, 0, 1, EmpCodigo).Split("?"c)
         Assert.Equal("1,0", totales(2))
     End Sub
 
