@@ -1575,9 +1575,8 @@ Public Class LiquidacionFormaPago
             Fecha2.Focus()
             Exit Sub
         End If
-        ' DialogResult is set to OK before saving. The early exits in FormaPago do not change it,
-        ' and the form closes either way.
-        Me.DialogResult = DialogResult.OK
+        ' FormaPago sets DialogResult to OK only once the payment is saved. After an early exit
+        ' the form still closes, and the caller gets Cancel.
         FormaPago()
         Me.Close()
     End Sub
@@ -1649,6 +1648,7 @@ Public Class LiquidacionFormaPago
             Call Principal.Mensaje(" La Fecha de la Liquidacion, esta incluida en un periodo cerrado en Contabilidad ", WinPopup1)
             Exit Sub
         Else
+            Me.DialogResult = DialogResult.OK
             Call Cierre()
         End If
 

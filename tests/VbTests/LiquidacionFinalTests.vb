@@ -314,4 +314,18 @@ Public Class LiquidacionFinalTests
         Assert.Equal({"1 1500000"}, New SentLiquidacionFinal.LiquidacionFinal().DsRecorrerDetalle(codigo).Rows.Cast(Of DataRow).Select(Function(r) r("CODTIPOMOV") & " " & CDec(r("IMPORTE")).ToString("0")).ToArray())
     End Sub
 
+    <Fact>
+    Public Sub FormaDePagoDeUnaLiquidacionYaCerradaNoVuelveAceptada()
+        Dim resultado As DialogResult = DialogResult.OK
+        ' The settlement is already in a close when Aceptar is pressed: nothing is saved.
+        CambiarFormaDePago(13592, "LIQCERRADA", Sub(p)
+                                                    Ejecutar("INSERT INTO PROCESOCIERRE(CODCIERRE, CODEMPLEADO, CODEMPRESA, FECHADESDE, FECHAHASTA, CODSUCURSAL, TIPOCIERRE) " &
+                                                             "VALUES (13592, 13592, 1, '01/06/2013', '30/06/2013', 1, 7)")
+                                                    Responder(DialogResult.OK)
+                                                    p.cmdAceptar.PerformClick()
+                                                    resultado = p.DialogResult
+                                                End Sub)
+        Assert.NotEqual(DialogResult.OK, resultado)
+    End Sub
+
 End Class
