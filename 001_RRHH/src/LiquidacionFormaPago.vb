@@ -840,7 +840,7 @@ Public Class LiquidacionFormaPago
         nAsc = Asc(e.KeyChar)
 
         If nAsc = 13 Then
-            cmdAceptaFormaPago.Enabled = True
+            If Integrado <> 1 Then cmdAceptaFormaPago.Enabled = True
             cmdAceptaFormaPago.Focus()
         End If
 
@@ -1156,7 +1156,7 @@ Public Class LiquidacionFormaPago
             TxtMoneda32.Text = Principal.funcion.Descripcion_Decimal("IMPORTE", "DEBITOS", "CODDEBITO", Val(TextBox1.Tag), EmpCodigo)
             TxtMoneda32.TextoSQL(TxtMoneda32.Text)
         End If
-        cmdAceptaFormaPago.Enabled = True
+        If Integrado <> 1 Then cmdAceptaFormaPago.Enabled = True
 
     End Sub
 

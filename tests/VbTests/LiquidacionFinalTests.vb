@@ -328,4 +328,19 @@ Public Class LiquidacionFinalTests
         Assert.NotEqual(DialogResult.OK, resultado)
     End Sub
 
+    <Fact>
+    Public Sub FormaDePagoIntegradaNoHabilitaAgregarConEnterEnElImporte()
+        Dim habilitado As Boolean = True
+        Integrado = 1
+        Try
+            CambiarFormaDePago(13596, "LIQINTEGRA", Sub(p)
+                                                        PrestamosTests.Tecla(p.TxtMoneda32, ChrW(13))
+                                                        habilitado = p.cmdAceptaFormaPago.Enabled
+                                                    End Sub)
+        Finally
+            Integrado = 0
+        End Try
+        Assert.False(habilitado)
+    End Sub
+
 End Class
