@@ -93,9 +93,9 @@ Public Class LiquidacionFormaPago
     Dim canDecimalesRedondeo As Integer
     Dim canDecimalesRedondeoFormaPago As Integer
     ''' <summary>
-    ''' Zero-based row index in detFormaPago of the line being edited.
+    ''' Zero-based row index in detFormaPago of the line being edited; -1 until a line is picked.
     ''' </summary>
-    Dim lineaPago As Integer
+    Dim lineaPago As Integer = -1
     Dim diferencia As Decimal
     Dim vuelto As Decimal
     Dim modificarFormaPago As Boolean = False

@@ -343,4 +343,16 @@ Public Class LiquidacionFinalTests
         Assert.False(habilitado)
     End Sub
 
+    <Fact>
+    Public Sub EliminarSinElegirLineaNoBorraLaPrimera()
+        Dim lineas As Integer = -1
+        ' Eliminar pressed as the form opens, before any line is picked.
+        CambiarFormaDePago(13600, "LIQSINELEGIR", Sub(p)
+                                                      Responder(DialogResult.Yes)
+                                                      p.cmdEliminaFormaPago.PerformClick()
+                                                      lineas = p.detFormaPago.Rows.Count
+                                                  End Sub)
+        Assert.Equal(1, lineas)
+    End Sub
+
 End Class
