@@ -1339,13 +1339,13 @@ Public Class LiquidacionFormaPago
             Exit Sub
         End If
 
-        If CDec(TxtMoneda36.Text.Trim) = 0 Then
+        If CDec(TxtMoneda36.TxtMonedaBase) = 0 Then
             Call Principal.Mensaje("Ingrese una cotizacion", WinPopup1)
             TxtMoneda36.Focus()
             Exit Sub
         End If
 
-        If CDec(TxtMoneda34.Text.Trim) = 0 Then
+        If CDec(TxtMoneda34.TxtMonedaBase) = 0 Then
             Call Principal.Mensaje("Ingrese una cotizacion", WinPopup1)
             TxtMoneda34.Focus()
             Exit Sub

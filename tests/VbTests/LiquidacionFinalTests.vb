@@ -355,4 +355,20 @@ Public Class LiquidacionFinalTests
         Assert.Equal(1, lineas)
     End Sub
 
+    <Fact>
+    Public Sub LineaConLaCotizacionBorradaPideLaCotizacion()
+        Dim mensaje As String = ""
+        CambiarFormaDePago(13604, "LIQSINCOTIZ", Sub(p)
+                                                     p.TextBox5.Text = "EFE"
+                                                     PrestamosTests.Dejar(p.TextBox5)
+                                                     p.TextBox24.Text = "2"
+                                                     PrestamosTests.Dejar(p.TextBox24)
+                                                     p.TxtMoneda36.Text = ""
+                                                     p.TxtMoneda32.Text = "100"
+                                                     p.cmdAceptaFormaPago.PerformClick()
+                                                     mensaje = MDI.lblMensaje.Text
+                                                 End Sub)
+        Assert.Equal("Ingrese una cotizacion", mensaje)
+    End Sub
+
 End Class
