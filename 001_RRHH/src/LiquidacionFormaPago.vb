@@ -1067,7 +1067,8 @@ Public Class LiquidacionFormaPago
         ' Prefills the amount with what is still owed, in the line's currency. For the settlement
         ' currency this is diferencia as is. Otherwise it is diferencia divided by the rate in
         ' TxtMoneda36, rounded to the line currency's decimals. Example: 1,460,000 owed at a rate
-        ' of 7,300 gives 200. With no rate loaded (0) the amount is left for the user to type.
+        ' of 7,300 gives 200. With no rate loaded (0 or an empty box) the amount is left for the user
+        ' to type.
         If Moneda = NumMoneda Then
 
             TxtMoneda32.Text = Math.Round(diferencia, canDecimalesFormaPago)
@@ -1076,7 +1077,7 @@ Public Class LiquidacionFormaPago
 
             aux = 1
             importeAuxiliar = diferencia * aux
-            aux = TxtMoneda36.Text
+            aux = TxtMoneda36.TxtMonedaBase
 
             If aux <> 0 Then TxtMoneda32.Text = Math.Round(importeAuxiliar / aux, canDecimalesFormaPago)
 

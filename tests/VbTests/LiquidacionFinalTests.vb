@@ -371,4 +371,25 @@ Public Class LiquidacionFinalTests
         Assert.Equal("Ingrese una cotizacion", mensaje)
     End Sub
 
+    <Fact>
+    Public Sub LineaEnDolaresConLaCotizacionBorradaSeRecorreSinError()
+        Dim importe As String = ""
+        ' Besides the cash line, 100 dollars at 10.000; view only, the dollar line is picked, its rate
+        ' cleared and the currency box passed through.
+        Ejecutar("INSERT INTO LIQUIDACIONFORMAPAGODETALLE(CODPAGO, LIN, CODTIPOPAGO, CODMONEDA, COTIZACION1, COTIZACION2, IMPORTE, CODBANCO, CODDEBITO, FECHAPAGO, CODEMPRESA) " &
+                 "VALUES (13608, 2, 1, 2, 10000, 1, 100, 0, 0, '20/06/2013', 1)")
+        Integrado = 1
+        Try
+            CambiarFormaDePago(13608, "LIQDOLARVISTA", Sub(p)
+                                                           Elegir(p.dgFormaPago, 1, 1)
+                                                           p.TxtMoneda36.Text = ""
+                                                           PrestamosTests.Dejar(p.TextBox24)
+                                                           importe = p.TxtMoneda32.Text
+                                                       End Sub)
+        Finally
+            Integrado = 0
+        End Try
+        Assert.Equal(100D, CDec(importe))
+    End Sub
+
 End Class
