@@ -20,23 +20,32 @@ Public Class MarcacionesTests
         Return String.Join(";", dt.Rows.Cast(Of DataRow).Select(Function(r) CDec(r(0)).ToString("0") & "=" & CDec(r(1)).ToString("0")))
     End Function
 
+    ''' <summary>An employee of the clock, on 07:00 to 11:00 and 12:00 to 16:00 from 2010.</summary>
+    Private Shared Sub EmpleadoDelReloj(ByVal codigo As Long)
+        Empleado(codigo, "RELOJ", #1/1/2009#, 3000000D)
+        Ejecutar("INSERT INTO HORARIO(CODHORARIO, CODEMPLEADO, CODEMPRESA, FECHADESDE, HORASLABORALES, ENTRADAAM, SALIDAAM, ENTRADAPM, SALIDAPM) " &
+                 "VALUES (@p0, @p0, 1, '01/01/2010', 8, '01/01/1900 07:00', '01/01/1900 11:00', '01/01/1900 12:00', '01/01/1900 16:00')", codigo)
+    End Sub
+
+    ''' <summary>
+    ''' A new folder holding marcaciones.txt, one line a marking given as "employee day time": employee,
+    ''' date and time, not processed, remark, kind, user, date written, the four columns of the hours
+    ''' import left empty, company.
+    ''' </summary>
+    Private Shared Function Marcaciones(ByVal ParamArray marcas As String()) As String
+        Dim carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), "reloj_" & Guid.NewGuid.ToString("N")) & IO.Path.DirectorySeparatorChar
+        IO.Directory.CreateDirectory(carpeta)
+        IO.File.WriteAllText(carpeta & "marcaciones.txt", String.Join(vbLf, marcas.Select(Function(m) m.Split(" "c)).Select(Function(c) _
+            c(0) & vbTab & c(1) & " " & c(2) & vbTab & "0" & vbTab & vbTab & "0" & vbTab & "1" & vbTab & c(1) & vbTab & vbTab & vbTab & vbTab & vbTab & "1")) & vbLf)
+        Return carpeta
+    End Function
+
     <Fact>
     Public Sub UnArchivoDeMarcacionesDeDosEmpleadosDaSusHorasYLaReversionLasQuita()
         Ingresar()
-        For Each codigo As Long In {10511, 10512}
-            Empleado(codigo, "RELOJ", #1/1/2009#, 3000000D)
-            Ejecutar("INSERT INTO HORARIO(CODHORARIO, CODEMPLEADO, CODEMPRESA, FECHADESDE, HORASLABORALES, ENTRADAAM, SALIDAAM, ENTRADAPM, SALIDAPM) " &
-                     "VALUES (@p0, @p0, 1, '01/01/2010', 8, '01/01/1900 07:00', '01/01/1900 11:00', '01/01/1900 12:00', '01/01/1900 16:00')", codigo)
-        Next
-        ' One line a marking: employee, date and time, not processed, remark, kind, user, date written, the
-        ' four columns of the hours import left empty, company.
-        Dim carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), "reloj_" & Guid.NewGuid.ToString("N")) & IO.Path.DirectorySeparatorChar
-        IO.Directory.CreateDirectory(carpeta)
-        IO.File.WriteAllText(carpeta & "marcaciones.txt", String.Join(vbLf, {
-            "10511" & vbTab & DIA & " 07:30" & vbTab & "0" & vbTab & vbTab & "0" & vbTab & "1" & vbTab & DIA & vbTab & vbTab & vbTab & vbTab & vbTab & "1",
-            "10511" & vbTab & DIA & " 16:00" & vbTab & "0" & vbTab & vbTab & "0" & vbTab & "1" & vbTab & DIA & vbTab & vbTab & vbTab & vbTab & vbTab & "1",
-            "10512" & vbTab & DIA & " 07:00" & vbTab & "0" & vbTab & vbTab & "0" & vbTab & "1" & vbTab & DIA & vbTab & vbTab & vbTab & vbTab & vbTab & "1",
-            "10512" & vbTab & DIA & " 17:00" & vbTab & "0" & vbTab & vbTab & "0" & vbTab & "1" & vbTab & DIA & vbTab & vbTab & vbTab & vbTab & vbTab & "1"}) & vbLf)
+        EmpleadoDelReloj(10511)
+        EmpleadoDelReloj(10512)
+        Dim carpeta As String = Marcaciones("10511 " & DIA & " 07:30", "10511 " & DIA & " 16:00", "10512 " & DIA & " 07:00", "10512 " & DIA & " 17:00")
 
         Dim importar As New SentMovimiento.ImportarMovi
         Assert.Equal(4, importar.importarTxt("marcaciones.txt", carpeta))
@@ -55,14 +64,8 @@ Public Class MarcacionesTests
     Public Sub UnaObservacionConApostrofoSeGuardaConLasHorasDelDia()
         Ingresar()
         Const DIA2 As String = "05/01/2010"
-        Empleado(10513, "RELOJ", #1/1/2009#, 3000000D)
-        Ejecutar("INSERT INTO HORARIO(CODHORARIO, CODEMPLEADO, CODEMPRESA, FECHADESDE, HORASLABORALES, ENTRADAAM, SALIDAAM, ENTRADAPM, SALIDAPM) " &
-                 "VALUES (@p0, @p0, 1, '01/01/2010', 8, '01/01/1900 07:00', '01/01/1900 11:00', '01/01/1900 12:00', '01/01/1900 16:00')", 10513)
-        Dim carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), "reloj_" & Guid.NewGuid.ToString("N")) & IO.Path.DirectorySeparatorChar
-        IO.Directory.CreateDirectory(carpeta)
-        IO.File.WriteAllText(carpeta & "marcaciones.txt", String.Join(vbLf, {
-            "10513" & vbTab & DIA2 & " 07:30" & vbTab & "0" & vbTab & vbTab & "0" & vbTab & "1" & vbTab & DIA2 & vbTab & vbTab & vbTab & vbTab & vbTab & "1",
-            "10513" & vbTab & DIA2 & " 16:00" & vbTab & "0" & vbTab & vbTab & "0" & vbTab & "1" & vbTab & DIA2 & vbTab & vbTab & vbTab & vbTab & vbTab & "1"}) & vbLf)
+        EmpleadoDelReloj(10513)
+        Dim carpeta As String = Marcaciones("10513 " & DIA2 & " 07:30", "10513 " & DIA2 & " 16:00")
 
         Dim importar As New SentMovimiento.ImportarMovi
         Assert.Equal(2, importar.importarTxt("marcaciones.txt", carpeta))
@@ -83,9 +86,7 @@ Public Class MarcacionesTests
     <Fact>
     Public Sub LosMinutosNocturnosDeLosDomingosNoQuedanEnLosDelPeriodo()
         Ingresar()
-        Empleado(10514, "RELOJ", #1/1/2009#, 3000000D)
-        Ejecutar("INSERT INTO HORARIO(CODHORARIO, CODEMPLEADO, CODEMPRESA, FECHADESDE, HORASLABORALES, ENTRADAAM, SALIDAAM, ENTRADAPM, SALIDAPM) " &
-                 "VALUES (@p0, @p0, 1, '01/01/2010', 8, '01/01/1900 07:00', '01/01/1900 11:00', '01/01/1900 12:00', '01/01/1900 16:00')", 10514)
+        EmpleadoDelReloj(10514)
         ' Sunday 3, Monday 4 and Sunday 10 January 2010 (the last day marked), each from 08:00 to 21:00: an hour of night a day.
         For Each dia As Date In {#1/3/2010#, #1/4/2010#, #1/10/2010#}
             For Each hora As Date In {#1/1/1900 8:00:00 AM#, #1/1/1900 9:00:00 PM#}
@@ -123,14 +124,8 @@ Public Class MarcacionesTests
     Public Sub UnaLlegadaTardiaYUnaHoraExtraDelMismoDiaQuedanAmbas()
         Ingresar()
         Const DIA3 As String = "06/01/2010"
-        Empleado(10516, "RELOJ", #1/1/2009#, 3000000D)
-        Ejecutar("INSERT INTO HORARIO(CODHORARIO, CODEMPLEADO, CODEMPRESA, FECHADESDE, HORASLABORALES, ENTRADAAM, SALIDAAM, ENTRADAPM, SALIDAPM) " &
-                 "VALUES (@p0, @p0, 1, '01/01/2010', 8, '01/01/1900 07:00', '01/01/1900 11:00', '01/01/1900 12:00', '01/01/1900 16:00')", 10516)
-        Dim carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), "reloj_" & Guid.NewGuid.ToString("N")) & IO.Path.DirectorySeparatorChar
-        IO.Directory.CreateDirectory(carpeta)
-        IO.File.WriteAllText(carpeta & "marcaciones.txt", String.Join(vbLf, {
-            "10516" & vbTab & DIA3 & " 07:30" & vbTab & "0" & vbTab & vbTab & "0" & vbTab & "1" & vbTab & DIA3 & vbTab & vbTab & vbTab & vbTab & vbTab & "1",
-            "10516" & vbTab & DIA3 & " 17:00" & vbTab & "0" & vbTab & vbTab & "0" & vbTab & "1" & vbTab & DIA3 & vbTab & vbTab & vbTab & vbTab & vbTab & "1"}) & vbLf)
+        EmpleadoDelReloj(10516)
+        Dim carpeta As String = Marcaciones("10516 " & DIA3 & " 07:30", "10516 " & DIA3 & " 17:00")
 
         Dim importar As New SentMovimiento.ImportarMovi
         Assert.Equal(2, importar.importarTxt("marcaciones.txt", carpeta))

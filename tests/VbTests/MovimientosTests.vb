@@ -105,7 +105,10 @@ Public Class MovimientosTests
         f.Close()
     End Sub
 
-    ''' <summary>A workbook whose sheet is named after the movement, with a title row and one row per employee.</summary>
+    ''' <summary>
+    ''' A workbook whose sheet is named after the movement, with a title row and one row per employee.
+    ''' A row or an amount given as Nothing is left without cells.
+    ''' </summary>
     Private Shared Function Libro(ByVal hoja As String, ByVal ParamArray filas()() As Object) As String
         Dim ruta As String = IO.Path.Combine(IO.Path.GetTempPath(), "importar_" & Guid.NewGuid.ToString("N") & ".xls")
         Dim wb As New NPOI.HSSF.UserModel.HSSFWorkbook
@@ -115,16 +118,31 @@ Public Class MovimientosTests
         titulo.CreateCell(1).SetCellValue("EMPLEADO")
         titulo.CreateCell(2).SetCellValue("MONTO")
         For i As Integer = 0 To filas.Length - 1
+            If filas(i) Is Nothing Then Continue For
             Dim r As NPOI.SS.UserModel.IRow = sh.CreateRow(i + 1)
             r.CreateCell(0).SetCellValue(CStr(filas(i)(0)))
             r.CreateCell(1).SetCellValue(CStr(filas(i)(1)))
-            r.CreateCell(2).SetCellValue(CDbl(filas(i)(2)))
+            If filas(i)(2) IsNot Nothing Then r.CreateCell(2).SetCellValue(CDbl(filas(i)(2)))
         Next
         Using fs As New IO.FileStream(ruta, IO.FileMode.Create)
             wb.Write(fs)
         End Using
         Return ruta
     End Function
+
+    ''' <summary>Imports the workbook into movement 18 on the date given, only the employee given if any.</summary>
+    Private Shared Sub Importar(ByVal ruta As String, ByVal fecha As String, Optional ByVal empleado As String = "")
+        Responder()
+        Dim f As ImportarMovimientos = Abrir(Of ImportarMovimientos)("Movimientos", "Importar Movimientos")
+        f.TextBox3.Text = "18"
+        Validar(f.TextBox3)
+        f.Fecha1.Text = fecha
+        f.TextBox4.Text = empleado
+        f.TextBox2.Text = ruta
+        f.Btn_refrescar.PerformClick()
+        f.cmdProcesar.PerformClick()
+        f.Close()
+    End Sub
 
     <Fact>
     Public Sub ImportarUnLibroDeDosEmpleadosGeneraSuMovimiento()
@@ -228,16 +246,8 @@ Public Class MovimientosTests
         Using fs As New IO.FileStream(ruta, IO.FileMode.Create)
             wb.Write(fs)
         End Using
-        Responder()
-        Dim f As ImportarMovimientos = Abrir(Of ImportarMovimientos)("Movimientos", "Importar Movimientos")
-        f.TextBox3.Text = "18"
-        Validar(f.TextBox3)
-        f.Fecha1.Text = Today.ToString("dd/MM/yyyy")
-        f.TextBox2.Text = ruta
-        f.Btn_refrescar.PerformClick()
-        f.cmdProcesar.PerformClick()
+        Importar(ruta, Today.ToString("dd/MM/yyyy"))
         Assert.Equal("10013=55000;10014=65000", Importes(Principal.funcion.Maximo("CODMOVI", "MOVISUELDO")))
-        f.Close()
     End Sub
 
     <Fact>
@@ -245,57 +255,20 @@ Public Class MovimientosTests
         Empleado(10015, "KARINA", #1/1/2020#, 3000000D)
         Empleado(10016, "LUIS", #1/1/2020#, 2500000D)
         ' The second employee's amount is left empty, so the movement is not saved.
-        Dim ruta As String = IO.Path.Combine(IO.Path.GetTempPath(), "importar_" & Guid.NewGuid.ToString("N") & ".xls")
-        Dim wb As New NPOI.HSSF.UserModel.HSSFWorkbook
-        Dim sh As NPOI.SS.UserModel.ISheet = wb.CreateSheet("SANCIONES")
-        sh.CreateRow(0).CreateCell(0).SetCellValue("CEDULA")
-        Dim r As NPOI.SS.UserModel.IRow = sh.CreateRow(1)
-        r.CreateCell(0).SetCellValue("10015") : r.CreateCell(1).SetCellValue("KARINA") : r.CreateCell(2).SetCellValue(70000.0)
-        r = sh.CreateRow(2)
-        r.CreateCell(0).SetCellValue("10016") : r.CreateCell(1).SetCellValue("LUIS")
-        Using fs As New IO.FileStream(ruta, IO.FileMode.Create)
-            wb.Write(fs)
-        End Using
-        Responder()
-        Dim f As ImportarMovimientos = Abrir(Of ImportarMovimientos)("Movimientos", "Importar Movimientos")
-        f.TextBox3.Text = "18"
-        Validar(f.TextBox3)
-        f.Fecha1.Text = Today.ToString("dd/MM/yyyy")
-        f.TextBox2.Text = ruta
-        f.Btn_refrescar.PerformClick()
         Dim antes As Long = Principal.funcion.Maximo("CODMOVI", "MOVISUELDO")
-        f.cmdProcesar.PerformClick()
+        Importar(Libro("SANCIONES", New Object() {"10015", "KARINA", 70000}, New Object() {"10016", "LUIS", Nothing}), Today.ToString("dd/MM/yyyy"))
         Assert.Equal(antes, Principal.funcion.Maximo("CODMOVI", "MOVISUELDO"))
         Assert.EndsWith("No se han importado registros", Dialogos.Last())
-        f.Close()
     End Sub
 
     <Fact>
     Public Sub ImportarConFiltroDeEmpleadoPasaPorUnaFilaEnBlanco()
         Empleado(10017, "MARTA", #1/1/2020#, 3000000D)
         Empleado(10018, "NORA", #1/1/2020#, 2500000D)
-        Dim ruta As String = Libro("SANCIONES", New Object() {"10017", "MARTA", 30000}, New Object() {"", "", 0}, New Object() {"10018", "NORA", 40000})
-        ' The second data row is left without cells, as a blank line inside the sheet.
-        Dim wb As NPOI.HSSF.UserModel.HSSFWorkbook
-        Using fs As New IO.FileStream(ruta, IO.FileMode.Open)
-            wb = New NPOI.HSSF.UserModel.HSSFWorkbook(fs)
-        End Using
-        wb.GetSheetAt(0).RemoveRow(wb.GetSheetAt(0).GetRow(2))
-        Using fs As New IO.FileStream(ruta, IO.FileMode.Create)
-            wb.Write(fs)
-        End Using
-        Responder()
-        Dim f As ImportarMovimientos = Abrir(Of ImportarMovimientos)("Movimientos", "Importar Movimientos")
-        f.TextBox3.Text = "18"
-        Validar(f.TextBox3)
-        ' A month of its own, so that the other imports of this class find no import in their period.
-        f.Fecha1.Text = "15/08/2025"
-        f.TextBox4.Text = "10018"
-        f.TextBox2.Text = ruta
-        f.Btn_refrescar.PerformClick()
-        f.cmdProcesar.PerformClick()
+        ' The second data row is left without cells, as a blank line inside the sheet. A month of its
+        ' own, so that the other imports of this class find no import in their period.
+        Importar(Libro("SANCIONES", New Object() {"10017", "MARTA", 30000}, Nothing, New Object() {"10018", "NORA", 40000}), "15/08/2025", "10018")
         Assert.Equal("10018=40000", Importes(Principal.funcion.Maximo("CODMOVI", "MOVISUELDO")))
-        f.Close()
     End Sub
 
 End Class
