@@ -116,22 +116,8 @@ Public Class LiquidacionFinalTests
     <Fact>
     Public Sub FormaDePagoEnDolaresCierraLaLiquidacionEnLaMonedaPredeterminada()
         EmpleadoSalido(13585, "LIQDOLAR")
-        Dim f As LiquidacionFinal = Abrir(Of LiquidacionFinal)(Grupo, "Liquidación Final")
-        f.cmdNuevo.PerformClick()
-        f.TextBox1.Text = "13585"
-        PrestamosTests.Dejar(f.TextBox1)
-        f.Fecha5.Text = "20/06/2013"
-        PrestamosTests.Dejar(f.TextBox3)
-        f.TxtMoneda2.Text = "7300"
-        f.TextBox7.Text = "21"
-        PrestamosTests.Dejar(f.TextBox7)
-        f.TxtMoneda3.Text = "5"
-        f.TxtMoneda4.Text = "100000"
-        PrestamosTests.Dejar(f.TxtMoneda4)
-        PrestamosTests.Tecla(f.TxtMoneda5, ChrW(13))
+        Dim f As LiquidacionFinal = Guardada(13585, True)
         Assert.Equal(2000000D, CDec(f.TxtMoneda6.Text))
-        f.cmdGrabar.PerformClick()
-        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
         f.Close()
 
         Dim g As LiquidacionFinal = Buscada("LIQDOLAR")
@@ -158,8 +144,11 @@ Public Class LiquidacionFinalTests
         Assert.Equal(0, CInt(Ejecutar("SELECT COUNT(*) FROM PROCESOCIERRE WHERE CODEMPLEADO = 13585 AND TIPOCIERRE = 7 AND CODMONEDA <> 1")))
     End Sub
 
-    ''' <summary>A new settlement of the employee who left, on 20/06/2013 at a rate of 7.300, saved; its screen stays open.</summary>
-    Private Shared Function Guardada(ByVal codigo As Long) As LiquidacionFinal
+    ''' <summary>
+    ''' A new settlement of the employee who left, on 20/06/2013 at a rate of 7.300, with 5 days of
+    ''' vacations of 100.000 if asked, saved; its screen stays open.
+    ''' </summary>
+    Private Shared Function Guardada(ByVal codigo As Long, Optional ByVal conVacaciones As Boolean = False) As LiquidacionFinal
         Dim f As LiquidacionFinal = Abrir(Of LiquidacionFinal)(Grupo, "Liquidación Final")
         f.cmdNuevo.PerformClick()
         f.TextBox1.Text = CStr(codigo)
@@ -167,6 +156,14 @@ Public Class LiquidacionFinalTests
         f.Fecha5.Text = "20/06/2013"
         PrestamosTests.Dejar(f.TextBox3)
         f.TxtMoneda2.Text = "7300"
+        If conVacaciones Then
+            f.TextBox7.Text = "21"
+            PrestamosTests.Dejar(f.TextBox7)
+            f.TxtMoneda3.Text = "5"
+            f.TxtMoneda4.Text = "100000"
+            PrestamosTests.Dejar(f.TxtMoneda4)
+            PrestamosTests.Tecla(f.TxtMoneda5, ChrW(13))
+        End If
         f.cmdGrabar.PerformClick()
         Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
         Return f
@@ -248,21 +245,7 @@ Public Class LiquidacionFinalTests
     <Fact>
     Public Sub LineaQuitadaTrasGuardarUnaModificacionQuitaSuMovimiento()
         EmpleadoSalido(13588, "LIQDOSVECES")
-        Dim f As LiquidacionFinal = Abrir(Of LiquidacionFinal)(Grupo, "Liquidación Final")
-        f.cmdNuevo.PerformClick()
-        f.TextBox1.Text = "13588"
-        PrestamosTests.Dejar(f.TextBox1)
-        f.Fecha5.Text = "20/06/2013"
-        PrestamosTests.Dejar(f.TextBox3)
-        f.TxtMoneda2.Text = "7300"
-        f.TextBox7.Text = "21"
-        PrestamosTests.Dejar(f.TextBox7)
-        f.TxtMoneda3.Text = "5"
-        f.TxtMoneda4.Text = "100000"
-        PrestamosTests.Dejar(f.TxtMoneda4)
-        PrestamosTests.Tecla(f.TxtMoneda5, ChrW(13))
-        f.cmdGrabar.PerformClick()
-        Assert.Equal("Registro guardado correctamente", MDI.lblMensaje.Text)
+        Dim f As LiquidacionFinal = Guardada(13588, True)
         ' Another employee's payroll movement is written meanwhile, under the next number.
         Ejecutar("INSERT INTO MOVISUELDO(CODMOVI, NUMMOVI, CODTIPOMOV, FECHAMOVI, CODMONEDA, COTIZACION1, COTIZACION2, TIPO, CODEMPRESA, CODSUCURSAL, CODUSUARIO, FECGRA) " &
                  "SELECT MAX(CODMOVI) + 1, MAX(CODMOVI) + 1, 21, '10/06/2013', 1, 1, 1, 1, 1, 1, 1, GETDATE() FROM MOVISUELDO")

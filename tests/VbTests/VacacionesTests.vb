@@ -128,20 +128,30 @@ Public Class VacacionesTests
         f.Close()
     End Sub
 
-    <Fact>
-    Public Sub GenerarVacacionesPagaLaCargaYLaMarcaGenerada()
-        Dim inicio As Date = InicioVacaciones(2)
-        EmpleadoConCierres(12002, Today.AddYears(-3).AddDays(-20), New Date(inicio.Year, inicio.Month, 1))
-        CalcularVacaciones(12002, inicio).Close()
+    ''' <summary>
+    ''' An employee with three years of closes and vacations calculated from the vacation numero,
+    ''' generated over that month and the next for the employees desde to codigo, which pays them
+    ''' 1.200.000; the screen stays open.
+    ''' </summary>
+    Private Function Generadas(ByVal codigo As Long, ByVal numero As Integer, ByVal desde As String) As GenerarVacaciones
+        Dim inicio As Date = InicioVacaciones(numero)
+        EmpleadoConCierres(codigo, Today.AddYears(-3).AddDays(-20), New Date(inicio.Year, inicio.Month, 1))
+        CalcularVacaciones(codigo, inicio).Close()
         Dim g As GenerarVacaciones = Abrir(Of GenerarVacaciones)("Vacaciones", "Generación de Vacaciones")
         g.Fecha1.Text = New Date(inicio.Year, inicio.Month, 1).ToString("dd/MM/yyyy")
         g.Fecha3.Text = New Date(inicio.Year, inicio.Month, 1).AddMonths(2).AddDays(-1).ToString("dd/MM/yyyy")
-        g.TextBox3.Text = "12002"
-        g.TextBox4.Text = "12002"
+        g.TextBox3.Text = desde
+        g.TextBox4.Text = CStr(codigo)
         g.cmdGenerar.PerformClick()
         Assert.Equal("El Proceso de Generación ha terminado", MDI.lblMensaje.Text)
         Assert.Equal(1200000D, CDec(Principal.funcion.ExecuteScalar("SELECT SUM(D.IMPORTE) FROM MOVISUELDODETALLE D INNER JOIN MOVISUELDO M ON M.CODMOVI = D.CODMOVI " &
-                                                          "WHERE D.CODEMPLEADO = 12002 AND M.CODTIPOMOV = " & VACACIONES)))
+                                                          "WHERE D.CODEMPLEADO = " & codigo & " AND M.CODTIPOMOV = " & VACACIONES)))
+        Return g
+    End Function
+
+    <Fact>
+    Public Sub GenerarVacacionesPagaLaCargaYLaMarcaGenerada()
+        Dim g As GenerarVacaciones = Generadas(12002, 2, "12002")
         Dim cargas As DataTable = New SentCargaVacaciones.CargaVacaciones().DsRecorrerCargaVacaciones(12002)
         Assert.All(cargas.Rows.Cast(Of DataRow)(), Sub(r) Assert.Equal("Generado en Carga de Movimiento", r("MARCA")))
         g.Close()
@@ -301,20 +311,8 @@ Public Class VacacionesTests
 
     <Fact>
     Public Sub GenerarVacacionesAceptaUnRangoDeEmpleadosDeDistintoLargo()
-        Dim inicio As Date = InicioVacaciones(10)
-        EmpleadoConCierres(12010, Today.AddYears(-3).AddDays(-20), New Date(inicio.Year, inicio.Month, 1))
-        CalcularVacaciones(12010, inicio).Close()
-        Dim g As GenerarVacaciones = Abrir(Of GenerarVacaciones)("Vacaciones", "Generación de Vacaciones")
-        g.Fecha1.Text = New Date(inicio.Year, inicio.Month, 1).ToString("dd/MM/yyyy")
-        g.Fecha3.Text = New Date(inicio.Year, inicio.Month, 1).AddMonths(2).AddDays(-1).ToString("dd/MM/yyyy")
         ' 9999 to 12010 is a valid range, though as text "12010" sorts before "9999".
-        g.TextBox3.Text = "9999"
-        g.TextBox4.Text = "12010"
-        g.cmdGenerar.PerformClick()
-        Assert.Equal("El Proceso de Generación ha terminado", MDI.lblMensaje.Text)
-        Assert.Equal(1200000D, CDec(Principal.funcion.ExecuteScalar("SELECT SUM(D.IMPORTE) FROM MOVISUELDODETALLE D INNER JOIN MOVISUELDO M ON M.CODMOVI = D.CODMOVI " &
-                                                          "WHERE D.CODEMPLEADO = 12010 AND M.CODTIPOMOV = " & VACACIONES)))
-        g.Close()
+        Generadas(12010, 10, "9999").Close()
     End Sub
 
 End Class
