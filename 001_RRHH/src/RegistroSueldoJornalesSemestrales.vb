@@ -567,7 +567,7 @@ Public Class RegistroSueldoJornalesSemestrales
     End Function
 
     Private Sub ArmarCondicion()
-        ' With both employee boxes empty the condition stays empty, and no employee filter is
+        ' With the employee and branch boxes empty the condition stays empty, and no filter is
         ' applied.
         condiciones = ""
 
@@ -585,6 +585,15 @@ Public Class RegistroSueldoJornalesSemestrales
         If Me.TextBox3.Text.Trim.Length > 0 And Me.TextBox4.Text.Trim.Length = 0 Then
             condiciones = condiciones & " AND E.NUMEMPLEADO >='" & Me.TextBox3.Text.Trim.Replace("'", "''") & "'"
         End If
+
+        ' The branch boxes bound the employee's branch number the same way, each end on its own.
+        If Me.TextBox9.Text.Trim.Length > 0 Then
+            condiciones = condiciones & " AND SS.NUMSUCURSAL >='" & Me.TextBox9.Text.Trim.Replace("'", "''") & "'"
+        End If
+
+        If Me.TextBox10.Text.Trim.Length > 0 Then
+            condiciones = condiciones & " AND SS.NUMSUCURSAL <='" & Me.TextBox10.Text.Trim.Replace("'", "''") & "'"
+        End If
     End Sub
 
     Private Sub infSueldosJornalesSemestrales()
@@ -600,8 +609,8 @@ Public Class RegistroSueldoJornalesSemestrales
         If Tipo = 0 Then
             reporte = New Reportes.InfSueldosyJornalesAnual
             ' The annual register takes the employer number as shown in the combo, not its
-            ' CODSUCURSAL value, and the starting branch as the CODSUCURSAL of the number shown in TextBox9.
-            reporte.SetDataSource(informe.InfRegistroSueldoJornalesSemestralesAnual(FlatComboBox1.Text.Trim, condiciones, SUELDO, IPS, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, DIASLABORALES, REPOSO, HORASEXTRAS30, AGUINALDOPROPORCIONAL, VACACIONESPROPORCIONALES, canDecimales, CInt(TextBox1.Text), Val(funcion.Descripcion_Tabla("CODSUCURSAL", "SUCURSAL", "NUMSUCURSAL", TextBox9.Text.Trim, EmpCodigo)), 1))
+            ' CODSUCURSAL value; the branches are limited by condiciones, so no single branch is passed.
+            reporte.SetDataSource(informe.InfRegistroSueldoJornalesSemestralesAnual(FlatComboBox1.Text.Trim, condiciones, SUELDO, IPS, AUSENCIAS, HORASEXTRASNORMALES, HORASEXTRASNOCTURNAS, BONIFICACIONFAMILIAR, VACACIONES, VACACIONESCAUSADAS, VACACIONESVENCIDAS, AGUINALDO, HORASLABORALES, DIASLABORALES, REPOSO, HORASEXTRAS30, AGUINALDOPROPORCIONAL, VACACIONESPROPORCIONALES, canDecimales, CInt(TextBox1.Text), 0, 1))
         Else
             ' The semester is required only for the half-yearly register, so it is checked here
             ' rather than in Validaciones.

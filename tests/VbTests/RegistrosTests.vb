@@ -231,6 +231,15 @@ Public Class RegistrosTests
         Assert.Equal(3100000D, CDec(anual("Numero28")))
         Assert.Equal(6100000D, CDec(anual("Numero19")))
         Assert.Equal(2000000D, CDec(filas.Single(Function(r) r("NUMEMPLEADO") = "17032")("Numero20")))
+        ' Up to branch 1703 leaves out the employee of branch 1704, of the same employer number.
+        Ejecutar("INSERT INTO SUCURSAL(CODSUCURSAL, NUMSUCURSAL, DESSUCURSAL, CODEMPRESA, NUMPATRONAL) VALUES (17004, '1704', 'SUCURSAL SJ17 B', 1, 'SJ17')")
+        Empleado(17033, "OTRA SUCURSAL", #1/2/2034#, 3000000)
+        Ejecutar("UPDATE EMPLEADO SET CODSUCURSAL = 17004 WHERE CODEMPLEADO = 17033")
+        Cierre(17033, #3/1/2034#, 1, 240, 3000000)
+        f.TextBox4.Text = "17033"
+        f.TextBox10.Text = "1703"
+        f.cmdMostrar.PerformClick()
+        Assert.Equal("17031,17032", String.Join(",", Informe().Select(Function(r) r("NUMEMPLEADO")).OrderBy(Function(n) n)))
         f.Close()
     End Sub
 
