@@ -60,7 +60,7 @@ Public Class Auditoria
 
         sql = ""
         sql = "DECLARE @CODIGO AS NUMERIC(25) " & _
-            "SET @CODIGO = (SELECT ISNULL(MAX(CODIGO), 0) + 1 FROM AUDITORIATABLAS) " & _
+            "SET @CODIGO = (SELECT ISNULL(MAX(CODIGO), 0) + 1 FROM AUDITORIATABLAS WITH (UPDLOCK, HOLDLOCK)) " & _
             "INSERT INTO AUDITORIATABLAS(CODIGO, EMPRESA, TABLA, NUMCODIGO, DESCRIPCION, USUARIO, NIVEL, INSERTAR, MODIFICAR, ELIMINAR,IP,MAC)" & _
             " VALUES(@CODIGO, " & codEmpresa & ", @TABLA, @NUMCODIGO, @DESCRIPCION, @USUARIO, @NIVEL, " & insertar & ", " & modificar & ", " & eliminar & ", @IP, @MAC)"
         cmd.CommandText = sql
@@ -90,11 +90,13 @@ Public Class Auditoria
 
         sql = ""
         sql = "DECLARE @CODIGO AS NUMERIC(25) " & _
-            "SET @CODIGO = (SELECT ISNULL(MAX(CODIGO), 0) + 1 FROM AUDITORIALOGIN) " & _
+            "SET @CODIGO = (SELECT ISNULL(MAX(CODIGO), 0) + 1 FROM AUDITORIALOGIN WITH (UPDLOCK, HOLDLOCK)) " & _
             "INSERT INTO AUDITORIALOGIN(CODIGO, EMPRESA,SISTEMA, FECHA,USUARIO,NIVEL,IP,MAC," & NombreColumna(sistema) & " )" & _
             " VALUES(@CODIGO, " & codEmpresa & ", @SISTEMAS, @FECHA, @USUARIO, @NIVEL, @IP, @MAC,'1')"
         cmd = New SqlCommand(sql, cnn)
         cmd.CommandText = sql
+        ' The code is read and the row written in one transaction, so two logins at once cannot take the same code.
+        cmd.Transaction = cnn.BeginTransaction
         AgregarParametro(cmd, "@SISTEMAS", sistemas)
         AgregarParametro(cmd, "@FECHA", fecha)
         AgregarParametro(cmd, "@USUARIO", usuario)
@@ -102,6 +104,7 @@ Public Class Auditoria
         AgregarParametro(cmd, "@IP", ip)
         AgregarParametro(cmd, "@MAC", mac)
         cmd.ExecuteNonQuery()
+        cmd.Transaction.Commit()
         ser.Cerrar(cnn)
 
     End Sub
@@ -119,7 +122,7 @@ Public Class Auditoria
         End If
         sql = ""
         sql = "DECLARE @CODIGO AS NUMERIC(25) " & _
-            "SET @CODIGO = (SELECT ISNULL(MAX(CODIGO), 0) + 1 FROM AUDITORIAMOVIMIENTOS) " & _
+            "SET @CODIGO = (SELECT ISNULL(MAX(CODIGO), 0) + 1 FROM AUDITORIAMOVIMIENTOS WITH (UPDLOCK, HOLDLOCK)) " & _
             "INSERT INTO AUDITORIAMOVIMIENTOS(CODIGO, EMPRESA, MOVIMIENTO, SUCURSAL, COMPROBANTE, NUMERO, MONEDA, COTIZACION1, COTIZACION2, FECHAMOVIMIENTO, FECHAPROCESO, OBSERVACION, IMPORTE, DETALLE, USUARIO, NIVEL, INSERTAR, MODIFICAR, ELIMINAR,IP,MAC)" & _
             " VALUES(@CODIGO, " & codEmpresa & ", @MOVIMIENTO, @SUCURSAL, @COMPROBANTE, @NUMERO, @MONEDA, @COTIZACION1, @COTIZACION2, @FECHAMOVIMIENTO, @FECHAPROCESO, @OBSERVACION, @IMPORTE, @DETALLE, @USUARIO, @NIVEL, " & insertar & ", " & modificar & ", " & eliminar & ", @IP, @MAC)"
         cmd.CommandText = sql
